@@ -1,0 +1,54 @@
+Partial Class FRM_M42_001
+    Inherits FRM_COM01_001
+
+    Friend WithEvents btnHyoji As System.Windows.Forms.Button
+    Friend WithEvents lblCurrentName As System.Windows.Forms.Label
+    Friend WithEvents btnUrl As System.Windows.Forms.Button
+    Friend WithEvents btnMail As System.Windows.Forms.Button
+    Friend WithEvents bgWorkerKousin As System.ComponentModel.BackgroundWorker
+    Friend WithEvents txtItiranKm As MiteRio.Ctl_GcColorText
+    Friend WithEvents txtBikou As MiteRio.Ctl_GcColorText
+    Friend WithEvents pnlSetumei As System.Windows.Forms.Panel
+    Friend WithEvents txtSirskBnrCd1 As MiteRio.Ctl_GcCdBox
+    Friend WithEvents lblSirskBnrNm1 As System.Windows.Forms.Label
+    Friend WithEvents cboSirskSyubetu As MiteRio.Ctl_GcColorCombo
+    Friend WithEvents txtSirskKbn5 As MiteRio.Ctl_GcColorText
+    Friend WithEvents txtSirskKbn4 As MiteRio.Ctl_GcColorText
+    Friend WithEvents txtSirskKbn3 As MiteRio.Ctl_GcColorText
+    Friend WithEvents txtSirskKbn2 As MiteRio.Ctl_GcColorText
+    Friend WithEvents txtSirskKbn1 As MiteRio.Ctl_GcColorText
+    Friend WithEvents txtSihskCd As MiteRio.Ctl_GcCdBox
+    Friend WithEvents lblSihskRm As System.Windows.Forms.Label
+    Friend WithEvents lblShaSim As System.Windows.Forms.Label
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents lblSirskKbn5 As System.Windows.Forms.Label
+    Friend WithEvents lblSirskKbn4 As System.Windows.Forms.Label
+    Friend WithEvents lblSirskKbn3 As System.Windows.Forms.Label
+    Friend WithEvents lblSirskKbn2 As System.Windows.Forms.Label
+    Friend WithEvents lblSirskKbn1 As System.Windows.Forms.Label
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents txtItiranNum As MiteRio.Ctl_GcColorNum
+    Friend WithEvents txtItiranDate As MiteRio.Ctl_GcColorDate
+    Friend WithEvents cboItiranCombo As MiteRio.Ctl_GcColorCombo
+    Friend WithEvents lblCnter As System.Windows.Forms.Label
+    Friend WithEvents SpinButton1 As GrapeCity.Win.Editors.SpinButton
+    Friend WithEvents txtTegataSite As MiteRio.Ctl_GcColorNum
+    Friend WithEvents lblYayoiHjo As System.Windows.Forms.Label
+End Class
