@@ -106,7 +106,7 @@ namespace AdvanceSoftware.VBReport8
             EndReport();
             if (string.IsNullOrEmpty(FileName) || !File.Exists(FileName))
                 Fail(ReportErrorCode.TemplateNotFound, $"テンプレートがありません: {FileName}");
-            template = new XLWorkbook(FileName);
+            template = new XLWorkbook(new MemoryStream(File.ReadAllBytes(FileName)));
             output = new XLWorkbook();
             reportName = name;
             pages = new List<ReportDocument.PageBlock>();
@@ -119,7 +119,9 @@ namespace AdvanceSoftware.VBReport8
             EndPage();
             documents.TryGetValue(reportName, out var old);
             old?.Dispose();
-            documents[reportName] = new ReportDocument(reportName, output, pages);
+            documents.Remove(reportName);
+            if (pages.Count > 0) documents[reportName] = new ReportDocument(reportName, output, pages);
+            output.Dispose();
             template.Dispose();
             template = null;
             output = null;
@@ -156,7 +158,7 @@ namespace AdvanceSoftware.VBReport8
             pageNo = number;
             while (output.Worksheets.Contains(pageNo.ToString())) pageNo++;
             page = design.CopyTo(output, pageNo.ToString());
-            pages.Add(new ReportDocument.PageBlock { Sheet = page });
+            pages.Add(new ReportDocument.PageBlock { Sheet = page.Name });
         }
 
         internal void RepeatRows(int firstRow, int lastRow)

@@ -12,17 +12,25 @@ namespace AdvanceSoftware.VBReport8
     {
         internal sealed class PageBlock
         {
-            public IXLWorksheet Sheet;
+            public string Sheet;
             public int FirstRow, LastRow;
         }
 
+        readonly byte[] content;
         readonly XLWorkbook book;
         readonly List<PageBlock> pages;
 
-        internal ReportDocument(string name, XLWorkbook book, List<PageBlock> pages)
+        // The filled workbook is kept as its saved bytes (a ClosedXML workbook saves to a stream
+        // once) and read back for the pages.
+        internal ReportDocument(string name, XLWorkbook filled, List<PageBlock> pages)
         {
             Name = name;
-            this.book = book;
+            using (var ms = new MemoryStream())
+            {
+                filled.SaveAs(ms);
+                content = ms.ToArray();
+            }
+            book = new XLWorkbook(new MemoryStream(content));
             this.pages = pages;
         }
 
@@ -37,7 +45,7 @@ namespace AdvanceSoftware.VBReport8
             using (var fs = new FileStream(path, FileMode.Create, FileAccess.Write)) Save(fs);
         }
 
-        public void Save(Stream stream) => book.SaveAs(stream);
+        public void Save(Stream stream) => stream.Write(content, 0, content.Length);
 
         /// <summary>
         /// The texts of a page (0-based) as the sheet shows them, one row per sheet row of the page
@@ -46,7 +54,7 @@ namespace AdvanceSoftware.VBReport8
         public DataTable GetPageTable(int pageIndex)
         {
             var block = pages[pageIndex];
-            var ws = block.Sheet;
+            var ws = book.Worksheet(block.Sheet);
             int first = block.FirstRow > 0 ? block.FirstRow : 1;
             int last = block.LastRow > 0 ? block.LastRow : ws.LastRowUsed()?.RowNumber() ?? 0;
             int lastCol = ws.LastColumnUsed(XLCellsUsedOptions.All)?.ColumnNumber() ?? 0;
