@@ -180,7 +180,7 @@ namespace AdvanceSoftware.VBReport8
             foreach (var m in marks)
             {
                 var c = page.Cell(m.Value.RowNumber, m.Value.ColumnNumber);
-                if (c.DataType == XLDataType.Text && c.GetString() == m.Key) c.Value = Blank.Value;
+                if (c.DataType == XLDataType.Text && c.GetString().Trim() == m.Key) c.Value = Blank.Value;
             }
             page = null;
         }
