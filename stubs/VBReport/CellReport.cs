@@ -18,8 +18,9 @@
 //   margin.
 // - Markers that nothing wrote are blanked when their page ends. Formats, fonts, lines, column
 //   widths and page settings of the design stay on every page.
-// - A name missing from the sheet raises the Error event (ErrorCode CellNotFound) and the write is
-//   skipped; a missing template, sheet or document, or a call out of order, raises Error and throws.
+// - A name missing from the sheet raises the Error event (ErrorCode CellNotFound, once a name and
+//   sheet in a report) and the write is skipped; a missing template, sheet or document, or a call
+//   out of order, raises Error and throws a ReportException.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -39,6 +40,7 @@ namespace AdvanceSoftware.VBReport8
         readonly Dictionary<string, Dictionary<string, IXLAddress>> marksBySheet = new Dictionary<string, Dictionary<string, IXLAddress>>();
         List<ReportDocument.PageBlock> pages;
         readonly Dictionary<string, ReportDocument> documents = new Dictionary<string, ReportDocument>();
+        readonly HashSet<string> missing = new HashSet<string>();
 
         public CellReport()
         {
@@ -66,7 +68,8 @@ namespace AdvanceSoftware.VBReport8
             RequirePage();
             if (!marks.TryGetValue(name, out var at))
             {
-                Raise(ReportErrorCode.CellNotFound, $"セル {name} がシート {design.Name} にありません");
+                if (missing.Add(design.Name + "\t" + name))
+                    Raise(ReportErrorCode.CellNotFound, $"セル {name} がシート {design.Name} にありません");
                 return new CellRange(null);
             }
             return new CellRange(page.Range(at.RowNumber + y, at.ColumnNumber + x, at.RowNumber + y, at.ColumnNumber + x));
@@ -111,6 +114,7 @@ namespace AdvanceSoftware.VBReport8
             reportName = name;
             pages = new List<ReportDocument.PageBlock>();
             marksBySheet.Clear();
+            missing.Clear();
         }
 
         internal void EndReport()
