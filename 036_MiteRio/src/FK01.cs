@@ -1,6 +1,5 @@
 #pragma warning disable 0219, 0414, 1591, 0105, 0535, 1573
 
-using LornefenFkComBS;
 using GrapeCity.Win.Editors;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;

@@ -1,0 +1,145 @@
+using System;
+using System.Data;
+using System.Windows.Forms;
+
+namespace MiteRio
+{
+	/// <summary>
+	/// The running-program table C14_ACTIVE_PG: one row per company, terminal (TANID) and program
+	/// with the window handle of its screen (HWND 0 while it is starting). Programs whose
+	/// C12_PROGRAM.LOCK_KEY is the same non-blank key exclude each other on every terminal.
+	/// </summary>
+	public sealed partial class FK01
+	{
+		/// <summary>Registers the shown screen of a program on this terminal. Returns 0, or -255 with PO_ErrMsg.</summary>
+		public static int FK01_UpdateActivePG(string PI_PgId, IntPtr PI_Hwnd, ref string PO_ErrMsg)
+		{
+			PO_ErrMsg = "";
+			int cnt = 0;
+			Com01Def.Com01Err ret = gcnnMain.RunSql("UPDATE C14_ACTIVE_PG SET HWND = @HWND WHERE PG_ID = @PG_ID AND TANID = @TANID AND KAISYA_CD = @KAISYA_CD", ref cnt,
+				Prm("@HWND", PI_Hwnd.ToInt64()), Prm("@PG_ID", PI_PgId), Prm("@TANID", gstrTanmatu), Prm("@KAISYA_CD", gstrKaiCd));
+			if (ret == Com01Def.Com01Err.Inv)
+			{
+				ret = InsertActivePG(PI_PgId, PI_Hwnd.ToInt64());
+			}
+			if (ret != Com01Def.Com01Err.Ok)
+			{
+				PO_ErrMsg = "起動PGテーブルの更新に失敗しました。\r\n" + gcnnMain.ErrMsg;
+				return -255;
+			}
+			return 0;
+		}
+
+		/// <summary>
+		/// Registers a program as starting on this terminal unless a program with the same lock key
+		/// runs already. Returns 0 when registered; 1 when locked, with that program's lock key and
+		/// name and whether it runs on this terminal; -255 with PO_ErrMsg.
+		/// </summary>
+		public static int FK01_FncEntry_PGID(string PI_PgId, ref string PO_LockKey, ref string PO_LockPgNm, ref string PO_ErrMsg, ref bool PO_SameTanmatu)
+		{
+			PO_ErrMsg = "";
+			DataSet ds = new DataSet();
+			Com01Def.Com01Err ret = gcnnMain.ExecuteAdapter("SELECT A.TANID, P.PG_NM, P.LOCK_KEY FROM C14_ACTIVE_PG A INNER JOIN C12_PROGRAM P ON P.PG_ID = A.PG_ID " +
+				"WHERE P.LOCK_KEY <> '' AND P.LOCK_KEY = (SELECT LOCK_KEY FROM C12_PROGRAM WHERE PG_ID = @PG_ID) AND A.KAISYA_CD = @KAISYA_CD " +
+				"AND NOT (A.PG_ID = @PG_ID AND A.TANID = @TANID)", ref ds, "", Prm("@PG_ID", PI_PgId), Prm("@TANID", gstrTanmatu), Prm("@KAISYA_CD", gstrKaiCd));
+			if (ret == Com01Def.Com01Err.Ok)
+			{
+				DataRow row = ds.Tables[0].Rows[0];
+				PO_LockKey = Convert.ToString(row["LOCK_KEY"]).Trim();
+				PO_LockPgNm = Convert.ToString(row["PG_NM"]).Trim();
+				PO_SameTanmatu = Convert.ToString(row["TANID"]).Trim() == gstrTanmatu;
+				return 1;
+			}
+			if (ret == Com01Def.Com01Err.Inv)
+			{
+				ds = new DataSet();
+				ret = gcnnMain.ExecuteAdapter("SELECT HWND FROM C14_ACTIVE_PG WHERE PG_ID = @PG_ID AND TANID = @TANID AND KAISYA_CD = @KAISYA_CD", ref ds, "",
+					Prm("@PG_ID", PI_PgId), Prm("@TANID", gstrTanmatu), Prm("@KAISYA_CD", gstrKaiCd));
+				if (ret == Com01Def.Com01Err.Inv)
+				{
+					ret = InsertActivePG(PI_PgId, 0);
+				}
+			}
+			if (ret != Com01Def.Com01Err.Ok)
+			{
+				PO_ErrMsg = "起動PGテーブルの登録に失敗しました。\r\n" + gcnnMain.ErrMsg;
+				return -255;
+			}
+			return 0;
+		}
+
+		/// <summary>Takes a program of this terminal out of the table. Returns 0, or -255 with PO_ErrMsg.</summary>
+		public static int FK01_FncClear_PGID(string PI_PgId, ref string PO_ErrMsg)
+		{
+			PO_ErrMsg = "";
+			int cnt = 0;
+			if (gcnnMain.RunSql("DELETE FROM C14_ACTIVE_PG WHERE PG_ID = @PG_ID AND TANID = @TANID AND KAISYA_CD = @KAISYA_CD", ref cnt,
+				Prm("@PG_ID", PI_PgId), Prm("@TANID", gstrTanmatu), Prm("@KAISYA_CD", gstrKaiCd)) < 0)
+			{
+				PO_ErrMsg = "起動PGテーブルの削除に失敗しました。\r\n" + gcnnMain.ErrMsg;
+				return -255;
+			}
+			return 0;
+		}
+
+		/// <summary>
+		/// Looks for the shown screen of a program on this terminal, or of any program other than
+		/// this one when PI_PgId is blank. Returns 15 with its window handle when one is shown, 0
+		/// when none is, -255 with PO_ErrMsg.
+		/// </summary>
+		public static int FK01_FncCheckHyojiPG(string PI_PgId, ref IntPtr PO_Hwnd, ref string PO_ErrMsg)
+		{
+			PO_ErrMsg = "";
+			DataSet ds = new DataSet();
+			Com01Def.Com01Err ret = gcnnMain.ExecuteAdapter("SELECT HWND FROM C14_ACTIVE_PG WHERE HWND <> 0 AND " + (PI_PgId == "" ? "PG_ID <> @PG_ID" : "PG_ID = @PG_ID") +
+				" AND TANID = @TANID AND KAISYA_CD = @KAISYA_CD", ref ds, "",
+				Prm("@PG_ID", PI_PgId == "" ? gstrPgID : PI_PgId), Prm("@TANID", gstrTanmatu), Prm("@KAISYA_CD", gstrKaiCd));
+			if (ret < 0)
+			{
+				PO_ErrMsg = "起動PGテーブルの読み込みに失敗しました。\r\n" + gcnnMain.ErrMsg;
+				return -255;
+			}
+			if (ret == Com01Def.Com01Err.Inv)
+			{
+				return 0;
+			}
+			PO_Hwnd = new IntPtr(Convert.ToInt64(ds.Tables[0].Rows[0]["HWND"]));
+			return 15;
+		}
+
+		/// <summary>
+		/// Brings a window to the front, restoring it when minimised. Only the windows of this
+		/// process can be reached; another handle is left as it is. Returns 0.
+		/// </summary>
+		public static int FK01_FncToTopGamen(ref IntPtr PI_Hwnd, ref string PO_ErrMsg)
+		{
+			PO_ErrMsg = "";
+			foreach (Form frm in Application.OpenForms)
+			{
+				if (frm.IsHandleCreated && frm.Handle == PI_Hwnd)
+				{
+					if (frm.WindowState == FormWindowState.Minimized)
+					{
+						frm.WindowState = FormWindowState.Normal;
+					}
+					frm.Activate();
+					break;
+				}
+			}
+			return 0;
+		}
+
+		/// <summary>FK01_FncToTopGamen for a handle passed by value.</summary>
+		public static int FK01_FncToTopGamenEx(IntPtr PI_Hwnd, ref string PO_ErrMsg)
+		{
+			return FK01_FncToTopGamen(ref PI_Hwnd, ref PO_ErrMsg);
+		}
+
+		private static Com01Def.Com01Err InsertActivePG(string PI_PgId, long PI_Hwnd)
+		{
+			int cnt = 0;
+			return gcnnMain.RunSql("INSERT INTO C14_ACTIVE_PG (KAISYA_CD, TANID, PG_ID, HWND) VALUES (@KAISYA_CD, @TANID, @PG_ID, @HWND)", ref cnt,
+				Prm("@KAISYA_CD", gstrKaiCd), Prm("@TANID", gstrTanmatu), Prm("@PG_ID", PI_PgId), Prm("@HWND", PI_Hwnd));
+		}
+	}
+}
