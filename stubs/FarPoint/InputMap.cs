@@ -1,0 +1,87 @@
+// Stand-in for FarPoint Spread for Windows Forms (see FpSpread.cs): key bindings. Each grid has one
+// map for keys pressed while the grid has focus and one for keys pressed while its cell editor has it;
+// a map binds a keystroke to one of the SpreadActions.
+using System;
+using System.Collections.Generic;
+using System.Windows.Forms;
+
+namespace FarPoint.Win.Spread
+{
+    public enum InputMapMode { WhenFocused, WhenAncestorOfFocused }
+
+    public sealed class Keystroke
+    {
+        public Keystroke(Keys keyCode, Keys modifiers) { KeyCode = keyCode & Keys.KeyCode; Modifiers = modifiers & Keys.Modifiers; }
+        public Keys KeyCode { get; }
+        public Keys Modifiers { get; }
+        public override bool Equals(object obj) => obj is Keystroke k && k.KeyCode == KeyCode && k.Modifiers == Modifiers;
+        public override int GetHashCode() => (int)(KeyCode | Modifiers);
+    }
+
+    /// <summary>The things a key can be bound to.</summary>
+    public sealed class SpreadActions
+    {
+        readonly string name;
+        SpreadActions(string name) { this.name = name; }
+        public override string ToString() => name;
+
+        public static readonly object None = new SpreadActions("None");
+        public static readonly object MoveToNextRow = new SpreadActions("MoveToNextRow");
+        public static readonly object MoveToPreviousRow = new SpreadActions("MoveToPreviousRow");
+        public static readonly object MoveToNextColumn = new SpreadActions("MoveToNextColumn");
+        public static readonly object MoveToPreviousColumn = new SpreadActions("MoveToPreviousColumn");
+        public static readonly object MoveToNextColumnWrap = new SpreadActions("MoveToNextColumnWrap");
+        public static readonly object MoveToPreviousColumnWrap = new SpreadActions("MoveToPreviousColumnWrap");
+        public static readonly object MoveToFirstColumn = new SpreadActions("MoveToFirstColumn");
+        public static readonly object MoveToLastColumn = new SpreadActions("MoveToLastColumn");
+        public static readonly object MoveToFirstCell = new SpreadActions("MoveToFirstCell");
+        public static readonly object MoveToLastCell = new SpreadActions("MoveToLastCell");
+        public static readonly object MoveToNextPageOfRows = new SpreadActions("MoveToNextPageOfRows");
+        public static readonly object MoveToPreviousPageOfRows = new SpreadActions("MoveToPreviousPageOfRows");
+        public static readonly object StartEditing = new SpreadActions("StartEditing");
+        public static readonly object CancelEditing = new SpreadActions("CancelEditing");
+    }
+
+    public class InputMap
+    {
+        readonly Dictionary<Keystroke, object> map = new Dictionary<Keystroke, object>();
+
+        public InputMap Parent { get; set; }
+
+        public void Put(Keystroke keystroke, object action) => map[keystroke] = action;
+
+        /// <summary>The action bound to the keystroke here or in the parent map; null when none.</summary>
+        public object Get(Keystroke keystroke)
+            => map.TryGetValue(keystroke, out var a) ? a : Parent?.Get(keystroke);
+
+        public void Remove(Keystroke keystroke) => map.Remove(keystroke);
+
+        public void Clear() => map.Clear();
+
+        internal static InputMap DefaultFor(InputMapMode mode)
+        {
+            var m = new InputMap();
+            void Put(Keys k, Keys mods, object a) => m.Put(new Keystroke(k, mods), a);
+            Put(Keys.Up, Keys.None, SpreadActions.MoveToPreviousRow);
+            Put(Keys.Down, Keys.None, SpreadActions.MoveToNextRow);
+            Put(Keys.Enter, Keys.None, SpreadActions.MoveToNextRow);
+            Put(Keys.Enter, Keys.Shift, SpreadActions.MoveToPreviousRow);
+            Put(Keys.Tab, Keys.None, SpreadActions.MoveToNextColumnWrap);
+            Put(Keys.Tab, Keys.Shift, SpreadActions.MoveToPreviousColumnWrap);
+            Put(Keys.PageDown, Keys.None, SpreadActions.MoveToNextPageOfRows);
+            Put(Keys.PageUp, Keys.None, SpreadActions.MoveToPreviousPageOfRows);
+            Put(Keys.Escape, Keys.None, SpreadActions.CancelEditing);
+            if (mode == InputMapMode.WhenFocused)
+            {
+                Put(Keys.Left, Keys.None, SpreadActions.MoveToPreviousColumn);
+                Put(Keys.Right, Keys.None, SpreadActions.MoveToNextColumn);
+                Put(Keys.Home, Keys.None, SpreadActions.MoveToFirstColumn);
+                Put(Keys.End, Keys.None, SpreadActions.MoveToLastColumn);
+                Put(Keys.Home, Keys.Control, SpreadActions.MoveToFirstCell);
+                Put(Keys.End, Keys.Control, SpreadActions.MoveToLastCell);
+                Put(Keys.F2, Keys.None, SpreadActions.StartEditing);
+            }
+            return m;
+        }
+    }
+}
