@@ -109,7 +109,7 @@ Partial Public Class CLS_D41_Nsk
                 Case Com01Def.Com01Err.LockErr
                     PO_ErrMsg = "他端末もしくは自端末で処理中のため、追加処理ができませんでした。" &
                                 vbCrLf & "(入出庫データヘッダ　データNo[" & PI_HdStruct.DATA_NO & "])"
-                Case Com01Def.Com01Err.Normal
+                Case Com01Def.Com01Err.Ok
                     PO_DenNoMsg = "登録した伝票Noは" & vbCrLf & "[" & PI_HdStruct.DEN_NO & "]です。"
                     GoTo RESULT
                 Case Else
@@ -197,7 +197,7 @@ ErrTrap:
                 Case Com01Def.Com01Err.LockErr
                     PO_ErrMsg = "他端末もしくは自端末で処理中のため、更新処理ができませんでした。" &
                                 vbCrLf & "(入出庫データヘッダ　データNo[" & PI_HdStruct.DATA_NO & "])"
-                Case Com01Def.Com01Err.Normal
+                Case Com01Def.Com01Err.Ok
                     If iCnt = 0 Then
                         PO_ErrMsg = "更新データがありませんでした。" &
                                     vbCrLf & "(入出庫データヘッダ　データNo[" & PI_HdStruct.DATA_NO & "])"
@@ -242,7 +242,7 @@ ErrTrap:
             com01Ret = m_Com01.RunSql(strSQL, 0)
 
             Select Case com01Ret
-                Case Com01Def.Com01Err.Normal
+                Case Com01Def.Com01Err.Ok
                     GoTo RESULT
                 Case Com01Def.Com01Err.LockErr
                     PO_ErrMsg = "他端末もしくは自端末で処理中のため、更新処理ができませんでした。" &
@@ -366,7 +366,7 @@ ErrTrap:
                 Case Com01Def.Com01Err.LockErr
                     PO_ErrMsg = "他端末もしくは自端末で処理中のため、追加処理ができませんでした。" &
                                 vbCrLf & "(入出庫データボディ　データNo[" & PI_DataNo & "]　明細SEQ[" & PI_BdStruct.MEI_SEQ & "])"
-                Case Com01Def.Com01Err.Normal
+                Case Com01Def.Com01Err.Ok
                     GoTo RESULT
                 Case Else
                     PO_ErrMsg = "入出庫データボディの追加に失敗しました。" &
@@ -447,7 +447,7 @@ ErrTrap:
                 Case Com01Def.Com01Err.LockErr
                     PO_ErrMsg = "他端末もしくは自端末で処理中のため、更新処理ができませんでした。" &
                                 vbCrLf & "(入出庫データボディ　データNo[" & PI_DataNo & "]　明細SEQ[" & PI_BdStruct.MEI_SEQ & "])"
-                Case Com01Def.Com01Err.Normal
+                Case Com01Def.Com01Err.Ok
                     If iCnt = 0 Then
                         PO_ErrMsg = "更新データがありませんでした。" &
                                     vbCrLf & "(入出庫データボディ　データNo[" & PI_DataNo & "]　明細SEQ[" & PI_BdStruct.MEI_SEQ & "])"

@@ -36,7 +36,7 @@ Partial Public Class CLS_D41_Nsk
                                               ByVal PI_DenkuCd As String, ByVal PI_SurFugo As Integer,
                                               ByVal PI_ZaikFugo As Integer, ByVal PI_MntYmd As String,
                                               ByRef PO_ErrMsg As String) As Integer
-        ' The result stays -255 unless the statement reports Success. A key conflict, a lock, any
+        ' The result stays -255 unless the statement reports Ok. A key conflict, a lock, any
         ' other status or an exception leaves -255, with PO_ErrMsg set.
         Dim iRtn As Integer = -255
 
@@ -194,7 +194,7 @@ Partial Public Class CLS_D41_Nsk
             ' PrKeyErr, LockErr and all other statuses get separate messages so the user can tell
             ' a duplicate row or a concurrent lock from a general failure.
             Select Case udtRet
-                Case Com01Def.Com01Err.Success
+                Case Com01Def.Com01Err.Ok
                 Case Com01Def.Com01Err.PrKeyErr
                     PO_ErrMsg = "他端末もしくは自端末で同じ主キーをもつデータが登録されたため登録できませんでした。" & vbCrLf & _
                                 "(倉庫商品累計(ロット商品分)　入出庫データNo[" & PI_DataNo & "])"
@@ -352,7 +352,7 @@ Partial Public Class CLS_D41_Nsk
 
             udtRet = m_Com01.RunSql(sbSQL.ToString(), 0)
             Select Case udtRet
-                Case Com01Def.Com01Err.Success
+                Case Com01Def.Com01Err.Ok
                 Case Com01Def.Com01Err.PrKeyErr
                     PO_ErrMsg = "他端末もしくは自端末で同じ主キーをもつデータが登録されたため登録できませんでした。" & vbCrLf & _
                                 "(倉庫商品累計(ロット入庫商品分)　入出庫データNo[" & PI_DataNo & "])"
@@ -411,11 +411,11 @@ Partial Public Class CLS_D41_Nsk
             Select Case udtRet
                 Case Com01Def.Com01Err.LockErr
                     ' LockErr means another terminal or this one is processing the same rows.
-                    ' Every other status except Success is reported as an update failure.
+                    ' Every other status except Ok is reported as an update failure.
                     PO_ErrMsg = "他端末もしくは自端末で処理中のため、更新処理ができませんでした。"
                     PO_ErrMsg = PO_ErrMsg & vbCrLf & "(倉庫商品累計　入出庫データNo[" & PI_DataNo & "])"
                     Exit Try
-                Case Com01Def.Com01Err.Success
+                Case Com01Def.Com01Err.Ok
                 Case Else
                     PO_ErrMsg = "倉庫商品累計の更新に失敗しました。"
                     PO_ErrMsg = PO_ErrMsg & vbCrLf & "(倉庫商品累計　入出庫データNo[" & PI_DataNo & "])"
@@ -476,7 +476,7 @@ Partial Public Class CLS_D41_Nsk
             ' is disposed in Finally.
             udtRet = FK01.gcnnMain.ExecuteAdapter(sbSQL.ToString(), daData, "")
 
-            If udtRet <> Com01Def.Com01Err.Success Then
+            If udtRet <> Com01Def.Com01Err.Ok Then
                 If udtRet = Com01Def.Com01Err.Inv Then  ' データなし
                     iRtn = 15
                     Exit Try
@@ -593,7 +593,7 @@ Partial Public Class CLS_D41_Nsk
             sbSQL.AppendLine(") ")
             udtRet = m_Com01.RunSql(sbSQL.ToString(), 0)
             Select Case udtRet
-                Case Com01Def.Com01Err.Success
+                Case Com01Def.Com01Err.Ok
                 Case Com01Def.Com01Err.PrKeyErr
                     PO_ErrMsg = "他端末もしくは自端末で同じ主キーをもつデータが登録されたため登録できませんでした。" & vbCrLf & _
                                 "(倉庫別商品在庫マスタ　倉庫コード[" & PI_SoukoCd & "]　商品コード[" & PI_HinCd & "])"

@@ -20,6 +20,9 @@ Partial Public Class CLS_D41_Nsk
         Dim Zaik As Integer
     End Structure
 
+    ' 品名マスタ未登録時の区分の既定値(MakeSqlReadのISNULL)
+    Private Const C_DEFAULT_DAMY_0 As Integer = 0
+
 #End Region
 
 #Region "VRID定数定義"

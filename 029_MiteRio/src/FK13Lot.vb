@@ -9,7 +9,7 @@ Imports Common.CommonDefine
 ''' The dialog receives its input through m_SansyoInfo and hands the user's pick back through the
 ''' same variable.
 ''' </summary>
-Module FK13Lot
+Public Module FK13Lot
 #Region "定数"
     Private Const C_MODULE_NAME As String = "FK13Lot"
     Private Const C_GAMEN_NAME_NORMAL As String = "ロット別在庫一覧"              '0:通常

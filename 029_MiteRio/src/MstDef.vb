@@ -6,7 +6,7 @@ Imports FarPoint.Win.Spread
 Imports GrapeCity.Win.Editors
 
 
-Module MstDef
+Public Module MstDef
 
     '/////////////////////////////////////////////////////////////////////////////////////////
     '
@@ -63,6 +63,21 @@ Module MstDef
         Skip = 0    '無変更
         Add = 1
         Upd = 2
+    End Enum
+
+    '処理結果
+    Public Enum defCom
+        Err_Normal = 0
+    End Enum
+
+    '原価計算法
+    Public Enum defGenkaHou
+        Hyoujun = FKDef.genmGenkaHou.StandardCost
+    End Enum
+
+    '棚卸評価法
+    Public Enum defTanaHou
+        Hyoujun = FKDef.genmTanaHou.StandardCost
     End Enum
 
 #Region "structure 内の定数定義"

@@ -1,0 +1,170 @@
+Imports FarPoint.Win.Spread
+
+''' <summary>
+''' ロット別在庫一覧: lists the lots that FK13Lot.ShowSansyo put in FK13Lot.m_SansyoInfo and, when
+''' the caller allows a pick, hands the chosen lot back through m_SansyoInfo.SelLot/IsSelected.
+''' The caller sets the title.
+''' </summary>
+Partial Public Class FRM_FK13_LOT
+
+    Private Const C_GAMEN_NAME As String = "ロット別在庫一覧"
+
+    '列
+    Private Enum enmCol
+        LOT_NO
+        LOT_RENBAN
+        SELL_BY_YMD
+        KIKAKU
+        BIKOU
+        LOT_IN_YMD
+        LOT_GENTANKA
+        SirSur
+        SirJur
+        JituSur
+        JituJur
+        YukoSur
+        YukoJur
+    End Enum
+
+    Public Sub New()
+
+        Call InitializeComponent()
+
+        Dim sErrMsg As String = ""
+        Try
+            With spd1_Main
+                .OperationMode = OperationMode.RowMode
+                .ColumnCount = [Enum].GetValues(GetType(enmCol)).Length
+                .RowCount = 0
+                SetHeader(enmCol.LOT_NO, "ロットNo", 110)
+                SetHeader(enmCol.LOT_RENBAN, "ロット連番", 70)
+                SetHeader(enmCol.SELL_BY_YMD, "賞味期限", 80)
+                SetHeader(enmCol.KIKAKU, gstrKIKAKU_TITLE, 90)
+                SetHeader(enmCol.BIKOU, "備考", 120)
+                SetHeader(enmCol.LOT_IN_YMD, "入庫日", 80)
+                SetHeader(enmCol.LOT_GENTANKA, "原価単価", 80)
+                SetHeader(enmCol.SirSur, "仕入数", 70)
+                SetHeader(enmCol.SirJur, "仕入重量", 70)
+                SetHeader(enmCol.JituSur, "実在数", 70)
+                SetHeader(enmCol.JituJur, "実在重量", 70)
+                SetHeader(enmCol.YukoSur, "有効数", 70)
+                SetHeader(enmCol.YukoJur, "有効重量", 70)
+            End With
+        Catch ex As Exception
+            Dim sf As StackFrame = New StackTrace().GetFrame(0)
+            sErrMsg = ex.Message & vbCrLf & vbCrLf & sf.GetMethod.ReflectedType.ToString & vbCrLf & sf.GetMethod.Name
+        Finally
+            If sErrMsg <> "" Then
+                MessageBox.Show(sErrMsg, C_GAMEN_NAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Me.DialogResult = System.Windows.Forms.DialogResult.Abort
+            End If
+        End Try
+
+    End Sub
+
+    Private Sub SetHeader(ByVal PI_Col As enmCol, ByVal PI_Text As String, ByVal PI_Width As Integer)
+        spd1_Main.ColumnHeader.Cells(0, PI_Col).Text = If(PI_Text = "", "規格", PI_Text)
+        spd1_Main.Columns(PI_Col).Width = PI_Width
+    End Sub
+
+    Private Sub FRM_FK13_LOT_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+
+        With FK13Lot.m_SansyoInfo
+            lblHin.Text = .HIN_CD & "  " & .HIN_NM1 & " " & .HIN_NM2
+            lblSouko.Text = .SOUKO_CD & "  " & .SOUKO_RM
+
+            spd1_Main.RowCount = .LotLst.Count
+            For ii As Integer = 0 To .LotLst.Count - 1
+                With .LotLst(ii)
+                    spd1_Main.SetText(ii, enmCol.LOT_NO, .LOT_NO)
+                    spd1_Main.SetText(ii, enmCol.LOT_RENBAN, CStr(.LOT_RENBAN))
+                    spd1_Main.SetText(ii, enmCol.SELL_BY_YMD, .SELL_BY_YMD)
+                    spd1_Main.SetText(ii, enmCol.KIKAKU, .KIKAKU)
+                    spd1_Main.SetText(ii, enmCol.BIKOU, .BIKOU)
+                    spd1_Main.SetText(ii, enmCol.LOT_IN_YMD, .LOT_IN_YMD)
+                    spd1_Main.SetText(ii, enmCol.LOT_GENTANKA, .LOT_GENTANKA.ToString(gstrFmtTankaSyosuDisp))
+                    spd1_Main.SetText(ii, enmCol.SirSur, .SirSur.ToString(gstrFmtSurSyosuDisp))
+                    spd1_Main.SetText(ii, enmCol.SirJur, .SirJur.ToString(gstrFmtJurSyosuDisp))
+                    spd1_Main.SetText(ii, enmCol.JituSur, .JituSur.ToString(gstrFmtSurSyosuDisp))
+                    spd1_Main.SetText(ii, enmCol.JituJur, .JituJur.ToString(gstrFmtJurSyosuDisp))
+                    spd1_Main.SetText(ii, enmCol.YukoSur, .YukoSur.ToString(gstrFmtSurSyosuDisp))
+                    spd1_Main.SetText(ii, enmCol.YukoJur, .YukoJur.ToString(gstrFmtJurSyosuDisp))
+                    If .LOT_RENBAN = FK13Lot.m_SansyoInfo.InitSel_LOT_RENBAN Then
+                        spd1_Main.SetActiveCell(ii, 0)
+                    End If
+                End With
+            Next
+
+            lblTotal.Text = "実在数 " & .Total.JituSur.ToString(gstrFmtSurSyosuDisp) &
+                            "  実在重量 " & .Total.JituJur.ToString(gstrFmtJurSyosuDisp) &
+                            "  有効数 " & .Total.YukoSur.ToString(gstrFmtSurSyosuDisp) &
+                            "  有効重量 " & .Total.YukoJur.ToString(gstrFmtJurSyosuDisp)
+
+            btnSelect.Enabled = .CanSelect AndAlso .LotLst.Count > 0
+        End With
+
+    End Sub
+
+    ''' <summary>
+    ''' The active row's lot goes back to FK13Lot.ShowSansyo through m_SansyoInfo, and the dialog
+    ''' closes.
+    ''' </summary>
+    Private Sub SelectData()
+        Dim iRow As Integer = spd1_Main.ActiveRowIndex
+        If Not btnSelect.Enabled OrElse iRow < 0 OrElse iRow >= FK13Lot.m_SansyoInfo.LotLst.Count Then Exit Sub
+
+        Dim lot As FK13Lot.gtypFK13LotMeisai = FK13Lot.m_SansyoInfo.LotLst(iRow)
+        Dim sel As FK13Lot.gtypFK13SelLot = Nothing
+        sel.Initialize()
+        sel.LOT_NO = lot.LOT_NO
+        sel.LOT_RENBAN = lot.LOT_RENBAN
+        sel.SELL_BY_YMD = lot.SELL_BY_YMD
+        sel.KIKAKU = lot.KIKAKU
+        sel.BIKOU = lot.BIKOU
+        sel.BIKOU2 = lot.BIKOU2
+        sel.TANI_NM = lot.TANI_NM
+        sel.Jur_TANI_NM = lot.Jur_TANI_NM
+        sel.LOT_IN_YMD = lot.LOT_IN_YMD
+        sel.LOT_GENTANKA = lot.LOT_GENTANKA
+        sel.LOT_GENTANKA_JYU = lot.LOT_GENTANKA_JYU
+        sel.JUR_HISSU_FL = lot.JUR_HISSU_FL
+        sel.LOT_SIR_JUR = lot.SirJur
+        sel.LOT_SIR_SUR = lot.SirSur
+        sel.LOT_SIR_AvJUR = If(lot.SirSur = 0, 0D, lot.SirJur / lot.SirSur)
+
+        FK13Lot.m_SansyoInfo.SelLot = sel
+        FK13Lot.m_SansyoInfo.IsSelected = True
+        Me.Close()
+    End Sub
+
+    Private Sub btnSelect_Click(sender As Object, e As EventArgs) Handles btnSelect.Click
+        SelectData()
+    End Sub
+
+    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
+        Me.Close()
+    End Sub
+
+    Private Sub spd1_CellDoubleClick(sender As Object, e As CellClickEventArgs) Handles spd1.CellDoubleClick
+        SelectData()
+    End Sub
+
+    Private Sub spd1_KeyDown(sender As Object, e As KeyEventArgs) Handles spd1.KeyDown
+        If e.KeyCode = Keys.Enter Then
+            e.Handled = True
+            SelectData()
+        End If
+    End Sub
+
+    Private Sub FRM_FK13_LOT_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+        Select Case e.KeyCode
+            Case Keys.F5
+                e.Handled = True
+                SelectData()
+            Case Keys.Escape
+                e.Handled = True
+                Me.Close()
+        End Select
+    End Sub
+
+End Class
