@@ -3,10 +3,14 @@
 // that keeps a Modified flag of its own (set by what the user does, left alone by code that sets
 // Text or Value), shows its side buttons, hosts a drop-down (list or calendar) on the form below
 // the editor without taking the focus from it, steps its value with the spin keys, and shows
-// DisabledBackColor/DisabledForeColor while disabled.
+// DisabledBackColor/DisabledForeColor while disabled. The side buttons are child controls at the
+// right edge; the text keeps clear of them through the text box's right margin (Mono: the width
+// of its text view; Windows: EM_SETMARGINS).
 using System;
 using System.ComponentModel;
 using System.Drawing;
+using System.Reflection;
+using System.Runtime.InteropServices;
 using System.Windows.Forms;
 
 namespace GrapeCity.Win.Editors
@@ -36,6 +40,7 @@ namespace GrapeCity.Win.Editors
         private bool _modified;
         private bool _userEdit;
         private string _shownText = "";
+        private bool _hadMargin;
         private Control _dropDown;
         private ContentAlignment _contentAlignment = ContentAlignment.MiddleLeft;
         private Color _disabledBackColor = SystemColors.Control;
@@ -194,6 +199,7 @@ namespace GrapeCity.Win.Editors
             if (_internalSet > 0)
             {
                 base.OnTextChanged(e);
+                ApplyButtonMargin();
                 return;
             }
             string keep = OnUserEdit(text);
@@ -204,6 +210,7 @@ namespace GrapeCity.Win.Editors
                 if (keep == text)
                 {
                     base.OnTextChanged(e);
+                    ApplyButtonMargin();
                     return;
                 }
                 int caret = Math.Max(0, SelectionStart - (text.Length - keep.Length));
@@ -226,6 +233,17 @@ namespace GrapeCity.Win.Editors
         {
             CloseDropDown();
             base.OnLostFocus(e);
+        }
+
+        /// <summary>The arrow keys (and Enter/Escape while the drop-down is open) go to the editor,
+        /// not to the form's focus movement.</summary>
+        protected override bool IsInputKey(Keys keyData)
+        {
+            Keys key = keyData & Keys.KeyCode;
+            bool alt = (keyData & Keys.Alt) == Keys.Alt;
+            if (key == Keys.Up || key == Keys.Down || key == Keys.Left || key == Keys.Right) return !alt || key == Keys.Down;
+            if ((key == Keys.Enter || key == Keys.Escape) && DroppedDown) return true;
+            return base.IsInputKey(keyData);
         }
 
         protected override void OnKeyDown(KeyEventArgs e)
@@ -300,6 +318,45 @@ namespace GrapeCity.Win.Editors
             content.Parent?.Controls.Remove(content);
             content.Dispose();
             DropDownClosed?.Invoke(this, EventArgs.Empty);
+        }
+
+        private static readonly FieldInfo MonoDocument = typeof(TextBoxBase).GetField("document", BindingFlags.Instance | BindingFlags.NonPublic);
+
+        [DllImport("user32.dll")]
+        private static extern IntPtr SendMessage(IntPtr hWnd, int msg, IntPtr wParam, IntPtr lParam);
+
+        /// <summary>Keeps the text left of the side buttons.</summary>
+        internal void ApplyButtonMargin()
+        {
+            int margin = 0;
+            foreach (var b in SideButtons)
+            {
+                if (b.View != null && b.Visible) margin += b.View.Width;
+            }
+            if (!IsHandleCreated || (margin == 0 && !_hadMargin)) return;
+            _hadMargin = margin > 0;
+            var doc = MonoDocument?.GetValue(this);
+            if (doc == null)
+            {
+                SendMessage(Handle, 0xD3, (IntPtr)2, (IntPtr)(margin << 16));
+                return;
+            }
+            const BindingFlags any = BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public;
+            doc.GetType().GetProperty("ViewPortWidth", any)?.SetValue(doc, Math.Max(1, ClientSize.Width - margin));
+            doc.GetType().GetMethod("RecalculateAlignments", any, null, Type.EmptyTypes, null)?.Invoke(doc, null);
+            Invalidate();
+        }
+
+        protected override void OnHandleCreated(EventArgs e)
+        {
+            base.OnHandleCreated(e);
+            ApplyButtonMargin();
+        }
+
+        protected override void OnSizeChanged(EventArgs e)
+        {
+            base.OnSizeChanged(e);
+            ApplyButtonMargin();
         }
 
         protected override void Dispose(bool disposing)

@@ -7,7 +7,8 @@
 //   any other name                      calls the target's public method of that name with no
 //                                       arguments (the editors have ShortcutClear, SwitchDropDown,
 //                                       SetZero, SwitchSign).
-// A key whose action the target does not have is left to the control.
+// A key whose action the target does not have is left to the control, and so are all keys
+// while the focused editor's drop-down is open.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -131,7 +132,7 @@ namespace GrapeCity.Win.Editors
             {
                 if (m.Msg != WM_KEYDOWN && m.Msg != WM_SYSKEYDOWN) return false;
                 var focused = Control.FromChildHandle(m.HWnd);
-                if (focused == null) return false;
+                if (focused == null || (focused as EditBase)?.DroppedDown == true) return false;
                 var key = (Keys)((int)(long)m.WParam & 0xFFFF);
                 if (key == Keys.ShiftKey || key == Keys.ControlKey || key == Keys.Menu) return false;
                 return ProcessKey(focused, key | Control.ModifierKeys);

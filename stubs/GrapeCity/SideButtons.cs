@@ -28,7 +28,13 @@ namespace GrapeCity.Win.Editors
         public bool Visible
         {
             get { return _visible; }
-            set { _visible = value; if (View != null) View.Visible = value; }
+            set
+            {
+                _visible = value;
+                if (View == null) return;
+                View.Visible = value;
+                Owner.ApplyButtonMargin();
+            }
         }
 
         internal abstract Control CreateView();
@@ -42,14 +48,17 @@ namespace GrapeCity.Win.Editors
             View.Dock = DockStyle.Right;
             View.Width = 16;
             owner.Controls.Add(View);
+            owner.ApplyButtonMargin();
         }
 
         internal void Detach()
         {
-            if (View != null && Owner != null) Owner.Controls.Remove(View);
+            var owner = Owner;
+            if (View != null && owner != null) owner.Controls.Remove(View);
             View?.Dispose();
             View = null;
             Owner = null;
+            owner?.ApplyButtonMargin();
         }
 
         /// <summary>A button that takes no focus, so a click leaves the editor focused.</summary>
