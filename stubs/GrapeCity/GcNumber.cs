@@ -1,7 +1,10 @@
 // Stand-in for GrapeCity InputMan (GrapeCity.Win.Editors): GcNumber, the number editor. Written
-// from the project's callers. Value is a Decimal? kept within MinValue..MaxValue and the sign that
-// ValueSign allows. While focused the editor shows the plain number and takes digits, one
-// decimal point and a minus sign, no more digits than Fields allow; Value follows each keystroke.
+// from the project's callers. Value is a Decimal?; a value set by code is kept within
+// MinValue..MaxValue and the sign that ValueSign allows. While focused the editor shows the plain
+// number and takes digits, one decimal point and a minus sign (when MinValue is negative), no
+// more digits than Fields allow; Value follows each keystroke. A typed value outside
+// MinValue..MaxValue stays as typed, for the Validating handlers (the framework's editors apply
+// their invalid-value action there).
 // Unfocused it shows the value as DisplayFields say (zero padding, digit grouping, decimals), or
 // AlternateText for null and zero. Text gives the plain number ("" for null), so code can use it
 // in SQL or CDec.
@@ -129,7 +132,7 @@ namespace GrapeCity.Win.Editors
             decimal? v;
             if (!TryParseEdit(text, out v)) return _lastEditText;
             _lastEditText = text;
-            _value = Normalize(v);
+            _value = v.HasValue ? Sign(v.Value) : v;
             return text;
         }
 
@@ -148,9 +151,7 @@ namespace GrapeCity.Win.Editors
             if (dot >= 0 && (Fields.DecimalPart.MaxDigits == 0 || decPart.Length > Fields.DecimalPart.MaxDigits)) return false;
             if (intPart.Length + decPart.Length == 0) return true;
             decimal d = decimal.Parse((intPart.Length == 0 ? "0" : intPart) + (decPart.Length == 0 ? "" : "." + decPart), CultureInfo.InvariantCulture);
-            if (negative) d = -d;
-            if ((d > 0 && d > _maxValue) || (d < 0 && d < _minValue)) return false;
-            value = d;
+            value = negative ? -d : d;
             return true;
         }
 
@@ -166,10 +167,14 @@ namespace GrapeCity.Win.Editors
         private decimal? Normalize(decimal? value)
         {
             if (!value.HasValue) return null;
-            decimal v = value.Value;
-            if (_valueSign == ValueSignControl.Positive) v = Math.Abs(v);
-            else if (_valueSign == ValueSignControl.Negative) v = -Math.Abs(v);
-            return Math.Min(_maxValue, Math.Max(_minValue, v));
+            return Math.Min(_maxValue, Math.Max(_minValue, Sign(value.Value)));
+        }
+
+        private decimal Sign(decimal v)
+        {
+            if (_valueSign == ValueSignControl.Positive) return Math.Abs(v);
+            if (_valueSign == ValueSignControl.Negative) return -Math.Abs(v);
+            return v;
         }
 
         private void ShowValue()
