@@ -34,7 +34,7 @@ namespace GrapeCity.Win.Editors
         public bool AllowResize { get; set; } = true;
     }
 
-    public class EditBase : TextBox
+    public class EditBase : TextBox, ISupportInitialize
     {
         private int _internalSet;
         private bool _modified;
@@ -51,6 +51,16 @@ namespace GrapeCity.Win.Editors
         public EditBase()
         {
             SideButtons = new SideButtonCollection(this);
+        }
+
+        /// <summary>Designers bracket the settings with BeginInit/EndInit; every setting here takes
+        /// effect when it is set, so there is nothing to hold back.</summary>
+        public void BeginInit()
+        {
+        }
+
+        public void EndInit()
+        {
         }
 
         public SideButtonCollection SideButtons { get; }

@@ -2,7 +2,8 @@
 // from the project's callers. Value is a DateTime? (null when empty). Fields give the pattern of
 // the text that is typed and that Text returns (for example "yyyMMdd" -> "20240105"),
 // DisplayFields the pattern shown while the editor is not focused (for example
-// "yyyy/MM/dd(ddd)"; the input pattern when none is set). While focused the editor takes digits
+// "yyyy/MM/dd(ddd)"; the input pattern when cleared). Unless set otherwise they are yyyyMMdd and
+// yyyy/MM/dd, the forms the project's code reads and shows. While focused the editor takes digits
 // and the pattern's separators and sets Value as soon as the text is a whole date. Dates are
 // written with the Japanese culture. The drop-down is a month calendar; Up/Down step a day, or a
 // month when the pattern has no day.
@@ -27,8 +28,8 @@ namespace GrapeCity.Win.Editors
 
         public GcDateTime()
         {
-            Fields = new DateFields(null, "yyyy/MM/dd");
-            DisplayFields = new DateFields(Fields, "");
+            Fields = new DateFields(null, "yyyyMMdd");
+            DisplayFields = new DateFields(Fields, "yyyy/MM/dd");
             Fields.Changed += (s, e) => ShowValue();
             DisplayFields.Changed += (s, e) => ShowValue();
         }
