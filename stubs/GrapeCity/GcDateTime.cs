@@ -96,7 +96,8 @@ namespace GrapeCity.Win.Editors
         {
             base.OnKeyPress(e);
             char c = e.KeyChar;
-            if (!e.Handled && !char.IsControl(c) && !char.IsDigit(c) && Fields.Pattern.IndexOf(c) < 0) e.Handled = true;
+            bool separator = Fields.Pattern.IndexOf(c) >= 0 && "yMdHhmsfFgtzK".IndexOf(c) < 0;
+            if (!e.Handled && !char.IsControl(c) && !(c >= '0' && c <= '9') && !separator) e.Handled = true;
         }
 
         protected override string OnUserEdit(string text)
