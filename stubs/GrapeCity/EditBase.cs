@@ -143,7 +143,7 @@ namespace GrapeCity.Win.Editors
         /// <summary>Shortcut action: clears the content as if the user had deleted it.</summary>
         public virtual void ShortcutClear()
         {
-            if (!UserCanChange) return;
+            if (!UserCanChange || base.Text.Length == 0) return;
             SetTextInternal("");
             Modified = true;
         }
@@ -185,7 +185,8 @@ namespace GrapeCity.Win.Editors
             return null;
         }
 
-        /// <summary>A key pressed while the drop-down is open (Escape has already been handled).</summary>
+        /// <summary>A key pressed while the drop-down is open (Escape has already been handled);
+        /// sets Handled for the keys that it uses.</summary>
         protected virtual void OnDropDownKeyDown(KeyEventArgs e)
         {
         }
@@ -262,9 +263,12 @@ namespace GrapeCity.Win.Editors
             if (e.Handled) return;
             if (DroppedDown)
             {
-                if (e.KeyCode == Keys.Escape) CloseDropDown();
+                if (e.KeyCode == Keys.Escape)
+                {
+                    CloseDropDown();
+                    e.Handled = true;
+                }
                 else OnDropDownKeyDown(e);
-                e.Handled = true;
                 return;
             }
             if (e.KeyCode == Keys.Down && e.Alt && UserCanChange)

@@ -3,7 +3,8 @@
 // of an item is its first column. SelectedIndex counts every item, hidden ones (Visible = False)
 // too; hidden items are left out of the drop-down and skipped by the keys. DropDownList lets the
 // user only pick (from the drop-down, with Up/Down when spinning is allowed, or by typing the
-// first letter); DropDown also takes typed text and selects the item whose text it matches.
+// first letter; Up picks the item above, Down the one below); DropDown also takes typed text and
+// selects the item whose text it matches.
 using System;
 using System.Collections.ObjectModel;
 using System.Drawing;
@@ -169,13 +170,13 @@ namespace GrapeCity.Win.Editors
         public int SelectedIndex
         {
             get { return _selectedIndex; }
-            set { Select(value, false); }
+            set { SelectItem(value, false); }
         }
 
         public ListItem SelectedItem
         {
             get { return _selectedIndex >= 0 ? Items[_selectedIndex] : null; }
-            set { Select(value == null ? -1 : Items.IndexOf(value), false); }
+            set { SelectItem(value == null ? -1 : Items.IndexOf(value), false); }
         }
 
         /// <summary>Text set by code selects the item of that text (none when no item has it).</summary>
@@ -190,7 +191,7 @@ namespace GrapeCity.Win.Editors
                     SetTextInternal(value);
                     SetSelectedIndex(-1, false);
                 }
-                else Select(index, false);
+                else SelectItem(index, false);
             }
         }
 
@@ -206,7 +207,7 @@ namespace GrapeCity.Win.Editors
 
         public override void ShortcutClear()
         {
-            if (UserCanChange) Select(-1, true);
+            if (UserCanChange) SelectItem(-1, true);
         }
 
         internal void CloseList()
@@ -217,8 +218,8 @@ namespace GrapeCity.Win.Editors
         internal void ItemsChanged(int index, int delta)
         {
             CloseList();
-            if (delta == int.MinValue) Select(-1, false);
-            else if (delta < 0 && index == _selectedIndex) Select(-1, false);
+            if (delta == int.MinValue) SelectItem(-1, false);
+            else if (delta < 0 && index == _selectedIndex) SelectItem(-1, false);
             else if (delta != 0 && _selectedIndex >= index) _selectedIndex += delta;
             else if (delta == 0 && index == _selectedIndex) SetTextInternal(Items[index].Text);
         }
@@ -226,8 +227,8 @@ namespace GrapeCity.Win.Editors
         internal protected override bool SpinBy(int direction, bool byUser)
         {
             if (!Spin.AllowSpin) return false;
-            int next = NextVisible(_selectedIndex, direction, Spin.Wrap);
-            if (next >= 0) Select(next, byUser);
+            int next = NextVisible(_selectedIndex, -direction, Spin.Wrap);
+            if (next >= 0) SelectItem(next, byUser);
             return true;
         }
 
@@ -238,13 +239,13 @@ namespace GrapeCity.Win.Editors
             e.Handled = true;
             if (!UserCanChange) return;
             string key = e.KeyChar.ToString();
-            int i = _selectedIndex;
+            int i = _list != null ? _list.HighlightedIndex : _selectedIndex;
             for (int n = 0; n < Items.Count; n++)
             {
                 i = (i + 1) % Items.Count;
                 if (Items[i].Visible && Items[i].Text.StartsWith(key, StringComparison.OrdinalIgnoreCase))
                 {
-                    if (_list != null) _list.Highlight(i); else Select(i, true);
+                    if (_list != null) _list.Highlight(i); else SelectItem(i, true);
                     return;
                 }
             }
@@ -271,17 +272,19 @@ namespace GrapeCity.Win.Editors
             {
                 int next = NextVisible(_list.HighlightedIndex, e.KeyCode == Keys.Up ? -1 : 1, false);
                 if (next >= 0) _list.Highlight(next);
+                e.Handled = true;
             }
             else if (e.KeyCode == Keys.Enter)
             {
                 Pick(_list.HighlightedIndex);
+                e.Handled = true;
             }
         }
 
         private void Pick(int index)
         {
             DroppedDown = false;
-            if (index >= 0) Select(index, true);
+            if (index >= 0) SelectItem(index, true);
         }
 
         private int NextVisible(int from, int direction, bool wrap)
@@ -309,7 +312,7 @@ namespace GrapeCity.Win.Editors
             return -1;
         }
 
-        private void Select(int index, bool byUser)
+        private void SelectItem(int index, bool byUser)
         {
             if (index < -1 || index >= Items.Count) index = -1;
             SetTextInternal(index >= 0 ? Items[index].Text : "");

@@ -121,7 +121,9 @@ namespace GrapeCity.Win.Editors
 
         protected override void OnDropDownKeyDown(KeyEventArgs e)
         {
-            if (e.KeyCode == Keys.Enter) DroppedDown = false;
+            if (e.KeyCode != Keys.Enter) return;
+            DroppedDown = false;
+            e.Handled = true;
         }
 
         private void SetValue(DateTime? value, bool byUser)
@@ -160,13 +162,15 @@ namespace GrapeCity.Win.Editors
             return lenient && DateTime.TryParse(text, Japanese, DateTimeStyles.None, out d) ? d : (DateTime?)null;
         }
 
-        /// <summary>The calendar of the drop-down; it takes no focus, so the editor keeps it.</summary>
+        /// <summary>The calendar of the drop-down; it takes no focus, so the editor keeps it. Its font
+        /// is set to 8 points: Mono leaves the day grid empty at the default 8.25.</summary>
         private sealed class PopupCalendar : MonthCalendar
         {
             public PopupCalendar()
             {
                 SetStyle(ControlStyles.Selectable, false);
                 TabStop = false;
+                Font = new Font(FontFamily.GenericSansSerif, 8f);
             }
         }
     }
