@@ -4,7 +4,8 @@
 // DisplayFields the pattern shown while the editor is not focused (for example
 // "yyyy/MM/dd(ddd)"; the input pattern when cleared). Unless set otherwise they are yyyyMMdd and
 // yyyy/MM/dd, the forms the project's code reads and shows. While focused the editor takes digits
-// and the pattern's separators and sets Value as soon as the text is a whole date. Dates are
+// and the pattern's separators and sets Value as soon as the text is a whole date; typed text
+// that is no date leaves Value null and stays shown (and in Text) until the value is set. Dates are
 // written with the Japanese culture. The drop-down is a month calendar; Up/Down step a day, or a
 // month when the pattern has no day.
 using System;
@@ -24,6 +25,7 @@ namespace GrapeCity.Win.Editors
     {
         private static readonly CultureInfo Japanese = new CultureInfo("ja-JP");
         private DateTime? _value;
+        private string _notADate;
         private bool _editing;
 
         public GcDateTime()
@@ -55,7 +57,7 @@ namespace GrapeCity.Win.Editors
         /// <summary>The value in the input pattern ("" when empty); while focused, the text as typed.</summary>
         public override string Text
         {
-            get { return _editing ? base.Text : Format(_value, Fields.Pattern); }
+            get { return _editing ? base.Text : _notADate ?? Format(_value, Fields.Pattern); }
             set { SetValue(Parse(value, true), false); }
         }
 
@@ -103,6 +105,7 @@ namespace GrapeCity.Win.Editors
         protected override string OnUserEdit(string text)
         {
             _value = Parse(text, false);
+            _notADate = _value == null && text.Trim().Length > 0 ? text : null;
             return text;
         }
 
@@ -130,13 +133,14 @@ namespace GrapeCity.Win.Editors
         {
             bool changed = value != _value;
             _value = value;
+            _notADate = null;
             ShowValue();
             if (byUser && changed) MarkUserChange();
         }
 
         private void ShowValue()
         {
-            string text = Format(_value, _editing ? Fields.Pattern : DisplayFields.Pattern);
+            string text = _notADate ?? Format(_value, _editing ? Fields.Pattern : DisplayFields.Pattern);
             if (base.Text != text) SetTextInternal(text);
         }
 
