@@ -2,12 +2,11 @@
 // from the project's callers. Value is a Decimal?; a value set by code is kept within
 // MinValue..MaxValue and the sign that ValueSign allows. While focused the editor shows the plain
 // number and takes digits, one decimal point and a minus sign (when MinValue is negative), no
-// more digits than Fields allow; Value follows each keystroke. A typed value outside
-// MinValue..MaxValue stays as typed, for the Validating handlers (the framework's editors apply
-// their invalid-value action there).
-// Unfocused it shows the value as DisplayFields say (zero padding, digit grouping, decimals), or
-// AlternateText for null and zero. Text gives the plain number ("" for null), so code can use it
-// in SQL or CDec.
+// more digits than Fields allow; Value follows each keystroke. Unfocused it shows the value as
+// DisplayFields say (zero padding, digit grouping, decimals), or AlternateText for null and zero.
+// Text gives the plain number ("" for null), so code can use it in SQL or CDec. A typed value
+// outside MinValue..MaxValue stays as typed, for the Validating handlers (the framework's editors
+// apply their invalid-value action there).
 using System;
 using System.Globalization;
 using GrapeCity.Win.Editors.Fields;
@@ -136,7 +135,7 @@ namespace GrapeCity.Win.Editors
             return text;
         }
 
-        /// <summary>Whether the typed text is a number that the fields and the range allow.</summary>
+        /// <summary>Whether the typed text is a number that the fields and the sign allow.</summary>
         private bool TryParseEdit(string text, out decimal? value)
         {
             value = null;
