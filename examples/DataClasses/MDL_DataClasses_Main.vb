@@ -185,13 +185,13 @@ Module MDL_DataClasses_Main
         data.INPMAN = FK01.gstrInpMan
         If Not Check("仕入先別単価の追加", cls.FncInsert(data, True, msg), msg) Then Return False
         If Not Check("仕入先別単価の読込", cls.GetOneSirskTnk(C_SIRSK, C_HIN, data, msg), msg) Then Return False
-        Console.WriteLine("  " & data.SIRSK_CD & " " & data.HIN_CD & " " & data.HIN_RM & " 単価=" & data.SIR_TNK_NUKI & " 標準仕入=" & data.HSIR_TNK_NUKI & " CNTER=" & data.CNTER)
+        Console.WriteLine("  " & data.SIRSK_CD & " " & data.HIN_CD & " " & data.HIN_RM & " 単価=" & data.SIR_TNK_NUKI.ToString("#,##0.##") & " 標準仕入=" & data.HSIR_TNK_NUKI.ToString("#,##0.##") & " CNTER=" & data.CNTER)
 
         data.SIR_TNK_NUKI = 90D
         data.SIR_TNK_KOMI = 99D
         If Not Check("仕入先別単価の変更", cls.FncUpdate(data, True, msg), msg) Then Return False
         If Not Check("仕入先別単価の読込", cls.GetOneSirskTnk(C_SIRSK, C_HIN, data, msg), msg) Then Return False
-        Console.WriteLine("  " & data.SIRSK_CD & " " & data.HIN_CD & " " & data.HIN_RM & " 単価=" & data.SIR_TNK_NUKI & " 標準仕入=" & data.HSIR_TNK_NUKI & " CNTER=" & data.CNTER)
+        Console.WriteLine("  " & data.SIRSK_CD & " " & data.HIN_CD & " " & data.HIN_RM & " 単価=" & data.SIR_TNK_NUKI.ToString("#,##0.##") & " 標準仕入=" & data.HSIR_TNK_NUKI.ToString("#,##0.##") & " CNTER=" & data.CNTER)
 
         If Not Check("仕入先別単価の削除", cls.FncDelete(data, True, msg), msg) Then Return False
         Console.WriteLine("仕入先別単価 読込(削除後) → " & cls.GetOneSirskTnk(C_SIRSK, C_HIN, data, msg))
@@ -203,7 +203,7 @@ Module MDL_DataClasses_Main
     Private Sub PutMasters()
         RemoveMasters()
         For Each cd As String In New String() {C_HIN, C_HIN_LOT}
-            Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_NM1, HIN_RM, LOT_FL, ZAIKO_YOUHI, HSIR_TNK_NUKI, HSIR_TNK_KOMI, TRK_YMD, MNT_YMD, INPMAN, CNTER) " &
+            Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_NM, HIN_RM, LOT_FL, ZAIKO_YOUHI, HSIR_TNK_NUKI, HSIR_TNK_KOMI, TRK_YMD, MNT_YMD, INPMAN, CNTER) " &
                  "VALUES (@KAISYA_CD, @CD, @NM, @NM, @LOT_FL, 1, 100, 110, GETDATE(), GETDATE(), @INPMAN, 0)",
                  New SqlParameter("@CD", cd), New SqlParameter("@NM", "見本商品" & cd.Substring(5)),
                  New SqlParameter("@LOT_FL", If(cd = C_HIN_LOT, FKDef.genmLotFl.Lot, FKDef.genmLotFl.Normal)))

@@ -44,7 +44,7 @@ Namespace DataClasses
         ''' <summary>A product of the tests: stock kept (ZAIKO_YOUHI 1), with or without lots.</summary>
         Sub PutHin(ByVal PI_HinCd As String, ByVal PI_Lot As Boolean, Optional ByVal PI_HsirTnk As Decimal = 100D, Optional ByVal PI_HuriTnk As Decimal = 150D)
             Exec("DELETE FROM M52_HIN WHERE HIN_CD = @p0 AND KAISYA_CD = @KAISYA_CD", PI_HinCd)
-            Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_NM1, HIN_RM, LOT_FL, ZAIKO_YOUHI, HSIR_TNK_NUKI, HSIR_TNK_KOMI, HURI_TNK_NUKI, HURI_TNK_KOMI, TRK_YMD, MNT_YMD, INPMAN, CNTER) " &
+            Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_NM, HIN_RM, LOT_FL, ZAIKO_YOUHI, HSIR_TNK_NUKI, HSIR_TNK_KOMI, HURI_TNK_NUKI, HURI_TNK_KOMI, TRK_YMD, MNT_YMD, INPMAN, CNTER) " &
                  "VALUES (@KAISYA_CD, @p0, @p0, @p0, @p1, 1, @p2, @p2, @p3, @p3, GETDATE(), GETDATE(), '', 0)",
                  PI_HinCd, If(PI_Lot, 1, 0), PI_HsirTnk, PI_HuriTnk)
         End Sub

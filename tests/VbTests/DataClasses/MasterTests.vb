@@ -132,8 +132,8 @@ Namespace DataClasses
             Assert.Equal(1, data.CNTER)
 
             ' the delete takes the destination's rows of M56 with it
-            Exec("INSERT INTO M56_T_N_HIN_SUR_TNK (KAISYA_CD, TOKSK_CD, NOUNYU_CD, HIN_CD, TRK_YMD, MNT_YMD, INPMAN, CNTER) " &
-                 "VALUES (@KAISYA_CD, @p0, @p1, @p2, GETDATE(), GETDATE(), '', 0)", C_TOKSK, C_NOUNYU, C_HIN)
+            Exec("INSERT INTO M56_T_N_HIN_SUR_TNK (KAISYA_CD, TOKSK_CD, NOUNYU_CD, HIN_CD, TANKA_FL, TO_SUR, URI_TNK_NUKI) " &
+                 "VALUES (@KAISYA_CD, @p0, @p1, @p2, 0, 10, 100)", C_TOKSK, C_NOUNYU, C_HIN)
             Assert.True(m_Nounyu.FncDelete(C_NOUNYU, True, msg) = 0, msg)
             Assert.Equal(15, m_Nounyu.GetOneNounyu(C_NOUNYU, data, msg))
             Assert.Equal(0, Count("M56_T_N_HIN_SUR_TNK", "NOUNYU_CD = @p0", C_NOUNYU))
@@ -192,9 +192,20 @@ Namespace DataClasses
             Assert.Single(lst)
             Assert.Equal(1000D, lst(0).HSIR_TNK_NUKI)
             Assert.Equal(266D, lst(0).HANB_TNK_NUKI)
+        End Sub
 
-            ' with every product: the one without a price comes at 0 and CNTER -1
+        <Fact>
+        Public Sub SirskTnk_ListsEveryProductWithTheSuppliersPrices()
+            AddTnk(C_HIN, 95.5D)
+            Dim lst As New List(Of CLS_M55_SirskTnk.gtypSirskTnk)
+            Dim msg As String = ""
+            m_Tnk.m_Joken.Initialize()
+            m_Tnk.m_Joken.SirskCd = C_SIRSK
+            m_Tnk.m_Joken.HinCd1 = C_HIN
+            m_Tnk.m_Joken.HinCd2 = C_HIN2
             m_Tnk.m_Joken.AllHin = True
+
+            ' the product without a price of the supplier comes at 0 and CNTER -1
             Assert.True(m_Tnk.GetSirskTnk(lst, msg) = 0, msg)
             Assert.Equal({C_HIN, C_HIN2}, lst.Select(Function(d) d.HIN_CD.Trim).ToArray())
             Assert.Equal({0, -1}, lst.Select(Function(d) d.CNTER).ToArray())
