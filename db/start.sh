@@ -33,7 +33,6 @@ DBNAME=$(ini DB Database miterio)
 case "$HOST" in *,*) PORT=${HOST#*,}; HOST=${HOST%%,*} ;; esac
 PGPORT=${MITERIO_PG_PORT:-5433}
 PGDATA=$BIN/pgdata
-PGLOG=$BIN/pgdata/postgresql.log
 SQLLOG=$BIN/sqlserver/sqlserver.log
 DLL=$BIN/sqlserver/SqlServer.dll
 SRC=$ROOT/stubs/SqlServer
@@ -48,7 +47,9 @@ if [ "$MODE" = "--stop" ]; then
     rm -f "$BIN/sqlserver/sqlserver.pid"
   fi
   PGB=$(pgbin)
-  if [ -n "$PGB" ] && [ -f "$PGDATA/PG_VERSION" ]; then as_pg "$PGB/pg_ctl" -D "$PGDATA" -m fast stop || true; fi
+  for d in "$PGDATA" /var/lib/postgresql/miterio-$(echo "$ROOT" | md5sum | cut -c1-8); do
+    if [ -n "$PGB" ] && [ -f "$d/PG_VERSION" ]; then as_pg "$PGB/pg_ctl" -D "$d" -m fast stop || true; fi
+  done
   exit 0
 fi
 
@@ -60,6 +61,9 @@ if [ -z "$PGB" ]; then
   PGB=$(pgbin)
 fi
 mkdir -p "$BIN/sqlserver"
+# The cluster lives in bin/ unless the postgres user cannot reach that folder.
+if ! as_pg test -x "$BIN"; then PGDATA=/var/lib/postgresql/miterio-$(echo "$ROOT" | md5sum | cut -c1-8); fi
+PGLOG=$PGDATA/postgresql.log
 if [ ! -f "$PGDATA/PG_VERSION" ]; then
   echo "Creating the PostgreSQL cluster in $PGDATA ..."
   install -d -o postgres -g postgres -m 700 "$PGDATA"
@@ -81,10 +85,15 @@ if [ ! -f "$DLL" ] || [ -n "$(find "$SRC" -newer "$DLL" \( -name '*.cs' -o -name
   done
 fi
 STANDIN=(dotnet "$DLL" --host "$HOST" --port "$PORT" --pg-port "$PGPORT")
+PIDFILE=$BIN/sqlserver/sqlserver.pid
+if listening "$HOST" "$PORT" && [ -f "$PIDFILE" ] && [ "$DLL" -nt "$PIDFILE" ] && kill "$(cat "$PIDFILE")" 2>/dev/null; then
+  echo "Restarting the SQL Server stand-in (it was built anew) ..."
+  for _ in $(seq 1 20); do listening "$HOST" "$PORT" || break; sleep 0.5; done
+fi
 if ! listening "$HOST" "$PORT"; then
   echo "Starting the SQL Server stand-in on $HOST:$PORT ..."
   setsid nohup "${STANDIN[@]}" >>"$SQLLOG" 2>&1 < /dev/null &
-  echo $! > "$BIN/sqlserver/sqlserver.pid"
+  echo $! > "$PIDFILE"
   for _ in $(seq 1 60); do listening "$HOST" "$PORT" && break; sleep 0.5; done
   listening "$HOST" "$PORT" || { echo "The stand-in did not start; see $SQLLOG"; exit 1; }
 fi

@@ -9,6 +9,18 @@ CREATE FUNCTION tsql.compat_version() RETURNS int LANGUAGE sql IMMUTABLE AS 'SEL
 -- GETDATE(): the time of the statement, as datetime.
 CREATE FUNCTION tsql.getdate() RETURNS timestamp(3) LANGUAGE sql STABLE AS 'SELECT statement_timestamp()::timestamp(3)';
 
+-- ISNULL(x, 'literal') becomes COALESCE(x, tsql.dflt(x, 'literal')): the literal converted to the
+-- type of x as T-SQL converts it ('' is 1900-01-01 as a datetime and 0 as a number).
+CREATE FUNCTION tsql.dflt(anyelement, text) RETURNS anyelement LANGUAGE plpgsql IMMUTABLE AS $$
+DECLARE r ALIAS FOR $0;
+BEGIN
+  IF btrim($2) = '' AND pg_typeof($1) IN ('timestamp'::regtype, 'timestamptz'::regtype, 'date'::regtype) THEN r := '1900-01-01';
+  ELSIF btrim($2) = '' AND pg_typeof($1) IN ('smallint'::regtype, 'int'::regtype, 'bigint'::regtype, 'numeric'::regtype, 'real'::regtype, 'float8'::regtype) THEN r := 0;
+  ELSE r := $2;
+  END IF;
+  RETURN r;
+END $$;
+
 -- LEN(): characters without the trailing spaces.
 CREATE FUNCTION tsql.len(text) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT length(rtrim($1))';
 CREATE FUNCTION tsql.len(numeric) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT length($1::text)';

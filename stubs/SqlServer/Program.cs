@@ -3,6 +3,7 @@
 // creates a database and runs T-SQL script files into it through the same translation.
 //   dotnet SqlServer.dll [--host A] [--port N] [--pg-host A] [--pg-port N] [--pg-user U]
 //   dotnet SqlServer.dll [...] --create NAME [--reset] script.sql...
+//   dotnet SqlServer.dll --translate script.sql      prints what PostgreSQL is given
 // MITERIO_SQL_PORT and MITERIO_PG_PORT set the ports when no argument does.
 using System.Net;
 using System.Net.Sockets;
@@ -28,6 +29,10 @@ for (int i = 0; i < args.Length; i++)
         case "--pg-user": pgs.User = args[++i]; break;
         case "--create": create = args[++i]; break;
         case "--reset": reset = true; break;
+        case "--translate":
+            foreach (var st in TSqlTranslator.Translate(File.ReadAllText(args[++i])))
+                Console.WriteLine(st.Kind == StmtKind.Sql ? st.Sql.Trim() + ";" : "-- " + st.Kind);
+            return 0;
         default: files.Add(args[i]); break;
     }
 }
@@ -49,14 +54,22 @@ static class ScriptLoader
     public static int Create(PgSettings pgs, string name, bool reset, List<string> files)
     {
         name = name.ToLowerInvariant();
+        var quoted = "\"" + name.Replace("\"", "\"\"") + "\"";
+        var hash = "scripts " + System.Convert.ToHexString(System.Security.Cryptography.SHA256.HashData(
+            Encoding.UTF8.GetBytes(string.Concat(files.Select(f => Path.GetFileName(f) + "\n" + File.ReadAllText(f))))))[..16];
         using (var admin = new NpgsqlConnection(pgs.ConnectionString("postgres")))
         {
             admin.Open();
-            using var q = new NpgsqlCommand("SELECT count(*) FROM pg_database WHERE datname = @n", admin);
+            using var q = new NpgsqlCommand("SELECT shobj_description(oid, 'pg_database') FROM pg_database WHERE datname = @n", admin);
             q.Parameters.AddWithValue("n", name);
-            bool exists = (long)q.ExecuteScalar()! > 0;
-            if (exists && !reset) return 0;
-            var quoted = "\"" + name.Replace("\"", "\"\"") + "\"";
+            var loaded = q.ExecuteScalar();
+            bool exists = loaded != null;
+            if (exists && !reset)
+            {
+                if (loaded as string != hash)
+                    Console.WriteLine($"Note: the scripts changed since database {name} was loaded; --reset loads them anew.");
+                return 0;
+            }
             if (exists) new NpgsqlCommand($"DROP DATABASE {quoted} WITH (FORCE)", admin).ExecuteNonQuery();
             new NpgsqlCommand($"CREATE DATABASE {quoted} TEMPLATE template0 ENCODING 'UTF8'", admin).ExecuteNonQuery();
             Console.WriteLine($"Created database {name}.");
@@ -85,12 +98,18 @@ static class ScriptLoader
                 Console.WriteLine($"Loaded {file} ({n} statements).");
             }
         }
-        if (failed == null) return 0;
+        if (failed == null)
+        {
+            using var admin = new NpgsqlConnection(pgs.ConnectionString("postgres"));
+            admin.Open();
+            new NpgsqlCommand($"COMMENT ON DATABASE {quoted} IS '{hash}'", admin).ExecuteNonQuery();
+            return 0;
+        }
         Console.Error.WriteLine(failed);
         using (var admin = new NpgsqlConnection(pgs.ConnectionString("postgres")))
         {
             admin.Open();
-            new NpgsqlCommand($"DROP DATABASE \"{name.Replace("\"", "\"\"")}\" WITH (FORCE)", admin).ExecuteNonQuery();
+            new NpgsqlCommand($"DROP DATABASE {quoted} WITH (FORCE)", admin).ExecuteNonQuery();
         }
         Console.Error.WriteLine($"Database {name} was dropped again; mend the script and run the start command once more.");
         return 1;

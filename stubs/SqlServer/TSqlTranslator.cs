@@ -298,7 +298,7 @@ static class TSqlTranslator
             }
             if (k.Kind != TK.Word || prevDot || nextDot) continue;
             if (k.Text.StartsWith('@')) k.Text = k.Text.ToLowerInvariant();
-            if (k.Is("ISNULL") && call) k.Text = "COALESCE";
+            if (k.Is("ISNULL") && call) IsNull(t, i);
             else if (k.Is("LIKE")) k.Text = "ILIKE";
             else if (k.Is("COLLATE") && i + 1 < t.Count) { t.RemoveRange(i, 2); i--; }
             else if (k.Is("CONVERT") && call) Convert(t, i);
@@ -311,6 +311,24 @@ static class TSqlTranslator
             else if (k.IsAny("varchar", "varbinary")) MaxLength(t, i);
         }
         return t;
+    }
+
+    /// <summary>ISNULL(x, y) becomes COALESCE; a string y is first converted to x's type the way
+    /// T-SQL converts it (tsql.dflt: '' is 1900-01-01 for a datetime, 0 for a number).</summary>
+    static void IsNull(List<Tok> t, int i)
+    {
+        t[i].Text = "COALESCE";
+        int close = Close(t, i + 1);
+        if (close >= t.Count) return;
+        var args = SplitTop(t, i + 2, close);
+        if (args.Count != 2 || args[1].Count != 1 || args[1][0].Kind != TK.Str || args[0].Count == 0 || (args[0].Count == 1 && args[0][0].Is("NULL"))) return;
+        var repl = new List<Tok> { W("tsql", " "), O("."), W("dflt", ""), O("(") };
+        repl.AddRange(args[0].Select(x => new Tok(x.Kind, x.Text, x.Pre)));
+        repl.Add(O(","));
+        repl.Add(new Tok(TK.Str, args[1][0].Text, " "));
+        repl.Add(O(")"));
+        t.RemoveAt(close - 1);
+        t.InsertRange(close - 1, repl);
     }
 
     static bool InCast(List<Tok> t, int i)

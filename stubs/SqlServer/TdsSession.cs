@@ -313,7 +313,11 @@ sealed class TdsSession
             catch (Exception e) when (e is NpgsqlException or StandInError or InvalidOperationException or OperationCanceledException)
             {
                 // A statement cancelled by an attention ends the request without an error.
-                if (!(attention && e is OperationCanceledException)) Error(w, e);
+                if (!(attention && e is OperationCanceledException))
+                {
+                    Error(w, e);
+                    if (st.Sql != null) Console.WriteLine($"{DateTime.Now:HH:mm:ss} [{spid}] {(e as PostgresException)?.MessageText ?? e.Message}\n    in: {(st.Sql.Length > 2000 ? st.Sql[..2000] + " ..." : st.Sql.Trim())}");
+                }
                 if (pg.TransactionLost)
                 {
                     // SQL Server ends the transaction of a deadlock victim; the client learns it here.
