@@ -34,7 +34,9 @@ sealed class PgSettings
     public string ConnectionString(string database) => new NpgsqlConnectionStringBuilder
     {
         Host = Host, Port = Port, Username = User, Database = database, Pooling = false,
-        SearchPath = "public,tsql", CommandTimeout = 0, IncludeErrorDetail = true, Timezone = TimeZoneInfo.Local.Id,
+        SearchPath = "public,tsql", CommandTimeout = 0, IncludeErrorDetail = true,
+        // GETDATE() gives this machine's local time, as the programs' DateTime.Now does.
+        Timezone = TimeZoneInfo.Local.Id.Contains('/') || TimeZoneInfo.Local.Id == "UTC" ? TimeZoneInfo.Local.Id : null,
     }.ConnectionString;
 }
 
