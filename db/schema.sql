@@ -6,14 +6,14 @@
 -- db/start.sh loads this file, then db/seed.sql.
 
 CREATE TABLE C01_KAISYA (
-    KAISYA_CD              varchar(10) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
     KAISYA_RYK             nvarchar(40) DEFAULT '',
     CONSTRAINT PK_C01_KAISYA PRIMARY KEY (KAISYA_CD)
 );
 
 CREATE TABLE C06_DENKU (
-    KAISYA_CD              varchar(10) NOT NULL,
-    DENKU_CD               varchar(10) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    DENKU_CD               varchar(10) NOT NULL DEFAULT '',
     DENKU_RM               nvarchar(40) DEFAULT '',
     GENKAKE_FL             int DEFAULT 0,
     SUR_FUGO               int DEFAULT 0,
@@ -25,8 +25,8 @@ CREATE TABLE C06_DENKU (
 );
 
 CREATE TABLE C10_SAIBAN (
-    KAISYA_CD              varchar(10) NOT NULL,
-    SAIBAN_KBN             varchar(2) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    SAIBAN_KBN             varchar(2) NOT NULL DEFAULT '',
     DATA_NO                int DEFAULT 0,
     DEN_NO                 int DEFAULT 0,
     MAX_NO                 int DEFAULT 0,
@@ -36,7 +36,7 @@ CREATE TABLE C10_SAIBAN (
 );
 
 CREATE TABLE C12_PROGRAM (
-    PG_ID                  varchar(10) NOT NULL,
+    PG_ID                  varchar(10) NOT NULL DEFAULT '',
     KYOKA_KBN              int DEFAULT 0,
     LOCK_KEY               varchar(20) DEFAULT '',
     PG_NM                  nvarchar(60) DEFAULT '',
@@ -44,18 +44,18 @@ CREATE TABLE C12_PROGRAM (
 );
 
 CREATE TABLE C14_ACTIVE_PG (
-    KAISYA_CD              varchar(10) NOT NULL,
-    TANID                  varchar(20) NOT NULL,
-    PG_ID                  varchar(10) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    TANID                  varchar(20) NOT NULL DEFAULT '',
+    PG_ID                  varchar(10) NOT NULL DEFAULT '',
     HWND                   bigint DEFAULT 0,
     CONSTRAINT PK_C14_ACTIVE_PG PRIMARY KEY (KAISYA_CD, TANID, PG_ID)
 );
 
 CREATE TABLE C15_UNYO (
-    KAISYA_CD              varchar(10) NOT NULL,
-    PG_ID                  varchar(10) NOT NULL,
-    TAN_CD                 varchar(20) NOT NULL,
-    UNYO_KEY               varchar(100) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    PG_ID                  varchar(10) NOT NULL DEFAULT '',
+    TAN_CD                 varchar(20) NOT NULL DEFAULT '',
+    UNYO_KEY               varchar(100) NOT NULL DEFAULT '',
     BIKOU_1                nvarchar(200) DEFAULT '',
     BIKOU_2                nvarchar(200) DEFAULT '',
     BIKOU_3                nvarchar(200) DEFAULT '',
@@ -71,8 +71,8 @@ CREATE TABLE C15_UNYO (
 );
 
 CREATE TABLE D06_JYU_HD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    JDATA_NO               int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    JDATA_NO               int NOT NULL DEFAULT 0,
     ADR1                   nvarchar(100) DEFAULT '',
     ADR2                   nvarchar(100) DEFAULT '',
     BUKA_CD                varchar(20) DEFAULT '',
@@ -112,9 +112,9 @@ CREATE TABLE D06_JYU_HD (
 );
 
 CREATE TABLE D07_JYU_BD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    JDATA_NO               int NOT NULL,
-    JMEI_SEQ               int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    JDATA_NO               int NOT NULL DEFAULT 0,
+    JMEI_SEQ               int NOT NULL DEFAULT 0,
     HIN_CD                 varchar(30) DEFAULT '',
     JUR                    decimal(19,4) DEFAULT 0,
     LINE_NO                int DEFAULT 0,
@@ -136,8 +136,8 @@ CREATE TABLE D08_JYU_SYUKKA (
 );
 
 CREATE TABLE D11_URI_HD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    DATA_NO                int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    DATA_NO                int NOT NULL DEFAULT 0,
     ADR1                   nvarchar(100) DEFAULT '',
     ADR2                   nvarchar(100) DEFAULT '',
     ADR3                   nvarchar(100) DEFAULT '',
@@ -205,9 +205,9 @@ CREATE TABLE D11_URI_HD (
 );
 
 CREATE TABLE D12_URI_BD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    DATA_NO                int NOT NULL,
-    MEI_SEQ                int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    DATA_NO                int NOT NULL DEFAULT 0,
+    MEI_SEQ                int NOT NULL DEFAULT 0,
     BIKOU                  nvarchar(200) DEFAULT '',
     BIKOU2                 nvarchar(200) DEFAULT '',
     CASE_SUR               decimal(19,4) DEFAULT 0,
@@ -259,8 +259,8 @@ CREATE TABLE D16_URI_KESI (
 );
 
 CREATE TABLE D21_HTU_HD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    HDATA_NO               int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    HDATA_NO               int NOT NULL DEFAULT 0,
     ADR1                   nvarchar(100) DEFAULT '',
     ADR2                   nvarchar(100) DEFAULT '',
     BUKA_CD                varchar(20) DEFAULT '',
@@ -301,9 +301,9 @@ CREATE TABLE D21_HTU_HD (
 );
 
 CREATE TABLE D22_HTU_BD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    HDATA_NO               int NOT NULL,
-    HMEI_SEQ               int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    HDATA_NO               int NOT NULL DEFAULT 0,
+    HMEI_SEQ               int NOT NULL DEFAULT 0,
     BIKOU                  nvarchar(200) DEFAULT '',
     BIKOU2                 nvarchar(200) DEFAULT '',
     CASE_SUR               decimal(19,4) DEFAULT 0,
@@ -345,8 +345,8 @@ CREATE TABLE D23_HTU_NYUUKA (
 );
 
 CREATE TABLE D31_SIR_HD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    DATA_NO                int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    DATA_NO                int NOT NULL DEFAULT 0,
     ADR1                   nvarchar(100) DEFAULT '',
     ADR2                   nvarchar(100) DEFAULT '',
     ADR3                   nvarchar(100) DEFAULT '',
@@ -403,9 +403,9 @@ CREATE TABLE D31_SIR_HD (
 );
 
 CREATE TABLE D32_SIR_BD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    DATA_NO                int NOT NULL,
-    MEI_SEQ                int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    DATA_NO                int NOT NULL DEFAULT 0,
+    MEI_SEQ                int NOT NULL DEFAULT 0,
     BIKOU                  nvarchar(200) DEFAULT '',
     DENKU_CD               varchar(10) DEFAULT '',
     HAIFU_KIN_KANZEI       decimal(19,4) DEFAULT 0,
@@ -436,8 +436,8 @@ CREATE TABLE D32_SIR_BD (
 );
 
 CREATE TABLE D41_NYUSYU_HD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    DATA_NO                int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    DATA_NO                int NOT NULL DEFAULT 0,
     BUKA_CD                varchar(20) DEFAULT '',
     CHECK_FL               int DEFAULT 0,
     DENH_FL                int DEFAULT 0,
@@ -471,9 +471,9 @@ CREATE TABLE D41_NYUSYU_HD (
 );
 
 CREATE TABLE D42_NYUSYU_BD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    DATA_NO                int NOT NULL,
-    MEI_SEQ                int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    DATA_NO                int NOT NULL DEFAULT 0,
+    MEI_SEQ                int NOT NULL DEFAULT 0,
     BIKOU                  nvarchar(200) DEFAULT '',
     BIKOU2                 nvarchar(200) DEFAULT '',
     CASE_SUR               decimal(19,4) DEFAULT 0,
@@ -514,8 +514,8 @@ CREATE TABLE D42_NYUSYU_BD (
 );
 
 CREATE TABLE D61_PRD_HD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    DATA_NO                int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    DATA_NO                int NOT NULL DEFAULT 0,
     BIKOU                  nvarchar(200) DEFAULT '',
     BUKA_CD                varchar(20) DEFAULT '',
     CHECK_FL               int DEFAULT 0,
@@ -554,9 +554,9 @@ CREATE TABLE D61_PRD_HD (
 );
 
 CREATE TABLE D62_PRD_BD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    DATA_NO                int NOT NULL,
-    MEI_SEQ                int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    DATA_NO                int NOT NULL DEFAULT 0,
+    MEI_SEQ                int NOT NULL DEFAULT 0,
     BIKOU                  nvarchar(200) DEFAULT '',
     BIKOU2                 nvarchar(200) DEFAULT '',
     CHECK_MK               int DEFAULT 0,
@@ -586,8 +586,8 @@ CREATE TABLE D62_PRD_BD (
 );
 
 CREATE TABLE D71_NYUKN_HD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    DATA_NO                int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    DATA_NO                int NOT NULL DEFAULT 0,
     BUKA_CD                varchar(20) DEFAULT '',
     CHECK_FL               int DEFAULT 0,
     DENH_FL                int DEFAULT 0,
@@ -631,8 +631,8 @@ CREATE TABLE D72_NYUKN_BD (
 );
 
 CREATE TABLE D81_SHA_HD (
-    KAISYA_CD              varchar(10) NOT NULL,
-    DATA_NO                int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    DATA_NO                int NOT NULL DEFAULT 0,
     BUKA_CD                varchar(20) DEFAULT '',
     JIGYOU_CD              varchar(20) DEFAULT '',
     SIHSK_CD               varchar(20) DEFAULT '',
@@ -1222,9 +1222,9 @@ CREATE TABLE LU10_SEIQ (
 );
 
 CREATE TABLE M01_KAZEI_BD (
-    KAZEI                  varchar(10) NOT NULL,
-    ZEIBUN                 int NOT NULL,
-    SEKOU                  varchar(8) NOT NULL,
+    KAZEI                  varchar(10) NOT NULL DEFAULT '',
+    ZEIBUN                 int NOT NULL DEFAULT 0,
+    SEKOU                  varchar(8) NOT NULL DEFAULT '',
     ZEIRIT                 decimal(9,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
@@ -1234,8 +1234,8 @@ CREATE TABLE M01_KAZEI_BD (
 );
 
 CREATE TABLE M01_KAZEI_HD (
-    KAZEI                  varchar(10) NOT NULL,
-    ZEIBUN                 int NOT NULL,
+    KAZEI                  varchar(10) NOT NULL DEFAULT '',
+    ZEIBUN                 int NOT NULL DEFAULT 0,
     KAZEI_RM               nvarchar(40) DEFAULT '',
     ZEIRIT_KBN             int DEFAULT 0,
     TRK_YMD                datetime,
@@ -1260,41 +1260,45 @@ CREATE TABLE M10_SIRSK_HIN_INSATU (
 );
 
 CREATE TABLE M20_JIGYOUSYO (
-    KAISYA_CD              varchar(10) NOT NULL,
-    JIGYOU_CD              varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    JIGYOU_CD              varchar(20) NOT NULL DEFAULT '',
     JIGYOU_RM              nvarchar(40) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M20_JIGYOUSYO PRIMARY KEY (KAISYA_CD, JIGYOU_CD)
 );
 
 CREATE TABLE M24_KOZA (
-    KAISYA_CD              varchar(10) NOT NULL,
-    KOZA_CD                varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    KOZA_CD                varchar(20) NOT NULL DEFAULT '',
+    KOZA_NM                nvarchar(60) DEFAULT '',
+    SIYO_KBN               int DEFAULT 0,
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M24_KOZA PRIMARY KEY (KAISYA_CD, KOZA_CD)
 );
 
 CREATE TABLE M27_TIKU (
-    KAISYA_CD              varchar(10) NOT NULL,
-    TIKU_CD                varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    TIKU_CD                varchar(20) NOT NULL DEFAULT '',
     TIKU_NM                nvarchar(60) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M27_TIKU PRIMARY KEY (KAISYA_CD, TIKU_CD)
 );
 
 CREATE TABLE M28_BUKA (
-    KAISYA_CD              varchar(10) NOT NULL,
-    BUKA_CD                varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    BUKA_CD                varchar(20) NOT NULL DEFAULT '',
+    BUKA_NM                nvarchar(60) DEFAULT '',
     JIGYOU_CD              varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M28_BUKA PRIMARY KEY (KAISYA_CD, BUKA_CD)
 );
 
 CREATE TABLE M29_TANTO (
-    KAISYA_CD              varchar(10) NOT NULL,
-    TAN_CD                 varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    TAN_CD                 varchar(20) NOT NULL DEFAULT '',
     BUKA_CD                varchar(20) DEFAULT '',
     JIGYOU_CD              varchar(20) DEFAULT '',
+    SIYO_KBN               int DEFAULT 0,
     TAN_NM                 nvarchar(60) DEFAULT '',
     TAN_RM                 nvarchar(40) DEFAULT '',
     TRK_YMD                datetime,
@@ -1305,9 +1309,9 @@ CREATE TABLE M29_TANTO (
 );
 
 CREATE TABLE M30_KENGEN (
-    KAISYA_CD              varchar(10) NOT NULL,
-    TAN_CD                 varchar(20) NOT NULL,
-    PG_ID                  varchar(10) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    TAN_CD                 varchar(20) NOT NULL DEFAULT '',
+    PG_ID                  varchar(10) NOT NULL DEFAULT '',
     KYOKA_KBN              int DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
@@ -1317,17 +1321,17 @@ CREATE TABLE M30_KENGEN (
 );
 
 CREATE TABLE M31_TOKSK_BNR (
-    KAISYA_CD              varchar(10) NOT NULL,
-    TOKSK_BNR_KBN          varchar(2) NOT NULL,
-    TOKSK_BNR_CD           varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    TOKSK_BNR_KBN          varchar(2) NOT NULL DEFAULT '',
+    TOKSK_BNR_CD           varchar(20) NOT NULL DEFAULT '',
     TOKSK_BNR_NM           nvarchar(60) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M31_TOKSK_BNR PRIMARY KEY (KAISYA_CD, TOKSK_BNR_KBN, TOKSK_BNR_CD)
 );
 
 CREATE TABLE M32_TOKSK (
-    KAISYA_CD              varchar(10) NOT NULL,
-    TOKSK_CD               varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    TOKSK_CD               varchar(20) NOT NULL DEFAULT '',
     ADR1                   nvarchar(100) DEFAULT '',
     ADR2                   nvarchar(100) DEFAULT '',
     BIKOU                  nvarchar(200) DEFAULT '',
@@ -1416,8 +1420,8 @@ CREATE TABLE M32_TOKSK (
 );
 
 CREATE TABLE M33_NOUNYUSAKI (
-    KAISYA_CD              varchar(10) NOT NULL,
-    NOUNYU_CD              varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    NOUNYU_CD              varchar(20) NOT NULL DEFAULT '',
     ADR1                   nvarchar(100) DEFAULT '',
     ADR2                   nvarchar(100) DEFAULT '',
     ADR3                   nvarchar(100) DEFAULT '',
@@ -1447,34 +1451,36 @@ CREATE TABLE M33_NOUNYUSAKI (
 );
 
 CREATE TABLE M34_CHOKUSOSAKI (
-    KAISYA_CD              varchar(10) NOT NULL,
-    CHOKUSO_CD             varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    CHOKUSO_CD             varchar(20) NOT NULL DEFAULT '',
+    CHOKUSO_NM1            nvarchar(60) DEFAULT '',
     CHOKUSO_RM             nvarchar(40) DEFAULT '',
     JIGYOU_CD              varchar(20) DEFAULT '',
     SIRSK_CD               varchar(20) DEFAULT '',
+    SIYO_KBN               int DEFAULT 0,
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M34_CHOKUSOSAKI PRIMARY KEY (KAISYA_CD, CHOKUSO_CD)
 );
 
 CREATE TABLE M35_UNSOU (
-    KAISYA_CD              varchar(10) NOT NULL,
-    UNSOU_CD               varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    UNSOU_CD               varchar(20) NOT NULL DEFAULT '',
     UNSOU_NM               nvarchar(60) DEFAULT '',
     CONSTRAINT PK_M35_UNSOU PRIMARY KEY (KAISYA_CD, UNSOU_CD)
 );
 
 CREATE TABLE M41_SIRSK_BNR (
-    KAISYA_CD              varchar(10) NOT NULL,
-    SIRSK_BNR_KBN          varchar(2) NOT NULL,
-    SIRSK_BNR_CD           varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    SIRSK_BNR_KBN          varchar(2) NOT NULL DEFAULT '',
+    SIRSK_BNR_CD           varchar(20) NOT NULL DEFAULT '',
     SIRSK_BNR_NM           nvarchar(60) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M41_SIRSK_BNR PRIMARY KEY (KAISYA_CD, SIRSK_BNR_KBN, SIRSK_BNR_CD)
 );
 
 CREATE TABLE M42_SIRSK (
-    KAISYA_CD              varchar(10) NOT NULL,
-    SIRSK_CD               varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    SIRSK_CD               varchar(20) NOT NULL DEFAULT '',
     ADR1                   nvarchar(100) DEFAULT '',
     ADR2                   nvarchar(100) DEFAULT '',
     BIKOU                  nvarchar(200) DEFAULT '',
@@ -1552,11 +1558,12 @@ CREATE TABLE M42_SIRSK (
 );
 
 CREATE TABLE M50_SOUKO (
-    KAISYA_CD              varchar(10) NOT NULL,
-    SOUKO_CD               varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    SOUKO_CD               varchar(20) NOT NULL DEFAULT '',
     EIG_TNT_CD             varchar(20) DEFAULT '',
     JIGYOU_CD              varchar(20) DEFAULT '',
     MAIL                   varchar(100) DEFAULT '',
+    SIYO_KBN               int DEFAULT 0,
     SOUKO_NM               nvarchar(60) DEFAULT '',
     SOUKO_RM               nvarchar(40) DEFAULT '',
     CNTER                  int DEFAULT 0,
@@ -1564,17 +1571,17 @@ CREATE TABLE M50_SOUKO (
 );
 
 CREATE TABLE M51_HIN_BNR (
-    KAISYA_CD              varchar(10) NOT NULL,
-    HIN_BNR_KBN            varchar(2) NOT NULL,
-    HIN_BNR_CD             varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    HIN_BNR_KBN            varchar(2) NOT NULL DEFAULT '',
+    HIN_BNR_CD             varchar(20) NOT NULL DEFAULT '',
     HIN_BNR_NM             nvarchar(60) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M51_HIN_BNR PRIMARY KEY (KAISYA_CD, HIN_BNR_KBN, HIN_BNR_CD)
 );
 
 CREATE TABLE M52_HIN (
-    KAISYA_CD              varchar(10) NOT NULL,
-    HIN_CD                 varchar(30) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    HIN_CD                 varchar(30) NOT NULL DEFAULT '',
     BIKOU                  nvarchar(200) DEFAULT '',
     BIKOU2                 nvarchar(200) DEFAULT '',
     BIKOU3                 nvarchar(200) DEFAULT '',
@@ -1682,9 +1689,9 @@ CREATE TABLE M52_HIN (
 );
 
 CREATE TABLE M53_SOUKO_HIN (
-    KAISYA_CD              varchar(10) NOT NULL,
-    SOUKO_CD               varchar(20) NOT NULL,
-    HIN_CD                 varchar(30) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    SOUKO_CD               varchar(20) NOT NULL DEFAULT '',
+    HIN_CD                 varchar(30) NOT NULL DEFAULT '',
     SAIDAI_ZAI             decimal(19,4) DEFAULT 0,
     SAITEI_ZAI             decimal(19,4) DEFAULT 0,
     ST_KAZN_JUR            decimal(19,4) DEFAULT 0,
@@ -1704,10 +1711,10 @@ CREATE TABLE M53_SOUKO_HIN (
 );
 
 CREATE TABLE M54_TOKSK_HIN_TNK (
-    KAISYA_CD              varchar(10) NOT NULL,
-    TOKSK_CD               varchar(20) NOT NULL,
-    HIN_CD                 varchar(30) NOT NULL,
-    TANKA_FL               int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    TOKSK_CD               varchar(20) NOT NULL DEFAULT '',
+    HIN_CD                 varchar(30) NOT NULL DEFAULT '',
+    TANKA_FL               int NOT NULL DEFAULT 0,
     KAKE_RATE              decimal(19,4) DEFAULT 0,
     URI_TNK_KOMI           decimal(19,4) DEFAULT 0,
     URI_TNK_NUKI           decimal(19,4) DEFAULT 0,
@@ -1716,10 +1723,10 @@ CREATE TABLE M54_TOKSK_HIN_TNK (
 );
 
 CREATE TABLE M55_SIRSK_HIN_TNK (
-    KAISYA_CD              varchar(10) NOT NULL,
-    SIRSK_CD               varchar(20) NOT NULL,
-    HIN_CD                 varchar(30) NOT NULL,
-    TANKA_FL               int NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    SIRSK_CD               varchar(20) NOT NULL DEFAULT '',
+    HIN_CD                 varchar(30) NOT NULL DEFAULT '',
+    TANKA_FL               int NOT NULL DEFAULT 0,
     SIR_TNK_KOMI           decimal(19,4) DEFAULT 0,
     SIR_TNK_NUKI           decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
@@ -1730,12 +1737,12 @@ CREATE TABLE M55_SIRSK_HIN_TNK (
 );
 
 CREATE TABLE M56_T_N_HIN_SUR_TNK (
-    KAISYA_CD              varchar(10) NOT NULL,
-    TOKSK_CD               varchar(20) NOT NULL,
-    NOUNYU_CD              varchar(20) NOT NULL,
-    HIN_CD                 varchar(30) NOT NULL,
-    TANKA_FL               int NOT NULL,
-    TO_SUR                 decimal(19,4) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    TOKSK_CD               varchar(20) NOT NULL DEFAULT '',
+    NOUNYU_CD              varchar(20) NOT NULL DEFAULT '',
+    HIN_CD                 varchar(30) NOT NULL DEFAULT '',
+    TANKA_FL               int NOT NULL DEFAULT 0,
+    TO_SUR                 decimal(19,4) NOT NULL DEFAULT 0,
     URI_TNK_KOMI           decimal(19,4) DEFAULT 0,
     URI_TNK_NUKI           decimal(19,4) DEFAULT 0,
     CNTER                  int DEFAULT 0,
@@ -1756,8 +1763,8 @@ CREATE TABLE M59_KOUSEI_HD (
 );
 
 CREATE TABLE M62_HIN_SYU (
-    KAISYA_CD              varchar(10) NOT NULL,
-    HIN_SYU_CD             varchar(20) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    HIN_SYU_CD             varchar(20) NOT NULL DEFAULT '',
     HIN_SYU_BNR            int DEFAULT 0,
     HIN_SYU_RM             nvarchar(40) DEFAULT '',
     CONSTRAINT PK_M62_HIN_SYU PRIMARY KEY (KAISYA_CD, HIN_SYU_CD)
@@ -2135,13 +2142,13 @@ CREATE TABLE R24_SIRSHAMAE (
 );
 
 CREATE TABLE R31_SOUKO_HIN (
-    KAISYA_CD              varchar(10) NOT NULL,
-    SOUKO_CD               varchar(20) NOT NULL,
-    HIN_CD                 varchar(30) NOT NULL,
-    LOT_RENBAN             int NOT NULL,
-    DEN_BNR_CD             varchar(1) NOT NULL,
-    DATA_NO                int NOT NULL,
-    DENKU_CD               varchar(10) NOT NULL,
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    SOUKO_CD               varchar(20) NOT NULL DEFAULT '',
+    HIN_CD                 varchar(30) NOT NULL DEFAULT '',
+    LOT_RENBAN             int NOT NULL DEFAULT 0,
+    DEN_BNR_CD             varchar(1) NOT NULL DEFAULT '',
+    DATA_NO                int NOT NULL DEFAULT 0,
+    DENKU_CD               varchar(10) NOT NULL DEFAULT '',
     BIKOU                  nvarchar(200) DEFAULT '',
     BIKOU2                 nvarchar(200) DEFAULT '',
     DEN_YMD                varchar(8) DEFAULT '',
