@@ -63,8 +63,9 @@ Partial Public Class FRM_COM01_001
         Me.mnuTitle.BackColor = System.Drawing.Color.LightSteelBlue
         Me.mnuTitle.Dock = System.Windows.Forms.DockStyle.None
         Me.mnuTitle.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
-        Me.mnuTitle.Location = New System.Drawing.Point(512, 5)
+        Me.mnuTitle.Location = New System.Drawing.Point(400, 5)
         Me.mnuTitle.Name = "mnuTitle"
+        Me.mnuTitle.RenderMode = System.Windows.Forms.ToolStripRenderMode.System
         Me.mnuTitle.Size = New System.Drawing.Size(276, 24)
         Me.mnuTitle.TabIndex = 1
         '

@@ -156,6 +156,10 @@ Partial Public Class FRM_COM01_001
                     AddHandler CType(item, ToolStripMenuItem).DropDownItemClicked, AddressOf mnuTitle_DropDownItemClicked
                 End If
             Next
+            ' 項目の幅に合わせ、右端（右上の処理中表示の左）はそのままにする
+            Dim right As Integer = Me.mnuTitle.Right
+            Me.mnuTitle.Width = Me.mnuTitle.PreferredSize.Width
+            Me.mnuTitle.Left = right - Me.mnuTitle.Width
         End If
         MyBase.OnLoad(e)
     End Sub
