@@ -76,16 +76,8 @@ namespace FarPoint.Win.Spread.CellType
         public virtual object Clone() => MemberwiseClone();
     }
 
-    /// <summary>The cell type of a cell that has none: values show as they are, formatted by the cell's ParseFormatString.</summary>
-    public class GeneralCellType : BaseCellType
-    {
-        internal override object Parse(string text)
-        {
-            if (string.IsNullOrEmpty(text)) return null;
-            if (double.TryParse(text, NumberStyles.Number, CultureInfo.CurrentCulture, out double d)) return d;
-            return text;
-        }
-    }
+    /// <summary>The cell type of a cell that has none: values show as they are, formatted by the cell's ParseFormatString; text stays text.</summary>
+    internal sealed class GeneralCellType : BaseCellType { }
 
     public class TextCellType : BaseCellType
     {

@@ -220,6 +220,25 @@ namespace FarPoint.Win.Spread
         /// <summary>Name of the data column this column shows when the sheet is bound to a DataSource.</summary>
         public string DataField { get => Read.DataField; set => Set(l => l.DataField = value); }
         public SortIndicator SortIndicator { get => Read.SortIndicator ?? SortIndicator.None; set => Set(l => l.SortIndicator = value); }
+
+        /// <summary>The width that shows the widest text of the column, its header included.</summary>
+        public float GetPreferredWidth()
+        {
+            var sheet = Area.Sheet;
+            if (sheet == null || I1 < 0) return SizeValue;
+            var fallback = sheet.Owner?.Font ?? System.Windows.Forms.Control.DefaultFont;
+            int best = 0;
+            void Measure(CellArea a, int r, string text)
+            {
+                if (string.IsNullOrEmpty(text)) return;
+                var font = a.ResolveRef(r, I1, st => st.font) ?? fallback;
+                best = Math.Max(best, System.Windows.Forms.TextRenderer.MeasureText(text, font).Width + 6);
+            }
+            for (int r = 0; r < sheet.RowCount; r++) Measure(sheet.Data, r, sheet.Data.TextAt(r, I1));
+            var ch = sheet.ColHead;
+            for (int r = 0; r < ch.RowCount; r++) Measure(ch, r, FpSpread.HeaderText(sheet, ch, r, I1));
+            return best;
+        }
     }
 
     public class Rows
@@ -244,5 +263,9 @@ namespace FarPoint.Win.Spread
         public Column Get(int index, int index2) => this[index, index2];
         public Column Default => new Column(area, -1, -1, true);
         public int Count => area.ColumnCount;
+        /// <summary>Inserts count columns before index.</summary>
+        public void Add(int index, int count) => area.Sheet.AddColumns(index, count);
+        /// <summary>Removes every column.</summary>
+        public void Clear() => area.Sheet.RemoveColumns(0, area.ColumnCount);
     }
 }

@@ -43,7 +43,7 @@ namespace FarPoint.Win.Spread
             SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw
                      | ControlStyles.UserPaint | ControlStyles.Selectable, true);
             Sheets = new SheetViewCollection(this);
-            NamedStyles = new NamedStyleCollection { Changed = Invalidate };
+            NamedStyles = new NamedStyleCollection { Changed = RequestPaint };
             view = new SpreadView(this);
             editor = new ControlEditors.GeneralEditor(this) { Visible = false, BorderStyle = System.Windows.Forms.BorderStyle.None };
             Controls.Add(hbar); Controls.Add(vbar); Controls.Add(editor);
@@ -127,7 +127,7 @@ namespace FarPoint.Win.Spread
             RefreshLayout();
         }
 
-        internal void OnSheetChanged(SheetView s) { if (s == ActiveSheet) Invalidate(); }
+        internal void OnSheetChanged(SheetView s) { if (s == ActiveSheet) RequestPaint(); }
         internal void OnSheetLayoutChanged(SheetView s) { if (s == ActiveSheet || tabPolicy != TabStripPolicy.Never) RefreshLayout(); }
         internal void OnSheetVisibleChanged(SheetView s) => RefreshLayout();
         internal void OnSelectionChanged(SheetView s) => OnSheetChanged(s);
@@ -138,12 +138,29 @@ namespace FarPoint.Win.Spread
         public void BeginInit() { initDepth++; }
         public void EndInit() { if (initDepth > 0) initDepth--; RefreshLayout(); }
 
+        bool layoutDirty, paintPending;
+
+        /// <summary>Scroll bars and editor are placed again before the next paint.</summary>
         void RefreshLayout()
         {
-            if (initDepth > 0) return;
+            layoutDirty = true;
+            RequestPaint();
+        }
+
+        void ApplyLayout()
+        {
+            if (!layoutDirty || initDepth > 0) return;
+            layoutDirty = false;
             var g = Geometry();
             PlaceBars(g);
             PlaceEditor(g);
+        }
+
+        /// <summary>Invalidates once until the next paint: sheets change cell by cell while code fills them.</summary>
+        void RequestPaint()
+        {
+            if (paintPending && IsHandleCreated && Visible) return;
+            paintPending = true;
             Invalidate();
         }
 
@@ -413,6 +430,8 @@ namespace FarPoint.Win.Spread
         // ================= painting =================
         protected override void OnPaint(PaintEventArgs e)
         {
+            paintPending = false;
+            ApplyLayout();
             var g = Geometry();
             var gr = e.Graphics;
             var s = g.S;
@@ -441,21 +460,28 @@ namespace FarPoint.Win.Spread
         static Color Or(Color? c, Color fallback) => c.HasValue && !c.Value.IsEmpty ? c.Value : fallback;
 
         /// <summary>The rows drawn in each band: frozen, scrolling from the top row, trailing.</summary>
-        IEnumerable<int> VisibleRows(Geo g)
+        List<List<int>> RowGroups(Geo g)
         {
             var s = g.S;
-            for (int r = 0; r < g.Fr; r++) yield return r;
+            var frozen = new List<int>(); var scroll = new List<int>(); var trailing = new List<int>();
+            for (int r = 0; r < g.Fr; r++) frozen.Add(r);
             int limit = g.Data.Bottom - g.TrailH;
-            for (int r = g.Top; r < s.RowCount - g.Ft && g.RowY(r) < limit; r++) yield return r;
-            for (int r = s.RowCount - g.Ft; r < s.RowCount; r++) yield return r;
+            for (int r = g.Top; r < s.RowCount - g.Ft && g.RowY(r) < limit; r++) scroll.Add(r);
+            for (int r = s.RowCount - g.Ft; r < s.RowCount; r++) trailing.Add(r);
+            return new List<List<int>> { frozen, scroll, trailing };
         }
 
-        IEnumerable<int> VisibleCols(Geo g)
+        List<List<int>> ColGroups(Geo g)
         {
             var s = g.S;
-            for (int c = 0; c < g.Fc; c++) yield return c;
-            for (int c = g.Left; c < s.ColumnCount && g.ColX(c) < g.Data.Right; c++) yield return c;
+            var frozen = new List<int>(); var scroll = new List<int>();
+            for (int c = 0; c < g.Fc; c++) frozen.Add(c);
+            for (int c = g.Left; c < s.ColumnCount && g.ColX(c) < g.Data.Right; c++) scroll.Add(c);
+            return new List<List<int>> { frozen, scroll };
         }
+
+        IEnumerable<int> VisibleRows(Geo g) { foreach (var l in RowGroups(g)) foreach (int r in l) yield return r; }
+        IEnumerable<int> VisibleCols(Geo g) { foreach (var l in ColGroups(g)) foreach (int c in l) yield return c; }
 
         /// <summary>For areas with spans: each covered cell mapped to the cell whose span covers it.</summary>
         static Dictionary<long, long> Covered(CellArea a)
@@ -484,26 +510,25 @@ namespace FarPoint.Win.Spread
         {
             var s = g.S;
             var covered = Covered(s.Data);
-            var drawn = new HashSet<long>();
-            var rows = new List<int>(VisibleRows(g));
-            var cols = new List<int>(VisibleCols(g));
             var state = gr.Save();
-            foreach (int r in rows)
-            {
-                var band = g.RowBand(r);
-                foreach (int c in cols)
+            foreach (var rows in RowGroups(g))
+                foreach (var cols in ColGroups(g))
                 {
-                    int ar = r, ac = c;
-                    if (covered.TryGetValue(Key(r, c), out long anchor)) { ar = (int)(anchor >> 32); ac = (int)(anchor & 0xffffffff); }
-                    if (!drawn.Add(Key(ar, ac))) continue;
-                    var cb = g.ColBand(c);
+                    if (rows.Count == 0 || cols.Count == 0) continue;
+                    var band = g.RowBand(rows[0]); var cb = g.ColBand(cols[0]);
                     var clip = Rectangle.Intersect(new Rectangle(cb.X, band.Y, cb.Width, band.Height), g.Data);
                     if (clip.Width <= 0 || clip.Height <= 0) continue;
-                    var rect = g.CellRect(s.Data, ar, ac);
                     gr.SetClip(clip);
-                    PaintCell(gr, s, s.Data, ar, ac, rect, false);
+                    var drawn = new HashSet<long>();
+                    foreach (int r in rows)
+                        foreach (int c in cols)
+                        {
+                            int ar = r, ac = c;
+                            if (covered.TryGetValue(Key(r, c), out long anchor)) { ar = (int)(anchor >> 32); ac = (int)(anchor & 0xffffffff); }
+                            if (!drawn.Add(Key(ar, ac))) continue;
+                            PaintCell(gr, s, s.Data, ar, ac, g.CellRect(s.Data, ar, ac), false);
+                        }
                 }
-            }
             gr.Restore(state);
             // Active cell frame.
             if (!s.RowSelecting && s.RowCount > 0 && s.ColumnCount > 0 && s.ActiveRowIndex < s.RowCount && s.ActiveColumnIndex < s.ColumnCount)
@@ -639,23 +664,25 @@ namespace FarPoint.Win.Spread
             if (g.ColHeaderH <= 0) return;
             var s = g.S; var a = s.ColHead;
             var covered = Covered(a);
-            var drawn = new HashSet<long>();
             var hp = Prefix(a.RowAxis);
             var state = gr.Save();
-            foreach (int c in VisibleCols(g))
+            foreach (var cols in ColGroups(g))
             {
-                var cb = g.ColBand(c);
+                if (cols.Count == 0) continue;
+                var cb = g.ColBand(cols[0]);
                 gr.SetClip(new Rectangle(cb.X, g.Inner.Y, cb.Width, g.ColHeaderH));
-                for (int r = 0; r < a.RowCount; r++)
-                {
-                    int ar = r, ac = c;
-                    if (covered.TryGetValue(Key(r, c), out long an)) { ar = (int)(an >> 32); ac = (int)(an & 0xffffffff); }
-                    if (!drawn.Add(Key(ar, ac))) continue;
-                    var d = a.Data(ar, ac, false);
-                    var rect = new Rectangle(g.ColX(ac), g.Inner.Y + (int)hp[ar], g.ColW(ac, d?.ColumnSpan ?? 1),
-                        (int)(hp[Math.Min(a.RowCount, ar + (d?.RowSpan ?? 1))] - hp[ar]));
-                    PaintCell(gr, s, a, ar, ac, rect, true);
-                }
+                var drawn = new HashSet<long>();
+                foreach (int c in cols)
+                    for (int r = 0; r < a.RowCount; r++)
+                    {
+                        int ar = r, ac = c;
+                        if (covered.TryGetValue(Key(r, c), out long an)) { ar = (int)(an >> 32); ac = (int)(an & 0xffffffff); }
+                        if (!drawn.Add(Key(ar, ac))) continue;
+                        var d = a.Data(ar, ac, false);
+                        var rect = new Rectangle(g.ColX(ac), g.Inner.Y + (int)hp[ar], g.ColW(ac, d?.ColumnSpan ?? 1),
+                            (int)(hp[Math.Min(a.RowCount, ar + (d?.RowSpan ?? 1))] - hp[ar]));
+                        PaintCell(gr, s, a, ar, ac, rect, true);
+                    }
             }
             gr.Restore(state);
         }
@@ -666,22 +693,24 @@ namespace FarPoint.Win.Spread
             var s = g.S; var a = s.RowHead;
             var wp = Prefix(a.ColumnAxis);
             var covered = Covered(a);
-            var drawn = new HashSet<long>();
             var state = gr.Save();
-            foreach (int r in VisibleRows(g))
+            foreach (var rows in RowGroups(g))
             {
-                var band = g.RowBand(r);
+                if (rows.Count == 0) continue;
+                var band = g.RowBand(rows[0]);
                 gr.SetClip(new Rectangle(g.Inner.X, band.Y, g.RowHeaderW, band.Height));
-                for (int c = 0; c < a.ColumnCount; c++)
-                {
-                    int ar = r, ac = c;
-                    if (covered.TryGetValue(Key(r, c), out long an)) { ar = (int)(an >> 32); ac = (int)(an & 0xffffffff); }
-                    if (!drawn.Add(Key(ar, ac))) continue;
-                    var d = a.Data(ar, ac, false);
-                    var rect = new Rectangle(g.Inner.X + (int)wp[ac], g.RowY(ar),
-                        (int)(wp[Math.Min(a.ColumnCount, ac + (d?.ColumnSpan ?? 1))] - wp[ac]), g.RowH(ar, d?.RowSpan ?? 1));
-                    PaintCell(gr, s, a, ar, ac, rect, true);
-                }
+                var drawn = new HashSet<long>();
+                foreach (int r in rows)
+                    for (int c = 0; c < a.ColumnCount; c++)
+                    {
+                        int ar = r, ac = c;
+                        if (covered.TryGetValue(Key(r, c), out long an)) { ar = (int)(an >> 32); ac = (int)(an & 0xffffffff); }
+                        if (!drawn.Add(Key(ar, ac))) continue;
+                        var d = a.Data(ar, ac, false);
+                        var rect = new Rectangle(g.Inner.X + (int)wp[ac], g.RowY(ar),
+                            (int)(wp[Math.Min(a.ColumnCount, ac + (d?.ColumnSpan ?? 1))] - wp[ac]), g.RowH(ar, d?.RowSpan ?? 1));
+                        PaintCell(gr, s, a, ar, ac, rect, true);
+                    }
             }
             gr.Restore(state);
         }
@@ -1081,7 +1110,7 @@ namespace FarPoint.Win.Spread
             if (leave.Cancel) return false;
             s.SetActiveQuiet(r, c);
             ShowCellOf(s, r, c);
-            Invalidate();
+            RequestPaint();
             EnterCell?.Invoke(this, new EnterCellEventArgs(view, r, c));
             return true;
         }
@@ -1092,7 +1121,7 @@ namespace FarPoint.Win.Spread
         {
             var cell = s.Data.Data(r, c, true);
             cell.Value = !CheckBoxCellType.IsChecked(cell.Value);
-            Invalidate();
+            RequestPaint();
             ButtonClicked?.Invoke(this, new EditorNotifyEventArgs(view, null, r, c));
             Change?.Invoke(this, new ChangeEventArgs(view, r, c));
         }
@@ -1137,7 +1166,7 @@ namespace FarPoint.Win.Spread
             editor.Visible = true;
             editor.Focus();
             if (typed != null) editor.Select(editor.TextLength, 0); else editor.SelectAll();
-            Invalidate();
+            RequestPaint();
             EditModeOn?.Invoke(this, EventArgs.Empty);
             if (typed != null) RaiseEditChange();
             return true;
@@ -1172,7 +1201,7 @@ namespace FarPoint.Win.Spread
             editor.Visible = false;
             editSheet = null;
             if (hadFocus) Focus();
-            Invalidate();
+            RequestPaint();
             EditModeOff?.Invoke(this, EventArgs.Empty);
         }
 

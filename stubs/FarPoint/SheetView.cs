@@ -151,7 +151,8 @@ namespace FarPoint.Win.Spread
         bool visible = true;
         public bool Visible { get => visible; set { visible = value; Owner?.OnSheetVisibleChanged(this); } }
         public object Tag { get; set; }
-        public bool Protect { get; set; }
+        /// <summary>Whether Locked cells refuse editing.</summary>
+        public bool Protect { get; set; } = true;
         public ReferenceStyle ReferenceStyle { get; set; }
         public VisualStyles VisualStyles { get; set; }
         public Color GrayAreaBackColor { get; set; }
