@@ -17,7 +17,7 @@ Public Class Ctl_GcColorNum
     Private m_MaxValue As Decimal = Decimal.MaxValue
 
     ''' <summary>上下キーで値を変えない（orgDisableArrowKeys）ときなど、欄が使わなかった上下キー</summary>
-    Public Event KeyDownArrow(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Public Event KeyDownArrow As KeyEventHandler
 
     Public Sub New()
         MyBase.New()

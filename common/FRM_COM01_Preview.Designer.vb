@@ -116,7 +116,7 @@ Partial Class FRM_COM01_Preview
         Me.MinimizeBox = False
         Me.Name = "FRM_COM01_Preview"
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.pnlTool.ResumeLayout(False)
         CType(Me.dgvPage, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
