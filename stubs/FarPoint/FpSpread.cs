@@ -356,8 +356,15 @@ namespace FarPoint.Win.Spread
             var g = new Geo { S = s };
             var inner = ClientRectangle;
             if (borderStyle != System.Windows.Forms.BorderStyle.None) inner.Inflate(-1, -1);
-            g.Inner = inner;
             g.ShowTabs = tabPolicy == TabStripPolicy.Always || (tabPolicy == TabStripPolicy.AsNeeded && VisibleSheetCount() > 1);
+            int sbH = SystemInformation.HorizontalScrollBarHeight, sbW = SystemInformation.VerticalScrollBarWidth;
+            bool tabsTop = g.ShowTabs && TabStripPlacement == TabStripPlacement.Top;
+            if (tabsTop)
+            {
+                g.Tabs = new Rectangle(inner.X, inner.Y, inner.Width, sbH);
+                inner = new Rectangle(inner.X, inner.Y + sbH, inner.Width, Math.Max(0, inner.Height - sbH));
+            }
+            g.Inner = inner;
             if (s == null) { g.Data = inner; return g; }
             g.RowStart = Prefix(s.RowAxis); g.ColStart = Prefix(s.ColumnAxis);
             g.Fr = FrozenRows(s); g.Fc = FrozenCols(s); g.Ft = Trailing(s);
@@ -369,22 +376,22 @@ namespace FarPoint.Win.Spread
             g.FrozenW = (int)g.ColStart[g.Fc];
             g.FrozenH = (int)g.RowStart[g.Fr];
             g.TrailH = (int)(g.RowStart[s.RowCount] - g.RowStart[s.RowCount - g.Ft]);
-            int sbH = SystemInformation.HorizontalScrollBarHeight, sbW = SystemInformation.VerticalScrollBarWidth;
             int scrollRowsH = (int)(g.RowStart[s.RowCount - g.Ft] - g.RowStart[g.Fr]);
             int scrollColsW = (int)(g.ColStart[s.ColumnCount] - g.ColStart[g.Fc]);
             bool showV = vPolicy == ScrollBarPolicy.Always, showH = hPolicy == ScrollBarPolicy.Always;
             for (int pass = 0; pass < 2; pass++)
             {
-                int h = inner.Height - g.ColHeaderH - g.FrozenH - g.TrailH - (showH || g.ShowTabs ? sbH : 0);
+                int h = inner.Height - g.ColHeaderH - g.FrozenH - g.TrailH - (showH || (g.ShowTabs && !tabsTop) ? sbH : 0);
                 int w = inner.Width - g.RowHeaderW - g.FrozenW - (showV ? sbW : 0);
                 if (vPolicy == ScrollBarPolicy.AsNeeded) showV = scrollRowsH > h;
                 if (hPolicy == ScrollBarPolicy.AsNeeded) showH = scrollColsW > w;
             }
             g.ShowV = showV; g.ShowH = showH;
-            int bottom = showH || g.ShowTabs ? sbH : 0;
+            bool tabsBottom = g.ShowTabs && !tabsTop;
+            int bottom = showH || tabsBottom ? sbH : 0;
             g.Data = new Rectangle(inner.X + g.RowHeaderW, inner.Y + g.ColHeaderH,
                 Math.Max(0, inner.Width - g.RowHeaderW - (showV ? sbW : 0)), Math.Max(0, inner.Height - g.ColHeaderH - bottom));
-            if (g.ShowTabs)
+            if (tabsBottom)
             {
                 int tabsW = showH ? Math.Max(60, inner.Width * 2 / 5) : inner.Width - (showV ? sbW : 0);
                 g.Tabs = new Rectangle(inner.X, inner.Bottom - sbH, tabsW, sbH);
@@ -404,7 +411,8 @@ namespace FarPoint.Win.Spread
                 if (s == null) return;
                 if (g.ShowV)
                 {
-                    vbar.Bounds = new Rectangle(g.Inner.Right - sbW, g.Inner.Y, sbW, Math.Max(0, g.Inner.Height - (g.ShowH || g.ShowTabs ? sbH : 0)));
+                    bool bottomRow = g.ShowH || (g.ShowTabs && g.Tabs.Y > g.Inner.Y);
+                    vbar.Bounds = new Rectangle(g.Inner.Right - sbW, g.Inner.Y, sbW, Math.Max(0, g.Inner.Height - (bottomRow ? sbH : 0)));
                     int count = Math.Max(1, s.RowCount - g.Fr - g.Ft);
                     int page = 0; float used = 0, avail = g.Data.Height - g.FrozenH - g.TrailH;
                     for (int r = g.Top; r < s.RowCount - g.Ft && used + s.RowAxis.Size(r) <= avail; r++) { used += s.RowAxis.Size(r); page++; }
@@ -414,7 +422,7 @@ namespace FarPoint.Win.Spread
                 }
                 if (g.ShowH)
                 {
-                    int x = g.ShowTabs ? g.Tabs.Right : g.Inner.X;
+                    int x = g.ShowTabs && g.Tabs.Y > g.Inner.Y ? g.Tabs.Right : g.Inner.X;
                     hbar.Bounds = new Rectangle(x, g.Inner.Bottom - sbH, Math.Max(0, g.Inner.Right - (g.ShowV ? sbW : 0) - x), sbH);
                     int count = Math.Max(1, s.ColumnCount - g.Fc);
                     int page = 0; float used = 0, avail = g.Data.Width - g.FrozenW;
