@@ -1231,7 +1231,7 @@ Public Module FK08
             WW_MySet = New DataSet
             WW_Error = gcnnMain.ExecuteAdapter(WW_SQLText, WW_MySet, "")
 
-            If WW_Error <> Com01Def.Com01Err.None Then
+            If WW_Error <> Com01Def.Com01Err.Ok Then
                 If WW_Error = Com01Def.Com01Err.Inv Then
                     Read_M54_TOKSK_HIN_TNK = 15
                 Else
@@ -1328,7 +1328,7 @@ Public Module FK08
             WW_MySet = New DataSet
             WW_Error = gcnnMain.ExecuteAdapter(WW_SQLText, WW_MySet, "")
 
-            If WW_Error <> Com01Def.Com01Err.None Then
+            If WW_Error <> Com01Def.Com01Err.Ok Then
                 If WW_Error = Com01Def.Com01Err.Inv Then
                     Read_M56_T_N_HIN_SUR_TNK = 15
                 Else
@@ -1880,7 +1880,7 @@ Public Module FK08
             WW_MySet = New DataSet
             WW_Error = gcnnMain.ExecuteAdapter(WW_SQLText, WW_MySet, "")
 
-            If WW_Error <> Com01Def.Com01Err.None Then
+            If WW_Error <> Com01Def.Com01Err.Ok Then
                 If WW_Error = Com01Def.Com01Err.Inv Then
                     Read_M55_SIRSK_HIN_TNK = 15
                 Else
