@@ -122,6 +122,25 @@ CREATE TABLE D07_JYU_BD (
     SOUKO_CD               varchar(20) DEFAULT '',
     SUR                    decimal(19,4) DEFAULT 0,
     SYUKKA_FL              int DEFAULT 0,
+    DENKU_CD               varchar(10) DEFAULT '',
+    HIN_NM1                nvarchar(60) DEFAULT '',
+    KIKAKU                 nvarchar(100) DEFAULT '',
+    LOT_NO                 nvarchar(40) DEFAULT '',
+    SELL_BY_YMD            varchar(8) DEFAULT '',
+    HIN_SYU_CD             varchar(20) DEFAULT '',
+    TANKA_FL               int DEFAULT 0,
+    IRI_SUR                decimal(19,4) DEFAULT 0,
+    CASE_SUR               decimal(19,4) DEFAULT 0,
+    CASE_TANI_NM           nvarchar(60) DEFAULT '',
+    TANI_NM                nvarchar(60) DEFAULT '',
+    GENTANKA               decimal(19,4) DEFAULT 0,
+    GENKA                  decimal(19,4) DEFAULT 0,
+    TANKA                  decimal(19,4) DEFAULT 0,
+    KIN                    decimal(19,4) DEFAULT 0,
+    KAZEI_CD               varchar(10) DEFAULT '',
+    BIKOU                  nvarchar(200) DEFAULT '',
+    BIKOU2                 nvarchar(200) DEFAULT '',
+    CHECK_MK               int DEFAULT 0,
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D07_JYU_BD PRIMARY KEY (KAISYA_CD, JDATA_NO, JMEI_SEQ)
 );
@@ -132,6 +151,7 @@ CREATE TABLE D08_JYU_SYUKKA (
     KAISYA_CD              varchar(10) DEFAULT '',
     URI_DATA_NO            int DEFAULT 0,
     URI_JUR                decimal(19,4) DEFAULT 0,
+    URI_KIN                decimal(19,4) DEFAULT 0,
     URI_SUR                decimal(19,4) DEFAULT 0
 );
 
