@@ -831,6 +831,8 @@ namespace FarPoint.Win.Spread
         {
             if (CanFocus && !Focused && !editor.Focused) Focus();
             base.OnMouseDown(e);
+            // The second press of a double click selects nothing again (a multi-select row stays picked).
+            if (e.Clicks > 1) return;
             var s = ActiveSheet;
             var hit = HitTest(e.Location);
             if (hit.Kind == HitKind.Tab) { ActiveSheetIndex = hit.Tab; return; }
