@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports System.Text
 
 ''' <summary>
@@ -234,6 +235,8 @@ Public Class CLS_M52_Hin
             PO_Struct.CASE_TANI_NM = CType(.Item("CASE_TANI_NM"), String)
             PO_Struct.KNG_HSU_FL = CType(.Item("KNG_HSU_FL"), FKDef.genmKngHsuFl)
             PO_Struct.BIKOU = CType(.Item("BIKOU"), String)
+            PO_Struct.BIKOU2 = CType(.Item("BIKOU2"), String)
+            PO_Struct.BIKOU3 = CType(.Item("BIKOU3"), String)
             PO_Struct.SIYO_KBN = CType(.Item("SIYO_KBN"), FKDef.genmSiyoKbn)
             PO_Struct.HINDO = CType(.Item("HINDO"), String)
             ' Dates are formatted with the invariant culture, so the text does not depend on
@@ -936,6 +939,8 @@ Public Class CLS_M52_Hin
             strSQL.AppendLine(" JUR_TANI_NM, ")
             strSQL.AppendLine(" KNG_HSU_FL, ")
             strSQL.AppendLine(" BIKOU, ")
+            strSQL.AppendLine(" BIKOU2, ")
+            strSQL.AppendLine(" BIKOU3, ")
             strSQL.AppendLine(" SIYO_KBN, ")
             strSQL.AppendLine(" TRK_YMD, ")
             strSQL.AppendLine(" MNT_YMD, ")
@@ -1035,6 +1040,7 @@ Public Class CLS_M52_Hin
             strSQL.AppendLine("'" & Com06.Com06_ForSql(PI_Struct.JUR_TANI_NM, False) & "', ")
             strSQL.AppendLine(PI_Struct.KNG_HSU_FL & ", ")
             strSQL.AppendLine("'" & Com06.Com06_ForSql(PI_Struct.BIKOU, False) & "', ")
+            strSQL.AppendLine("@BIKOU2, @BIKOU3, ")
             strSQL.AppendLine(PI_Struct.SIYO_KBN & ", ")
             ' An empty TRK_YMD or MNT_YMD is replaced by the value of GetSvrTime, so a new
             ' struct from Initialize gets that time.
@@ -1058,7 +1064,7 @@ Public Class CLS_M52_Hin
             strSQL.AppendLine("0 ")
             strSQL.AppendLine(") ")
 
-            result = m_Com01.RunSql(strSQL.ToString)
+            result = m_Com01.RunSql(strSQL.ToString, 0, BikouParams(PI_Struct))
             ' Each database outcome has its own return code: FNC_NG_PRKEY when the code
             ' already exists and FNC_NG_LOCK for a lock conflict. This lets callers tell them
             ' apart from a plain FNC_NG.
@@ -1276,6 +1282,7 @@ Public Class CLS_M52_Hin
             strSQL.AppendLine(" JUR_TANI_NM = '" & Com06.Com06_ForSql(PI_Struct.JUR_TANI_NM, False) & "', ")
             strSQL.AppendLine(" KNG_HSU_FL = " & PI_Struct.KNG_HSU_FL & ", ")
             strSQL.AppendLine(" BIKOU = '" & Com06.Com06_ForSql(PI_Struct.BIKOU, False) & "', ")
+            strSQL.AppendLine(" BIKOU2 = @BIKOU2, BIKOU3 = @BIKOU3, ")
             strSQL.AppendLine(" SIYO_KBN = " & PI_Struct.SIYO_KBN & ", ")
             ' A struct loaded through GetHin carries the stored MNT_YMD, and that value is
             ' written back as it is. Only an empty MNT_YMD is replaced by GetSvrTime, so the
@@ -1299,7 +1306,7 @@ Public Class CLS_M52_Hin
             strSQL.AppendLine(" KAISYA_CD = '" & FK01.gstrKaiCd & "' ")
 
             result = m_Com01.RunSql(strSQL.ToString,
-                                    UpdCnt)
+                                    UpdCnt, BikouParams(PI_Struct))
             If result = Com01Def.Com01Err.LockErr Then
                 PO_ErrMsg = "他の端末または他の処理で処理中のため、更新処理ができませんでした。"
                 PO_ErrMsg = PO_ErrMsg & "(商品マスタ　商品コード[" & PI_Struct.CD & "])"
@@ -1921,6 +1928,7 @@ Public Class CLS_M52_Hin
             strSQL = strSQL & " DAIJIN_KARI_KMK, "
             strSQL = strSQL & " DAIJIN_KARI_HJO_FL, "
             strSQL = strSQL & " DAIJIN_KARI_HJO, "
+            strSQL = strSQL & " JUR_HISSU_FL, "
             strSQL = strSQL & " ZAIKO_YOUHI, "
             strSQL = strSQL & " KAKERITU_YOUHI, "
             strSQL = strSQL & " HIN_SYU_CD_HTU, "
@@ -1994,6 +2002,8 @@ Public Class CLS_M52_Hin
             strSQL = strSQL & " JUR_TANI_NM, "
             strSQL = strSQL & " KNG_HSU_FL, "
             strSQL = strSQL & " BIKOU, "
+            strSQL = strSQL & " BIKOU2, "
+            strSQL = strSQL & " BIKOU3, "
             strSQL = strSQL & " SIYO_KBN, "
             strSQL = strSQL & " HINDO, "
             strSQL = strSQL & " TRK_YMD, "
@@ -2037,6 +2047,7 @@ Public Class CLS_M52_Hin
             strSQL = strSQL & " DAIJIN_KARI_KMK, "
             strSQL = strSQL & " DAIJIN_KARI_HJO_FL, "
             strSQL = strSQL & " DAIJIN_KARI_HJO, "
+            strSQL = strSQL & " JUR_HISSU_FL, "
             strSQL = strSQL & " ZAIKO_YOUHI, "
             strSQL = strSQL & " KAKERITU_YOUHI, "
             strSQL = strSQL & " HIN_SYU_CD_HTU, "
@@ -2107,6 +2118,8 @@ Public Class CLS_M52_Hin
             strSQL = strSQL & " JUR_TANI_NM, "
             strSQL = strSQL & " KNG_HSU_FL, "
             strSQL = strSQL & " BIKOU, "
+            strSQL = strSQL & " BIKOU2, "
+            strSQL = strSQL & " BIKOU3, "
             strSQL = strSQL & " SIYO_KBN, "
             strSQL = strSQL & " HINDO, "
             strSQL = strSQL & " TRK_YMD, "
@@ -2773,6 +2786,56 @@ Public Class CLS_M52_Hin
     End Function
 
     ''' <summary>
+    ''' 大文字・小文字違いのコードの登録チェック
+    ''' </summary>
+    ''' <param name="PI_Cd">登録しようとする商品コード</param>
+    ''' <returns>0:なし  -100:大文字・小文字だけが違うコードが登録済み  それ以外:異常</returns>
+    Public Function CheckCd_Lower(ByVal PI_Cd As String,
+                                  ByRef PO_ErrMsg As String) As Integer
+        Dim ds As DataSet = Nothing
+        Dim FncVal As Integer = Com01Def.FNC_NG
+
+        Try
+            PO_ErrMsg = ""
+            ' The server may compare codes without regard to case, so the codes that match in
+            ' upper case are read and compared here exactly.
+            ds = New DataSet
+            Dim result As Com01Def.Com01Err = m_Com01.ExecuteAdapter(
+                "SELECT HIN_CD FROM M52_HIN WHERE UPPER(HIN_CD) = UPPER(@HIN_CD) AND KAISYA_CD = @KAISYA_CD", ds, "",
+                New SqlParameter("@HIN_CD", PI_Cd), New SqlParameter("@KAISYA_CD", FK01.gstrKaiCd))
+            If result < 0 Then
+                PO_ErrMsg = "商品マスタの読み込みに失敗しました。"
+                Exit Try
+            End If
+            FncVal = Com01Def.FNC_OK
+            For Each row As DataRow In ds.Tables(0).Rows
+                If Not String.Equals(CStr(row("HIN_CD")), PI_Cd, StringComparison.Ordinal) Then
+                    PO_ErrMsg = "大文字・小文字違いの同じコードが登録済みです。(商品コード[" & CStr(row("HIN_CD")) & "])"
+                    FncVal = -100
+                    Exit For
+                End If
+            Next
+
+        Catch exp As Exception
+            Dim st As StackFrame = New StackTrace().GetFrame(0)
+            PO_ErrMsg = exp.Message + vbCrLf + vbCrLf + st.GetMethod().ReflectedType.ToString + vbCrLf + st.GetMethod().Name
+        Finally
+            If ds IsNot Nothing Then
+                ds.Dispose()
+            End If
+        End Try
+        Return FncVal
+    End Function
+
+    ''' <summary>
+    ''' 備考2、備考3（追加・更新の @BIKOU2、@BIKOU3）
+    ''' </summary>
+    Private Function BikouParams(ByRef PI_Struct As gtypHin) As SqlParameter()
+        Return New SqlParameter() {New SqlParameter("@BIKOU2", If(PI_Struct.BIKOU2, "")),
+                                   New SqlParameter("@BIKOU3", If(PI_Struct.BIKOU3, ""))}
+    End Function
+
+    ''' <summary>
     ''' 項目チェック
     ''' 主に各区分フラグに伴う必須項目を整理する
     ''' </summary>
@@ -3024,6 +3087,8 @@ Public Class CLS_M52_Hin
         Public CASE_TANI_NM As String
         Public KNG_HSU_FL As genmKngHsuFl
         Public BIKOU As String
+        Public BIKOU2 As String
+        Public BIKOU3 As String
         Public SIYO_KBN As genmSiyoKbn
         Public HINDO As String
         ''' <summary>
@@ -3159,6 +3224,8 @@ Public Class CLS_M52_Hin
             CASE_TANI_NM = ""
             KNG_HSU_FL = genmKngHsuFl.Down
             BIKOU = ""
+            BIKOU2 = ""
+            BIKOU3 = ""
             SIYO_KBN = genmSiyoKbn.SiyoOn
             HINDO = ""
             TrkSoukoCd = New List(Of String)
