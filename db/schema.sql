@@ -118,29 +118,15 @@ CREATE TABLE D07_JYU_BD (
     HIN_CD                 varchar(30) DEFAULT '',
     JUR                    decimal(19,4) DEFAULT 0,
     LINE_NO                int DEFAULT 0,
+    LOT_NO                 nvarchar(40) DEFAULT '',
     LOT_RENBAN             int DEFAULT 0,
     SOUKO_CD               varchar(20) DEFAULT '',
     SUR                    decimal(19,4) DEFAULT 0,
     SYUKKA_FL              int DEFAULT 0,
-    DENKU_CD               varchar(10) DEFAULT '',
-    HIN_NM1                nvarchar(60) DEFAULT '',
-    KIKAKU                 nvarchar(100) DEFAULT '',
-    LOT_NO                 nvarchar(40) DEFAULT '',
-    SELL_BY_YMD            varchar(8) DEFAULT '',
-    HIN_SYU_CD             varchar(20) DEFAULT '',
-    TANKA_FL               int DEFAULT 0,
-    IRI_SUR                decimal(19,4) DEFAULT 0,
-    CASE_SUR               decimal(19,4) DEFAULT 0,
-    CASE_TANI_NM           nvarchar(60) DEFAULT '',
-    TANI_NM                nvarchar(60) DEFAULT '',
-    GENTANKA               decimal(19,4) DEFAULT 0,
-    GENKA                  decimal(19,4) DEFAULT 0,
-    TANKA                  decimal(19,4) DEFAULT 0,
-    KIN                    decimal(19,4) DEFAULT 0,
-    KAZEI_CD               varchar(10) DEFAULT '',
-    BIKOU                  nvarchar(200) DEFAULT '',
-    BIKOU2                 nvarchar(200) DEFAULT '',
-    CHECK_MK               int DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D07_JYU_BD PRIMARY KEY (KAISYA_CD, JDATA_NO, JMEI_SEQ)
 );
@@ -151,8 +137,12 @@ CREATE TABLE D08_JYU_SYUKKA (
     KAISYA_CD              varchar(10) DEFAULT '',
     URI_DATA_NO            int DEFAULT 0,
     URI_JUR                decimal(19,4) DEFAULT 0,
-    URI_KIN                decimal(19,4) DEFAULT 0,
-    URI_SUR                decimal(19,4) DEFAULT 0
+    URI_SUR                decimal(19,4) DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
+    CNTER                  int DEFAULT 0
 );
 
 CREATE TABLE D11_URI_HD (
@@ -266,7 +256,10 @@ CREATE TABLE D12_URI_BD (
     ZEI                    decimal(19,4) DEFAULT 0,
     ZEIOFF                 decimal(19,4) DEFAULT 0,
     ZEIRIT                 decimal(9,4) DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
     CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D12_URI_BD PRIMARY KEY (KAISYA_CD, DATA_NO, MEI_SEQ)
 );
@@ -275,7 +268,12 @@ CREATE TABLE D16_URI_KESI (
     DATA_NO                int DEFAULT 0,
     KAISYA_CD              varchar(10) DEFAULT '',
     KESI_KIN               decimal(19,4) DEFAULT 0,
-    MEI_SEQ                int DEFAULT 0
+    MEI_SEQ                int DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
+    CNTER                  int DEFAULT 0
 );
 
 CREATE TABLE D21_HTU_HD (
@@ -350,7 +348,10 @@ CREATE TABLE D22_HTU_BD (
     TANKA                  decimal(19,4) DEFAULT 0,
     TANKA_FL               int DEFAULT 0,
     ZEIOFF                 decimal(19,4) DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
     CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D22_HTU_BD PRIMARY KEY (KAISYA_CD, HDATA_NO, HMEI_SEQ)
 );
@@ -361,7 +362,12 @@ CREATE TABLE D23_HTU_NYUUKA (
     KAISYA_CD              varchar(10) DEFAULT '',
     MEI_SEQ                int DEFAULT 0,
     SIR_DATA_NO            int DEFAULT 0,
-    SIR_SUR                decimal(19,4) DEFAULT 0
+    SIR_SUR                decimal(19,4) DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
+    CNTER                  int DEFAULT 0
 );
 
 CREATE TABLE D31_SIR_HD (
@@ -382,6 +388,9 @@ CREATE TABLE D31_SIR_HD (
     FAXNO                  varchar(30) DEFAULT '',
     GENKAKE_FL             int DEFAULT 0,
     GOTANTOU               nvarchar(60) DEFAULT '',
+    HAIFU_MEI_KANZEI       varchar(1000) DEFAULT '',
+    HAIFU_MEI_KEIHI        varchar(1000) DEFAULT '',
+    HAIFU_MEI_SEQ          varchar(1000) DEFAULT '',
     HAIFU_SUMI_FL          int DEFAULT 0,
     HAIT_YMD               varchar(8) DEFAULT '',
     HDATA_NO               int DEFAULT 0,
@@ -440,17 +449,22 @@ CREATE TABLE D32_SIR_BD (
     JUR                    decimal(19,4) DEFAULT 0,
     JUR_HAIFU_TANKA        decimal(19,4) DEFAULT 0,
     JYU_NO                 varchar(20) DEFAULT '',
+    KAIK_IKKATUZEI         decimal(19,4) DEFAULT 0,
     KIN                    decimal(19,4) DEFAULT 0,
     LINE_NO                int DEFAULT 0,
     LOT_NO                 nvarchar(40) DEFAULT '',
     LOT_RENBAN             int DEFAULT 0,
+    MIHA_IKKATUZEI         decimal(19,4) DEFAULT 0,
     SELL_BY_YMD            varchar(8) DEFAULT '',
     SOUKO_CD               varchar(20) DEFAULT '',
     SUR                    decimal(19,4) DEFAULT 0,
     TANKA                  decimal(19,4) DEFAULT 0,
     TANKA_FL               int DEFAULT 0,
     ZEIOFF                 decimal(19,4) DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
     CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D32_SIR_BD PRIMARY KEY (KAISYA_CD, DATA_NO, MEI_SEQ)
 );
@@ -599,8 +613,10 @@ CREATE TABLE D62_PRD_BD (
     SUR                    decimal(19,4) DEFAULT 0,
     TANI_NM                nvarchar(60) DEFAULT '',
     TANKA                  decimal(19,4) DEFAULT 0,
+    TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D62_PRD_BD PRIMARY KEY (KAISYA_CD, DATA_NO, MEI_SEQ)
 );
@@ -646,7 +662,10 @@ CREATE TABLE D72_NYUKN_BD (
     SIRSK_CD               varchar(20) DEFAULT '',
     TEG_NO                 varchar(20) DEFAULT '',
     TEG_YMD                varchar(8) DEFAULT '',
+    TRK_YMD                datetime,
     MNT_YMD                datetime,
+    CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -658,6 +677,10 @@ CREATE TABLE D81_SHA_HD (
     SIHSK_CD               varchar(20) DEFAULT '',
     SIRSK_CD               varchar(20) DEFAULT '',
     TAN_CD                 varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D81_SHA_HD PRIMARY KEY (KAISYA_CD, DATA_NO)
 );
@@ -666,6 +689,10 @@ CREATE TABLE D82_SHA_BD (
     KAISYA_CD              varchar(10) DEFAULT '',
     KOZA_CD                varchar(20) DEFAULT '',
     TOKSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -718,10 +745,15 @@ CREATE TABLE DR07_JYU_BD_LOG (
     KAISYA_CD              varchar(10) DEFAULT '',
     LINE_NO                int DEFAULT 0,
     LOG_FL                 int DEFAULT 0,
+    LOT_NO                 nvarchar(40) DEFAULT '',
     LOT_RENBAN             int DEFAULT 0,
     SOUKO_CD               varchar(20) DEFAULT '',
     SUR                    decimal(19,4) DEFAULT 0,
     SYUKKA_FL              int DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -837,7 +869,10 @@ CREATE TABLE DR12_URI_BD_LOG (
     ZEI                    decimal(19,4) DEFAULT 0,
     ZEIOFF                 decimal(19,4) DEFAULT 0,
     ZEIRIT                 decimal(9,4) DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
     CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -914,7 +949,10 @@ CREATE TABLE DR22_HTU_BD_LOG (
     TANKA                  decimal(19,4) DEFAULT 0,
     TANKA_FL               int DEFAULT 0,
     ZEIOFF                 decimal(19,4) DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
     CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -935,6 +973,9 @@ CREATE TABLE DR31_SIR_HD_LOG (
     FAXNO                  varchar(30) DEFAULT '',
     GENKAKE_FL             int DEFAULT 0,
     GOTANTOU               nvarchar(60) DEFAULT '',
+    HAIFU_MEI_KANZEI       varchar(1000) DEFAULT '',
+    HAIFU_MEI_KEIHI        varchar(1000) DEFAULT '',
+    HAIFU_MEI_SEQ          varchar(1000) DEFAULT '',
     HAIFU_SUMI_FL          int DEFAULT 0,
     HAIT_YMD               varchar(8) DEFAULT '',
     HDATA_NO               int DEFAULT 0,
@@ -992,6 +1033,7 @@ CREATE TABLE DR32_SIR_BD_LOG (
     JUR                    decimal(19,4) DEFAULT 0,
     JUR_HAIFU_TANKA        decimal(19,4) DEFAULT 0,
     JYU_NO                 varchar(20) DEFAULT '',
+    KAIK_IKKATUZEI         decimal(19,4) DEFAULT 0,
     KAISYA_CD              varchar(10) DEFAULT '',
     KIN                    decimal(19,4) DEFAULT 0,
     LINE_NO                int DEFAULT 0,
@@ -999,13 +1041,17 @@ CREATE TABLE DR32_SIR_BD_LOG (
     LOT_NO                 nvarchar(40) DEFAULT '',
     LOT_RENBAN             int DEFAULT 0,
     MEI_SEQ                int DEFAULT 0,
+    MIHA_IKKATUZEI         decimal(19,4) DEFAULT 0,
     SELL_BY_YMD            varchar(8) DEFAULT '',
     SOUKO_CD               varchar(20) DEFAULT '',
     SUR                    decimal(19,4) DEFAULT 0,
     TANKA                  decimal(19,4) DEFAULT 0,
     TANKA_FL               int DEFAULT 0,
     ZEIOFF                 decimal(19,4) DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
     CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1154,8 +1200,10 @@ CREATE TABLE DR62_PRD_BD_LOG (
     SUR                    decimal(19,4) DEFAULT 0,
     TANI_NM                nvarchar(60) DEFAULT '',
     TANKA                  decimal(19,4) DEFAULT 0,
+    TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1201,7 +1249,10 @@ CREATE TABLE DR72_NYUKN_BD_LOG (
     SIRSK_CD               varchar(20) DEFAULT '',
     TEG_NO                 varchar(20) DEFAULT '',
     TEG_YMD                varchar(8) DEFAULT '',
+    TRK_YMD                datetime,
     MNT_YMD                datetime,
+    CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1214,6 +1265,10 @@ CREATE TABLE DR81_SHA_HD_LOG (
     SIHSK_CD               varchar(20) DEFAULT '',
     SIRSK_CD               varchar(20) DEFAULT '',
     TAN_CD                 varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1222,6 +1277,10 @@ CREATE TABLE DR82_SHA_BD_LOG (
     KOZA_CD                varchar(20) DEFAULT '',
     LOG_FL                 int DEFAULT 0,
     TOKSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    CHG_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1269,6 +1328,9 @@ CREATE TABLE M09_TOKSK_HIN_INSATU (
     HIN_CD                 varchar(30) DEFAULT '',
     KAISYA_CD              varchar(10) DEFAULT '',
     TOKSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1276,6 +1338,9 @@ CREATE TABLE M10_SIRSK_HIN_INSATU (
     HIN_CD                 varchar(30) DEFAULT '',
     KAISYA_CD              varchar(10) DEFAULT '',
     SIRSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1283,6 +1348,9 @@ CREATE TABLE M20_JIGYOUSYO (
     KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
     JIGYOU_CD              varchar(20) NOT NULL DEFAULT '',
     JIGYOU_RM              nvarchar(40) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M20_JIGYOUSYO PRIMARY KEY (KAISYA_CD, JIGYOU_CD)
 );
@@ -1292,6 +1360,9 @@ CREATE TABLE M24_KOZA (
     KOZA_CD                varchar(20) NOT NULL DEFAULT '',
     KOZA_NM                nvarchar(60) DEFAULT '',
     SIYO_KBN               int DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M24_KOZA PRIMARY KEY (KAISYA_CD, KOZA_CD)
 );
@@ -1300,6 +1371,9 @@ CREATE TABLE M27_TIKU (
     KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
     TIKU_CD                varchar(20) NOT NULL DEFAULT '',
     TIKU_NM                nvarchar(60) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M27_TIKU PRIMARY KEY (KAISYA_CD, TIKU_CD)
 );
@@ -1309,6 +1383,9 @@ CREATE TABLE M28_BUKA (
     BUKA_CD                varchar(20) NOT NULL DEFAULT '',
     BUKA_NM                nvarchar(60) DEFAULT '',
     JIGYOU_CD              varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M28_BUKA PRIMARY KEY (KAISYA_CD, BUKA_CD)
 );
@@ -1345,6 +1422,9 @@ CREATE TABLE M31_TOKSK_BNR (
     TOKSK_BNR_KBN          varchar(2) NOT NULL DEFAULT '',
     TOKSK_BNR_CD           varchar(20) NOT NULL DEFAULT '',
     TOKSK_BNR_NM           nvarchar(60) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M31_TOKSK_BNR PRIMARY KEY (KAISYA_CD, TOKSK_BNR_KBN, TOKSK_BNR_CD)
 );
@@ -1478,6 +1558,9 @@ CREATE TABLE M34_CHOKUSOSAKI (
     JIGYOU_CD              varchar(20) DEFAULT '',
     SIRSK_CD               varchar(20) DEFAULT '',
     SIYO_KBN               int DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M34_CHOKUSOSAKI PRIMARY KEY (KAISYA_CD, CHOKUSO_CD)
 );
@@ -1486,6 +1569,10 @@ CREATE TABLE M35_UNSOU (
     KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
     UNSOU_CD               varchar(20) NOT NULL DEFAULT '',
     UNSOU_NM               nvarchar(60) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
+    CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M35_UNSOU PRIMARY KEY (KAISYA_CD, UNSOU_CD)
 );
 
@@ -1494,6 +1581,9 @@ CREATE TABLE M41_SIRSK_BNR (
     SIRSK_BNR_KBN          varchar(2) NOT NULL DEFAULT '',
     SIRSK_BNR_CD           varchar(20) NOT NULL DEFAULT '',
     SIRSK_BNR_NM           nvarchar(60) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M41_SIRSK_BNR PRIMARY KEY (KAISYA_CD, SIRSK_BNR_KBN, SIRSK_BNR_CD)
 );
@@ -1586,6 +1676,9 @@ CREATE TABLE M50_SOUKO (
     SIYO_KBN               int DEFAULT 0,
     SOUKO_NM               nvarchar(60) DEFAULT '',
     SOUKO_RM               nvarchar(40) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M50_SOUKO PRIMARY KEY (KAISYA_CD, SOUKO_CD)
 );
@@ -1595,6 +1688,9 @@ CREATE TABLE M51_HIN_BNR (
     HIN_BNR_KBN            varchar(2) NOT NULL DEFAULT '',
     HIN_BNR_CD             varchar(20) NOT NULL DEFAULT '',
     HIN_BNR_NM             nvarchar(60) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M51_HIN_BNR PRIMARY KEY (KAISYA_CD, HIN_BNR_KBN, HIN_BNR_CD)
 );
@@ -1738,6 +1834,9 @@ CREATE TABLE M54_TOKSK_HIN_TNK (
     KAKE_RATE              decimal(19,4) DEFAULT 0,
     URI_TNK_KOMI           decimal(19,4) DEFAULT 0,
     URI_TNK_NUKI           decimal(19,4) DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M54_TOKSK_HIN_TNK PRIMARY KEY (KAISYA_CD, TOKSK_CD, HIN_CD, TANKA_FL)
 );
@@ -1765,6 +1864,9 @@ CREATE TABLE M56_T_N_HIN_SUR_TNK (
     TO_SUR                 decimal(19,4) NOT NULL DEFAULT 0,
     URI_TNK_KOMI           decimal(19,4) DEFAULT 0,
     URI_TNK_NUKI           decimal(19,4) DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M56_T_N_HIN_SUR_TNK PRIMARY KEY (KAISYA_CD, TOKSK_CD, NOUNYU_CD, HIN_CD, TANKA_FL, TO_SUR)
 );
@@ -1773,12 +1875,18 @@ CREATE TABLE M59_KOUSEI_BD (
     HIN_CD                 varchar(30) DEFAULT '',
     KAISYA_CD              varchar(10) DEFAULT '',
     KANSEIHIN_CD           varchar(30) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
 CREATE TABLE M59_KOUSEI_HD (
     KAISYA_CD              varchar(10) DEFAULT '',
     KANSEIHIN_CD           varchar(30) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1787,36 +1895,55 @@ CREATE TABLE M62_HIN_SYU (
     HIN_SYU_CD             varchar(20) NOT NULL DEFAULT '',
     HIN_SYU_BNR            int DEFAULT 0,
     HIN_SYU_RM             nvarchar(40) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
+    CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M62_HIN_SYU PRIMARY KEY (KAISYA_CD, HIN_SYU_CD)
 );
 
 CREATE TABLE M63_SEQSK_ZAN (
     KAISYA_CD              varchar(10) DEFAULT '',
     SEQSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
 CREATE TABLE M64_SIHSK_ZAN (
     KAISYA_CD              varchar(10) DEFAULT '',
     SIHSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
 CREATE TABLE M91_TOKSK_YOSAN (
     KAISYA_CD              varchar(10) DEFAULT '',
     TOKSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
 CREATE TABLE M93_TANTO_YOSAN (
     KAISYA_CD              varchar(10) DEFAULT '',
     TAN_CD                 varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
 CREATE TABLE M95_HIN_YOSAN (
     HIN_CD                 varchar(30) DEFAULT '',
     KAISYA_CD              varchar(10) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1869,9 +1996,9 @@ CREATE TABLE MR32_TOKSK_LOG (
     SEK_PRN_FL             int DEFAULT 0,
     SEQSK_CD               varchar(20) DEFAULT '',
     SIME_TYPE              int DEFAULT 0,
-    SIME_YMD1              varchar(8) DEFAULT '',
-    SIME_YMD2              varchar(8) DEFAULT '',
-    SIME_YMD3              varchar(8) DEFAULT '',
+    SIME_YMD1              int DEFAULT 0,
+    SIME_YMD2              int DEFAULT 0,
+    SIME_YMD3              int DEFAULT 0,
     SIYO_KBN               int DEFAULT 0,
     SOKUDEN_FL             int DEFAULT 0,
     SOUSAI_SIRSK_CD        varchar(20) DEFAULT '',
@@ -1953,9 +2080,9 @@ CREATE TABLE MR42_SIRSK_LOG (
     SHA_SIM_YMD            varchar(8) DEFAULT '',
     SIHSK_CD               varchar(20) DEFAULT '',
     SIME_TYPE              int DEFAULT 0,
-    SIME_YMD1              varchar(8) DEFAULT '',
-    SIME_YMD2              varchar(8) DEFAULT '',
-    SIME_YMD3              varchar(8) DEFAULT '',
+    SIME_YMD1              int DEFAULT 0,
+    SIME_YMD2              int DEFAULT 0,
+    SIME_YMD3              int DEFAULT 0,
     SIRSK_BNR_CD1          varchar(20) DEFAULT '',
     SIRSK_BNR_CD2          varchar(20) DEFAULT '',
     SIRSK_BNR_CD3          varchar(20) DEFAULT '',
@@ -2106,6 +2233,9 @@ CREATE TABLE R11_URINYUKN (
     KAISYA_CD              varchar(10) DEFAULT '',
     SEQSK_CD               varchar(20) DEFAULT '',
     TOKSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2114,12 +2244,18 @@ CREATE TABLE R12_SEIQ (
     KAISYA_CD              varchar(10) DEFAULT '',
     SEQSK_CD               varchar(20) DEFAULT '',
     TOKSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
 CREATE TABLE R13_KAISYU_YOTEI (
     KAISYA_CD              varchar(10) DEFAULT '',
     SEQSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2128,6 +2264,9 @@ CREATE TABLE R14_URINYUKNMAE (
     KAISYA_CD              varchar(10) DEFAULT '',
     SEQSK_CD               varchar(20) DEFAULT '',
     TOKSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2136,6 +2275,9 @@ CREATE TABLE R21_SIRSHA (
     KAISYA_CD              varchar(10) DEFAULT '',
     SIHSK_CD               varchar(20) DEFAULT '',
     SIRSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2144,12 +2286,18 @@ CREATE TABLE R22_SIHA (
     KAISYA_CD              varchar(10) DEFAULT '',
     SIHSK_CD               varchar(20) DEFAULT '',
     SIRSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
 CREATE TABLE R23_KESAI_YOTEI (
     KAISYA_CD              varchar(10) DEFAULT '',
     SIHSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2158,6 +2306,9 @@ CREATE TABLE R24_SIRSHAMAE (
     KAISYA_CD              varchar(10) DEFAULT '',
     SIHSK_CD               varchar(20) DEFAULT '',
     SIRSK_CD               varchar(20) DEFAULT '',
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2332,6 +2483,7 @@ CREATE TABLE WLZ21_SONEKI (
     HIN_RM                 nvarchar(40) DEFAULT '',
     KAISYA_CD              varchar(10) DEFAULT '',
     KAISYA_RYK             nvarchar(40) DEFAULT '',
+    KON_ZAN_KIN            decimal(19,4) DEFAULT 0,
     KON_ZAN_KIN_IDOU       decimal(19,4) DEFAULT 0,
     KON_ZAN_KIN_KEI        decimal(19,4) DEFAULT 0,
     KON_ZAN_KIN_LOT        decimal(19,4) DEFAULT 0,
@@ -2354,6 +2506,7 @@ CREATE TABLE WLZ21_SONEKI (
     TANID                  varchar(20) DEFAULT '',
     ZAICHOKU_FL            varchar(1) DEFAULT '',
     ZAIKO_TNK_NUKI         decimal(19,4) DEFAULT 0,
+    ZEN_ZAN_KIN            decimal(19,4) DEFAULT 0,
     ZEN_ZAN_KIN_IDOU       decimal(19,4) DEFAULT 0,
     ZEN_ZAN_KIN_KEI        decimal(19,4) DEFAULT 0,
     ZEN_ZAN_KIN_LOT        decimal(19,4) DEFAULT 0,
