@@ -115,13 +115,15 @@ namespace MiteRio
 
 		public enum genmSekPrnFl { Hituyou = 1 }
 
-		public enum genmKozaSyu { Toza = 1, Futu = 2 }
+		/// <summary>Account type as the import lists it: 1 普通, 2 当座.</summary>
+		public enum genmKozaSyu { Futu = 1, Toza = 2 }
 
 		public enum genmKaisyuSyuFl { Koufuri = 1 }
 
 		public enum genmHikiYouhi { Yuu = 1 }
 
-		public enum genmHikiKoza { Torihiki = 1 }
+		/// <summary>JIDO_HIKI_KOZA_FL: 0 the business account (取引口座), 1 the customer's own account (040 writes 0 for the 取引口座 button).</summary>
+		public enum genmHikiKoza { Torihiki = 0 }
 
 		public enum genmFbFl { Sinai = 0, Suru = 1 }
 
