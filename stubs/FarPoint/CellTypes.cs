@@ -48,7 +48,6 @@ namespace FarPoint.Win.Spread.CellType
 
         internal virtual bool IsMultiline => false;
         internal virtual int EditMaxLength => 0;
-        internal virtual CharacterCasing EditCasing => CharacterCasing.Normal;
         internal virtual Color TextColor(object value, Color fore) => fore;
 
         internal virtual void Paint(Graphics g, Rectangle r, object value, string text, Color fore, Font font,
@@ -83,20 +82,9 @@ namespace FarPoint.Win.Spread.CellType
     {
         public bool Multiline { get; set; }
         public int MaxLength { get; set; } = 255;
-        public CharacterCasing CharacterCasing { get; set; } = CharacterCasing.Normal;
-        public bool ReadOnly { get; set; }
 
         internal override bool IsMultiline => Multiline;
         internal override int EditMaxLength => MaxLength;
-        internal override CharacterCasing EditCasing => CharacterCasing;
-
-        internal override object Parse(string text)
-        {
-            if (string.IsNullOrEmpty(text)) return null;
-            if (CharacterCasing == CharacterCasing.Upper) text = text.ToUpper();
-            else if (CharacterCasing == CharacterCasing.Lower) text = text.ToLower();
-            return text;
-        }
     }
 
     /// <summary>A number shown with a fixed count of decimals and an optional thousands separator.</summary>
@@ -104,13 +92,10 @@ namespace FarPoint.Win.Spread.CellType
     {
         public int DecimalPlaces { get; set; } = 2;
         public bool ShowSeparator { get; set; }
-        public string Separator { get; set; } = ",";
-        public string DecimalSeparator { get; set; } = ".";
         public double MinimumValue { get; set; } = -99999999999999;
         public double MaximumValue { get; set; } = 99999999999999;
         public LeadingZero LeadingZero { get; set; } = LeadingZero.UseRegional;
         public bool NegativeRed { get; set; }
-        public bool FixedPoint { get; set; } = true;
 
         internal virtual string Prefix => "";
 
@@ -129,10 +114,8 @@ namespace FarPoint.Win.Spread.CellType
         {
             int places = Math.Max(0, Math.Min(DecimalPlaces, 15));
             d = Math.Round(d, places, MidpointRounding.AwayFromZero);
-            var nf = (NumberFormatInfo)CultureInfo.InvariantCulture.NumberFormat.Clone();
-            nf.NumberGroupSeparator = Separator ?? ",";
-            nf.NumberDecimalSeparator = DecimalSeparator ?? ".";
-            string s = d.ToString((separators ? "#,##0" : "0") + (places > 0 ? "." + new string(FixedPoint ? '0' : '#', places) : ""), nf);
+            var nf = CultureInfo.InvariantCulture.NumberFormat;
+            string s = d.ToString((separators ? "#,##0" : "0") + (places > 0 ? "." + new string('0', places) : ""), nf);
             if (LeadingZero == LeadingZero.No)
             {
                 if (s.StartsWith("0" + nf.NumberDecimalSeparator)) s = s.Substring(1);
@@ -156,8 +139,7 @@ namespace FarPoint.Win.Spread.CellType
             if (string.IsNullOrEmpty(text)) return null;
             string t = text.Trim();
             if (!string.IsNullOrEmpty(Prefix)) t = t.Replace(Prefix, "");
-            if (!string.IsNullOrEmpty(Separator)) t = t.Replace(Separator, "");
-            if (DecimalSeparator != "." && !string.IsNullOrEmpty(DecimalSeparator)) t = t.Replace(DecimalSeparator, ".");
+            t = t.Replace(",", "");
             t = t.Normalize(System.Text.NormalizationForm.FormKC);
             if (!double.TryParse(t, NumberStyles.Float, CultureInfo.InvariantCulture, out double d)) return null;
             d = Math.Round(d, Math.Max(0, Math.Min(DecimalPlaces, 15)), MidpointRounding.AwayFromZero);
@@ -175,16 +157,12 @@ namespace FarPoint.Win.Spread.CellType
     {
         public CurrencyCellType() { DecimalPlaces = 0; ShowSeparator = true; }
         public bool ShowCurrencySymbol { get; set; } = true;
-        public string CurrencySymbol { get; set; } = "\u00a5";
-        internal override string Prefix => ShowCurrencySymbol ? CurrencySymbol ?? "" : "";
+        internal override string Prefix => ShowCurrencySymbol ? "\u00a5" : "";
     }
 
     /// <summary>A check box: the value is a Boolean, toggled by a click or the space bar.</summary>
     public class CheckBoxCellType : BaseCellType
     {
-        public string Caption { get; set; }
-        public bool ThreeState { get; set; }
-
         internal override EditKind Kind => EditKind.Toggle;
 
         internal static bool IsChecked(object value)
@@ -221,9 +199,6 @@ namespace FarPoint.Win.Spread.CellType
                 using (var pen = new Pen(Color.Black, 2))
                     g.DrawLines(pen, new[] { new Point(box.X + 2, box.Y + size / 2), new Point(box.X + size / 2 - 1, box.Bottom - 3), new Point(box.Right - 2, box.Y + 2) });
             }
-            if (!string.IsNullOrEmpty(Caption))
-                TextRenderer.DrawText(g, Caption, font, new Rectangle(box.Right + 3, r.Y, Math.Max(0, r.Right - box.Right - 3), r.Height), fore,
-                    TextFormatFlags.VerticalCenter | TextFormatFlags.Left | TextFormatFlags.NoPrefix);
         }
     }
 
@@ -237,9 +212,6 @@ namespace FarPoint.Win.Spread.CellType
         public DateTime DateDefault { get; set; } = DateTime.Today;
         public DateTime TimeDefault { get; set; }
         public TimeSpan MaximumTime { get; set; } = new TimeSpan(23, 59, 59);
-        public TimeSpan MinimumTime { get; set; }
-        public DateTime MaximumDate { get; set; } = new DateTime(9999, 12, 31);
-        public DateTime MinimumDate { get; set; } = new DateTime(1, 1, 1);
 
         internal string Pattern => DateTimeFormat == DateTimeFormat.UserDefined && !string.IsNullOrEmpty(UserDefinedFormat) ? UserDefinedFormat
             : DateTimeFormat == DateTimeFormat.LongDate ? "yyyy年M月d日" : "yyyy/MM/dd";

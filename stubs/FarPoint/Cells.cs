@@ -36,8 +36,6 @@ namespace FarPoint.Win.Spread
 
         public int Row => R;
         public int Column => C;
-        public int Row2 => R2;
-        public int Column2 => C2;
 
         void Each(Action<CellData> set)
         {
@@ -69,7 +67,6 @@ namespace FarPoint.Win.Spread
             }
         }
 
-        public string Note { get => First?.Note; set => Each(d => d.Note = value); }
         public object Tag { get => First?.Tag; set => Each(d => d.Tag = value); }
         public int RowSpan { get => First?.RowSpan ?? 1; set { Area.Data(R, C, true).RowSpan = Math.Max(1, value); Spanned(value); } }
         public int ColumnSpan { get => First?.ColumnSpan ?? 1; set { Area.Data(R, C, true).ColumnSpan = Math.Max(1, value); Spanned(value); } }
@@ -219,7 +216,6 @@ namespace FarPoint.Win.Spread
         public float Width { get => SizeValue; set => SizeValue = value; }
         /// <summary>Name of the data column this column shows when the sheet is bound to a DataSource.</summary>
         public string DataField { get => Read.DataField; set => Set(l => l.DataField = value); }
-        public SortIndicator SortIndicator { get => Read.SortIndicator ?? SortIndicator.None; set => Set(l => l.SortIndicator = value); }
 
         /// <summary>The width that shows the widest text of the column, its header included.</summary>
         public float GetPreferredWidth()

@@ -38,8 +38,6 @@ namespace FarPoint.Win.Spread
     public enum HorizontalPosition { Left, Center, Right, Nearest }
 
     /// <summary>Text a header shows where no label is set.</summary>
-    public enum SortIndicator { None, Ascending, Descending }
-
     public enum HeaderAutoText { Blank, Numbers, Letters, BlankWithIndex }
 }
 

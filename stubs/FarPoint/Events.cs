@@ -1,50 +1,26 @@
 // Stand-in for FarPoint Spread for Windows Forms (see FpSpread.cs): the grid's event arguments and
 // handlers, with the members that the project's handlers read.
 using System;
-using System.Windows.Forms;
 
 namespace FarPoint.Win.Spread
 {
-    /// <summary>The part of the grid an event happened in; here always the whole sheet view.</summary>
-    public class SpreadView
-    {
-        internal SpreadView(FpSpread owner) { Owner = owner; }
-        public FpSpread Owner { get; }
-        public SheetView Sheet => Owner.ActiveSheet;
-    }
-
     public class CellClickEventArgs : EventArgs
     {
-        public CellClickEventArgs(SpreadView view, int row, int column, int x, int y, MouseButtons button, bool columnHeader, bool rowHeader)
-        {
-            View = view; Row = row; Column = column; X = x; Y = y; Button = button; ColumnHeader = columnHeader; RowHeader = rowHeader;
-        }
-        public SpreadView View { get; }
+        internal CellClickEventArgs(int row, int column) { Row = row; Column = column; }
         public int Row { get; }
         public int Column { get; }
-        public int X { get; }
-        public int Y { get; }
-        public MouseButtons Button { get; }
-        public bool ColumnHeader { get; }
-        public bool RowHeader { get; }
-        public bool Cancel { get; set; }
     }
 
     public class EnterCellEventArgs : EventArgs
     {
-        public EnterCellEventArgs(SpreadView view, int row, int column) { View = view; Row = row; Column = column; }
-        public SpreadView View { get; }
+        internal EnterCellEventArgs(int row, int column) { Row = row; Column = column; }
         public int Row { get; }
         public int Column { get; }
     }
 
     public class LeaveCellEventArgs : EventArgs
     {
-        public LeaveCellEventArgs(SpreadView view, int row, int column, int newRow, int newColumn)
-        {
-            View = view; Row = row; Column = column; NewRow = newRow; NewColumn = newColumn;
-        }
-        public SpreadView View { get; }
+        internal LeaveCellEventArgs(int row, int column, int newRow, int newColumn) { Row = row; Column = column; NewRow = newRow; NewColumn = newColumn; }
         public int Row { get; }
         public int Column { get; }
         public int NewRow { get; }
@@ -53,75 +29,38 @@ namespace FarPoint.Win.Spread
         public bool Cancel { get; set; }
     }
 
-    /// <summary>Arguments of EditChange, EditModeOn/Off-style notifications and ButtonClicked.</summary>
+    /// <summary>Arguments of ButtonClicked: the cell whose check box was clicked.</summary>
     public class EditorNotifyEventArgs : EventArgs
     {
-        public EditorNotifyEventArgs(SpreadView view, Control editingControl, int row, int column)
-        {
-            View = view; EditingControl = editingControl; Row = row; Column = column;
-        }
-        public SpreadView View { get; }
-        public Control EditingControl { get; }
+        internal EditorNotifyEventArgs(int row, int column) { Row = row; Column = column; }
         public int Row { get; }
         public int Column { get; }
     }
 
-    public class ChangeEventArgs : EventArgs
-    {
-        public ChangeEventArgs(SpreadView view, int row, int column) { View = view; Row = row; Column = column; }
-        public SpreadView View { get; }
-        public int Row { get; }
-        public int Column { get; }
-    }
+    public class TopChangeEventArgs : EventArgs { internal TopChangeEventArgs() { } }
 
-    public class TopChangeEventArgs : EventArgs
-    {
-        public TopChangeEventArgs(int rowViewportIndex, int oldTop, int newTop) { RowViewportIndex = rowViewportIndex; OldTop = oldTop; NewTop = newTop; }
-        public int RowViewportIndex { get; }
-        public int OldTop { get; }
-        public int NewTop { get; }
-    }
-
-    public class LeftChangeEventArgs : EventArgs
-    {
-        public LeftChangeEventArgs(int columnViewportIndex, int oldLeft, int newLeft) { ColumnViewportIndex = columnViewportIndex; OldLeft = oldLeft; NewLeft = newLeft; }
-        public int ColumnViewportIndex { get; }
-        public int OldLeft { get; }
-        public int NewLeft { get; }
-    }
+    public class LeftChangeEventArgs : EventArgs { internal LeftChangeEventArgs() { } }
 
     /// <summary>A run of columns whose width changed.</summary>
     public class ColumnWidthChangeExtents
     {
-        public ColumnWidthChangeExtents(int firstColumn, int lastColumn) { FirstColumn = firstColumn; LastColumn = lastColumn; }
+        internal ColumnWidthChangeExtents(int firstColumn, int lastColumn) { FirstColumn = firstColumn; LastColumn = lastColumn; }
         public int FirstColumn { get; }
         public int LastColumn { get; }
     }
 
     public class ColumnWidthChangedEventArgs : EventArgs
     {
-        public ColumnWidthChangedEventArgs(ColumnWidthChangeExtents[] columnList) { ColumnList = columnList; }
+        internal ColumnWidthChangedEventArgs(ColumnWidthChangeExtents[] columnList) { ColumnList = columnList; }
         public ColumnWidthChangeExtents[] ColumnList { get; }
     }
 
-    public class RowHeightChangeExtents
-    {
-        public RowHeightChangeExtents(int firstRow, int lastRow) { FirstRow = firstRow; LastRow = lastRow; }
-        public int FirstRow { get; }
-        public int LastRow { get; }
-    }
-
-    public class RowHeightChangedEventArgs : EventArgs
-    {
-        public RowHeightChangedEventArgs(RowHeightChangeExtents[] rowList) { RowList = rowList; }
-        public RowHeightChangeExtents[] RowList { get; }
-    }
+    public class RowHeightChangedEventArgs : EventArgs { internal RowHeightChangedEventArgs() { } }
 
     public delegate void CellClickEventHandler(object sender, CellClickEventArgs e);
     public delegate void EnterCellEventHandler(object sender, EnterCellEventArgs e);
     public delegate void LeaveCellEventHandler(object sender, LeaveCellEventArgs e);
     public delegate void EditorNotifyEventHandler(object sender, EditorNotifyEventArgs e);
-    public delegate void ChangeEventHandler(object sender, ChangeEventArgs e);
     public delegate void TopChangeEventHandler(object sender, TopChangeEventArgs e);
     public delegate void LeftChangeEventHandler(object sender, LeftChangeEventArgs e);
     public delegate void ColumnWidthChangedEventHandler(object sender, ColumnWidthChangedEventArgs e);

@@ -34,7 +34,6 @@ namespace FarPoint.Win.Spread
         readonly VScrollBar vbar = new VScrollBar { Visible = false, TabStop = false };
         readonly ControlEditors.GeneralEditor editor;
         internal readonly Dictionary<InputMapMode, InputMap> inputMaps = new Dictionary<InputMapMode, InputMap>();
-        readonly SpreadView view;
         int activeSheetIndex = -1;
         bool syncingBars;
 
@@ -44,7 +43,6 @@ namespace FarPoint.Win.Spread
                      | ControlStyles.UserPaint | ControlStyles.Selectable, true);
             Sheets = new SheetViewCollection(this);
             NamedStyles = new NamedStyleCollection { Changed = RequestPaint };
-            view = new SpreadView(this);
             editor = new ControlEditors.GeneralEditor(this) { Visible = false, BorderStyle = System.Windows.Forms.BorderStyle.None };
             Controls.Add(hbar); Controls.Add(vbar); Controls.Add(editor);
             hbar.ValueChanged += (s, e) => { if (!syncingBars) SetLeft(ActiveSheet, hbar.Value + FrozenCols(ActiveSheet), true); };
@@ -93,27 +91,12 @@ namespace FarPoint.Win.Spread
         }
 
         public InputMap GetInputMap(InputMapMode mode) => inputMaps[mode];
-        public void SetInputMap(InputMapMode mode, InputMap map) => inputMaps[mode] = map ?? new InputMap();
-
-        /// <summary>True while a cell is being edited; setting it starts or ends editing of the active cell.</summary>
-        public bool EditMode
-        {
-            get => editing;
-            set { if (value) StartEdit(null); else EndEdit(true); }
-        }
-
-        public Control EditingControl => editing ? editor : null;
 
         // ================= events =================
-        public event CellClickEventHandler CellClick;
         public event CellClickEventHandler CellDoubleClick;
         public event EnterCellEventHandler EnterCell;
         public event LeaveCellEventHandler LeaveCell;
-        public event EditorNotifyEventHandler EditChange;
         public event EditorNotifyEventHandler ButtonClicked;
-        public event EventHandler EditModeOn;
-        public event EventHandler EditModeOff;
-        public event ChangeEventHandler Change;
         public event TopChangeEventHandler TopChange;
         public event LeftChangeEventHandler LeftChange;
         public event ColumnWidthChangedEventHandler ColumnWidthChanged;
@@ -174,15 +157,8 @@ namespace FarPoint.Win.Spread
         /// <summary>Sets the first scrolling column shown; the first two arguments name the viewport and are 0 here.</summary>
         public void SetViewportLeftColumn(int rowViewportIndex, int columnViewportIndex, int column) => SetLeft(ActiveSheet, column, false);
         public void SetViewportTopRow(int rowViewportIndex, int columnViewportIndex, int row) => SetTop(ActiveSheet, row, false);
-        public void SetViewportLeftColumn(int columnViewportIndex, int column) => SetLeft(ActiveSheet, column, false);
-        public void SetViewportTopRow(int rowViewportIndex, int row) => SetTop(ActiveSheet, row, false);
         /// <summary>The grid has one viewport, which is always active.</summary>
         public void SetActiveViewport(int sheetIndex, int rowViewportIndex, int columnViewportIndex) { }
-        public int GetViewportTopRow(int rowViewportIndex) => ActiveSheet == null ? 0 : TopOf(ActiveSheet);
-        public int GetViewportLeftColumn(int columnViewportIndex) => ActiveSheet == null ? 0 : LeftOf(ActiveSheet);
-        public int GetRowViewportTopRow(int rowViewportIndex) => GetViewportTopRow(rowViewportIndex);
-        public int GetColumnViewportLeftColumn(int columnViewportIndex) => GetViewportLeftColumn(columnViewportIndex);
-
         static int TopOf(SheetView s) => Math.Max(s.ViewTop, FrozenRows(s));
         static int LeftOf(SheetView s) => Math.Max(s.ViewLeft, FrozenCols(s));
 
@@ -194,7 +170,7 @@ namespace FarPoint.Win.Spread
             s.ViewTop = top;
             if (top == old || s != ActiveSheet) return;
             RefreshLayout();
-            TopChange?.Invoke(this, new TopChangeEventArgs(0, old, top));
+            TopChange?.Invoke(this, new TopChangeEventArgs());
         }
 
         void SetLeft(SheetView s, int left, bool user)
@@ -205,7 +181,7 @@ namespace FarPoint.Win.Spread
             s.ViewLeft = left;
             if (left == old || s != ActiveSheet) return;
             RefreshLayout();
-            LeftChange?.Invoke(this, new LeftChangeEventArgs(0, old, left));
+            LeftChange?.Invoke(this, new LeftChangeEventArgs());
         }
 
         /// <summary>Scrolls so that the active cell shows at the given place.</summary>
@@ -215,14 +191,6 @@ namespace FarPoint.Win.Spread
             if (s == null) return;
             ShowRow(s, s.ActiveRowIndex, vertical);
             ShowColumn(s, s.ActiveColumnIndex, horizontal);
-        }
-
-        public void ShowRow(int rowViewportIndex, int row, VerticalPosition position) => ShowRow(ActiveSheet, row, position);
-        public void ShowColumn(int columnViewportIndex, int column, HorizontalPosition position) => ShowColumn(ActiveSheet, column, position);
-        public void ShowCell(int rowViewportIndex, int columnViewportIndex, int row, int column, VerticalPosition vertical, HorizontalPosition horizontal)
-        {
-            ShowRow(ActiveSheet, row, vertical);
-            ShowColumn(ActiveSheet, column, horizontal);
         }
 
         void ShowRow(SheetView s, int row, VerticalPosition position)
@@ -275,13 +243,6 @@ namespace FarPoint.Win.Spread
                     break;
             }
             SetLeft(s, left, false);
-        }
-
-        /// <summary>The cell at a point of the control: Row and Column of the result, -1 where there is none.</summary>
-        public Model.CellRange GetCellFromPixel(int rowViewportIndex, int columnViewportIndex, int x, int y)
-        {
-            var h = HitTest(new Point(x, y));
-            return h.Kind == HitKind.Cell ? new Model.CellRange(h.Row, h.Column, 1, 1) : new Model.CellRange(-1, -1, 0, 0);
         }
 
         /// <summary>Where a cell of the active sheet is drawn, in the control's coordinates (empty when scrolled away).</summary>
@@ -591,36 +552,18 @@ namespace FarPoint.Win.Spread
             if (header)
             {
                 HeaderEdge(gr, rect);
-                if (a == s.ColHead && r == a.RowCount - 1)
-                {
-                    var ind = s.ColumnAxis.Get(c, false)?.SortIndicator ?? SortIndicator.None;
-                    if (ind != SortIndicator.None)
-                    {
-                        int x = rect.Right - 12, y = rect.Y + rect.Height / 2;
-                        var pts = ind == SortIndicator.Ascending
-                            ? new[] { new Point(x, y + 3), new Point(x + 8, y + 3), new Point(x + 4, y - 3) }
-                            : new[] { new Point(x, y - 3), new Point(x + 8, y - 3), new Point(x + 4, y + 3) };
-                        gr.FillPolygon(Brushes.DimGray, pts);
-                    }
-                }
                 return;
             }
             GridLines(gr, s, rect);
-            if (!string.IsNullOrEmpty(d?.Note))
-            {
-                var nc = a.Resolve(r, c, st => st.noteIndicatorColor, Color.Red);
-                using (var b = new SolidBrush(nc))
-                    gr.FillPolygon(b, new[] { new Point(rect.Right - 6, rect.Y), new Point(rect.Right, rect.Y), new Point(rect.Right, rect.Y + 6) });
-            }
         }
 
         static void GridLines(Graphics gr, SheetView s, Rectangle rect)
         {
             var hl = s.HorizontalGridLine; var vl = s.VerticalGridLine;
             if (hl != null && hl.Type != GridLineType.None)
-                using (var p = new Pen(hl.Type == GridLineType.Lowered ? hl.ShadowColor : hl.Color)) gr.DrawLine(p, rect.X, rect.Bottom - 1, rect.Right - 1, rect.Bottom - 1);
+                using (var p = new Pen(hl.Color)) gr.DrawLine(p, rect.X, rect.Bottom - 1, rect.Right - 1, rect.Bottom - 1);
             if (vl != null && vl.Type != GridLineType.None)
-                using (var p = new Pen(vl.Type == GridLineType.Lowered ? vl.ShadowColor : vl.Color)) gr.DrawLine(p, rect.Right - 1, rect.Y, rect.Right - 1, rect.Bottom - 1);
+                using (var p = new Pen(vl.Color)) gr.DrawLine(p, rect.Right - 1, rect.Y, rect.Right - 1, rect.Bottom - 1);
         }
 
         static void HeaderEdge(Graphics gr, Rectangle rect)
@@ -848,9 +791,7 @@ namespace FarPoint.Win.Spread
                     return;
                 case HitKind.ColumnHeader:
                     {
-                        var args = new CellClickEventArgs(view, -1, hit.Column, e.X, e.Y, e.Button, true, false);
-                        CellClick?.Invoke(this, args);
-                        if (args.Cancel || e.Button != MouseButtons.Left) return;
+                        if (e.Button != MouseButtons.Left) return;
                         if (s.OperationMode == OperationMode.Normal && (SelectionBlockOptions & SelectionBlockOptions.Columns) != 0 && s.RowCount > 0)
                         {
                             if (MoveActive(s, Math.Max(0, s.ActiveRowIndex), hit.Column))
@@ -860,9 +801,7 @@ namespace FarPoint.Win.Spread
                     }
                 case HitKind.RowHeader:
                     {
-                        var args = new CellClickEventArgs(view, hit.Row, -1, e.X, e.Y, e.Button, false, true);
-                        CellClick?.Invoke(this, args);
-                        if (args.Cancel || e.Button != MouseButtons.Left) return;
+                        if (e.Button != MouseButtons.Left) return;
                         if (s.RowSelecting) { ClickRow(s, hit.Row, s.ActiveColumnIndex); drag = Drag.Rows; anchorRow = hit.Row; }
                         else if ((SelectionBlockOptions & SelectionBlockOptions.Rows) != 0 && MoveActive(s, hit.Row, s.ActiveColumnIndex))
                         {
@@ -873,9 +812,7 @@ namespace FarPoint.Win.Spread
                     }
                 case HitKind.Cell:
                     {
-                        var args = new CellClickEventArgs(view, hit.Row, hit.Column, e.X, e.Y, e.Button, false, false);
-                        CellClick?.Invoke(this, args);
-                        if (args.Cancel || e.Button != MouseButtons.Left) return;
+                        if (e.Button != MouseButtons.Left) return;
                         if (s.RowSelecting) { ClickRow(s, hit.Row, hit.Column); drag = Drag.Rows; anchorRow = hit.Row; return; }
                         bool shift = (ModifierKeys & Keys.Shift) != 0;
                         if (shift && (SelectionBlockOptions & SelectionBlockOptions.Cells) != 0)
@@ -969,7 +906,7 @@ namespace FarPoint.Win.Spread
             else if (d == Drag.RowSize)
             {
                 s.OnLinesChanged();
-                RowHeightChanged?.Invoke(this, new RowHeightChangedEventArgs(new[] { new RowHeightChangeExtents(dragIndex, dragIndex) }));
+                RowHeightChanged?.Invoke(this, new RowHeightChangedEventArgs());
             }
         }
 
@@ -979,9 +916,8 @@ namespace FarPoint.Win.Spread
             var s = ActiveSheet;
             var hit = HitTest(e.Location);
             if (s == null || hit.Kind != HitKind.Cell) return;
-            var args = new CellClickEventArgs(view, hit.Row, hit.Column, e.X, e.Y, e.Button, false, false);
-            CellDoubleClick?.Invoke(this, args);
-            if (args.Cancel || e.Button != MouseButtons.Left) return;
+            CellDoubleClick?.Invoke(this, new CellClickEventArgs(hit.Row, hit.Column));
+            if (e.Button != MouseButtons.Left) return;
             if (s.ActiveRowIndex == hit.Row && s.ActiveColumnIndex == hit.Column && s.Data.TypeAt(hit.Row, hit.Column).Kind == EditKind.Text)
                 StartEdit(null);
         }
@@ -1115,13 +1051,13 @@ namespace FarPoint.Win.Spread
             int or = s.ActiveRowIndex, oc = s.ActiveColumnIndex;
             if (r == or && c == oc) { ShowCellOf(s, r, c); return true; }
             if (editing) EndEdit(true);
-            var leave = new LeaveCellEventArgs(view, or, oc, r, c);
+            var leave = new LeaveCellEventArgs(or, oc, r, c);
             LeaveCell?.Invoke(this, leave);
             if (leave.Cancel) return false;
             s.SetActiveQuiet(r, c);
             ShowCellOf(s, r, c);
             RequestPaint();
-            EnterCell?.Invoke(this, new EnterCellEventArgs(view, r, c));
+            EnterCell?.Invoke(this, new EnterCellEventArgs(r, c));
             return true;
         }
 
@@ -1132,13 +1068,12 @@ namespace FarPoint.Win.Spread
             var cell = s.Data.Data(r, c, true);
             cell.Value = !CheckBoxCellType.IsChecked(cell.Value);
             RequestPaint();
-            ButtonClicked?.Invoke(this, new EditorNotifyEventArgs(view, null, r, c));
-            Change?.Invoke(this, new ChangeEventArgs(view, r, c));
+            ButtonClicked?.Invoke(this, new EditorNotifyEventArgs(r, c));
         }
 
         // ================= editing =================
         internal bool editing;
-        bool settingEditorText;
+        
         int editRow, editCol;
         SheetView editSheet;
 
@@ -1160,10 +1095,8 @@ namespace FarPoint.Win.Spread
             ShowCellOf(s, r, c);
             var d = s.Data.Data(r, c, false);
             editing = true; editSheet = s; editRow = r; editCol = c;
-            settingEditorText = true;
             editor.Multiline = type.IsMultiline;
             editor.MaxLength = type.EditMaxLength > 0 ? type.EditMaxLength : 32767;
-            editor.CharacterCasing = type.EditCasing;
             editor.Font = s.Data.ResolveRef(r, c, st => st.font) ?? Font;
             var back = s.Data.Resolve(r, c, st => st.backColor, Color.Empty);
             editor.BackColor = back.IsEmpty ? Color.White : back;
@@ -1171,14 +1104,11 @@ namespace FarPoint.Win.Spread
             if (h == CellHorizontalAlignment.General) h = type.GeneralAlignment(d?.Value);
             editor.TextAlign = h == CellHorizontalAlignment.Right ? HorizontalAlignment.Right : h == CellHorizontalAlignment.Center ? HorizontalAlignment.Center : HorizontalAlignment.Left;
             editor.Text = typed ?? type.EditText(d?.Value, d?.ParseFormatInfo, d?.ParseFormatString);
-            settingEditorText = false;
             PlaceEditor(Geometry());
             editor.Visible = true;
             editor.Focus();
             if (typed != null) editor.Select(editor.TextLength, 0); else editor.SelectAll();
             RequestPaint();
-            EditModeOn?.Invoke(this, EventArgs.Empty);
-            if (typed != null) RaiseEditChange();
             return true;
         }
 
@@ -1202,22 +1132,12 @@ namespace FarPoint.Win.Spread
                 var d = s.Data.Data(editRow, editCol, true);
                 var old = d.Value;
                 string oldText = type.EditText(old, d.ParseFormatInfo, d.ParseFormatString);
-                if (editor.Text != oldText)
-                {
-                    d.Value = type.Parse(editor.Text);
-                    Change?.Invoke(this, new ChangeEventArgs(view, editRow, editCol));
-                }
+                if (editor.Text != oldText) d.Value = type.Parse(editor.Text);
             }
             editor.Visible = false;
             editSheet = null;
             if (hadFocus) Focus();
             RequestPaint();
-            EditModeOff?.Invoke(this, EventArgs.Empty);
-        }
-
-        internal void RaiseEditChange()
-        {
-            if (editing && !settingEditorText) EditChange?.Invoke(this, new EditorNotifyEventArgs(view, editor, editRow, editCol));
         }
 
         internal void OnKeyDownFromEditor(KeyEventArgs e) => base.OnKeyDown(e);
@@ -1241,8 +1161,6 @@ namespace FarPoint.Win.Spread.ControlEditors
             }
             return base.IsInputKey(keyData);
         }
-
-        protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); owner.RaiseEditChange(); }
 
         protected override void OnKeyDown(KeyEventArgs e)
         {

@@ -12,8 +12,8 @@ namespace FarPoint.Win.Spread
     public sealed class Keystroke
     {
         public Keystroke(Keys keyCode, Keys modifiers) { KeyCode = keyCode & Keys.KeyCode; Modifiers = modifiers & Keys.Modifiers; }
-        public Keys KeyCode { get; }
-        public Keys Modifiers { get; }
+        internal Keys KeyCode { get; }
+        internal Keys Modifiers { get; }
         public override bool Equals(object obj) => obj is Keystroke k && k.KeyCode == KeyCode && k.Modifiers == Modifiers;
         public override int GetHashCode() => (int)(KeyCode | Modifiers);
     }
@@ -25,38 +25,31 @@ namespace FarPoint.Win.Spread
         SpreadActions(string name) { this.name = name; }
         public override string ToString() => name;
 
-        public static readonly object None = new SpreadActions("None");
+        internal static readonly object None = new SpreadActions("None");
         public static readonly object MoveToNextRow = new SpreadActions("MoveToNextRow");
         public static readonly object MoveToPreviousRow = new SpreadActions("MoveToPreviousRow");
-        public static readonly object MoveToNextColumn = new SpreadActions("MoveToNextColumn");
-        public static readonly object MoveToPreviousColumn = new SpreadActions("MoveToPreviousColumn");
-        public static readonly object MoveToNextColumnWrap = new SpreadActions("MoveToNextColumnWrap");
-        public static readonly object MoveToPreviousColumnWrap = new SpreadActions("MoveToPreviousColumnWrap");
-        public static readonly object MoveToFirstColumn = new SpreadActions("MoveToFirstColumn");
-        public static readonly object MoveToLastColumn = new SpreadActions("MoveToLastColumn");
-        public static readonly object MoveToFirstCell = new SpreadActions("MoveToFirstCell");
-        public static readonly object MoveToLastCell = new SpreadActions("MoveToLastCell");
-        public static readonly object MoveToNextPageOfRows = new SpreadActions("MoveToNextPageOfRows");
-        public static readonly object MoveToPreviousPageOfRows = new SpreadActions("MoveToPreviousPageOfRows");
-        public static readonly object StartEditing = new SpreadActions("StartEditing");
-        public static readonly object CancelEditing = new SpreadActions("CancelEditing");
+        internal static readonly object MoveToNextColumn = new SpreadActions("MoveToNextColumn");
+        internal static readonly object MoveToPreviousColumn = new SpreadActions("MoveToPreviousColumn");
+        internal static readonly object MoveToNextColumnWrap = new SpreadActions("MoveToNextColumnWrap");
+        internal static readonly object MoveToPreviousColumnWrap = new SpreadActions("MoveToPreviousColumnWrap");
+        internal static readonly object MoveToFirstColumn = new SpreadActions("MoveToFirstColumn");
+        internal static readonly object MoveToLastColumn = new SpreadActions("MoveToLastColumn");
+        internal static readonly object MoveToFirstCell = new SpreadActions("MoveToFirstCell");
+        internal static readonly object MoveToLastCell = new SpreadActions("MoveToLastCell");
+        internal static readonly object MoveToNextPageOfRows = new SpreadActions("MoveToNextPageOfRows");
+        internal static readonly object MoveToPreviousPageOfRows = new SpreadActions("MoveToPreviousPageOfRows");
+        internal static readonly object StartEditing = new SpreadActions("StartEditing");
+        internal static readonly object CancelEditing = new SpreadActions("CancelEditing");
     }
 
     public class InputMap
     {
         readonly Dictionary<Keystroke, object> map = new Dictionary<Keystroke, object>();
 
-        public InputMap Parent { get; set; }
-
         public void Put(Keystroke keystroke, object action) => map[keystroke] = action;
 
-        /// <summary>The action bound to the keystroke here or in the parent map; null when none.</summary>
-        public object Get(Keystroke keystroke)
-            => map.TryGetValue(keystroke, out var a) ? a : Parent?.Get(keystroke);
-
-        public void Remove(Keystroke keystroke) => map.Remove(keystroke);
-
-        public void Clear() => map.Clear();
+        /// <summary>The action bound to the keystroke; null when none.</summary>
+        internal object Get(Keystroke keystroke) => map.TryGetValue(keystroke, out var a) ? a : null;
 
         internal static InputMap DefaultFor(InputMapMode mode)
         {

@@ -11,7 +11,6 @@ namespace FarPoint.Win.Spread
     internal sealed class CellData
     {
         public object Value;
-        public string Note;
         public object Tag;
         public int RowSpan = 1, ColumnSpan = 1;
         public StyleInfo Style;
@@ -37,7 +36,6 @@ namespace FarPoint.Win.Spread
         public string DataField;
         public string StyleName;
         public StyleInfo Style;
-        public SortIndicator? SortIndicator;
 
         public LineData Clone()
         {

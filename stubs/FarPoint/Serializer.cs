@@ -65,8 +65,7 @@ namespace FarPoint.Win
         }
 
         static XElement WriteGridLine(string name, GridLine g)
-            => g == null ? null : new XElement(name, new XAttribute("Type", g.Type), new XAttribute("Color", ColorText(g.Color)),
-                new XAttribute("Highlight", ColorText(g.HighlightColor)), new XAttribute("Shadow", ColorText(g.ShadowColor)), new XAttribute("Width", g.Width));
+            => g == null ? null : new XElement(name, new XAttribute("Type", g.Type), new XAttribute("Color", ColorText(g.Color)));
 
         static XElement WriteAxis(string name, Axis a)
         {
@@ -86,7 +85,6 @@ namespace FarPoint.Win
             if (l.Label != null) x.Add(new XAttribute("Label", l.Label));
             if (l.DataField != null) x.Add(new XAttribute("DataField", l.DataField));
             if (l.StyleName != null) x.Add(new XAttribute("StyleName", l.StyleName));
-            if (l.SortIndicator.HasValue) x.Add(new XAttribute("SortIndicator", l.SortIndicator.Value));
             if (l.Tag != null) x.Add(WriteValue("Tag", l.Tag));
             if (l.Style != null) x.Add(WriteStyle("Style", l.Style));
             return x;
@@ -106,7 +104,6 @@ namespace FarPoint.Win
                     if (d.RowSpan != 1) c.Add(new XAttribute("RowSpan", d.RowSpan));
                     if (d.ColumnSpan != 1) c.Add(new XAttribute("ColumnSpan", d.ColumnSpan));
                     if (d.StyleName != null) c.Add(new XAttribute("StyleName", d.StyleName));
-                    if (d.Note != null) c.Add(new XAttribute("Note", d.Note));
                     if (d.ParseFormatString != null) c.Add(new XAttribute("ParseFormatString", d.ParseFormatString));
                     if (d.ParseFormatInfo is NumberFormatInfo nf)
                         c.Add(new XElement("NumberFormat", new XAttribute("Digits", nf.NumberDecimalDigits),
@@ -225,8 +222,7 @@ namespace FarPoint.Win
         static GridLine ReadGridLine(XElement x)
         {
             if (x == null) return null;
-            return new GridLine(Enum<GridLineType>(x, "Type"), ColorOf((string)x.Attribute("Color")),
-                ColorOf((string)x.Attribute("Highlight")), ColorOf((string)x.Attribute("Shadow")), (int?)x.Attribute("Width") ?? 1);
+            return new GridLine(Enum<GridLineType>(x, "Type"), ColorOf((string)x.Attribute("Color")));
         }
 
         static void ReadAxis(XElement x, Axis a)
@@ -255,8 +251,6 @@ namespace FarPoint.Win
                 DataField = (string)x.Attribute("DataField"),
                 StyleName = (string)x.Attribute("StyleName"),
             };
-            var si = (string)x.Attribute("SortIndicator");
-            if (si != null) l.SortIndicator = (SortIndicator)System.Enum.Parse(typeof(SortIndicator), si);
             if (x.Element("Tag") != null) l.Tag = ReadValue(x.Element("Tag"));
             if (x.Element("Style") != null) { l.Style = new StyleInfo(); ReadStyle(x.Element("Style"), l.Style); }
             return l;
@@ -274,7 +268,6 @@ namespace FarPoint.Win
                 d.RowSpan = (int?)c.Attribute("RowSpan") ?? 1;
                 d.ColumnSpan = (int?)c.Attribute("ColumnSpan") ?? 1;
                 d.StyleName = (string)c.Attribute("StyleName");
-                d.Note = (string)c.Attribute("Note");
                 d.ParseFormatString = (string)c.Attribute("ParseFormatString");
                 var nf = c.Element("NumberFormat");
                 if (nf != null)

@@ -26,8 +26,8 @@ namespace FarPoint.Win.Spread
         public Columns Columns => new Columns(Area);
         public StyleInfo DefaultStyle => Area.DefaultStyle;
         public HeaderAutoText AutoText { get; set; } = HeaderAutoText.Letters;
-        /// <summary>Header row that shows the automatic text and the column labels; -1 is the last row.</summary>
-        public int AutoTextIndex { get; set; } = -1;
+        /// <summary>Header row that shows the automatic text; -1 is the last row.</summary>
+        internal int AutoTextIndex { get; set; } = -1;
         bool visible = true;
         public bool Visible { get => visible; set { visible = value; Sheet.Touch(); } }
         public GridLine HorizontalGridLine { get; set; } = new GridLine(GridLineType.Flat, SystemColors.ControlDark);
@@ -50,7 +50,7 @@ namespace FarPoint.Win.Spread
         public Columns Columns => new Columns(Area);
         public StyleInfo DefaultStyle => Area.DefaultStyle;
         public HeaderAutoText AutoText { get; set; } = HeaderAutoText.Numbers;
-        public int AutoTextIndex { get; set; } = -1;
+        internal int AutoTextIndex { get; set; } = -1;
         bool visible = true;
         public bool Visible { get => visible; set { visible = value; Sheet.Touch(); } }
         public GridLine HorizontalGridLine { get; set; } = new GridLine(GridLineType.Flat, SystemColors.ControlDark);
@@ -126,8 +126,8 @@ namespace FarPoint.Win.Spread
             VerticalGridLine = new GridLine(GridLineType.Flat, Color.FromArgb(210, 210, 210));
             SheetCornerHorizontalGridLine = new GridLine(GridLineType.Flat, SystemColors.ControlDark);
             SheetCornerVerticalGridLine = new GridLine(GridLineType.Flat, SystemColors.ControlDark);
-            ColumnFooterSheetCornerHorizontalGridLine = new GridLine();
-            ColumnFooterSheetCornerVerticalGridLine = new GridLine();
+            ColumnFooterSheetCornerHorizontalGridLine = new GridLine(GridLineType.Flat, SystemColors.ControlDark);
+            ColumnFooterSheetCornerVerticalGridLine = new GridLine(GridLineType.Flat, SystemColors.ControlDark);
             GrayAreaBackColor = SystemColors.AppWorkspace;
             SelectionBackColor = Color.FromArgb(90, 51, 153, 255);
             SelectionForeColor = Color.Empty;
@@ -233,7 +233,7 @@ namespace FarPoint.Win.Spread
             ClampActive(); OnLinesChanged();
         }
 
-        public void AddColumns(int column, int count)
+        internal void AddColumns(int column, int count)
         {
             if (count <= 0) return;
             column = Math.Max(0, Math.Min(column, ColumnCount));
@@ -244,7 +244,7 @@ namespace FarPoint.Win.Spread
             OnLinesChanged();
         }
 
-        public void RemoveColumns(int column, int count)
+        internal void RemoveColumns(int column, int count)
         {
             if (count <= 0 || column < 0 || column >= ColumnCount) return;
             count = Math.Min(count, ColumnCount - column);
@@ -254,33 +254,10 @@ namespace FarPoint.Win.Spread
             ClampActive(); OnLinesChanged();
         }
 
-        /// <summary>Empties the values (and, unless dataOnly, the cell settings) of a block of cells.</summary>
-        public void ClearRange(int row, int column, int rowCount, int columnCount, bool dataOnly)
-        {
-            if (row < 0) { row = 0; rowCount = RowCount; }
-            if (column < 0) { column = 0; columnCount = ColumnCount; }
-            for (int r = row; r < row + rowCount; r++)
-                for (int c = column; c < column + columnCount; c++)
-                {
-                    var d = Data.Data(r, c, false);
-                    if (d == null) continue;
-                    if (dataOnly) d.Value = null;
-                    else if (r < Data.Store.Rows.Count) Data.Store.Rows[r]?.Remove(c);
-                }
-            Touch();
-        }
-
-        public object GetValue(int row, int column) => Data.Data(row, column, false)?.Value;
-        public void SetValue(int row, int column, object value) => Cells[row, column].Value = value;
-        public string GetText(int row, int column) => Data.TextAt(row, column);
-        public void SetText(int row, int column, string value) => Cells[row, column].Text = value;
-
         // ---- active cell ----
         public int ActiveRowIndex { get => activeRow; set => SetActiveCell(value, activeColumn); }
         public int ActiveColumnIndex { get => activeColumn; set => SetActiveCell(activeRow, value); }
         public Cell ActiveCell => RowCount == 0 || ColumnCount == 0 ? null : Cells[activeRow, activeColumn];
-        public Row ActiveRow => Rows[activeRow];
-        public Column ActiveColumn => Columns[activeColumn];
 
         public void SetActiveCell(int row, int column) => SetActiveCell(row, column, true);
 
@@ -317,58 +294,14 @@ namespace FarPoint.Win.Spread
             || opMode == OperationMode.MultiSelect || opMode == OperationMode.ExtendedSelect;
         internal SheetSelectionModel Selection => selection;
 
-        // ---- sorting ----
-        /// <summary>Sorts the rows of the data area by the values of one column.</summary>
-        public void SortRows(int column, bool ascending, bool showIndicator)
-        {
-            Owner?.EndEditFor(this, true);
-            int n = Math.Min(RowCount, Math.Max(Data.Store.Rows.Count, RowHead.Store.Rows.Count));
-            var order = new List<int>();
-            for (int r = 0; r < RowCount; r++) order.Add(r);
-            var comparer = Comparer<object>.Create(CompareValues);
-            order.Sort((a, b) =>
-            {
-                int k = comparer.Compare(GetValue(a, column), GetValue(b, column));
-                if (!ascending) k = -k;
-                return k != 0 ? k : a.CompareTo(b);
-            });
-            var rows = new List<Dictionary<int, CellData>>(); var heads = new List<Dictionary<int, CellData>>(); var lines = new List<LineData>();
-            foreach (int r in order)
-            {
-                rows.Add(r < Data.Store.Rows.Count ? Data.Store.Rows[r] : null);
-                heads.Add(r < RowHead.Store.Rows.Count ? RowHead.Store.Rows[r] : null);
-                lines.Add(r < RowAxis.Lines.Count ? RowAxis.Lines[r] : null);
-            }
-            Data.Store.Rows = rows; RowHead.Store.Rows = heads; RowAxis.Lines = lines;
-            if (showIndicator)
-            {
-                for (int c = 0; c < ColumnCount; c++) if (ColumnAxis.Get(c, false)?.SortIndicator != null) ColumnAxis.Get(c, true).SortIndicator = SortIndicator.None;
-                ColumnAxis.Get(column, true).SortIndicator = ascending ? SortIndicator.Ascending : SortIndicator.Descending;
-            }
-            Touch();
-        }
-
-        static int CompareValues(object a, object b)
-        {
-            bool na = a == null || a is DBNull || (a is string sa && sa.Length == 0);
-            bool nb = b == null || b is DBNull || (b is string sb && sb.Length == 0);
-            if (na || nb) return na == nb ? 0 : na ? 1 : -1;
-            if (CellType.BaseCellType.IsNumber(a) && CellType.BaseCellType.IsNumber(b))
-                return Convert.ToDecimal(a).CompareTo(Convert.ToDecimal(b));
-            if (a is DateTime da && b is DateTime db) return da.CompareTo(db);
-            return string.CompareOrdinal(Convert.ToString(a), Convert.ToString(b));
-        }
-
         // ---- data binding ----
         object dataSource;
         public bool AutoGenerateColumns { get; set; } = true;
         public bool DataAutoCellTypes { get; set; } = true;
         public bool DataAutoSizeColumns { get; set; } = true;
-        public bool DataAutoHeadings { get; set; } = true;
-        public string DataMember { get; set; }
 
         /// <summary>
-        /// Binds the sheet to a DataSet (its DataMember table or first table), DataTable or DataView: the sheet
+        /// Binds the sheet to a DataSet (its first table), DataTable or DataView: the sheet
         /// gets one row per data row and each column shows the data column named by its DataField (or, when
         /// AutoGenerateColumns is on, one column per data column).
         /// </summary>
@@ -382,8 +315,7 @@ namespace FarPoint.Win.Spread
                 DataView view = null;
                 if (value is DataSet ds)
                 {
-                    var t = !string.IsNullOrEmpty(DataMember) && ds.Tables.Contains(DataMember) ? ds.Tables[DataMember]
-                        : ds.Tables.Count > 0 ? ds.Tables[0] : null;
+                    var t = ds.Tables.Count > 0 ? ds.Tables[0] : null;
                     view = t?.DefaultView;
                 }
                 else if (value is DataTable dt) view = dt.DefaultView;
@@ -396,7 +328,7 @@ namespace FarPoint.Win.Spread
                     for (int c = 0; c < ColumnCount; c++)
                     {
                         ColumnAxis.Get(c, true).DataField = view.Table.Columns[c].ColumnName;
-                        if (DataAutoHeadings) Columns[c].Label = view.Table.Columns[c].ColumnName;
+                        Columns[c].Label = view.Table.Columns[c].ColumnName;
                     }
                 }
                 RowCount = view.Count;
@@ -491,7 +423,6 @@ namespace FarPoint.Win.Spread
         public void Clear() { while (items.Count > 0) RemoveAt(items.Count - 1); }
         public int IndexOf(SheetView sheet) => items.IndexOf(sheet);
         public bool Contains(SheetView sheet) => items.Contains(sheet);
-        public int Count_Visible => items.FindAll(s => s.Visible).Count;
 
         public IEnumerator<SheetView> GetEnumerator() => items.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();
@@ -528,7 +459,6 @@ namespace FarPoint.Win.Spread.Model
         public SelectionPolicy SelectionPolicy { get; set; } = SelectionPolicy.MultiRange;
         public SelectionUnit SelectionUnit { get; set; } = SelectionUnit.Cell;
         public int Count => ranges.Count;
-        public bool IsEmpty => ranges.Count == 0;
 
         public CellRange[] GetSelections() => ranges.ToArray();
 
@@ -539,7 +469,7 @@ namespace FarPoint.Win.Spread.Model
             Changed();
         }
 
-        public void SetSelection(int row, int column, int rowCount, int columnCount)
+        internal void SetSelection(int row, int column, int rowCount, int columnCount)
         {
             ranges.Clear();
             ranges.Add(new CellRange(row, column, rowCount, columnCount));

@@ -102,19 +102,9 @@ namespace FarPoint.Win.Spread
     /// <summary>One grid line setting: its kind and colour.</summary>
     public class GridLine
     {
-        public GridLine() : this(GridLineType.Flat, Color.FromArgb(210, 210, 210)) { }
-        public GridLine(GridLineType type) : this(type, Color.FromArgb(210, 210, 210)) { }
         public GridLine(GridLineType type, Color color) { Type = type; Color = color; }
-        public GridLine(GridLineType type, Color color, Color highlightColor, Color shadowColor)
-        { Type = type; Color = color; HighlightColor = highlightColor; ShadowColor = shadowColor; }
-        public GridLine(GridLineType type, Color color, Color highlightColor, Color shadowColor, int width)
-            : this(type, color, highlightColor, shadowColor) { Width = width; }
-
-        public GridLineType Type { get; set; }
-        public Color Color { get; set; }
-        public Color HighlightColor { get; set; } = SystemColors.ControlLightLight;
-        public Color ShadowColor { get; set; } = SystemColors.ControlDark;
-        public int Width { get; set; } = 1;
+        internal GridLineType Type { get; }
+        internal Color Color { get; }
     }
 
     /// <summary>A look for a whole sheet, applied when it is set as the sheet's ActiveSkin.</summary>
@@ -137,16 +127,16 @@ namespace FarPoint.Win.Spread
             HeaderForeColor = headerForeColor; SelectionForeColor = selectionForeColor; SelectionBackColor = selectionBackColor;
         }
 
-        public string Name { get; }
-        public Color GrayAreaBackColor { get; }
-        public Color BackColor { get; }
-        public Color ForeColor { get; }
-        public Color GridLineColor { get; }
-        public GridLines GridLines { get; }
-        public Color HeaderBackColor { get; }
-        public Color HeaderForeColor { get; }
-        public Color SelectionForeColor { get; }
-        public Color SelectionBackColor { get; }
+        internal string Name { get; }
+        internal Color GrayAreaBackColor { get; }
+        internal Color BackColor { get; }
+        internal Color ForeColor { get; }
+        internal Color GridLineColor { get; }
+        internal GridLines GridLines { get; }
+        internal Color HeaderBackColor { get; }
+        internal Color HeaderForeColor { get; }
+        internal Color SelectionForeColor { get; }
+        internal Color SelectionBackColor { get; }
 
         internal void Apply(SheetView sheet)
         {
@@ -154,7 +144,7 @@ namespace FarPoint.Win.Spread
             if (!BackColor.IsEmpty) sheet.DefaultStyle.BackColor = BackColor;
             if (!ForeColor.IsEmpty) sheet.DefaultStyle.ForeColor = ForeColor;
             var line = new GridLine(GridLineType.Flat, GridLineColor.IsEmpty ? Color.FromArgb(210, 210, 210) : GridLineColor);
-            var none = new GridLine(GridLineType.None);
+            var none = new GridLine(GridLineType.None, Color.Empty);
             sheet.HorizontalGridLine = GridLines == GridLines.Both || GridLines == GridLines.Horizontal ? line : none;
             sheet.VerticalGridLine = GridLines == GridLines.Both || GridLines == GridLines.Vertical ? line : none;
             if (!HeaderBackColor.IsEmpty)
