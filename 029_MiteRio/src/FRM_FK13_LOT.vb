@@ -76,19 +76,19 @@ Partial Public Class FRM_FK13_LOT
             spd1_Main.RowCount = .LotLst.Count
             For ii As Integer = 0 To .LotLst.Count - 1
                 With .LotLst(ii)
-                    spd1_Main.SetText(ii, enmCol.LOT_NO, .LOT_NO)
-                    spd1_Main.SetText(ii, enmCol.LOT_RENBAN, CStr(.LOT_RENBAN))
-                    spd1_Main.SetText(ii, enmCol.SELL_BY_YMD, .SELL_BY_YMD)
-                    spd1_Main.SetText(ii, enmCol.KIKAKU, .KIKAKU)
-                    spd1_Main.SetText(ii, enmCol.BIKOU, .BIKOU)
-                    spd1_Main.SetText(ii, enmCol.LOT_IN_YMD, .LOT_IN_YMD)
-                    spd1_Main.SetText(ii, enmCol.LOT_GENTANKA, .LOT_GENTANKA.ToString(gstrFmtTankaSyosuDisp))
-                    spd1_Main.SetText(ii, enmCol.SirSur, .SirSur.ToString(gstrFmtSurSyosuDisp))
-                    spd1_Main.SetText(ii, enmCol.SirJur, .SirJur.ToString(gstrFmtJurSyosuDisp))
-                    spd1_Main.SetText(ii, enmCol.JituSur, .JituSur.ToString(gstrFmtSurSyosuDisp))
-                    spd1_Main.SetText(ii, enmCol.JituJur, .JituJur.ToString(gstrFmtJurSyosuDisp))
-                    spd1_Main.SetText(ii, enmCol.YukoSur, .YukoSur.ToString(gstrFmtSurSyosuDisp))
-                    spd1_Main.SetText(ii, enmCol.YukoJur, .YukoJur.ToString(gstrFmtJurSyosuDisp))
+                    spd1_Main.Cells(ii, enmCol.LOT_NO).Text = .LOT_NO
+                    spd1_Main.Cells(ii, enmCol.LOT_RENBAN).Text = CStr(.LOT_RENBAN)
+                    spd1_Main.Cells(ii, enmCol.SELL_BY_YMD).Text = .SELL_BY_YMD
+                    spd1_Main.Cells(ii, enmCol.KIKAKU).Text = .KIKAKU
+                    spd1_Main.Cells(ii, enmCol.BIKOU).Text = .BIKOU
+                    spd1_Main.Cells(ii, enmCol.LOT_IN_YMD).Text = .LOT_IN_YMD
+                    spd1_Main.Cells(ii, enmCol.LOT_GENTANKA).Text = .LOT_GENTANKA.ToString(gstrFmtTankaSyosuDisp)
+                    spd1_Main.Cells(ii, enmCol.SirSur).Text = .SirSur.ToString(gstrFmtSurSyosuDisp)
+                    spd1_Main.Cells(ii, enmCol.SirJur).Text = .SirJur.ToString(gstrFmtJurSyosuDisp)
+                    spd1_Main.Cells(ii, enmCol.JituSur).Text = .JituSur.ToString(gstrFmtSurSyosuDisp)
+                    spd1_Main.Cells(ii, enmCol.JituJur).Text = .JituJur.ToString(gstrFmtJurSyosuDisp)
+                    spd1_Main.Cells(ii, enmCol.YukoSur).Text = .YukoSur.ToString(gstrFmtSurSyosuDisp)
+                    spd1_Main.Cells(ii, enmCol.YukoJur).Text = .YukoJur.ToString(gstrFmtJurSyosuDisp)
                     If .LOT_RENBAN = FK13Lot.m_SansyoInfo.InitSel_LOT_RENBAN Then
                         spd1_Main.SetActiveCell(ii, 0)
                     End If
