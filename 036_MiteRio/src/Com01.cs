@@ -196,7 +196,7 @@ namespace MiteRio
 			}
 			catch (SqlException ex)
 			{
-				ErrMsg = ex.Message;
+				ErrMsg = ex.Errors.Count > 0 ? ex.Errors[0].Message : ex.Message;
 				switch (ex.Number)
 				{
 					case 2627:
