@@ -5,7 +5,8 @@
 #   2. the SQL Server stand-in (stubs/SqlServer), built when its sources are newer than its build,
 #      serving TDS on the [DB] Server and Port of bin/FkHb.ini;
 #   3. the database named by [DB] Database, created with db/schema*.sql and then db/seed*.sql,
-#      run through the stand-in's T-SQL translation, when it does not exist yet.
+#      run through the stand-in's T-SQL translation, when it does not exist yet or when those
+#      scripts changed since it was loaded.
 # Usage: db/start.sh            start what is not running, create the database when missing
 #        db/start.sh --reset    the same, but drop the database and load schema and seed anew
 #        db/start.sh --stop     stop the stand-in and PostgreSQL
@@ -53,6 +54,12 @@ if [ "$MODE" = "--stop" ]; then
   exit 0
 fi
 
+# One start at a time (the lock is held by flock itself, so no started server inherits it).
+mkdir -p "$BIN/sqlserver"
+if [ -z "${MITERIO_START_LOCKED:-}" ]; then
+  MITERIO_START_LOCKED=1 exec flock -o "$BIN/sqlserver/start.lck" bash "${BASH_SOURCE[0]}" "$@"
+fi
+
 # 1. PostgreSQL
 PGB=$(pgbin)
 if [ -z "$PGB" ]; then
@@ -60,7 +67,6 @@ if [ -z "$PGB" ]; then
   apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq postgresql >/dev/null
   PGB=$(pgbin)
 fi
-mkdir -p "$BIN/sqlserver"
 # The cluster lives in bin/ unless the postgres user cannot reach that folder.
 if ! as_pg test -x "$BIN"; then PGDATA=/var/lib/postgresql/miterio-$(echo "$ROOT" | md5sum | cut -c1-8); fi
 PGLOG=$PGDATA/postgresql.log

@@ -1,6 +1,7 @@
 // The SQL Server stand-in's entry point. Serves TDS on the given address (default 127.0.0.1:1433)
 // for System.Data.SqlClient, running each request on the local PostgreSQL; or, with --create,
-// creates a database and runs T-SQL script files into it through the same translation.
+// creates a database and runs T-SQL script files into it through the same translation (again
+// when the scripts changed since, or with --reset).
 //   dotnet SqlServer.dll [--host A] [--port N] [--pg-host A] [--pg-port N] [--pg-user U]
 //   dotnet SqlServer.dll [...] --create NAME [--reset] script.sql...
 //   dotnet SqlServer.dll --translate script.sql      prints what PostgreSQL is given
@@ -64,12 +65,8 @@ static class ScriptLoader
             q.Parameters.AddWithValue("n", name);
             var loaded = q.ExecuteScalar();
             bool exists = loaded != null;
-            if (exists && !reset)
-            {
-                if (loaded as string != hash)
-                    Console.WriteLine($"Note: the scripts changed since database {name} was loaded; --reset loads them anew.");
-                return 0;
-            }
+            if (exists && !reset && loaded as string == hash) return 0;
+            if (exists && !reset) Console.WriteLine($"The scripts changed since database {name} was loaded: loading them anew.");
             if (exists) new NpgsqlCommand($"DROP DATABASE {quoted} WITH (FORCE)", admin).ExecuteNonQuery();
             new NpgsqlCommand($"CREATE DATABASE {quoted} TEMPLATE template0 ENCODING 'UTF8'", admin).ExecuteNonQuery();
             Console.WriteLine($"Created database {name}.");
