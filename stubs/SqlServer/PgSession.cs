@@ -134,7 +134,9 @@ sealed class PgSession : IDisposable
     public void Reset(bool keepTransaction)
     {
         CheckOpen();
-        if (tx != null && !keepTransaction) { try { tx.Rollback(); } catch (NpgsqlException) { } tx = null; }
+        if (keepTransaction && tx != null) return;
+        if (tx != null) { try { tx.Rollback(); } catch (NpgsqlException) { } tx = null; }
+        Exec("RESET ALL");
     }
 
     public void Cancel()
