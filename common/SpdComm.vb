@@ -175,8 +175,8 @@ Public Module SpdComm
     End Sub
 
     ''' <summary>セルに Boolean（チェック）を入れる。PO_Changed は値が変わったか。</summary>
-    Public Sub SetCellValue_Boolean(ByRef PI_Sheet As SheetView, ByVal PI_Row As Integer, ByVal PI_Col As Integer, ByVal PI_Value As Boolean, ByRef PO_Changed As Boolean)
-        SetValue(PI_Sheet, PI_Row, PI_Col, PI_Value, PO_Changed)
+    Public Sub SetCellValue_Boolean(ByRef PI_Sheet As SheetView, ByVal PI_Row As Integer, ByVal PI_Col As Integer, ByVal bolCellData As Boolean, ByRef PO_Changed As Boolean)
+        SetValue(PI_Sheet, PI_Row, PI_Col, bolCellData, PO_Changed)
     End Sub
 
     ''' <summary>セルに yyyyMMdd の日付を Date で入れる（空・日付でなければ値なし）。PO_Changed は値が変わったか。</summary>

@@ -69,8 +69,8 @@ Partial Public Class FRM_FK08
             spd1_Main.RowCount = m_RowIdx.Count
             For r As Integer = 0 To m_RowIdx.Count - 1
                 Dim idx As Integer = m_RowIdx(r)
-                spd1_Main.SetText(r, enmCol.Title, .Rows(idx).Title & If(.Rows(idx).TrkTnk.IsUseKakeRate, " ※", ""))
-                spd1_Main.SetText(r, enmCol.TrkTnk, RowTnk(idx).ToString(gstrFmtTankaSyosuDisp))
+                spd1_Main.Cells(r, enmCol.Title).Text = (.Rows(idx).Title & If(.Rows(idx).TrkTnk.IsUseKakeRate, " ※", ""))
+                spd1_Main.Cells(r, enmCol.TrkTnk).Text = RowTnk(idx).ToString(gstrFmtTankaSyosuDisp)
                 If idx = .InitRowIdx Then spd1_Main.SetActiveCell(r, 0)
             Next
         End With
