@@ -331,7 +331,7 @@ namespace MiteRio {
 						}
 						if (this.mnuRowDown.Enabled)
 						{
-							this.mnuRowDown_Click(this.mnuRowUp, null);
+							this.mnuRowDown_Click(this.mnuRowDown, null);
 						}
 					}
 					break;
@@ -604,7 +604,7 @@ namespace MiteRio {
 						case SetumeiFld.TANKA_KB:
 							// The numbers in this text are built from the enum values, so the help
 							// stays in step with the codes that are actually stored.
-							lblSetumei.Text = "【単価区分】" + ((int)FKDef.genmTankaKbn.Su).ToString() + "=数量×単価、" + ((int)FKDef.genmTankaKbn.Case).ToString() + "=ケース×単価、" + ((int)FKDef.genmTankaKbn.Omosa).ToString() + "=重量×単価のいずれかを指定できます。この指定に応じて売上金額が自動計算されます";
+							lblSetumei.Text = "【単価区分】" + ((int)FKDef.genmTankaFl.parSur).ToString() + "=数量×単価、" + ((int)FKDef.genmTankaFl.parCase).ToString() + "=ケース×単価、" + ((int)FKDef.genmTankaFl.parJur).ToString() + "=重量×単価のいずれかを指定できます。この指定に応じて売上金額が自動計算されます";
 							break;
 
 						case SetumeiFld.OMOSA:

@@ -3,13 +3,13 @@ using System;
 using System.ComponentModel;
 using System.Diagnostics;
 using System.Windows.Forms;
-using SpdComm2;
+using static MiteRio.SpdComm2;
 using FarPoint.Win.Spread;
 using FarPoint.Win.Spread.CellType;
 
 namespace MiteRio
 {
-    public partial class FRM_D11_001 : FkHb.MainForm.FRM_COM01_001
+    public partial class FRM_D11_001 : FRM_COM01_001
     {
         #region "入力処理"
         /// <summary>

@@ -345,7 +345,7 @@ namespace MiteRio
 			FKDef.genmLotFl int原名Lot管理フラグ;
 			int int商品ケース数 = 0;
 
-			FKDef.genmJurHissuFl int商品Jur必須Fl = FKDef.genmJurHissuFl.Nasi;
+			FKDef.genmJurHissuFl int商品Jur必須Fl = FKDef.genmJurHissuFl.NotNeed;
 
 			//戻り値
 			decimal dcl原価単価 = default(decimal);

@@ -180,10 +180,10 @@ namespace MiteRio
 						FK08.GetUriTnk(m_FK08UriTnkArg, txtNounyuCd.Text, HinCd, FKDef.genmTankaFl.parSur, UriTnk, Suuryou, ref LotTnk, ref FK08_SQL, FKDef.genmKakerituYouhi.Need);
 						break;
 					case 1:
-						FK08.GetUriTnk(m_FK08UriTnkArg, txtNounyuCd.Text, HinCd, FKDef.genmTankaFl.cSur, UriTnk, Suuryou, ref LotTnk, ref FK08_SQL, FKDef.genmKakerituYouhi.Need);
+						FK08.GetUriTnk(m_FK08UriTnkArg, txtNounyuCd.Text, HinCd, FKDef.genmTankaFl.parCase, UriTnk, Suuryou, ref LotTnk, ref FK08_SQL, FKDef.genmKakerituYouhi.Need);
 						break;
 					case 2:
-						FK08.GetUriTnk(m_FK08UriTnkArg, txtNounyuCd.Text, HinCd, FKDef.genmTankaFl.jSur, UriTnk, Suuryou, ref LotTnk, ref FK08_SQL, FKDef.genmKakerituYouhi.Need);
+						FK08.GetUriTnk(m_FK08UriTnkArg, txtNounyuCd.Text, HinCd, FKDef.genmTankaFl.parJur, UriTnk, Suuryou, ref LotTnk, ref FK08_SQL, FKDef.genmKakerituYouhi.Need);
 						break;
 				}
 
