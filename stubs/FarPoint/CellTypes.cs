@@ -18,7 +18,7 @@ namespace FarPoint.Win.Spread.CellType
     internal enum EditKind { Text, Toggle }
 
     /// <summary>The behaviour shared by all cell types.</summary>
-    public abstract class BaseCellType : ICellType, IRenderer, ICloneable
+    public abstract class BaseCellType : ICellType, IRenderer
     {
         internal virtual EditKind Kind => EditKind.Text;
 
@@ -71,8 +71,6 @@ namespace FarPoint.Win.Spread.CellType
         internal static bool IsNumber(object v)
             => v is byte || v is short || v is int || v is long || v is float || v is double || v is decimal
                || v is sbyte || v is ushort || v is uint || v is ulong;
-
-        public virtual object Clone() => MemberwiseClone();
     }
 
     /// <summary>The cell type of a cell that has none: values show as they are, formatted by the cell's ParseFormatString; text stays text.</summary>

@@ -34,9 +34,6 @@ namespace FarPoint.Win.Spread
             R = Math.Min(r, r2); R2 = Math.Max(r, r2); C = Math.Min(c, c2); C2 = Math.Max(c, c2);
         }
 
-        public int Row => R;
-        public int Column => C;
-
         void Each(Action<CellData> set)
         {
             for (int r = R; r <= R2; r++)
@@ -77,14 +74,10 @@ namespace FarPoint.Win.Spread
         public string ParseFormatString { get => First?.ParseFormatString; set => Each(d => d.ParseFormatString = value); }
 
         public ICellType CellType { get => Area.CellTypeAt(R, C); set => Style(s => s.cellType = value); }
-        public IRenderer Renderer { get => Area.ResolveRef(R, C, s => s.renderer); set => Style(s => s.renderer = value); }
         public bool Locked { get => Area.LockedAt(R, C); set => Style(s => s.locked = value); }
         public bool TabStop { get => Area.Resolve(R, C, s => s.tabStop, true); set => Style(s => s.tabStop = value); }
-        public bool CanFocus { get => Area.Resolve(R, C, s => s.canFocus, true); set => Style(s => s.canFocus = value); }
         public Color BackColor { get => Area.Resolve(R, C, s => s.backColor, Color.Empty); set => Style(s => s.backColor = value); }
         public Color ForeColor { get => Area.Resolve(R, C, s => s.foreColor, Color.Empty); set => Style(s => s.foreColor = value); }
-        public Color NoteIndicatorColor { get => Area.Resolve(R, C, s => s.noteIndicatorColor, Color.Red); set => Style(s => s.noteIndicatorColor = value); }
-        public Font Font { get => Area.ResolveRef(R, C, s => s.font); set => Style(s => s.font = value); }
         public CellHorizontalAlignment HorizontalAlignment
         {
             get => Area.Resolve(R, C, s => s.hAlign, CellHorizontalAlignment.General);
@@ -150,19 +143,13 @@ namespace FarPoint.Win.Spread
             set => Set(l => l.Size = value);
         }
 
-        public int Index => I1;
         public bool Visible { get => Read.Visible ?? Axis.Default.Visible ?? true; set => Set(l => l.Visible = value); }
         public bool Resizable { get => Read.Resizable ?? Axis.Default.Resizable ?? true; set => Set(l => l.Resizable = value); }
-        public object Tag { get => Read.Tag; set => Set(l => l.Tag = value); }
         public string StyleName { get => Read.StyleName; set => Set(l => l.StyleName = value); }
         public ICellType CellType { get => PickRef(s => s.cellType); set => SetStyle(s => s.cellType = value); }
-        public IRenderer Renderer { get => PickRef(s => s.renderer); set => SetStyle(s => s.renderer = value); }
         public bool Locked { get => Pick(s => s.locked, Area.DefaultStyle.Locked); set => SetStyle(s => s.locked = value); }
-        public bool TabStop { get => Pick(s => s.tabStop, true); set => SetStyle(s => s.tabStop = value); }
-        public bool CanFocus { get => Pick(s => s.canFocus, true); set => SetStyle(s => s.canFocus = value); }
         public Color BackColor { get => Pick(s => s.backColor, Color.Empty); set => SetStyle(s => s.backColor = value); }
         public Color ForeColor { get => Pick(s => s.foreColor, Color.Empty); set => SetStyle(s => s.foreColor = value); }
-        public Font Font { get => PickRef(s => s.font); set => SetStyle(s => s.font = value); }
         public VisualStyles VisualStyles { get => Pick(s => s.visualStyles, VisualStyles.Auto); set => SetStyle(s => s.visualStyles = value); }
         public CellHorizontalAlignment HorizontalAlignment
         {

@@ -17,13 +17,6 @@ namespace FarPoint.Win.Spread
         public string StyleName;
         public IFormatProvider ParseFormatInfo;
         public string ParseFormatString;
-
-        public CellData Clone()
-        {
-            var c = (CellData)MemberwiseClone();
-            c.Style = Style?.Clone();
-            return c;
-        }
     }
 
     /// <summary>What one row or column holds beyond the defaults.</summary>
@@ -36,13 +29,6 @@ namespace FarPoint.Win.Spread
         public string DataField;
         public string StyleName;
         public StyleInfo Style;
-
-        public LineData Clone()
-        {
-            var l = (LineData)MemberwiseClone();
-            l.Style = Style?.Clone();
-            return l;
-        }
     }
 
     /// <summary>The rows or the columns of an area: a count, a default line and the lines that differ from it.</summary>
@@ -99,14 +85,6 @@ namespace FarPoint.Win.Spread
             Count = Math.Max(0, n);
             if (Lines.Count > Count) Lines.RemoveRange(Count, Lines.Count - Count);
         }
-
-        public Axis Clone()
-        {
-            var a = (Axis)MemberwiseClone();
-            a.Default = Default.Clone();
-            a.Lines = Lines.ConvertAll(l => l?.Clone());
-            return a;
-        }
     }
 
     /// <summary>Cells of one area, by row then column.</summary>
@@ -159,19 +137,6 @@ namespace FarPoint.Win.Spread
         {
             foreach (var row in Rows)
                 if (row != null) foreach (var k in new List<int>(row.Keys)) if (k >= count) row.Remove(k);
-        }
-
-        public CellStore Clone()
-        {
-            var s = new CellStore();
-            foreach (var row in Rows)
-            {
-                if (row == null) { s.Rows.Add(null); continue; }
-                var copy = new Dictionary<int, CellData>();
-                foreach (var kv in row) copy[kv.Key] = kv.Value.Clone();
-                s.Rows.Add(copy);
-            }
-            return s;
         }
     }
 
@@ -282,14 +247,5 @@ namespace FarPoint.Win.Spread
         public void InsertRows(int at, int n) { Store.InsertRows(at, n); }
 
         public void RemoveRows(int at, int n) { Store.RemoveRows(at, n); }
-
-        public CellArea CloneFor(SheetView sheet, Axis rows, Axis cols)
-        {
-            var a = (CellArea)MemberwiseClone();
-            a.Sheet = sheet; a.RowAxis = rows; a.ColumnAxis = cols;
-            a.Store = Store.Clone();
-            a.DefaultStyle = DefaultStyle.Clone();
-            return a;
-        }
     }
 }

@@ -150,7 +150,6 @@ namespace FarPoint.Win.Spread
         public string SheetName { get => name; set { name = value; Owner?.OnSheetLayoutChanged(this); } }
         bool visible = true;
         public bool Visible { get => visible; set { visible = value; Owner?.OnSheetVisibleChanged(this); } }
-        public object Tag { get; set; }
         /// <summary>Whether Locked cells refuse editing.</summary>
         public bool Protect { get; set; } = true;
         public ReferenceStyle ReferenceStyle { get; set; }
@@ -177,10 +176,7 @@ namespace FarPoint.Win.Spread
         public SheetSkin ActiveSkin { get => skin; set { skin = value; value?.Apply(this); Touch(); } }
 
         /// <summary>The grid's named styles when the sheet is in a grid, else the sheet's own.</summary>
-        public NamedStyleCollection NamedStyles => Owner?.NamedStyles ?? ownStyles;
-
-        /// <summary>The grid that shows this sheet.</summary>
-        public FpSpread FpSpread => Owner;
+        internal NamedStyleCollection NamedStyles => Owner?.NamedStyles ?? ownStyles;
 
         int frozenCols, frozenRows, frozenTrailing;
         public int FrozenColumnCount { get => frozenCols; set { frozenCols = Math.Max(0, value); OnLinesChanged(); } }
@@ -223,7 +219,7 @@ namespace FarPoint.Win.Spread
             OnLinesChanged();
         }
 
-        public void RemoveRows(int row, int count)
+        internal void RemoveRows(int row, int count)
         {
             if (count <= 0 || row < 0 || row >= RowCount) return;
             count = Math.Min(count, RowCount - row);
@@ -286,9 +282,6 @@ namespace FarPoint.Win.Spread
         public int SelectionCount => selection.Count;
         public CellRange[] GetSelections() => selection.GetSelections();
         public CellRange GetSelection(int index) => selection.GetSelections()[index];
-        public void AddSelection(int row, int column, int rowCount, int columnCount) => selection.AddSelection(row, column, rowCount, columnCount);
-        public void ClearSelection() => selection.ClearSelection();
-        public bool IsSelected(int row, int column) => selection.Contains(row, column);
 
         internal bool RowSelecting => opMode == OperationMode.RowMode || opMode == OperationMode.SingleSelect
             || opMode == OperationMode.MultiSelect || opMode == OperationMode.ExtendedSelect;
@@ -353,38 +346,6 @@ namespace FarPoint.Win.Spread
         // ---- ISupportInitialize ----
         public void BeginInit() { }
         public void EndInit() { Touch(); }
-
-        /// <summary>A separate sheet with the same layout, styles, cells and settings.</summary>
-        internal SheetView Copy()
-        {
-            var s = (SheetView)MemberwiseClone();
-            s.Owner = null;
-            s.RowAxis = RowAxis.Clone(); s.ColumnAxis = ColumnAxis.Clone();
-            s.Data = Data.CloneFor(s, s.RowAxis, s.ColumnAxis);
-            s.ColHead = ColHead.CloneFor(s, ColHead.RowAxis.Clone(), s.ColumnAxis);
-            s.RowHead = RowHead.CloneFor(s, s.RowAxis, RowHead.ColumnAxis.Clone());
-            s.ColFoot = ColFoot.CloneFor(s, ColFoot.RowAxis.Clone(), s.ColumnAxis);
-            foreach (var a in new[] { s.Data, s.ColHead, s.RowHead, s.ColFoot }) a.DefaultStyle.Changed = s.Touch;
-            s.ColumnHeader = new ColumnHeader(s, s.ColHead)
-            {
-                AutoText = ColumnHeader.AutoText, AutoTextIndex = ColumnHeader.AutoTextIndex, Visible = ColumnHeader.Visible,
-                HorizontalGridLine = ColumnHeader.HorizontalGridLine, VerticalGridLine = ColumnHeader.VerticalGridLine
-            };
-            s.RowHeader = new RowHeader(s, s.RowHead)
-            {
-                AutoText = RowHeader.AutoText, AutoTextIndex = RowHeader.AutoTextIndex, Visible = RowHeader.Visible,
-                HorizontalGridLine = RowHeader.HorizontalGridLine, VerticalGridLine = RowHeader.VerticalGridLine
-            };
-            s.ColumnFooter = new ColumnFooter(s.ColFoot) { Visible = ColumnFooter.Visible };
-            s.FilterBar = new FilterBar { DefaultStyle = FilterBar.DefaultStyle.Clone() };
-            s.SheetCornerStyle = SheetCornerStyle.Clone();
-            s.ColumnFooterSheetCornerStyle = ColumnFooterSheetCornerStyle.Clone();
-            s.FilterBarHeaderStyle = FilterBarHeaderStyle.Clone();
-            s.selection = new SheetSelectionModel(s) { SelectionPolicy = selection.SelectionPolicy, SelectionUnit = selection.SelectionUnit };
-            s.Models = new SheetViewModels(s.selection);
-            s.dataSource = null;
-            return s;
-        }
     }
 
     /// <summary>The sheets of a grid.</summary>
@@ -401,7 +362,7 @@ namespace FarPoint.Win.Spread
         public int Add(SheetView sheet) { Insert(items.Count, sheet); return items.Count - 1; }
         public void AddRange(SheetView[] sheets) { foreach (var s in sheets) Add(s); }
 
-        public void Insert(int index, SheetView sheet)
+        internal void Insert(int index, SheetView sheet)
         {
             if (sheet.Owner != null && sheet.Owner != owner) sheet.Owner.Sheets.Remove(sheet);
             sheet.Owner = owner;
@@ -409,7 +370,7 @@ namespace FarPoint.Win.Spread
             owner.OnSheetsChanged();
         }
 
-        public void Remove(SheetView sheet) { int i = items.IndexOf(sheet); if (i >= 0) RemoveAt(i); }
+        internal void Remove(SheetView sheet) { int i = items.IndexOf(sheet); if (i >= 0) RemoveAt(i); }
 
         public void RemoveAt(int index)
         {
@@ -420,9 +381,7 @@ namespace FarPoint.Win.Spread
             owner.OnSheetsChanged();
         }
 
-        public void Clear() { while (items.Count > 0) RemoveAt(items.Count - 1); }
-        public int IndexOf(SheetView sheet) => items.IndexOf(sheet);
-        public bool Contains(SheetView sheet) => items.Contains(sheet);
+        internal int IndexOf(SheetView sheet) => items.IndexOf(sheet);
 
         public IEnumerator<SheetView> GetEnumerator() => items.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();
@@ -458,9 +417,9 @@ namespace FarPoint.Win.Spread.Model
 
         public SelectionPolicy SelectionPolicy { get; set; } = SelectionPolicy.MultiRange;
         public SelectionUnit SelectionUnit { get; set; } = SelectionUnit.Cell;
-        public int Count => ranges.Count;
+        internal int Count => ranges.Count;
 
-        public CellRange[] GetSelections() => ranges.ToArray();
+        internal CellRange[] GetSelections() => ranges.ToArray();
 
         public void AddSelection(int row, int column, int rowCount, int columnCount)
         {

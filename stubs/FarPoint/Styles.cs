@@ -30,10 +30,10 @@ namespace FarPoint.Win.Spread
         public Color BackColor { get => backColor ?? Color.Empty; set { backColor = value; Touch(); } }
         public Color ForeColor { get => foreColor ?? Color.Empty; set { foreColor = value; Touch(); } }
         public Color NoteIndicatorColor { get => noteIndicatorColor ?? Color.Red; set { noteIndicatorColor = value; Touch(); } }
-        public Font Font { get => font; set { font = value; Touch(); } }
+        internal Font Font { get => font; set { font = value; Touch(); } }
         public bool Locked { get => locked ?? false; set { locked = value; Touch(); } }
-        public bool TabStop { get => tabStop ?? true; set { tabStop = value; Touch(); } }
-        public bool CanFocus { get => canFocus ?? true; set { canFocus = value; Touch(); } }
+        internal bool TabStop { get => tabStop ?? true; set { tabStop = value; Touch(); } }
+        internal bool CanFocus { get => canFocus ?? true; set { canFocus = value; Touch(); } }
         public ICellType CellType { get => cellType; set { cellType = value; Touch(); } }
         public IRenderer Renderer { get => renderer; set { renderer = value; Touch(); } }
         public CellHorizontalAlignment HorizontalAlignment { get => hAlign ?? CellHorizontalAlignment.General; set { hAlign = value; Touch(); } }
@@ -42,37 +42,21 @@ namespace FarPoint.Win.Spread
         public string Parent { get => parent; set { parent = value; Touch(); } }
         public VisualStyles VisualStyles { get => visualStyles ?? VisualStyles.Auto; set { visualStyles = value; Touch(); } }
 
-        internal void CopyTo(StyleInfo t)
-        {
-            t.backColor = backColor; t.foreColor = foreColor; t.noteIndicatorColor = noteIndicatorColor;
-            t.font = font; t.locked = locked; t.tabStop = tabStop; t.canFocus = canFocus;
-            t.cellType = cellType; t.renderer = renderer; t.hAlign = hAlign; t.vAlign = vAlign;
-            t.parent = parent; t.visualStyles = visualStyles;
-        }
-
-        internal StyleInfo Clone() { var s = new StyleInfo(); CopyTo(s); return s; }
     }
 
     /// <summary>A style with a name, kept in the grid's NamedStyles and referred to by StyleName.</summary>
     public class NamedStyle : StyleInfo
     {
-        public NamedStyle() { }
         public NamedStyle(string name) { Name = name; }
-        public NamedStyle(string name, string parentName) { Name = name; Parent = parentName; }
-        public string Name { get; set; }
-
-        internal NamedStyle CloneNamed() { var s = new NamedStyle(Name); CopyTo(s); return s; }
+        internal string Name { get; }
     }
 
-    public class NamedStyleCollection : IEnumerable
+    public class NamedStyleCollection
     {
         readonly List<NamedStyle> items = new List<NamedStyle>();
         internal Action Changed;
 
-        public int Count => items.Count;
-        public NamedStyle this[int index] => items[index];
-        public NamedStyle this[string name] => Find(name);
-
+        /// <summary>Adds the style, or replaces the one with the same name.</summary>
         public int Add(NamedStyle style)
         {
             int i = items.FindIndex(s => string.Equals(s.Name, style.Name, StringComparison.OrdinalIgnoreCase));
@@ -84,19 +68,11 @@ namespace FarPoint.Win.Spread
 
         public void AddRange(NamedStyle[] styles) { foreach (var s in styles) Add(s); }
 
-        public NamedStyle Find(string name)
+        internal NamedStyle Find(string name)
         {
             if (name == null) return null;
             return items.Find(s => string.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase));
         }
-
-        public int IndexOf(string name) => items.FindIndex(s => string.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase));
-
-        public void Remove(NamedStyle style) { items.Remove(style); Changed?.Invoke(); }
-
-        public void Clear() { items.Clear(); Changed?.Invoke(); }
-
-        public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 
     /// <summary>One grid line setting: its kind and colour.</summary>
