@@ -82,10 +82,11 @@ Partial Public Class FRM_COM01_001
         '
         'pnl1
         '
-        Me.pnl1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.pnl1.Location = New System.Drawing.Point(0, 34)
+        Me.pnl1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.pnl1.Location = New System.Drawing.Point(12, 40)
         Me.pnl1.Name = "pnl1"
-        Me.pnl1.Size = New System.Drawing.Size(792, 490)
+        Me.pnl1.Size = New System.Drawing.Size(768, 478)
         Me.pnl1.TabIndex = 1
         '
         'pnlFoot
@@ -136,7 +137,7 @@ Partial Public Class FRM_COM01_001
         '
         'FRM_COM01_001
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 13.0!)
+        ' 倍率（AutoScaleDimensions）は派生画面のデザイナーが決めるので、ここでは拡大しない
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(792, 566)
         Me.Controls.Add(Me.pnl1)
