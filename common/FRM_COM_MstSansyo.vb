@@ -55,9 +55,9 @@ Public Class FRM_COM_MstSansyo
                 Return New SansyoDef With {.Title = "商品", .Table = "M52_HIN", .CdCol = "HIN_CD", .NmCol = "HIN_NM", .RmCol = "HIN_RM",
                     .KmCol = "HIN_KM", .HasSiyo = True, .ZaikoCol = "ZAIKO_YOUHI"}
             Case Ctl_GcCdBox.CdBoxMstType.Souko
-                Return New SansyoDef With {.Title = "倉庫", .Table = "M50_SOUKO", .CdCol = "SOUKO_CD", .NmCol = "SOUKO_NM", .RmCol = "SOUKO_RM"}
+                Return New SansyoDef With {.Title = "倉庫", .Table = "M50_SOUKO", .CdCol = "SOUKO_CD", .NmCol = "SOUKO_NM", .RmCol = "SOUKO_RM", .HasSiyo = True}
             Case Ctl_GcCdBox.CdBoxMstType.Tanto
-                Return New SansyoDef With {.Title = "担当者", .Table = "M29_TANTO", .CdCol = "TAN_CD", .NmCol = "TAN_NM", .RmCol = "TAN_RM"}
+                Return New SansyoDef With {.Title = "担当者", .Table = "M29_TANTO", .CdCol = "TAN_CD", .NmCol = "TAN_NM", .RmCol = "TAN_RM", .HasSiyo = True}
             Case Ctl_GcCdBox.CdBoxMstType.Buka
                 Return New SansyoDef With {.Title = "部課", .Table = "M28_BUKA", .CdCol = "BUKA_CD", .NmCol = "BUKA_NM"}
             Case Ctl_GcCdBox.CdBoxMstType.Nounyu
@@ -66,7 +66,7 @@ Public Class FRM_COM_MstSansyo
             Case Ctl_GcCdBox.CdBoxMstType.Tiku
                 Return New SansyoDef With {.Title = "地区", .Table = "M27_TIKU", .CdCol = "TIKU_CD", .NmCol = "TIKU_NM"}
             Case Ctl_GcCdBox.CdBoxMstType.Koza
-                Return New SansyoDef With {.Title = "口座", .Table = "M24_KOZA", .CdCol = "KOZA_CD", .NmCol = "KOZA_NM"}
+                Return New SansyoDef With {.Title = "口座", .Table = "M24_KOZA", .CdCol = "KOZA_CD", .NmCol = "KOZA_NM", .HasSiyo = True}
             Case Ctl_GcCdBox.CdBoxMstType.Unsou
                 Return New SansyoDef With {.Title = "運送会社", .Table = "M35_UNSOU", .CdCol = "UNSOU_CD", .NmCol = "UNSOU_NM"}
             Case Ctl_GcCdBox.CdBoxMstType.Soufu
