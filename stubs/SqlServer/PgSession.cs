@@ -51,7 +51,6 @@ sealed class PgSession : IDisposable
     NpgsqlTransaction tx;
     volatile NpgsqlCommand current;
     public string Database { get; private set; }
-    public bool InTransaction => tx != null;
     /// <summary>Set when the last statement ended the transaction (a deadlock or serialization failure).</summary>
     public bool TransactionLost { get; private set; }
 

@@ -18,7 +18,7 @@ sealed class TdsSession
 {
     const byte PktBatch = 1, PktRpc = 3, PktReply = 4, PktAttention = 6, PktTm = 14, PktLogin = 16, PktPrelogin = 18;
     const ushort DoneMore = 1, DoneError = 2, DoneCount = 0x10, DoneAttn = 0x20;
-    static readonly byte[] Collation = { 0x11, 0x04, 0xD0, 0x00, 0x00 };   // Japanese, case-insensitive
+    public static readonly byte[] Collation = { 0x11, 0x04, 0xD0, 0x00, 0x00 };   // Japanese, case-insensitive
     static int nextSpid = 51;
 
     readonly Socket socket;
@@ -251,15 +251,15 @@ sealed class TdsSession
                 break;
             case 7:   // commit
             case 8:   // rollback
-                var name = Encoding.Unicode.GetString(d, p + 1, d[p] * 2);
-                p += 1 + d[p] * 2;
+                var name = Encoding.Unicode.GetString(d, p + 1, d[p]);   // the length counts bytes here
+                p += 1 + d[p];
                 if (kind == 8 && name.Length > 0) { pg.Rollback(name); break; }
                 if (kind == 7) pg.Commit(); else pg.Rollback();
                 w.EnvChange(kind == 7 ? (byte)9 : (byte)10, Array.Empty<byte>(), desc);
                 if (p < d.Length && (d[p] & 1) != 0) Begin(w, d[p + 1]);
                 break;
             case 9:   // save
-                pg.Save(Encoding.Unicode.GetString(d, p + 1, d[p] * 2));
+                pg.Save(Encoding.Unicode.GetString(d, p + 1, d[p]));
                 break;
             default:
                 throw new StandInError(50000, $"Transaction request {kind} is not supported by the stand-in.");
@@ -579,7 +579,7 @@ sealed class Token
                 case ColType.Bit: Byte(0x68); Byte(1); break;
                 case ColType.DateTime: Byte(0x6F); Byte(8); break;
                 case ColType.Decimal: Byte(0x6A); Byte(17); Byte(38); Byte(Math.Min(c.Scale, 38)); break;
-                default: Byte(0xE7); UShort(c.Long ? 0xFFFF : 8000); Bytes(new byte[] { 0x11, 0x04, 0xD0, 0x00, 0x00 }); break;
+                default: Byte(0xE7); UShort(c.Long ? 0xFFFF : 8000); Bytes(TdsSession.Collation); break;
             }
             Bytes(BVarChar(c.Name.Length > 128 ? c.Name[..128] : c.Name));
         }
