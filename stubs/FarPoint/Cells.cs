@@ -48,7 +48,7 @@ namespace FarPoint.Win.Spread
         public object Value
         {
             get => First?.Value;
-            set { Each(d => d.Value = value); Area.Sheet?.OnCellValueSet(Area, R, C); }
+            set => Each(d => d.Value = value);
         }
 
         /// <summary>The value as the cell's type formats it; setting parses the text into the value.</summary>
@@ -60,7 +60,6 @@ namespace FarPoint.Win.Spread
                 for (int r = R; r <= R2; r++)
                     for (int c = C; c <= C2; c++) Area.Data(r, c, true).Value = Area.TypeAt(r, c).Parse(value);
                 Area.Touch();
-                Area.Sheet?.OnCellValueSet(Area, R, C);
             }
         }
 

@@ -8,7 +8,6 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
-using System.Drawing.Drawing2D;
 using System.Windows.Forms;
 using FarPoint.Win.Spread.CellType;
 
@@ -45,8 +44,8 @@ namespace FarPoint.Win.Spread
             NamedStyles = new NamedStyleCollection { Changed = RequestPaint };
             editor = new ControlEditors.GeneralEditor(this) { Visible = false, BorderStyle = System.Windows.Forms.BorderStyle.None };
             Controls.Add(hbar); Controls.Add(vbar); Controls.Add(editor);
-            hbar.ValueChanged += (s, e) => { if (!syncingBars) SetLeft(ActiveSheet, hbar.Value + FrozenCols(ActiveSheet), true); };
-            vbar.ValueChanged += (s, e) => { if (!syncingBars) SetTop(ActiveSheet, vbar.Value + FrozenRows(ActiveSheet), true); };
+            hbar.ValueChanged += (s, e) => { if (!syncingBars) SetLeft(ActiveSheet, hbar.Value + FrozenCols(ActiveSheet)); };
+            vbar.ValueChanged += (s, e) => { if (!syncingBars) SetTop(ActiveSheet, vbar.Value + FrozenRows(ActiveSheet)); };
             inputMaps[InputMapMode.WhenFocused] = InputMap.DefaultFor(InputMapMode.WhenFocused);
             inputMaps[InputMapMode.WhenAncestorOfFocused] = InputMap.DefaultFor(InputMapMode.WhenAncestorOfFocused);
             BackColor = SystemColors.Control;
@@ -155,14 +154,14 @@ namespace FarPoint.Win.Spread
         static int Trailing(SheetView s) => s == null ? 0 : Math.Min(s.FrozenTrailingRowCount, Math.Max(0, s.RowCount - FrozenRows(s)));
 
         /// <summary>Sets the first scrolling column shown; the first two arguments name the viewport and are 0 here.</summary>
-        public void SetViewportLeftColumn(int rowViewportIndex, int columnViewportIndex, int column) => SetLeft(ActiveSheet, column, false);
-        public void SetViewportTopRow(int rowViewportIndex, int columnViewportIndex, int row) => SetTop(ActiveSheet, row, false);
+        public void SetViewportLeftColumn(int rowViewportIndex, int columnViewportIndex, int column) => SetLeft(ActiveSheet, column);
+        public void SetViewportTopRow(int rowViewportIndex, int columnViewportIndex, int row) => SetTop(ActiveSheet, row);
         /// <summary>The grid has one viewport, which is always active.</summary>
         public void SetActiveViewport(int sheetIndex, int rowViewportIndex, int columnViewportIndex) { }
         static int TopOf(SheetView s) => Math.Max(s.ViewTop, FrozenRows(s));
         static int LeftOf(SheetView s) => Math.Max(s.ViewLeft, FrozenCols(s));
 
-        void SetTop(SheetView s, int top, bool user)
+        void SetTop(SheetView s, int top)
         {
             if (s == null) return;
             int old = TopOf(s);
@@ -173,7 +172,7 @@ namespace FarPoint.Win.Spread
             TopChange?.Invoke(this, new TopChangeEventArgs());
         }
 
-        void SetLeft(SheetView s, int left, bool user)
+        void SetLeft(SheetView s, int left)
         {
             if (s == null) return;
             int old = LeftOf(s);
@@ -216,7 +215,7 @@ namespace FarPoint.Win.Spread
                     else if (g.RowY(row) + rowH > g.Data.Bottom - g.TrailH) top = NearTop(avail);
                     break;
             }
-            SetTop(s, top, false);
+            SetTop(s, top);
         }
 
         void ShowColumn(SheetView s, int column, HorizontalPosition position)
@@ -242,7 +241,7 @@ namespace FarPoint.Win.Spread
                     else if (g.ColX(column) + colW > g.Data.Right) left = NearLeft(avail);
                     break;
             }
-            SetLeft(s, left, false);
+            SetLeft(s, left);
         }
 
         /// <summary>Where a cell of the active sheet is drawn, in the control's coordinates (empty when scrolled away).</summary>
@@ -772,8 +771,9 @@ namespace FarPoint.Win.Spread
 
         protected override void OnMouseDown(MouseEventArgs e)
         {
-            if (CanFocus && !Focused && !editor.Focused) Focus();
+            // MouseDown handlers run before the grid takes focus (and raises Enter).
             base.OnMouseDown(e);
+            if (CanFocus && !Focused && !editor.Focused) Focus();
             // The second press of a double click selects nothing again (a multi-select row stays picked).
             if (e.Clicks > 1) return;
             var s = ActiveSheet;
@@ -928,7 +928,7 @@ namespace FarPoint.Win.Spread
             var s = ActiveSheet;
             if (s == null) return;
             int lines = Math.Max(1, SystemInformation.MouseWheelScrollLines);
-            SetTop(s, TopOf(s) - Math.Sign(e.Delta) * lines, true);
+            SetTop(s, TopOf(s) - Math.Sign(e.Delta) * lines);
         }
 
         // ================= keyboard =================

@@ -141,7 +141,6 @@ namespace FarPoint.Win.Spread
 
         internal void Touch() => Owner?.OnSheetChanged(this);
         internal void OnLinesChanged() { Touch(); Owner?.OnSheetLayoutChanged(this); }
-        internal void OnCellValueSet(CellArea area, int r, int c) { }
 
         internal NamedStyle FindNamedStyle(string name) => NamedStyles.Find(name);
 
