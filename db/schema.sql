@@ -1392,6 +1392,19 @@ CREATE TABLE M20_JIGYOUSYO (
     CONSTRAINT PK_M20_JIGYOUSYO PRIMARY KEY (KAISYA_CD, JIGYOU_CD)
 );
 
+CREATE TABLE M23_KAISYU (
+    KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
+    KAISYU_CD              varchar(20) NOT NULL DEFAULT '',
+    GYO_NO                 int NOT NULL DEFAULT 1,
+    KAISYU_NM              nvarchar(60) DEFAULT '',
+    KAISYU_SYU_FL_1        int DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(10) DEFAULT '',
+    CNTER                  int DEFAULT 0,
+    CONSTRAINT PK_M23_KAISYU PRIMARY KEY (KAISYA_CD, KAISYU_CD, GYO_NO)
+);
+
 CREATE TABLE M24_KOZA (
     KAISYA_CD              varchar(10) NOT NULL DEFAULT '',
     KOZA_CD                varchar(20) NOT NULL DEFAULT '',
@@ -1548,9 +1561,9 @@ CREATE TABLE M32_TOKSK (
     UNSOU_CD               varchar(20) DEFAULT '',
     URL                    varchar(200) DEFAULT '',
     YAYOI_HJO              nvarchar(60) DEFAULT '',
-    YSN_R_DAY              int DEFAULT 0,
+    YSN_R_DAY              varchar(8) DEFAULT '',
     YSN_R_GAK              decimal(19,4) DEFAULT 0,
-    YSN_T_DAY              int DEFAULT 0,
+    YSN_T_DAY              varchar(8) DEFAULT '',
     YSN_T_GAK              decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
@@ -1664,6 +1677,7 @@ CREATE TABLE M42_SIRSK (
     FB_TAKO_FL             int DEFAULT 0,
     FB_TESURYO             decimal(19,4) DEFAULT 0,
     FB_TESURYO_FL          int DEFAULT 0,
+    GENKAKE_FL             int DEFAULT 0,
     JIGYOU_CD              varchar(20) DEFAULT '',
     KAISYU_CD1             varchar(20) DEFAULT '',
     KAISYU_CD2             varchar(20) DEFAULT '',
@@ -1708,6 +1722,7 @@ CREATE TABLE M42_SIRSK (
     TIKU_CD                varchar(20) DEFAULT '',
     TKA_KAKE_RATE          int DEFAULT 0,
     TKA_SYURUI             int DEFAULT 0,
+    TUKA_CD                varchar(10) DEFAULT 'JPY',
     URL                    varchar(200) DEFAULT '',
     YAYOI_HJO              nvarchar(60) DEFAULT '',
     TRK_YMD                datetime,
@@ -2081,9 +2096,9 @@ CREATE TABLE MR32_TOKSK_LOG (
     UNSOU_CD               varchar(20) DEFAULT '',
     URL                    varchar(200) DEFAULT '',
     YAYOI_HJO              nvarchar(60) DEFAULT '',
-    YSN_R_DAY              int DEFAULT 0,
+    YSN_R_DAY              varchar(8) DEFAULT '',
     YSN_R_GAK              decimal(19,4) DEFAULT 0,
-    YSN_T_DAY              int DEFAULT 0,
+    YSN_T_DAY              varchar(8) DEFAULT '',
     YSN_T_GAK              decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
@@ -2115,6 +2130,7 @@ CREATE TABLE MR42_SIRSK_LOG (
     FB_TAKO_FL             int DEFAULT 0,
     FB_TESURYO             decimal(19,4) DEFAULT 0,
     FB_TESURYO_FL          int DEFAULT 0,
+    GENKAKE_FL             int DEFAULT 0,
     JIGYOU_CD              varchar(20) DEFAULT '',
     KAISYA_CD              varchar(10) DEFAULT '',
     KAISYU_CD1             varchar(20) DEFAULT '',
@@ -2163,6 +2179,7 @@ CREATE TABLE MR42_SIRSK_LOG (
     TIKU_CD                varchar(20) DEFAULT '',
     TKA_KAKE_RATE          int DEFAULT 0,
     TKA_SYURUI             int DEFAULT 0,
+    TUKA_CD                varchar(10) DEFAULT 'JPY',
     URL                    varchar(200) DEFAULT '',
     YAYOI_HJO              nvarchar(60) DEFAULT '',
     TRK_YMD                datetime,

@@ -1,0 +1,19 @@
+''' <summary>得意先分類マスタ M31_TOKSK_BNR の読込（会社 FK01.gstrKaiCd のデータのみ）</summary>
+Public Class CLS_M31_TokskBnr
+
+    Public m_Com01 As Com01
+
+    Public Sub New(ByRef PI_Com01 As Com01)
+        If PI_Com01 Is Nothing Then
+            Throw New Exception("CLS_M31_TokskBnr初期化エラー  PI_Com01がNothingです")
+        End If
+        m_Com01 = PI_Com01
+    End Sub
+
+    ''' <summary>分類区分 PI_Kbn（"1"～）の分類の一覧（コード順、KBN・CD・NM）。戻り値 FNC_OK、なし FNC_INV、異常 FNC_NG。</summary>
+    Public Function GetTokskBnr(ByVal PI_Kbn As String, ByRef PO_DataList As List(Of MstDef.gtypBnr), ByRef PO_ErrMsg As String) As Integer
+        Return GetBnrList(m_Com01, "SELECT TOKSK_BNR_CD AS BNR_CD, TOKSK_BNR_NM AS BNR_NM, CNTER FROM M31_TOKSK_BNR " &
+                          "WHERE TOKSK_BNR_KBN = @KBN AND KAISYA_CD = @KAISYA_CD ORDER BY TOKSK_BNR_CD", PI_Kbn, PO_DataList, "得意先分類マスタ", PO_ErrMsg)
+    End Function
+
+End Class
