@@ -48,10 +48,12 @@ Partial Public Class FRM_M52_001
                             ' Rows with no action are skipped, so only changed rows reach
                             ' HinWriteList. An unchanged grid yields an empty list, which
                             ' HinWriteList treats as success.
-                            If wHin.KousinSiji = MstDef.defKousin.Non Then Continue For
+                            If wHin.KousinSiji = MstDef.defKousin.Skip Then Continue For
                             ' The code is read for every action. A delete needs nothing else, so
                             ' the other fields stay at their Initialize values.
                             wHin.CD = .Cells(intRow, 3).Text
+                            '画面にない項目は読み込んだ値のまま更新する
+                            If wHin.KousinSiji = MstDef.defKousin.Upd Then wHin = m_hinData(intRow) : wHin.KousinSiji = MstDef.defKousin.Upd
 
                             If wHin.KousinSiji = MstDef.defKousin.Add Or wHin.KousinSiji = MstDef.defKousin.Upd Then
                                 wHin.NM1 = .Cells(intRow, 4).Text
@@ -153,7 +155,7 @@ Partial Public Class FRM_M52_001
                     wHin.Initialize()
                     ' Any label text other than "新規" is treated as an update. The form path never
                     ' produces a delete.
-                    If lblMode.Text = "新規" Then wHin.KousinSiji = MstDef.defKousin.Add Else wHin.KousinSiji = MstDef.defKousin.Upd
+                    If lblMode.Text = "新規" Then wHin.KousinSiji = MstDef.defKousin.Add Else wHin = m_hinData(0) : wHin.KousinSiji = MstDef.defKousin.Upd
                     wHin.CD = txtCd.Text
                     wHin.NM1 = Trim(txtNm1.Text)
                     wHin.NM2 = Trim(txtNm2.Text)

@@ -116,7 +116,7 @@ Partial Public Class FRM_M52_001
 
         ' When case units are not used, the case price fields and their titles are hidden. Nothing
         ' in this method shows them again.
-        If gunyUSE_IRISU_CASE = genmUseIrisuCase.NotUse Then
+        If gunyUSE_IRISU_CASE <> genmKyokaKbn.Ari Then
             lblCaseTanka.Visible = False
             lblCaseNuki.Visible = False : lblCaseKomi.Visible = False
             txtHgenCaseTnkNuki.Visible = False : txtHuriCaseTnkNuki.Visible = False : txtHuriCaseTnkKomi.Visible = False
@@ -255,10 +255,10 @@ Partial Public Class FRM_M52_001
 
                 '起動モードと存在ﾁｪｯｸ結果で画面モードを切り分ける
                 Select Case SyoriSts
-                    ' 15 is the result handled as "code not found", so the screen opens in add
+                    ' FNC_INV (15) is the result handled as "code not found", so the screen opens in add
                     ' mode. Every other non-negative result is treated as an existing product, and
                     ' row 0 of m_hinData is shown.
-                    Case 15
+                    Case Com01Def.FNC_INV
                         '新規追加モード
                         If m_kengenAdd = False Then
                             MessageBox.Show("追加権限がないので新しい商品は登録できません", "商品登録", _

@@ -417,6 +417,7 @@ Partial Public Class FRM_M52_001
                                 SetItiranCboList(m_curRow, 53)
                                 .Cells(m_curRow, 53).Text = Trim(cboItiranCombo.SelectedItem.Text)
                                 .Cells(m_curRow, 52).Text = CType(cboItiranCombo.SelectedItem.Tag, String)
+                                m_curCol = 16   'SetItiranCboList が移した編集中の列を戻す
                             End If
                         End If
                     End If

@@ -69,16 +69,16 @@ Partial Public Class FRM_M52_001
             If Not listItem Is Nothing Then
 
                 ' The cost-method and inventory-method lists depend on column 15 of the same row.
-                ' When that cell is 1, only the standard entry is offered; otherwise every entry
-                ' except the standard one is offered. An empty cell converts to 0 and takes the
+                ' When that cell is 1 (lot), only the lot cost entry is offered; otherwise every entry
+                ' except the lot cost one is offered, as in the detail view. An empty cell converts to 0 and takes the
                 ' second branch, and a non-numeric value throws into the handler below.
                 If m_curCol = 55 Then
                     '原価方法でリスト要素数分、データセット
                     If CInt(spdMaster.ActiveSheet.Cells(PI_Row, 15).Value) = 1 Then
 
                         For i = 0 To listItem.Count - 1
-                            '売上高連動の場合、標準を表示
-                            If CInt(listItem.Item(i).value) = MstDef.defGenkaHou.Hyoujun Then
+                            'ロット商品の場合、ﾛｯﾄ原価を表示
+                            If CInt(listItem.Item(i).value) = FKDef.genmGenkaHou.Lot Then
                                 cboItiranCombo.AddList(listItem.Item(i).nm, listItem.Item(i).value)
                             End If
                         Next
@@ -86,8 +86,8 @@ Partial Public Class FRM_M52_001
                     Else
 
                         For i = 0 To listItem.Count - 1
-                            '売上高連動でない場合、標準以外を表示
-                            If CInt(listItem.Item(i).value) <> MstDef.defGenkaHou.Hyoujun Then
+                            'ロット商品でない場合、ﾛｯﾄ原価以外を表示
+                            If CInt(listItem.Item(i).value) <> FKDef.genmGenkaHou.Lot Then
                                 cboItiranCombo.AddList(listItem.Item(i).nm, listItem.Item(i).value)
                             End If
                         Next
@@ -99,8 +99,8 @@ Partial Public Class FRM_M52_001
                     If CInt(spdMaster.ActiveSheet.Cells(PI_Row, 15).Value) = 1 Then
 
                         For i = 0 To listItem.Count - 1
-                            '売上高連動の場合、標準を表示
-                            If CInt(listItem.Item(i).value) = MstDef.defTanaHou.Hyoujun Then
+                            'ロット商品の場合、ﾛｯﾄ原価を表示
+                            If CInt(listItem.Item(i).value) = FKDef.genmTanaHou.Lot Then
                                 cboItiranCombo.AddList(listItem.Item(i).nm, listItem.Item(i).value)
                             End If
                         Next
@@ -108,8 +108,8 @@ Partial Public Class FRM_M52_001
                     Else
 
                         For i = 0 To listItem.Count - 1
-                            '売上高連動でない場合、標準以外を表示
-                            If CInt(listItem.Item(i).value) <> MstDef.defTanaHou.Hyoujun Then
+                            'ロット商品でない場合、ﾛｯﾄ原価以外を表示
+                            If CInt(listItem.Item(i).value) <> FKDef.genmTanaHou.Lot Then
                                 cboItiranCombo.AddList(listItem.Item(i).nm, listItem.Item(i).value)
                             End If
                         Next
