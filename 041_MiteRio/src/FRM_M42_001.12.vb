@@ -680,7 +680,7 @@ Partial Public Class FRM_M42_001
             If CInt(e.Result) = -255 Then
                 FK01.FK01_FncToTopGamenEx(Me.Handle, msg)
             Else
-                If m_curTaisyo = MyTaisyo.Itiran Then
+                If m_curTaisyo = enmTaisyo.Itiran Then
                     '一覧画面再表示
                     ShowItiranPanel()
                 Else

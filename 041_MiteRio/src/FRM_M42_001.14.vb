@@ -17,7 +17,7 @@ Partial Public Class FRM_M42_001
         ' code and payment name.
         With objSpd
             '締めタイプ に応じて、一覧に表示する文字列を作成する
-            If CInt(.Cells(PI_Row, 44).Value) = FKDef.genmSimeType.sime_type_getu Then
+            If CInt(.Cells(PI_Row, 44).Value) = FKDef.genmSimeType.Tuki Then
                 strSiireSetu = "月締 "
                 strSiireSetu = strSiireSetu & _
                                "締１=" & String.Format("{0, 2}", .Cells(PI_Row, 48).Text) & "日締め " & _
@@ -32,7 +32,7 @@ Partial Public Class FRM_M42_001
                     strSiireSetu = strSiireSetu & "/締３=" & String.Format("{0, 2}", .Cells(PI_Row, 54).Text) & "日締め " & _
                                                   "決済方法:" & .Cells(PI_Row, 55).Text
                 End If
-            ElseIf CInt(.Cells(PI_Row, 44).Value) = FKDef.genmSimeType.sime_type_syu Then
+            ElseIf CInt(.Cells(PI_Row, 44).Value) = FKDef.genmSimeType.Syu Then
                 strSiireSetu = "週締 "
                 ' Side effect: building a weekly summary also swaps the help label to explain the
                 ' weekday codes.

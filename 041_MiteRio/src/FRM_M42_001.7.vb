@@ -402,7 +402,7 @@ Partial Public Class FRM_M42_001
                 commSpd.Cells(m_curRow, 71).Text = txtItiranMstCd.m_Nm1
 
             Case 72
-                commSpd.Cells(m_curRow, 72).Text = txtItiranMstCd.m_Rm
+                commSpd.Cells(m_curRow, 73).Text = txtItiranMstCd.m_Rm
 
         End Select
         commSpd = Nothing
