@@ -41,6 +41,7 @@ Public Class Ctl_GcCdBox
         Unsou
         Soufu
         Koza
+        Kaisyu
     End Enum
 
     ''' <summary>マスタ参照画面でコードが選ばれた（Text は選ばれたコード、名称は表示済み）</summary>

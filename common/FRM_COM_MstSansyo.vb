@@ -71,6 +71,9 @@ Public Class FRM_COM_MstSansyo
                 Return New SansyoDef With {.Title = "運送会社", .Table = "M35_UNSOU", .CdCol = "UNSOU_CD", .NmCol = "UNSOU_NM"}
             Case Ctl_GcCdBox.CdBoxMstType.Soufu
                 Return New SansyoDef With {.Title = "送付元", .Table = "M36_SOUFU", .CdCol = "SOUFU_CD", .NmCol = "SOUFU_NM", .RmCol = "SOUFU_RM"}
+            Case Ctl_GcCdBox.CdBoxMstType.Kaisyu
+                Return New SansyoDef With {.Title = "回収・決済方法", .Table = "M23_KAISYU", .CdCol = "KAISYU_CD", .NmCol = "KAISYU_NM",
+                                           .KbnCol = "GYO_NO", .KbnVal = "1"}
             Case Ctl_GcCdBox.CdBoxMstType.HinBnr1 To Ctl_GcCdBox.CdBoxMstType.HinBnr6
                 Return BnrDef("商品分類", "M51_HIN_BNR", "HIN_BNR", PI_Type - Ctl_GcCdBox.CdBoxMstType.HinBnr1 + 1)
             Case Ctl_GcCdBox.CdBoxMstType.TokskBnr1 To Ctl_GcCdBox.CdBoxMstType.TokskBnr5

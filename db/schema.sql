@@ -2323,6 +2323,10 @@ CREATE TABLE R12_SEIQ (
 CREATE TABLE R13_KAISYU_YOTEI (
     KAISYA_CD              varchar(10) DEFAULT '',
     SEQSK_CD               varchar(20) DEFAULT '',
+    SIME_YMD               varchar(8) DEFAULT '',
+    YOTEI_YMD              varchar(8) DEFAULT '',
+    KAISYU_CD              varchar(20) DEFAULT '',
+    YOTEI_KIN              decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     INPMAN                 varchar(10) DEFAULT '',
@@ -2365,6 +2369,10 @@ CREATE TABLE R22_SIHA (
 CREATE TABLE R23_KESAI_YOTEI (
     KAISYA_CD              varchar(10) DEFAULT '',
     SIHSK_CD               varchar(20) DEFAULT '',
+    SIME_YMD               varchar(8) DEFAULT '',
+    YOTEI_YMD              varchar(8) DEFAULT '',
+    KAISYU_CD              varchar(20) DEFAULT '',
+    YOTEI_KIN              decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     INPMAN                 varchar(10) DEFAULT '',
