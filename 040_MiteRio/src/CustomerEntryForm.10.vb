@@ -18,7 +18,7 @@ Partial Public Class CustomerEntryForm
     ''' <summary>
     '''      ラジオボタン   変更時 </summary>
     ''' --------------------------------------------------------------------------------
-    Private Sub radSiyoOn_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub radSiyoOn_CheckedChanged(sender As Object, e As EventArgs) Handles radGaikoku_No.CheckedChanged, radJidoHikiKozaFl_KozaCd.CheckedChanged, AutoDebitRequiredCheck.CheckedChanged
             If TypeOf sender Is Ctl_ColorRadio Then
                 ' Selecting radGaikoku_No fixes the currency to JPY and takes the field out of
                 ' editing and tab order.
@@ -258,7 +258,7 @@ Partial Public Class CustomerEntryForm
 
 #Region " 締日コントロール   変更時 "
 
-    Private Sub radSimeTuki_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub radSimeTuki_CheckedChanged(sender As Object, e As EventArgs) Handles radSimeTuki.CheckedChanged, radSimeSyu.CheckedChanged, radSimeTudo.CheckedChanged
 
         'CHECKEDのときのみ処理を実行するように修正（不動産対応）
         If CType(sender, RadioButton).Checked = True Then

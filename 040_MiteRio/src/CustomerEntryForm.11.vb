@@ -84,53 +84,53 @@ Partial Public Class CustomerEntryForm
                 '複数レコードの行に設定
                 Dim l_Sheet As FarPoint.Win.Spread.SheetView = Me.spdMaster.ActiveSheet
                 With l_ClsToksk.OyaData
-					l_Sheet.Cells(PI_SpdRowNo, SprCol.NYUKIN_GRP_KBN).Value = .NYUKIN_GRP_KBN
-					l_Sheet.Cells(PI_SpdRowNo, SprCol.SIME_TYPE).Value = .SIME_TYPE
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.KAISYU_CD_TUDO).Value = .KAISYU_CD_TUDO
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.KAISYU_NM_TUDO).Text = .KAISYU_NM_TUDO
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.SIME_YMD1).Value = .SIME_YMD1
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.KAISYU_CD1).Text = .KAISYU_CD1
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.KAISYU_NM1).Text = .KAISYU_NM1
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.SIME_YMD2).Value = .SIME_YMD2
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.KAISYU_CD2).Text = .KAISYU_CD2
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.KAISYU_NM2).Text = .KAISYU_NM2
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.SIME_YMD3).Value = .SIME_YMD3
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.KAISYU_CD3).Text = .KAISYU_CD3
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.KAISYU_NM3).Text = .KAISYU_NM3
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.CHUKET_MD).Text = .CHUKET_MD
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.CHUKET_KAISYU_CD).Text = .CHUKET_KAISYU_CD
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.CHUKET_KAISYU_NM).Text = .CHUKET_KAISYU_NM
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.HONKET_MD).Text = .HONKET_MD
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.HONKET_KAISYU_CD).Text = .HONKET_KAISYU_CD
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.HONKET_KAISYU_NM).Text = .HONKET_KAISYU_NM
+					l_Sheet.Cells(PI_SpdRowNo, enmCol.NyukinGrpKbn).Value = .NYUKIN_GRP_KBN
+					l_Sheet.Cells(PI_SpdRowNo, enmCol.SimeType).Value = .SIME_TYPE
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.KaisyuCdTudo).Value = .KAISYU_CD_TUDO
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.KaisyuNmTudo).Text = .KAISYU_NM_TUDO
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.SimeYmd1).Value = .SIME_YMD1
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.KaisyuCd1).Text = .KAISYU_CD1
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.KaisyuNm1).Text = .KAISYU_NM1
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.SimeYmd2).Value = .SIME_YMD2
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.KaisyuCd2).Text = .KAISYU_CD2
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.KaisyuNm2).Text = .KAISYU_NM2
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.SimeYmd3).Value = .SIME_YMD3
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.KaisyuCd3).Text = .KAISYU_CD3
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.KaisyuNm3).Text = .KAISYU_NM3
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.ChuketMd).Text = .CHUKET_MD
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.ChuketKaisyuCd).Text = .CHUKET_KAISYU_CD
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.ChuketKaisyuNm).Text = .CHUKET_KAISYU_NM
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.HonketMd).Text = .HONKET_MD
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.HonketKaisyuCd).Text = .HONKET_KAISYU_CD
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.HonketKaisyuNm).Text = .HONKET_KAISYU_NM
 
                     ' In the grid branch the form combos are also updated, not just the row cells.
                     cboTokskSyubetu.SelectedIndex = CInt(.TOKSK_SYUBETU)
                     _sealPrintCombo.SelectedIndex = CInt(.SEK_PRN_FL)
 
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.TOKSK_SYUBETU).Value = .TOKSK_SYUBETU
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.TokskSyubetu).Value = .TOKSK_SYUBETU
                     ' The code goes into the value cell and its display name into the _DISP cell,
                     ' and both must be kept in step.
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.TOKSK_SYUBETU_DISP).Text =
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.TokskSyubetuNm).Text =
                                             MstDef.GetValListNm(MDL_M32_Main.m_listTokskSyubetu, CInt(.TOKSK_SYUBETU))
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.SEK_PRN_FL).Value = .SEK_PRN_FL
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.SEK_PRN_FL_DISP).Text =
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.SekPrnFl).Value = .SEK_PRN_FL
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.SekPrnFlNm).Text =
                                            MstDef.GetValListNm(MDL_M32_Main.m_listSekPrnFl, CInt(.SEK_PRN_FL))
                     ''自動引き落としデータ
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.IRAININ_NM).Text = .IRAININ_NM.Trim()
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.IraininNm).Text = .IRAININ_NM.Trim()
                     ' The cell holds a Boolean, not the raw flag: 1 becomes True, and anything
                     ' else becomes False.
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.JIDO_HIKI_YOUHI).Value = (.JIDO_HIKI_YOUHI = 1)
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.JIDO_HIKI_KOZA_FL).Value = .JIDO_HIKI_KOZA_FL
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.JIDO_BANK_CD).Text = .JIDO_BANK_CD
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.JIDO_BANK_NM).Text = .JIDO_BANK_NM
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.JIDO_SITEN_CD).Text = .JIDO_SITEN_CD
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.JIDO_SITEN_NM).Text = .JIDO_SITEN_NM
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.JIDO_KOZA_SYU).Value = .JIDO_KOZA_SYU
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.JIDO_KOZA_SYU_DISP).Text =
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.JidoHikiYouhi).Value = (.JIDO_HIKI_YOUHI = 1)
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.JidoHikiKozaFl).Value = .JIDO_HIKI_KOZA_FL
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.JidoBankCd).Text = .JIDO_BANK_CD
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.JidoBankNm).Text = .JIDO_BANK_NM
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.JidoSitenCd).Text = .JIDO_SITEN_CD
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.JidoSitenNm).Text = .JIDO_SITEN_NM
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.JidoKozaSyu).Value = .JIDO_KOZA_SYU
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.JidoKozaSyuNm).Text =
                                             MstDef.GetValListNm(MDL_M32_Main.m_listJidoKozaSyu, CInt(.JIDO_KOZA_SYU))
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.JIDO_KOZA_NO).Text = .JIDO_KOZA_NO.Trim()
-                    l_Sheet.Cells(PI_SpdRowNo, SprCol.JIDO_MEIGI).Text = .JIDO_MEIGI.Trim()
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.JidoKozaNo).Text = .JIDO_KOZA_NO.Trim()
+                    l_Sheet.Cells(PI_SpdRowNo, enmCol.JidoMeigi).Text = .JIDO_MEIGI.Trim()
                 End With
             End If
             r_ErrNum = 0
@@ -410,28 +410,28 @@ Partial Public Class CustomerEntryForm
         Dim r_WeekSimeStr As String = ""
 
         With Me.spdMaster.ActiveSheet
-            If CInt(.Cells(PI_Row, SprCol.SIME_TYPE).Value) = FKDef.genmSimeType.Tuki Then
+            If CInt(.Cells(PI_Row, enmCol.SimeType).Value) = FKDef.genmSimeType.Tuki Then
                 r_Str_Type = "月締 "
                 ' "{0, 2}" right-aligns to width 2, so "5" becomes " 5" and one-digit and
                 ' two-digit days line up.
-                r_Str_Type &= "締１=" & String.Format("{0, 2}", .Cells(PI_Row, SprCol.SIME_YMD1).Text) & "日締め 回収方法:" & .Cells(PI_Row, SprCol.KAISYU_CD1).Text
+                r_Str_Type &= "締１=" & String.Format("{0, 2}", .Cells(PI_Row, enmCol.SimeYmd1).Text) & "日締め 回収方法:" & .Cells(PI_Row, enmCol.KaisyuCd1).Text
                 '締め2
-                If CInt(.Cells(PI_Row, SprCol.SIME_YMD2).Value) <> 0 Then
-                    r_Str_Type &= "/締２=" & String.Format("{0, 2}", .Cells(PI_Row, SprCol.SIME_YMD2).Text) & "日締め 回収方法:" & .Cells(PI_Row, SprCol.KAISYU_CD2).Text
+                If CInt(.Cells(PI_Row, enmCol.SimeYmd2).Value) <> 0 Then
+                    r_Str_Type &= "/締２=" & String.Format("{0, 2}", .Cells(PI_Row, enmCol.SimeYmd2).Text) & "日締め 回収方法:" & .Cells(PI_Row, enmCol.KaisyuCd2).Text
                 End If
                 '締め3
-                If CInt(.Cells(PI_Row, SprCol.SIME_YMD3).Value) <> 0 Then
-                    r_Str_Type &= "/締３=" & String.Format("{0, 2}", .Cells(PI_Row, SprCol.SIME_YMD3).Text) & "日締め 回収方法:" & .Cells(PI_Row, SprCol.KAISYU_CD3).Text
+                If CInt(.Cells(PI_Row, enmCol.SimeYmd3).Value) <> 0 Then
+                    r_Str_Type &= "/締３=" & String.Format("{0, 2}", .Cells(PI_Row, enmCol.SimeYmd3).Text) & "日締め 回収方法:" & .Cells(PI_Row, enmCol.KaisyuCd3).Text
                 End If
 
-            ElseIf CInt(.Cells(PI_Row, SprCol.SIME_TYPE).Value) = FKDef.genmSimeType.Syu Then
+            ElseIf CInt(.Cells(PI_Row, enmCol.SimeType).Value) = FKDef.genmSimeType.Syu Then
                 r_Str_Type = "週締 "
                 ' Side effect: weekly closing also replaces the explanation label text.
                 lblSetumei.Text = "【締日】リストから選択してください。91=月曜、92=火曜、93=水曜、94=木曜、95=金曜、96=土曜、97=日曜です"
 
                 ' Codes 91–97 are the weekday codes listed in the label. Any other text leaves the
                 ' weekday name blank and only shows the raw code.
-                Select Case .Cells(PI_Row, SprCol.SIME_YMD1).Text
+                Select Case .Cells(PI_Row, enmCol.SimeYmd1).Text
                     Case "91"
                         r_WeekSimeStr = "月曜"
                     Case "92"
@@ -447,10 +447,10 @@ Partial Public Class CustomerEntryForm
                     Case "97"
                         r_WeekSimeStr = "日曜"
                 End Select
-                r_Str_Type &= String.Format("{0, 2}", .Cells(PI_Row, SprCol.SIME_YMD1).Text) & r_WeekSimeStr & "締め 回収方法:" & .Cells(PI_Row, SprCol.KAISYU_CD1).Text
+                r_Str_Type &= String.Format("{0, 2}", .Cells(PI_Row, enmCol.SimeYmd1).Text) & r_WeekSimeStr & "締め 回収方法:" & .Cells(PI_Row, enmCol.KaisyuCd1).Text
             Else
                 ' Any closing type other than monthly or weekly is treated as per-invoice billing.
-                r_Str_Type = "都度請求 回収方法:" & .Cells(PI_Row, SprCol.KAISYU_CD_TUDO).Text
+                r_Str_Type = "都度請求 回収方法:" & .Cells(PI_Row, enmCol.KaisyuCdTudo).Text
             End If
 
         End With

@@ -116,7 +116,7 @@ Partial Public Class CustomerEntryForm
     ''' <summary>
     ''' 前後の空白をトリムする
     ''' </summary>
-    Private Sub cboKeisyoNm_Validated(sender As Object, e As EventArgs)
+    Private Sub cboKeisyoNm_Validated(sender As Object, e As EventArgs) Handles cboKeisyoNm.Validated
         Dim cboWork As GrapeCity.Win.Editors.GcComboBox = DirectCast(sender, GrapeCity.Win.Editors.GcComboBox)
 
         ' The trimmed text goes into txtKeisyoNm first and is then copied back, so both controls
@@ -126,7 +126,7 @@ Partial Public Class CustomerEntryForm
 
     End Sub
 
-    Private Sub cboKeisyoNm_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub cboKeisyoNm_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles cboKeisyoNm.KeyPress
         Dim cbo As GrapeCity.Win.Editors.GcComboBox = CType(sender, GrapeCity.Win.Editors.GcComboBox)
         ' Only a full-width space toggles the drop-down; marking it handled keeps that space out
         ' of the text.
@@ -137,20 +137,20 @@ Partial Public Class CustomerEntryForm
         End If
     End Sub
 
-    Private Sub cboSimeYmd2_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cboSimeYmd2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboSimeYmd2.SelectedIndexChanged
         ' Index 0 is the blank entry, and the matching collection code is cleared with it.
         If cboSimeYmd2.SelectedIndex = 0 Then
             Me.txtKaisyuCd2.Text = ""
         End If
     End Sub
 
-    Private Sub cboSimeYmd3_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cboSimeYmd3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboSimeYmd3.SelectedIndexChanged
         If cboSimeYmd3.SelectedIndex = 0 Then
             Me.txtKaisyuCd3.Text = ""
         End If
     End Sub
 
-    Private Sub cboChuketM_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cboChuketM_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboChuketM.SelectedIndexChanged
         ' The code is cleared only when both month and day are at index 0; a blank month with a
         ' day still set keeps it.
         If cboChuketM.SelectedIndex = 0 And cboChuketD.SelectedIndex = 0 Then
@@ -158,13 +158,13 @@ Partial Public Class CustomerEntryForm
         End If
     End Sub
 
-    Private Sub cboHonketM_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cboHonketM_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboHonketM.SelectedIndexChanged
         If cboHonketM.SelectedIndex = 0 And cboHonketD.SelectedIndex = 0 Then
             Me.txtHonketKaisyuCd.Text = ""
         End If
     End Sub
 
-    Private Sub chkOya_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkOya_CheckedChanged(sender As Object, e As EventArgs) Handles ParentCheck.CheckedChanged
         Dim strMsg As String = ""
         Try
             SetStatusOyaIzonKoumoku(Me.ParentCheck.Checked)
@@ -185,7 +185,7 @@ Partial Public Class CustomerEntryForm
         End Try
     End Sub
 
-    Private Sub btnJokenSyosai_Click(sender As Object, e As EventArgs)
+    Private Sub btnJokenSyosai_Click(sender As Object, e As EventArgs) Handles btnJokenSyosai.Click
         Dim w As System.Windows.Forms.Panel
 
         ' A height of exactly 20 counts as folded, and each toggle shifts both panels by

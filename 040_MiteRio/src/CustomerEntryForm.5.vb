@@ -85,7 +85,7 @@ Partial Public Class CustomerEntryForm
     '戻り値：なし
     '備考　：別ワーカー
     '-----------------------------------------------------------------
-    Private Sub bgWorkerHyoji_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub bgWorkerHyoji_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgWorkerHyoji.DoWork
         Dim strErr As String = ""
 
         Try
@@ -177,7 +177,7 @@ Partial Public Class CustomerEntryForm
     '戻り値：なし
     '備考　：別ワーカー
     '-----------------------------------------------------------------
-    Private Sub bgWorkerHyoji_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs)
+    Private Sub bgWorkerHyoji_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bgWorkerHyoji.ProgressChanged
     End Sub
 
     '-----------------------------------------------------------------
@@ -186,7 +186,7 @@ Partial Public Class CustomerEntryForm
     '戻り値：なし
     '備考　：別ワーカー
     '-----------------------------------------------------------------
-    Private Sub bgWorkerHyoji_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub bgWorkerHyoji_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgWorkerHyoji.RunWorkerCompleted
         Dim strErr As String = ""
         Dim r As Integer
 

@@ -51,7 +51,7 @@ Partial Public Class CustomerEntryForm
                                 End If
                             End If
 
-                            If wrkM08_ToksDeta.KousinSiji <> MstDef.defKousin.None Then
+                            If wrkM08_ToksDeta.KousinSiji <> MstDef.defKousin.Skip Then
 
                                 ' A delete needs only the code, so the remaining fields are filled
                                 ' for Add and Upd only.
@@ -505,23 +505,23 @@ Partial Public Class CustomerEntryForm
             Select Case ColorConstants.gunyZEI_KEISAN
                 Case FKDef.genmZeiKeisan.DenpyoUti
                     cboTaxProcFl.SelectedIndex = _
-                        MstDef.GetValListIdx(MDL_M32_Main.m_listTaxProcFl, FKDef.genmTaxProcFl.TkaMeisai)            '税計算区分(初期値：単価明細)
+                        MstDef.GetValListIdx(MDL_M32_Main.m_listTaxProcFl, FKDef.genmTaxProcFl.DenUti)            '税計算区分(初期値：単価明細)
                 Case FKDef.genmZeiKeisan.DenpyoSoto
                     cboTaxProcFl.SelectedIndex = _
-                        MstDef.GetValListIdx(MDL_M32_Main.m_listTaxProcFl, FKDef.genmTaxProcFl.DenDenpyou)      '税計算区分(初期値：伝票単位請求内計算)
+                        MstDef.GetValListIdx(MDL_M32_Main.m_listTaxProcFl, FKDef.genmTaxProcFl.DenSoto)      '税計算区分(初期値：伝票単位請求内計算)
                 Case FKDef.genmZeiKeisan.DenMeisaiSoto
                     cboTaxProcFl.SelectedIndex = _
-                        MstDef.GetValListIdx(MDL_M32_Main.m_listTaxProcFl, FKDef.genmTaxProcFl.DenMeisai)      '税計算区分(初期値：伝票単位明細単位)
+                        MstDef.GetValListIdx(MDL_M32_Main.m_listTaxProcFl, FKDef.genmTaxProcFl.DenMeisaiSoto)      '税計算区分(初期値：伝票単位明細単位)
                 Case FKDef.genmZeiKeisan.Nasi
                     cboTaxProcFl.SelectedIndex = _
-                        MstDef.GetValListIdx(MDL_M32_Main.m_listTaxProcFl, FKDef.genmTaxProcFl.None)            '税計算区分(初期値：無し)
+                        MstDef.GetValListIdx(MDL_M32_Main.m_listTaxProcFl, FKDef.genmTaxProcFl.Nasi)            '税計算区分(初期値：無し)
                 Case Else
                     cboTaxProcFl.SelectedIndex = _
-                        MstDef.GetValListIdx(MDL_M32_Main.m_listTaxProcFl, FKDef.genmTaxProcFl.VB_Null)         '税計算区分
+                        MstDef.GetValListIdx(MDL_M32_Main.m_listTaxProcFl, FKDef.genmTaxProcFl.SeiqSoto)         '税計算区分
             End Select
 
             _invoicePrintCombo.SelectedIndex = _
-                MstDef.GetValListIdx(MDL_M32_Main.m_listNhnPrnFl, FKDef.genmNhnPrnFl.Hituyou)           '納品書印刷区分(初期値：必要)
+                MstDef.GetValListIdx(MDL_M32_Main.m_listNhnPrnFl, FKDef.genmNhnPrnFl.Common)           '納品書印刷区分(初期値：必要)
             _sealPrintCombo.SelectedIndex = _
                 MstDef.GetValListIdx(MDL_M32_Main.m_listSekPrnFl, FKDef.genmSekPrnFl.Hituyou)           '請求書印刷区分(初期値：必要)
             ' A rate of 100 is the starting default.

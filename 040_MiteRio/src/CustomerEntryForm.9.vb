@@ -105,7 +105,7 @@ Partial Public Class CustomerEntryForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub txtKaisyuCd1_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub txtKaisyuCd1_KeyDown(sender As Object, e As KeyEventArgs) Handles txtKaisyuCd1.KeyDown, txtKaisyuCd2.KeyDown, txtKaisyuCd3.KeyDown, txtChuketKaisyuCd.KeyDown, txtHonketKaisyuCd.KeyDown, PerInvoiceCollectionCodeBox.KeyDown
         Dim lblnF4 As Boolean = False
         If e.KeyCode = Keys.Enter Then
             ' The first matching case wins. A filled PerInvoiceCollectionCodeBox matches none of
@@ -516,7 +516,7 @@ Partial Public Class CustomerEntryForm
     End Sub
 #End Region
 
-    Private Sub radSearchCd_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub radSearchCd_CheckedChanged(sender As Object, e As EventArgs) Handles radSearchCd.CheckedChanged
 
         ' Switching the search type clears the condition and copies the IME mode and format from
         ' the matching entry field, so search input follows the same input rules.
@@ -528,7 +528,7 @@ Partial Public Class CustomerEntryForm
         End If
     End Sub
 
-    Private Sub radSearchNm_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub radSearchNm_CheckedChanged(sender As Object, e As EventArgs) Handles radSearchNm.CheckedChanged
 
         If radSearchNm.Checked = True Then
             txtJoken.Text = ""
@@ -537,7 +537,7 @@ Partial Public Class CustomerEntryForm
         End If
     End Sub
 
-    Private Sub radSearchKm_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub radSearchKm_CheckedChanged(sender As Object, e As EventArgs) Handles radSearchKm.CheckedChanged
 
         If radSearchKm.Checked = True Then
             txtJoken.Text = ""
@@ -560,7 +560,7 @@ Partial Public Class CustomerEntryForm
         End If
     End Sub
 
-    Private Sub btnYoteiKakunin_Click(sender As Object, e As EventArgs)
+    Private Sub btnYoteiKakunin_Click(sender As Object, e As EventArgs) Handles btnYoteiKakunin.Click
 
         ' An empty billing code is rejected before the dialog opens. The dialog is disposed after
         ' it closes.
@@ -576,7 +576,7 @@ Partial Public Class CustomerEntryForm
     End Sub
 
     ''' <summary>
-    ''' Only the controls listed here can switch the screen to the changed state.
+    ''' An edit in any input control of the detail body switches the screen to the changed state.
     ''' </summary>
     Private Sub txtCd_ModifiedChanged(sender As Object, e As EventArgs) Handles txtIraininNm.ModifiedChanged,
                                                                                 txtJidoBankCd.ModifiedChanged,
@@ -609,7 +609,27 @@ Partial Public Class CustomerEntryForm
                                                                                 txtAdr2.ModifiedChanged,
                                                                                 txtTelno.ModifiedChanged,
                                                                                 _faxText.ModifiedChanged,
-                                                                                txtNm1.ModifiedChanged
+                                                                                txtNm1.ModifiedChanged,
+                                                                                cboKeisyoNm.ModifiedChanged, txtBikou2.ModifiedChanged, txtBikou3.ModifiedChanged,
+                                                                                _usageTypeCombo.ModifiedChanged, _businessCombo.ModifiedChanged,
+                                                                                txtTokskBnrCd2.ModifiedChanged, txtTokskBnrCd3.ModifiedChanged,
+                                                                                txtTokskBnrCd4.ModifiedChanged, txtTokskBnrCd5.ModifiedChanged,
+                                                                                cboNyukinGrpKbn.ModifiedChanged, txtYsn_t_day.ModifiedChanged, txtYsn_t_gak.ModifiedChanged,
+                                                                                txtYsn_r_day.ModifiedChanged, txtYsn_r_gak.ModifiedChanged,
+                                                                                cboSimeYmd1.ModifiedChanged, cboSimeYmd2.ModifiedChanged, cboSimeYmd3.ModifiedChanged,
+                                                                                PerInvoiceCollectionCodeBox.ModifiedChanged, txtKaisyuCd1.ModifiedChanged,
+                                                                                txtKaisyuCd2.ModifiedChanged, txtKaisyuCd3.ModifiedChanged,
+                                                                                txtChuketKaisyuCd.ModifiedChanged, txtHonketKaisyuCd.ModifiedChanged,
+                                                                                cboChuketM.ModifiedChanged, cboChuketD.ModifiedChanged,
+                                                                                cboHonketM.ModifiedChanged, cboHonketD.ModifiedChanged,
+                                                                                _amountRoundingCombo.ModifiedChanged, cboTkaSyurui.ModifiedChanged,
+                                                                                txtTkaKakeRate.ModifiedChanged, txtGotantou.ModifiedChanged,
+                                                                                _invoicePrintCombo.ModifiedChanged, cboSokudenFl.ModifiedChanged,
+                                                                                _sealPrintCombo.ModifiedChanged, txtUnsouCd.ModifiedChanged, txtSoufuCd.ModifiedChanged,
+                                                                                cboTesuuryoFl.ModifiedChanged, txtTegataSite.ModifiedChanged,
+                                                                                BankAccountCodeBox.ModifiedChanged, txtSousaiSirskCd.ModifiedChanged,
+                                                                                YayoiSubsidiaryText.ModifiedChanged, txtBugyoTorisk.ModifiedChanged,
+                                                                                TreasurySubsidiaryText.ModifiedChanged
         ' Edits change the mode only while the label reads "修正", the text set when an existing
         ' record loads. In add mode this handler does nothing.
         If lblMode.Text = "修正" Then

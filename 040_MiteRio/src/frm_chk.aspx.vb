@@ -27,7 +27,19 @@ Partial Public Class CustomerEntryForm
         cboTaxProcFl.Enter, _taxRoundingCombo.Enter, cboGenkakeFl.Enter,
         txtIraininNm.Enter,
         txtJidoBankCd.Enter, txtJidoBankNm.Enter, txtJidoSitenCd.Enter, txtJidoSitenNm.Enter,
-        txtJidoKozaNo.Enter, txtJidoMeigi.Enter
+        txtJidoKozaNo.Enter, txtJidoMeigi.Enter,
+        cboKeisyoNm.Enter, txtBikou2.Enter, txtBikou3.Enter, _usageTypeCombo.Enter, _businessCombo.Enter,
+        txtTokskBnrCd2.Enter, txtTokskBnrCd3.Enter, txtTokskBnrCd4.Enter, txtTokskBnrCd5.Enter, ParentCheck.Enter,
+        cboNyukinGrpKbn.Enter, txtYsn_t_day.Enter, txtYsn_t_gak.Enter, txtYsn_r_day.Enter, txtYsn_r_gak.Enter,
+        radSimeTuki.Enter, radSimeSyu.Enter, radSimeTudo.Enter, cboSimeYmd1.Enter, cboSimeYmd2.Enter, cboSimeYmd3.Enter,
+        PerInvoiceCollectionCodeBox.Enter, txtKaisyuCd1.Enter, txtKaisyuCd2.Enter, txtKaisyuCd3.Enter,
+        txtChuketKaisyuCd.Enter, txtHonketKaisyuCd.Enter, cboChuketM.Enter, cboChuketD.Enter, cboHonketM.Enter, cboHonketD.Enter,
+        _amountRoundingCombo.Enter, cboTkaSyurui.Enter, txtTkaKakeRate.Enter, txtGotantou.Enter,
+        _invoicePrintCombo.Enter, cboSokudenFl.Enter, _sealPrintCombo.Enter, txtUnsouCd.Enter, txtSoufuCd.Enter,
+        cboTesuuryoFl.Enter, txtTegataSite.Enter, BankAccountCodeBox.Enter, txtSousaiSirskCd.Enter,
+        AutoDebitRequiredCheck.Enter, radJidoHikiKozaFl_KozaCd.Enter, radJidoHikiKozaFl_Toksk.Enter,
+        radJidoKozaSyu_Toza.Enter, radJidoKozaSyu_Futu.Enter,
+        YayoiSubsidiaryText.Enter, txtBugyoTorisk.Enter, TreasurySubsidiaryText.Enter
         ' Each branch tests the sender by reference. A control that matches no branch clears the
         ' help line.
         Select Case True
@@ -167,7 +179,7 @@ Partial Public Class CustomerEntryForm
     ''' </summary>
     Private Sub btnF5_Enter(sender As Object, e As EventArgs) Handles btnF5.Enter, btnF6.Enter, btnF7.Enter, btnF8.Enter,
         btnF9.Enter, btnF10.Enter, btnF11.Enter, btnF12.Enter,
-        btnHyoji.Enter, txtJoken.Enter
+        btnHyoji.Enter, txtJoken.Enter, cboItiranJigyou.Enter, radSearchCd.Enter, radSearchNm.Enter, radSearchKm.Enter
 
         ' Matching is by control Name string. A renamed control falls to Case Else and clears the
         ' help line.
