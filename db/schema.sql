@@ -1632,6 +1632,7 @@ CREATE TABLE M35_UNSOU (
 CREATE TABLE M36_SOUFU (
     KAISYA_CD              varchar(10) DEFAULT '',
     SOUFU_CD               varchar(20) DEFAULT '',
+    SOUFU_NM               nvarchar(60) DEFAULT '',
     SOUFU_RM               nvarchar(40) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
