@@ -857,25 +857,25 @@ namespace MiteRio
             pnlKey.Enabled = isKey;
             txtDenNo.Enabled = PI_Mode == MyMode.Edit_1 || PI_Mode == MyMode.Delete_1 || (PI_Mode == MyMode.Add_1 && m_Saiban.SAIBANHOU == FKDef.genmSaibanHou.Nyuryoku);
             txtJyuNo.Enabled = PI_Mode == MyMode.Add_1 && FK01.gkinoURI_USE_JYUNO;
-            txtJyuNo.TabStop = txtJyuNo.Enabled;
+            txtJyuNo.TabStop = FK01.gkinoURI_USE_JYUNO;
             txtTokskCd.Enabled = PI_Mode == MyMode.Add_1;
             txtTokskNm1.Enabled = PI_Mode == MyMode.Add_1;
             txtTokskNm2.Enabled = PI_Mode == MyMode.Add_1;
             cboTaxProcFl.Enabled = PI_Mode == MyMode.Add_1;
-
-            pnlHd.Enabled = isInput && PI_Mode != MyMode.Delete_2 && m_GamenKyoka.EditValue;
-            pnlBd.Enabled = isInput;
-            pnlTotal.Enabled = isInput && PI_Mode != MyMode.Delete_2 && m_GamenKyoka.EditValue;
 
             if (isKey || PI_Mode == MyMode.InitErr)
             {
                 ClearHdAndBd();
             }
 
-            SyoriBtnChg(SyoriBtnIdxCom.F5, PI_Mode == MyMode.Delete_2 ? SyoriBtnState.CanUse : SyoriBtnState.OutOfUse);
-            SyoriBtnChg(SyoriBtnIdxCom.F7, PI_Mode == MyMode.Add_1 || PI_Mode == MyMode.Add_2 ? SyoriBtnState.InUse : SyoriBtnState.CanUse);
-            SyoriBtnChg(SyoriBtnIdxCom.F8, PI_Mode == MyMode.Edit_1 || PI_Mode == MyMode.Edit_2 ? SyoriBtnState.InUse : SyoriBtnState.CanUse);
-            SyoriBtnChg(SyoriBtnIdxCom.F9, PI_Mode == MyMode.Delete_1 || PI_Mode == MyMode.Delete_2 ? SyoriBtnState.InUse : SyoriBtnState.CanUse);
+            pnlHd.Enabled = isInput && PI_Mode != MyMode.Delete_2 && m_GamenKyoka.EditValue;
+            pnlBd.Enabled = isInput;
+            pnlTotal.Enabled = isInput && PI_Mode != MyMode.Delete_2 && m_GamenKyoka.EditValue;
+
+            SyoriBtnChg(SyoriBtnIdxCom.F5, SyoriBtnState.OutOfUse);
+            SyoriBtnChg(SyoriBtnIdxCom.F7, PI_Mode == MyMode.Add_1 ? SyoriBtnState.InUse : SyoriBtnState.CanUse);
+            SyoriBtnChg(SyoriBtnIdxCom.F8, PI_Mode == MyMode.Edit_1 ? SyoriBtnState.InUse : SyoriBtnState.CanUse);
+            SyoriBtnChg(SyoriBtnIdxCom.F9, PI_Mode == MyMode.Delete_1 ? SyoriBtnState.InUse : SyoriBtnState.CanUse);
             SyoriBtnChg(SyoriBtnIdxCom.F10, PI_Mode == MyMode.Edit_2 || PI_Mode == MyMode.Delete_2 ? SyoriBtnState.CanUse : SyoriBtnState.OutOfUse);
             if (PI_Mode == MyMode.InitErr)
             {
@@ -896,7 +896,13 @@ namespace MiteRio
                     c.Text = "";
                 }
             }
+            txtDenYmd.Value = null;
+            txtSimeYmd.Value = null;
+            txtHaitYmd.Value = null;
             chkKeijoFl.Checked = false;
+            radGenkakeFl_Kake.Checked = false;
+            radGenkakeFl_Cash.Checked = false;
+            radGenkakeFl_Mae.Checked = false;
             btnMemo.Text = "メモ 無";
             btnMemo.BackColor = CtlDef.btnColorMemoOff;
             spd1_Main.RowCount = 0;

@@ -42,8 +42,8 @@ namespace MiteRio
             { 1, 5, "LOTNo", 90, C_STYLENAME_TEXT, false, false },
             { 0, 6, "LOT連番", 80, C_STYLENAME_INTEGER, true, false },
             { 1, 6, "賞味期限", 80, C_STYLENAME_YMD, true, false },
-            { 0, 7, "単価区分", 60, C_STYLENAME_INTEGER, false, false },
-            { 1, 7, "", 60, C_STYLENAME_TEXT, true, false },
+            { 0, 7, "単価区分", 70, C_STYLENAME_INTEGER, false, false },
+            { 1, 7, " ", 60, C_STYLENAME_TEXT, true, false },
             { 0, 8, "入数", 60, C_STYLENAME_SUR, false, false },
             { 1, 8, "ケース数", 60, C_STYLENAME_SUR, false, false },
             { 0, 9, "ケース単位", 50, C_STYLENAME_TEXT, false, false },
@@ -97,6 +97,7 @@ namespace MiteRio
             spd1_Main.ColumnCount = m_SpdInfo.ColCnt_All;
             spd1_Main.RowCount = 0;
             spd1_Main.ColumnHeader.RowCount = 2;
+            spd1_Main.ColumnHeader.Cells[0, 0, 1, m_SpdInfo.ColCnt_All - 1].Text = " ";
             spd1_Main.RowHeader.Columns[0].Width = 32;
             for (int i = 0; i < m_SpdInfo.FldCnt_All; i++)
             {
@@ -132,9 +133,6 @@ namespace MiteRio
                 fld.ValueAsNewRow = fld.CellStyleNm == C_STYLENAME_CHK ? (object)false : null;
             }
             spd1_Main.Columns[m_SpdInfo.Fld[1].Retu].Visible = FK01.gkinoURI_USE_JYUNOMEISAI;
-            spd1_Main.Columns[m_SpdInfo.Fld[7].Retu].Visible = FK01.gunyUSE_SOUKO == FKDef.genmKyokaKbn.Ari;
-            spd1_Main.Columns[m_SpdInfo.Fld[14].Retu].Visible = FK01.gunyUSE_IRISU_CASE == FKDef.genmKyokaKbn.Ari;
-            spd1_Main.Columns[m_SpdInfo.Fld[16].Retu].Visible = FK01.gunyUSE_IRISU_CASE == FKDef.genmKyokaKbn.Ari;
             return 0;
         }
 
@@ -380,6 +378,9 @@ namespace MiteRio
             string text = SpdComm.GetCellValue_String(ref sht, PI_Row, PI_Col);
             if (editor is Ctl_GcColorNum num)
             {
+                string style = m_SpdInfo.Fld[fld].CellStyleNm;
+                num.SetDisplayFields(style == C_STYLENAME_TANKA ? FK01.gKetaTANKA_SYOSU_DISP : style == C_STYLENAME_SUR ? FK01.gKetaSUR_SYOSU_DISP
+                                     : style == C_STYLENAME_JUR ? FK01.gKetaJUR_SYOSU_DISP : 0, ",");
                 num.Value = SpdComm.GetCellValue_Decimal(ref sht, PI_Row, PI_Col);
                 num.Modified = false;
             }
