@@ -72,10 +72,12 @@ namespace GrapeCity.Win.Editors
             set { SetValue(value, false); }
         }
 
-        /// <summary>The plain number ("" when null); while focused, the number as typed.</summary>
+        /// <summary>The plain number ("" when null); while focused, the number as typed. While the shown
+        /// text is being replaced it is the shown text, since Mono's text box leaves its text as it is
+        /// when the new text equals Text.</summary>
         public override string Text
         {
-            get { return _editing ? base.Text : Plain(_value); }
+            get { return _editing || IsSettingText ? base.Text : Plain(_value); }
             set { SetValue(Parse(value), false); }
         }
 
