@@ -82,6 +82,8 @@ Public Module FK04
                 For Each row As DataRow In ds.Tables(0).Rows
                     cbo.AddList(row("NM").ToString().Trim(), row("CD").ToString().Trim())
                 Next
+                '先頭の項目（空の行があればそれ）を選んでおく
+                If cbo.Items.Count > 0 Then cbo.SelectedIndex = 0
             Next
             Return 0
         Catch ex As Exception
