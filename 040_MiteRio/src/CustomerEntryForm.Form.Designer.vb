@@ -86,7 +86,7 @@ Partial Public Class CustomerEntryForm
         Place(Me.pnlItiranJoken, Me.txtJoken, "txtJoken", 328, 2, 220, 1)
         Me.Label3 = NewTitle(Me.pnlItiranJoken, "Label3", "事業所", 558, 4, 50)
         Me.cboItiranJigyou = NewCombo(Me.pnlItiranJoken, "cboItiranJigyou", 610, 2, 140, 2, True)
-        Me.btnHyoji = NewButton(Me.pnlItiranJoken, "btnHyoji", "表示(F1)", 760, 1, 90, 3)
+        Me.btnHyoji = NewButton(Me.pnlItiranJoken, "btnHyoji", "表示", 760, 1, 90, 3)
         Me.btnJokenSyosai = NewButton(Me.pnlItiranJoken, "btnJokenSyosai", "詳細条件", 856, 1, 90, 4)
 
         '詳細条件（btnJokenSyosai で開閉する）
