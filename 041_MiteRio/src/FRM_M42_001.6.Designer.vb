@@ -241,7 +241,7 @@ Partial Public Class FRM_M42_001
         Me.lblFrmTitle.Text = "仕入先登録"
         Me.Ani_ProgressRev1.Name = "Ani_ProgressRev1"
         Me.Ani_ProgressRev1.Anchor = AnchorStyles.Top Or AnchorStyles.Right
-        Me.Ani_ProgressRev1.Location = New Point(920, 8)
+        Me.Ani_ProgressRev1.Location = New Point(950, 8)
         Me.Ani_ProgressRev1.Size = New Size(90, 20)
         Me.Ani_ProgressRev1.Visible = False
         Me.pnlTitle.Controls.Add(Me.Ani_ProgressRev1)
@@ -257,22 +257,22 @@ Partial Public Class FRM_M42_001
         Me.pnl1.Controls.Add(Me.pnlItiranHead)
         Me.pnlItiranHead.Name = "pnlItiranHead"
         Me.pnlItiranHead.Dock = DockStyle.Top
-        Me.pnlItiranHead.Height = 214
+        Me.pnlItiranHead.Height = 218
         Me.pnlItiranHead.TabIndex = 0
         Me.pnlItiranJoken.Name = "pnlItiranJoken"
         Me.pnlItiranJoken.Dock = DockStyle.Top
-        Me.pnlItiranJoken.Height = 190
+        Me.pnlItiranJoken.Height = 194
         Me.pnlItiranJoken.TabIndex = 0
         Me.pnlItiranHead.Controls.Add(Me.pnlItiranJoken)
         InitLabel(Me.Label17, Me.pnlItiranJoken, "Label17", "絞込条件", 6, 6, 70)
-        InitControl(Me.Panel3, Me.pnlItiranJoken, "Panel3", 80, 4, 190, 25)
-        InitControl(Me.radSearchCd, Me.Panel3, "radSearchCd", 2, 2, 60, 21)
+        InitControl(Me.Panel3, Me.pnlItiranJoken, "Panel3", 80, 4, 206, 25)
+        InitControl(Me.radSearchCd, Me.Panel3, "radSearchCd", 2, 2, 70, 21)
         Me.radSearchCd.Text = "コード"
-        InitControl(Me.radSearchNm, Me.Panel3, "radSearchNm", 64, 2, 60, 21)
+        InitControl(Me.radSearchNm, Me.Panel3, "radSearchNm", 74, 2, 64, 21)
         Me.radSearchNm.Text = "名称"
-        InitControl(Me.radSearchKm, Me.Panel3, "radSearchKm", 126, 2, 60, 21)
+        InitControl(Me.radSearchKm, Me.Panel3, "radSearchKm", 140, 2, 64, 21)
         Me.radSearchKm.Text = "カナ"
-        InitControl(Me.txtJoken, Me.pnlItiranJoken, "txtJoken", 276, 6, 220)
+        InitControl(Me.txtJoken, Me.pnlItiranJoken, "txtJoken", 290, 6, 210)
         InitLabel(Me.Label19, Me.pnlItiranJoken, "Label19", "事業所", 506, 6, 60)
         InitControl(Me.cboItiranJigyou, Me.pnlItiranJoken, "cboItiranJigyou", 570, 6, 160)
         Me.cboItiranJigyou.DropDownStyle = ComboBoxStyle.DropDownList
@@ -281,54 +281,54 @@ Partial Public Class FRM_M42_001
         InitControl(Me.btnJokenSyosai, Me.pnlItiranJoken, "btnJokenSyosai", 836, 4, 90, 26)
         Me.btnJokenSyosai.Text = "詳細条件"
 
-        InitControl(Me.grpJokenSyosai, Me.pnlItiranJoken, "grpJokenSyosai", 6, 34, 960, 152)
+        InitControl(Me.grpJokenSyosai, Me.pnlItiranJoken, "grpJokenSyosai", 6, 34, 960, 156)
         Me.grpJokenSyosai.Text = "詳細条件"
-        InitLabel(Me.Label26, Me.grpJokenSyosai, "Label26", "締切形式", 10, 20, 80)
-        InitControl(Me.Panel4, Me.grpJokenSyosai, "Panel4", 94, 18, 240, 25)
+        InitLabel(Me.Label26, Me.grpJokenSyosai, "Label26", "締切形式", 10, 24, 80)
+        InitControl(Me.Panel4, Me.grpJokenSyosai, "Panel4", 94, 22, 240, 25)
         InitCheck(Me.chkFindSimeTuki, Me.Panel4, "chkFindSimeTuki", "月締", 2, 60)
         InitCheck(Me.chkFindSimeSyu, Me.Panel4, "chkFindSimeSyu", "週締", 64, 60)
         InitCheck(Me.chkFindSimeTudo, Me.Panel4, "chkFindSimeTudo", "都度支払", 126, 90)
-        InitLabel(Me.Label62, Me.grpJokenSyosai, "Label62", "税処理区分", 344, 20, 80)
-        InitControl(Me.Panel5, Me.grpJokenSyosai, "Panel5", 428, 18, 440, 25)
+        InitLabel(Me.Label62, Me.grpJokenSyosai, "Label62", "税処理区分", 344, 24, 80)
+        InitControl(Me.Panel5, Me.grpJokenSyosai, "Panel5", 428, 22, 440, 25)
         InitCheck(Me.chkFindTaxProcIkkatu, Me.Panel5, "chkFindTaxProcIkkatu", "支払時外税", 2, 100)
         InitCheck(Me.chkFindTaxProcSoto, Me.Panel5, "chkFindTaxProcSoto", "伝票毎外税", 110, 100)
         InitCheck(Me.chkFindTaxProcUti, Me.Panel5, "chkFindTaxProcUti", "伝票毎内税", 218, 100)
         InitCheck(Me.chkFindTaxProcNasi, Me.Panel5, "chkFindTaxProcNasi", "税計算なし", 326, 100)
-        InitLabel(Me.Label63, Me.grpJokenSyosai, "Label63", "国内/海外", 10, 46, 80)
-        InitControl(Me.Panel1, Me.grpJokenSyosai, "Panel1", 94, 44, 240, 25)
+        InitLabel(Me.Label63, Me.grpJokenSyosai, "Label63", "国内/海外", 10, 50, 80)
+        InitControl(Me.Panel1, Me.grpJokenSyosai, "Panel1", 94, 48, 240, 25)
         InitCheck(Me.chkFindGakikokuUti, Me.Panel1, "chkFindGakikokuUti", "国内", 2, 60)
         InitCheck(Me.chkFindGakikokuSoto, Me.Panel1, "chkFindGakikokuSoto", "海外", 64, 60)
-        InitLabel(Me.Label67, Me.grpJokenSyosai, "Label67", "支払先", 344, 46, 80)
-        InitCdBox(Me.txtFindSihskCd, Me.grpJokenSyosai, "txtFindSihskCd", 428, 46, 110, Ctl_GcCdBox.CdBoxMstType.Sihsk)
-        InitLabel(Me.Label68, Me.grpJokenSyosai, "Label68", "締日", 548, 46, 50)
-        InitControl(Me.txtFindSimebi, Me.grpJokenSyosai, "txtFindSimebi", 602, 46, 40)
+        InitLabel(Me.Label67, Me.grpJokenSyosai, "Label67", "支払先", 344, 50, 80)
+        InitCdBox(Me.txtFindSihskCd, Me.grpJokenSyosai, "txtFindSihskCd", 428, 50, 110, Ctl_GcCdBox.CdBoxMstType.Sihsk)
+        InitLabel(Me.Label68, Me.grpJokenSyosai, "Label68", "締日", 548, 50, 50)
+        InitControl(Me.txtFindSimebi, Me.grpJokenSyosai, "txtFindSimebi", 602, 50, 40)
         Me.txtFindSimebi.Format = "9"
         Me.txtFindSimebi.MaxLength = 2
         Me.txtFindSimebi.ImeMode = ImeMode.Disable
-        InitLabel(Me.Label69, Me.grpJokenSyosai, "Label69", "住所", 652, 46, 50)
-        InitControl(Me.txtFindAdr, Me.grpJokenSyosai, "txtFindAdr", 706, 46, 240)
+        InitLabel(Me.Label69, Me.grpJokenSyosai, "Label69", "住所", 652, 50, 50)
+        InitControl(Me.txtFindAdr, Me.grpJokenSyosai, "txtFindAdr", 706, 50, 240)
         Me.txtFindAdr.ImeMode = ImeMode.Hiragana
-        InitLabel(Me.lblItiranHinBnr1, Me.grpJokenSyosai, "lblItiranHinBnr1", "仕入先分類１", 10, 72, 80)
-        InitCdBox(Me.txtFindSirskBnrCd1, Me.grpJokenSyosai, "txtFindSirskBnrCd1", 94, 72, 90, Ctl_GcCdBox.CdBoxMstType.SirskBnr1)
-        InitLabel(Me.lblItiranHinBnr2, Me.grpJokenSyosai, "lblItiranHinBnr2", "仕入先分類２", 194, 72, 80)
-        InitCdBox(Me.txtFindSirskBnrCd2, Me.grpJokenSyosai, "txtFindSirskBnrCd2", 278, 72, 90, Ctl_GcCdBox.CdBoxMstType.SirskBnr2)
-        InitLabel(Me.lblItiranHinBnr3, Me.grpJokenSyosai, "lblItiranHinBnr3", "仕入先分類３", 378, 72, 80)
-        InitCdBox(Me.txtFindSirskBnrCd3, Me.grpJokenSyosai, "txtFindSirskBnrCd3", 462, 72, 90, Ctl_GcCdBox.CdBoxMstType.SirskBnr3)
-        InitLabel(Me.lblItiranHinBnr4, Me.grpJokenSyosai, "lblItiranHinBnr4", "仕入先分類４", 10, 98, 80)
-        InitCdBox(Me.txtFindSirskBnrCd4, Me.grpJokenSyosai, "txtFindSirskBnrCd4", 94, 98, 90, Ctl_GcCdBox.CdBoxMstType.SirskBnr4)
-        InitLabel(Me.lblItiranHinBnr5, Me.grpJokenSyosai, "lblItiranHinBnr5", "仕入先分類５", 194, 98, 80)
-        InitCdBox(Me.txtFindSirskBnrCd5, Me.grpJokenSyosai, "txtFindSirskBnrCd5", 278, 98, 90, Ctl_GcCdBox.CdBoxMstType.SirskBnr5)
-        InitLabel(Me.Label70, Me.grpJokenSyosai, "Label70", "地区", 378, 98, 80)
-        InitCdBox(Me.txtFindTikuCd, Me.grpJokenSyosai, "txtFindTikuCd", 462, 98, 90, Ctl_GcCdBox.CdBoxMstType.Tiku)
-        InitLabel(Me.Label72, Me.grpJokenSyosai, "Label72", "締日：1～27、99＝末日、91～97＝月曜～日曜", 10, 124, 400)
+        InitLabel(Me.lblItiranHinBnr1, Me.grpJokenSyosai, "lblItiranHinBnr1", "仕入先分類１", 10, 76, 80)
+        InitCdBox(Me.txtFindSirskBnrCd1, Me.grpJokenSyosai, "txtFindSirskBnrCd1", 94, 76, 90, Ctl_GcCdBox.CdBoxMstType.SirskBnr1)
+        InitLabel(Me.lblItiranHinBnr2, Me.grpJokenSyosai, "lblItiranHinBnr2", "仕入先分類２", 194, 76, 80)
+        InitCdBox(Me.txtFindSirskBnrCd2, Me.grpJokenSyosai, "txtFindSirskBnrCd2", 278, 76, 90, Ctl_GcCdBox.CdBoxMstType.SirskBnr2)
+        InitLabel(Me.lblItiranHinBnr3, Me.grpJokenSyosai, "lblItiranHinBnr3", "仕入先分類３", 378, 76, 80)
+        InitCdBox(Me.txtFindSirskBnrCd3, Me.grpJokenSyosai, "txtFindSirskBnrCd3", 462, 76, 90, Ctl_GcCdBox.CdBoxMstType.SirskBnr3)
+        InitLabel(Me.lblItiranHinBnr4, Me.grpJokenSyosai, "lblItiranHinBnr4", "仕入先分類４", 10, 102, 80)
+        InitCdBox(Me.txtFindSirskBnrCd4, Me.grpJokenSyosai, "txtFindSirskBnrCd4", 94, 102, 90, Ctl_GcCdBox.CdBoxMstType.SirskBnr4)
+        InitLabel(Me.lblItiranHinBnr5, Me.grpJokenSyosai, "lblItiranHinBnr5", "仕入先分類５", 194, 102, 80)
+        InitCdBox(Me.txtFindSirskBnrCd5, Me.grpJokenSyosai, "txtFindSirskBnrCd5", 278, 102, 90, Ctl_GcCdBox.CdBoxMstType.SirskBnr5)
+        InitLabel(Me.Label70, Me.grpJokenSyosai, "Label70", "地区", 378, 102, 80)
+        InitCdBox(Me.txtFindTikuCd, Me.grpJokenSyosai, "txtFindTikuCd", 462, 102, 90, Ctl_GcCdBox.CdBoxMstType.Tiku)
+        InitLabel(Me.Label72, Me.grpJokenSyosai, "Label72", "締日：1～27、99＝末日、91～97＝月曜～日曜", 10, 128, 400)
         Me.Label72.BackColor = Color.Transparent
 
-        InitLabel(Me.Label25, Me.pnlItiranHead, "Label25", "選択中", 6, 192, 60)
+        InitLabel(Me.Label25, Me.pnlItiranHead, "Label25", "選択中", 6, 196, 60)
         Me.Label25.Anchor = AnchorStyles.Bottom Or AnchorStyles.Left
-        InitLabel(Me.lblCurrentName, Me.pnlItiranHead, "lblCurrentName", "", 70, 192, 600)
+        InitLabel(Me.lblCurrentName, Me.pnlItiranHead, "lblCurrentName", "", 70, 196, 600)
         Me.lblCurrentName.Anchor = AnchorStyles.Bottom Or AnchorStyles.Left
         Me.lblCurrentName.BackColor = Color.Transparent
-        InitLabel(Me.Label3, Me.pnlItiranHead, "Label3", "コードをダブルクリックすると個別表示します", 680, 192, 290)
+        InitLabel(Me.Label3, Me.pnlItiranHead, "Label3", "コードをダブルクリックすると個別表示します", 680, 196, 290)
         Me.Label3.Anchor = AnchorStyles.Bottom Or AnchorStyles.Left
         Me.Label3.BackColor = Color.Transparent
 
@@ -344,6 +344,8 @@ Partial Public Class FRM_M42_001
         Me.spdMaster.TabIndex = 0
         Me.spdMaster.Sheets.AddRange(New FarPoint.Win.Spread.SheetView() {Me.spdMaster_Sheet1})
         Me.spdMaster_Sheet1.SheetName = "仕入先"
+        Me.spdMaster_Sheet1.ColumnCount = 103
+        Me.spdMaster_Sheet1.Columns(1).Label = "削除"
         Me.spdMaster_Sheet1.FrozenColumnCount = 4
         Me.spdMaster_Sheet1.Rows.Default.Height = 22.0!
         m_DesignTabIndex = 1
@@ -392,7 +394,6 @@ Partial Public Class FRM_M42_001
         Me.txtCd.ImeMode = ImeMode.Disable
         InitLabel(Me.lblMode, Me.Panel2, "lblMode", "新規", 262, 8, 50)
         Me.lblMode.TextAlign = ContentAlignment.MiddleCenter
-        Me.lblMode.ForeColor = Color.White
         InitLabel(Me.Label2, Me.Panel2, "Label2", "更新日時", 520, 8, 70)
         InitValueLabel(Me.lblMntYmd, Me.Panel2, "lblMntYmd", 594, 8, 150)
         InitLabel(Me.Label18, Me.Panel2, "Label18", "入力担当", 754, 8, 70)
@@ -474,7 +475,7 @@ Partial Public Class FRM_M42_001
         InitControl(Me.cboSiyoKbn, Me.Panel6, "cboSiyoKbn", 98, 394, 120)
         Me.cboSiyoKbn.DropDownStyle = ComboBoxStyle.DropDownList
 
-        InitPanel(Me.Panel7, Me.pnlKobetuBody, "Panel7", 348, 4, 340, 430)
+        InitPanel(Me.Panel7, Me.pnlKobetuBody, "Panel7", 348, 4, 340, 370)
         Dim kbnLbls() As Label = {Me.lblSirskKbn1, Me.lblSirskKbn2, Me.lblSirskKbn3, Me.lblSirskKbn4, Me.lblSirskKbn5}
         Dim kbnTxts() As Ctl_GcColorText = {Me.txtSirskKbn1, Me.txtSirskKbn2, Me.txtSirskKbn3, Me.txtSirskKbn4, Me.txtSirskKbn5}
         For ii As Integer = 0 To 4
@@ -545,7 +546,7 @@ Partial Public Class FRM_M42_001
         InitValueLabel(Me.lblSousaiTokskRm, Me.Panel8, "lblSousaiTokskRm", 202, 238, 132)
         Me.txtSousaiTokskCd.orgLabelRm = Me.lblSousaiTokskRm
 
-        InitPanel(Me.Panel9, Me.pnlKobetuBody, "Panel9", 4, 438, 340, 246)
+        InitPanel(Me.Panel9, Me.pnlKobetuBody, "Panel9", 348, 378, 340, 246)
         InitLabel(Me.Label42, Me.Panel9, "Label42", "税処理区分", 4, 4)
         InitControl(Me.cboTaxProcFl, Me.Panel9, "cboTaxProcFl", 98, 4, 150)
         Me.cboTaxProcFl.DropDownStyle = ComboBoxStyle.DropDownList
@@ -566,7 +567,7 @@ Partial Public Class FRM_M42_001
         InitLabel(Me.Label59, Me.Panel9, "Label59", "ご担当者", 4, 134)
         InitControl(Me.txtGotantou, Me.Panel9, "txtGotantou", 98, 134, 236)
         Me.txtGotantou.ImeMode = ImeMode.Hiragana
-        InitLabel(Me.Label71, Me.Panel9, "Label71", "手数料負担区分", 4, 160)
+        InitLabel(Me.Label71, Me.Panel9, "Label71", "手数料負担", 4, 160)
         InitControl(Me.cboTesuuryoFl, Me.Panel9, "cboTesuuryoFl", 98, 160, 90)
         Me.cboTesuuryoFl.DropDownStyle = ComboBoxStyle.DropDownList
         InitLabel(Me.Label73, Me.Panel9, "Label73", "手形サイト", 4, 186)
@@ -580,7 +581,7 @@ Partial Public Class FRM_M42_001
         Me.txtKozaCd.orgLabelNm1 = Me.lblKozaNm
 
         '帳簿ソフトの補助コード（使う帳簿ソフトのものだけを出すのは画面の初期処理）
-        InitPanel(Me.pnlKobetu_Kaikei, Me.pnlKobetuBody, "pnlKobetu_Kaikei", 348, 438, 340, 86)
+        InitPanel(Me.pnlKobetu_Kaikei, Me.pnlKobetuBody, "pnlKobetu_Kaikei", 4, 438, 340, 86)
         InitLabel(Me.lblYayoiHjo, Me.pnlKobetu_Kaikei, "lblYayoiHjo", "弥生補助", 4, 4)
         InitControl(Me.txtYayoiHjo, Me.pnlKobetu_Kaikei, "txtYayoiHjo", 98, 4, 236)
         Me.txtYayoiHjo.ImeMode = ImeMode.Hiragana
@@ -594,7 +595,7 @@ Partial Public Class FRM_M42_001
         Me.txtDaijinHjo.ImeMode = ImeMode.Disable
 
         '登録しない項目（現掛区分・注文書印刷・国内/海外と通貨）は出さない
-        InitPanel(Me.Panel11, Me.pnlKobetuBody, "Panel11", 348, 528, 340, 86)
+        InitPanel(Me.Panel11, Me.pnlKobetuBody, "Panel11", 4, 528, 340, 86)
         Me.Panel11.Visible = False
         InitLabel(Me.Label44, Me.Panel11, "Label44", "現掛区分", 4, 4)
         InitControl(Me.cboGenkakeFl, Me.Panel11, "cboGenkakeFl", 98, 4, 110)
@@ -672,7 +673,7 @@ Partial Public Class FRM_M42_001
         'FRM_M42_001
         '
         Me.AutoScaleMode = AutoScaleMode.None
-        Me.ClientSize = New Size(1040, 760)
+        Me.ClientSize = New Size(1060, 840)
         Me.Controls.Add(Me.pnlKobetu)
         Me.Controls.Add(Me.pnlSetumei)
         Me.KeyPreview = True
