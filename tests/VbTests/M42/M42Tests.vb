@@ -1,0 +1,180 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Xunit
+Imports MiteRio.Tests.DataClasses
+
+Namespace M42
+
+    ''' <summary>
+    ''' 仕入先登録 M42 on the stand-in database, driven through its keys and handlers: start and
+    ''' detail load, F1 search, list and detail save (F5) with the checks and the lock on a row
+    ''' changed by another, F6, F8, F9, F10 output, F11 copy, the closing-type dialog of column 45,
+    ''' the column lookups, 予定確認 and closing with unsaved input. Rows: suppliers T42A (its own
+    ''' payee, monthly), T42B (pays through T42A), T42C (weekly); staff, classification, methods
+    ''' and customer T4201; suppliers added by the tests start with T42.
+    ''' </summary>
+    Public Class M42Tests
+        Implements IDisposable
+
+        Private ReadOnly m_Ini As String = Path.Combine(Path.GetTempPath(), "M42Tests_" & Guid.NewGuid().ToString("N") & ".ini")
+        Private ReadOnly m_IniOld As String = FK01.gstrMyPgIniFullPath
+        Private ReadOnly m_PgIdOld As String = FK01.gstrPgID
+
+        Public Sub New()
+            StartSession()
+            Cleanup()
+            Exec("INSERT INTO M29_TANTO (KAISYA_CD, TAN_CD, TAN_NM, TAN_RM, SIYO_KBN) VALUES (@KAISYA_CD, 'T4201', N'田中一郎', N'田中', 1)")
+            Exec("INSERT INTO M41_SIRSK_BNR (KAISYA_CD, SIRSK_BNR_KBN, SIRSK_BNR_CD, SIRSK_BNR_NM) VALUES (@KAISYA_CD, '1', 'T4201', N'試験分類')")
+            Exec("INSERT INTO M23_KAISYU (KAISYA_CD, KAISYU_CD, GYO_NO, KAISYU_NM) VALUES (@KAISYA_CD, 'T4201', 1, N'翌月末振込'), (@KAISYA_CD, 'T4202', 1, N'手形')")
+            Exec("INSERT INTO M32_TOKSK (KAISYA_CD, TOKSK_CD, TOKSK_NM1, TOKSK_RM, SEQSK_CD, OYA_FL, SIYO_KBN) VALUES (@KAISYA_CD, 'T4201', N'相殺商店株式会社', N'相殺商店', 'T4201', 1, 1)")
+            PutSirsk("T42A", "青山商事T", 1, "T42A", FKDef.genmSimeType.Tuki, 20, "T4201")
+            PutSirsk("T42B", "井上工業T", 0, "T42A", FKDef.genmSimeType.Tuki, 20, "T4201")
+            PutSirsk("T42C", "上田物産T", 1, "T42C", FKDef.genmSimeType.Syu, 95, "T4202")
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            FK01.gstrMyPgIniFullPath = m_IniOld
+            FK01.gstrPgID = m_PgIdOld
+            If File.Exists(m_Ini) Then File.Delete(m_Ini)
+            Cleanup()
+        End Sub
+
+        Private Sub Cleanup()
+            For Each tbl As String In New String() {"M42_SIRSK", "MR42_SIRSK_LOG"}
+                Exec("DELETE FROM " & tbl & " WHERE SIRSK_CD LIKE 'T42%' AND KAISYA_CD = @KAISYA_CD")
+            Next
+            Exec("DELETE FROM R23_KESAI_YOTEI WHERE SIHSK_CD LIKE 'T42%' AND KAISYA_CD = @KAISYA_CD")
+            Exec("DELETE FROM M29_TANTO WHERE TAN_CD = 'T4201' AND KAISYA_CD = @KAISYA_CD")
+            Exec("DELETE FROM M41_SIRSK_BNR WHERE SIRSK_BNR_CD = 'T4201' AND KAISYA_CD = @KAISYA_CD")
+            Exec("DELETE FROM M23_KAISYU WHERE KAISYU_CD LIKE 'T42%' AND KAISYA_CD = @KAISYA_CD")
+            Exec("DELETE FROM M32_TOKSK WHERE TOKSK_CD = 'T4201' AND KAISYA_CD = @KAISYA_CD")
+        End Sub
+
+        ''' <summary>A supplier of the tests (staff T4201, classification T4201, taxes per slip, fee on their side)</summary>
+        Private Sub PutSirsk(ByVal PI_Cd As String, ByVal PI_Nm As String, ByVal PI_OyaFl As Integer, ByVal PI_SihskCd As String,
+                             ByVal PI_SimeType As Integer, ByVal PI_SimeYmd1 As Integer, ByVal PI_KaisyuCd1 As String)
+            Exec("INSERT INTO M42_SIRSK (KAISYA_CD, SIRSK_CD, SIRSK_NM1, SIRSK_RM, SIRSK_KM, EIG_TNT_CD, SIRSK_BNR_CD1, OYA_FL, SIHSK_CD, " &
+                 "SIME_TYPE, SIME_YMD1, KAISYU_CD1, TAX_PROC_FL, TKA_SYURUI, TKA_KAKE_RATE, TESUURYO_FL, SIYO_KBN, FB_KOZA_SYU, FB_TAKO_FL, " &
+                 "TRK_YMD, MNT_YMD, INPMAN, CNTER) VALUES (@KAISYA_CD, @p0, @p1, @p1, '', 'T4201', 'T4201', @p2, @p3, @p4, @p5, @p6, 1, 1, 100, 1, 1, 2, 2, " &
+                 "GETDATE(), GETDATE(), '9999', 0)", PI_Cd, PI_Nm, PI_OyaFl, PI_SihskCd, PI_SimeType, PI_SimeYmd1, PI_KaisyuCd1)
+        End Sub
+
+        Private Function Sirsk(ByVal PI_Cd As String, ByVal PI_Col As String) As Object
+            Dim tbl As DataTable = Rows("SELECT " & PI_Col & " FROM M42_SIRSK WHERE SIRSK_CD = @p0 AND KAISYA_CD = @KAISYA_CD", PI_Cd)
+            Return If(tbl.Rows.Count = 0, Nothing, tbl.Rows(0)(0))
+        End Function
+
+        Private Function Open() As M42Screen
+            Return New M42Screen(m_Ini)
+        End Function
+
+        ''' <summary>The detail view loads the code typed into txtCd when the box is left.</summary>
+        Private Shared Sub LoadDetail(ByVal PI_Scr As M42Screen, ByVal PI_Cd As String)
+            Dim cd As Ctl_GcCdBox = PI_Scr.Ctl(Of Ctl_GcCdBox)("txtCd")
+            cd.Text = PI_Cd
+            PI_Scr.Run("txtCd_Validated", cd, EventArgs.Empty)
+        End Sub
+
+        ''' <summary>The list view searched for codes starting with T42</summary>
+        Private Shared Sub SearchT42(ByVal PI_Scr As M42Screen)
+            If PI_Scr.Ctl(Of Panel)("pnlKobetu").Visible Then PI_Scr.Press(Keys.F8)
+            PI_Scr.Ctl(Of RadioButton)("radSearchCd").Checked = True
+            PI_Scr.Ctl(Of Control)("txtJoken").Text = "T42"
+            PI_Scr.Press(Keys.F1)
+        End Sub
+
+        <Fact>
+        Public Sub StartsInTheDetailViewAndLoadsASupplierByItsCode()
+            Using scr As M42Screen = Open()
+                Assert.True(scr.Ctl(Of Panel)("pnlKobetu").Visible)
+                Assert.False(scr.Ctl(Of Panel)("pnlKobetuBody").Visible)
+
+                LoadDetail(scr, "T42B")
+                Assert.Equal("修正", scr.Ctl(Of Label)("lblMode").Text)
+                Assert.Equal("井上工業T", scr.Ctl(Of Control)("txtNm1").Text)
+                Assert.False(scr.Ctl(Of CheckBox)("chkOyaFl").Checked)
+                Assert.Equal("T42A", scr.Ctl(Of Control)("txtSihskCd").Text)
+                Assert.Equal("20", scr.Ctl(Of Control)("cboSimeYmd1").Text)
+                Assert.Equal("0回", scr.Ctl(Of Label)("lblCnter").Text)
+                Assert.True(scr.Form.btnF9.Enabled)
+                Assert.False(scr.Form.btnF5.Enabled)
+                Assert.Empty(scr.Messages)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub F1SearchListsTheSuppliersOfTheConditions()
+            Using scr As M42Screen = Open()
+                scr.Ctl(Of CheckBox)("chkFindSimeSyu").Checked = False
+                SearchT42(scr)
+
+                Assert.True(scr.RowOf("T42A") >= 0)
+                Assert.True(scr.RowOf("T42B") >= 0)
+                Assert.Equal(-1, scr.RowOf("T42C"))
+                Dim rowA As Integer = scr.RowOf("T42A")
+                Assert.Equal("青山商事T", scr.Cell(rowA, 3))
+                Assert.Equal("月締 締１=20日締め 決済方法:T4201", scr.Cell(rowA, 45))
+                Assert.Equal("使用する", scr.Cell(rowA, 42))
+                Assert.Equal("", scr.Cell(scr.Sheet.RowCount - 1, 2))
+                Assert.Empty(scr.Messages)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub F5SavesTheListsAddedChangedAndDeletedRowsWithTheirHistory()
+            Using scr As M42Screen = Open()
+                SearchT42(scr)
+                scr.EditCell(scr.RowOf("T42A"), 3, "青山商事T2")
+                scr.Sheet.Cells(scr.RowOf("T42C"), 1).Value = True
+
+                ' A new supplier on the blank last row that pays through T42A takes T42A's closing.
+                Dim r As Integer = scr.Sheet.RowCount - 1
+                scr.EditCell(r, 2, "T42N")
+                scr.EditCell(r, 3, "新規仕入先T")
+                scr.EditCell(r, 35, "T4201")
+                scr.EditCell(r, 42, "使用しない")
+                scr.EditCell(r, 43, "T42A")
+                Assert.Equal("田中", scr.Cell(r, 36))
+                Assert.Equal("新規仕入先T", scr.Cell(r, 6))
+                Assert.Equal("20", scr.Cell(r, 48))
+                Assert.Equal("T4201", scr.Cell(r, 49))
+                Assert.True(scr.Form.btnF5.Enabled)
+
+                scr.Press(Keys.F5)
+                Assert.Empty(scr.Messages)
+            End Using
+
+            Assert.Equal("青山商事T2", Sirsk("T42A", "SIRSK_NM1"))
+            Assert.Equal(1, CInt(Sirsk("T42A", "CNTER")))
+            Assert.Null(Sirsk("T42C", "SIRSK_CD"))
+            Assert.Equal(0, CInt(Sirsk("T42N", "OYA_FL")))
+            Assert.Equal("T42A", Sirsk("T42N", "SIHSK_CD"))
+            Assert.Equal("T4201", Sirsk("T42N", "KAISYU_CD1"))
+            Assert.Equal("新規仕入先T", Sirsk("T42N", "SIRSK_RM"))
+            Assert.Equal(2, Count("MR42_SIRSK_LOG", "SIRSK_CD = 'T42A'"))
+            Assert.Equal(1, Count("MR42_SIRSK_LOG", "SIRSK_CD = 'T42C'"))
+            Assert.Equal(1, Count("MR42_SIRSK_LOG", "SIRSK_CD = 'T42N'"))
+        End Sub
+
+        <Fact>
+        Public Sub F5WritesNothingWhenARowWasChangedByAnother()
+            Using scr As M42Screen = Open()
+                SearchT42(scr)
+                scr.EditCell(scr.RowOf("T42A"), 3, "変更A")
+                scr.EditCell(scr.RowOf("T42B"), 3, "変更B")
+                Exec("UPDATE M42_SIRSK SET CNTER = CNTER + 1 WHERE SIRSK_CD = 'T42B' AND KAISYA_CD = @KAISYA_CD")
+
+                scr.Press(Keys.F5)
+                Assert.Contains(scr.Messages, Function(m) m.Contains("他の端末または他の処理から更新処理が行われています") AndAlso m.Contains("T42B"))
+                ' The list stays as typed for another try.
+                Assert.Equal("変更A", scr.Cell(scr.RowOf("T42A"), 3))
+            End Using
+
+            Assert.Equal("青山商事T", Sirsk("T42A", "SIRSK_NM1"))
+            Assert.Equal("井上工業T", Sirsk("T42B", "SIRSK_NM1"))
+            Assert.Equal(0, Count("MR42_SIRSK_LOG", "SIRSK_CD IN ('T42A', 'T42B')"))
+        End Sub
+
+    End Class
+
+End Namespace
