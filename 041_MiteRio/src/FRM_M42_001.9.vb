@@ -350,7 +350,7 @@ Partial Public Class FRM_M42_001
                                 End If
 
                                 '検証６：FB口座種別が未入力の場合エラー
-                                If .Cells(intRow, 88).Text = "" Then
+                                If .Cells(intRow, 89).Text = "" Then
                                     strMsg = "FBデータを作成する場合は" & vbNewLine & "FB口座種別を指定してください"
                                     ErrRowIndex = intRow : ErrColIndex = 89
                                     Exit Try
