@@ -281,10 +281,11 @@ namespace GrapeCity.Win.Editors
             }
         }
 
+        /// <summary>The picked item is selected before the list closes, so DropDownClosed sees it.</summary>
         private void Pick(int index)
         {
-            DroppedDown = false;
             if (index >= 0) SelectItem(index, true);
+            DroppedDown = false;
         }
 
         private int NextVisible(int from, int direction, bool wrap)
