@@ -22,6 +22,8 @@ Partial Class FRM_M52_001
 
         '----------------------------------------------------------------- 画面
         Me.lblFrmTitle.Text = "商品登録"
+        Me.btnF7.Text = ""
+        Me.btnF10.Text = "印刷、出力"
         Place(Me.pnlTitle, Me.Ani_ProgressRev1, "Ani_ProgressRev1", 160, 10, 80, 16)
         Me.Ani_ProgressRev1.Visible = False
 
@@ -191,36 +193,36 @@ Partial Class FRM_M52_001
         Me.grpJokenSyosai.Name = "grpJokenSyosai"
         Me.grpJokenSyosai.Text = "詳細条件"
         Me.grpJokenSyosai.Location = New Point(102, 34)
-        Me.grpJokenSyosai.Size = New Size(900, 140)
+        Me.grpJokenSyosai.Size = New Size(900, 148)
         Dim g As GroupBox = Me.grpJokenSyosai
         Dim bnrLbl() As Label = {lblItiranHinBnr1, lblItiranHinBnr2, lblItiranHinBnr3, lblItiranHinBnr4, lblItiranHinBnr5, lblItiranHinBnr6}
         Dim bnrTxt() As Ctl_GcCdBox = {txtFindHinBnrCd1, txtFindHinBnrCd2, txtFindHinBnrCd3, txtFindHinBnrCd4, txtFindHinBnrCd5, txtFindHinBnrCd6}
         For i As Integer = 0 To 5
             Dim x As Integer = 8 + (i Mod 3) * 292
-            Dim y As Integer = 18 + (i \ 3) * ROW_H
+            Dim y As Integer = 24 + (i \ 3) * ROW_H
             Caption(g, bnrLbl(i), "lblItiranHinBnr" & (i + 1), "", x, y, 90)
             Place(g, bnrTxt(i), "txtFindHinBnrCd" & (i + 1), x + 92, y, 100, 20)
             CdBox(bnrTxt(i), Ctl_GcCdBox.CdBoxMstType.HinBnr1 + i, Nothing)
         Next
-        Caption(g, Label62, "Label62", "仕入先", 8, 66, 90)
-        Place(g, txtFindSirskCd, "txtFindSirskCd", 100, 66, 100, 20)
+        Caption(g, Label62, "Label62", "仕入先", 8, 72, 90)
+        Place(g, txtFindSirskCd, "txtFindSirskCd", 100, 72, 100, 20)
         CdBox(txtFindSirskCd, Ctl_GcCdBox.CdBoxMstType.Sirsk, Nothing)
-        Caption(g, Label63, "Label63", "倉庫", 300, 66, 90)
-        Place(g, txtFindSoukoCd, "txtFindSoukoCd", 392, 66, 100, 20)
+        Caption(g, Label63, "Label63", "倉庫", 300, 72, 90)
+        Place(g, txtFindSoukoCd, "txtFindSoukoCd", 392, 72, 100, 20)
         CdBox(txtFindSoukoCd, Ctl_GcCdBox.CdBoxMstType.Souko, Nothing)
         '通貨（画面では使わない）
-        Caption(g, Label44, "Label44", "通貨", 592, 66, 90)
-        Place(g, txtFindTukaCd, "txtFindTukaCd", 684, 66, 100, 20)
+        Caption(g, Label44, "Label44", "通貨", 592, 72, 90)
+        Place(g, txtFindTukaCd, "txtFindTukaCd", 684, 72, 100, 20)
         NotUsed(Label44, txtFindTukaCd)
-        CheckPair(g, Label26, "Label26", "在庫管理", Panel4, "Panel4", 8, 90, chkFindZaikoYou, "chkFindZaikoYou", "必要", chkFindZaikoHi, "chkFindZaikoHi", "不要")
-        CheckPair(g, Label68, "Label68", "構成区分", Panel5, "Panel5", 300, 90, chkFindKoseiIppan, "chkFindKoseiIppan", "一般", chkFindKoseiKansei, "chkFindKoseiKansei", "完成品")
-        CheckPair(g, Label56, "Label56", "使用区分", Panel6, "Panel6", 8, 112, chkFindSiyoOn, "chkFindSiyoOn", "使用する", chkFindSiyoOff, "chkFindSiyoOff", "使用しない")
-        CheckPair(g, Label55, "Label55", "ﾛｯﾄ区分", Panel9, "Panel9", 300, 112, chkFindLotFl_Normal, "chkFindLotFl_Normal", "通常", chkFindLotFl_Lot, "chkFindLotFl_Lot", "ﾛｯﾄ")
+        CheckPair(g, Label26, "Label26", "在庫管理", Panel4, "Panel4", 8, 96, chkFindZaikoYou, "chkFindZaikoYou", "必要", chkFindZaikoHi, "chkFindZaikoHi", "不要")
+        CheckPair(g, Label68, "Label68", "構成区分", Panel5, "Panel5", 300, 96, chkFindKoseiIppan, "chkFindKoseiIppan", "一般", chkFindKoseiKansei, "chkFindKoseiKansei", "完成品")
+        CheckPair(g, Label56, "Label56", "使用区分", Panel6, "Panel6", 8, 120, chkFindSiyoOn, "chkFindSiyoOn", "使用する", chkFindSiyoOff, "chkFindSiyoOff", "使用しない")
+        CheckPair(g, Label55, "Label55", "ﾛｯﾄ区分", Panel9, "Panel9", 300, 120, chkFindLotFl_Normal, "chkFindLotFl_Normal", "通常", chkFindLotFl_Lot, "chkFindLotFl_Lot", "ﾛｯﾄ")
 
         Dim j As Panel = Me.pnlItiranJoken
         j.Name = "pnlItiranJoken"
         j.Dock = DockStyle.Top
-        j.Height = 180
+        j.Height = 188
         Caption(j, Label19, "Label19", "事業所", 6, 6, 60)
         Place(j, cboItiranJigyou, "cboItiranJigyou", 68, 6, 150, 20)
         Combo(cboItiranJigyou, DropDownButton1, "DropDownButton1", ComboBoxStyle.DropDownList)
@@ -234,7 +236,7 @@ Partial Class FRM_M52_001
         TextLimit(txtJoken, 40, ImeMode.Hiragana)
         Place(j, btnHyoji, "btnHyoji", 866, 3, 90, 26) : btnHyoji.Text = "表示(F1)"
         Place(j, btnJokenSyosai, "btnJokenSyosai", 6, 34, 90, 22) : btnJokenSyosai.Text = "詳細条件"
-        Place(j, grpJokenSyosai, "grpJokenSyosai", 102, 34, 900, 140)
+        Place(j, grpJokenSyosai, "grpJokenSyosai", 102, 34, 900, 148)
 
         Me.pnlItiranHead.Name = "pnlItiranHead"
         Me.pnlItiranHead.Dock = DockStyle.Top
@@ -253,6 +255,9 @@ Partial Class FRM_M52_001
         Me.spdMaster.BeginInit()
         Me.spdMaster_Sheet1.SheetName = "商品"
         Me.spdMaster.Sheets.AddRange(New FarPoint.Win.Spread.SheetView() {Me.spdMaster_Sheet1})
+        Me.spdMaster_Sheet1.ColumnCount = 104
+        Me.spdMaster_Sheet1.Columns(2).Label = "削除"
+        Me.spdMaster_Sheet1.Columns(2).Width = 40
         Place(Me.pnlItiran, Me.spdMaster, "spdMaster", 0, 0, 800, 400)
         Me.spdMaster.Dock = DockStyle.Fill
         Me.spdMaster.EndInit()
@@ -295,8 +300,8 @@ Partial Class FRM_M52_001
 
         'コード
         Me.Panel2.Name = "Panel2"
+        Me.Panel2.Size = New Size(1180, 36)
         Me.Panel2.Dock = DockStyle.Top
-        Me.Panel2.Height = 36
         Caption(Panel2, Label1, "Label1", "ｺｰﾄﾞ", 8, 8, 60)
         Place(Panel2, txtCd, "txtCd", 70, 8, 140, 20)
         CdBox(txtCd, Ctl_GcCdBox.CdBoxMstType.Hin, Nothing)
