@@ -36,7 +36,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" R31.HIN_CD = WLZ21_SONEKI.HIN_CD AND")
             strSQL.AppendLine(" R31.SOUKO_CD = WLZ21_SONEKI.SOUKO_CD AND ")
 
-            If (gunyZAIKO_KJN = InventoryBasis.HaitYmd) Then
+            If (gunyZAIKO_KJN = genmZaikoKjn.HaitYmd) Then
                 '入出庫日
                 strSQL.AppendLine(" R31.INOUT_YMD > WLZ21_SONEKI.ST_KAZN_YMD AND")
                 strSQL.AppendLine(" R31.INOUT_YMD <= '" & m_Joken.KikanFrZen & "'")
@@ -96,7 +96,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" R31.KAISYA_CD = WLZ21_SONEKI.KAISYA_CD AND")
             strSQL.AppendLine(" R31.HIN_CD = WLZ21_SONEKI.HIN_CD AND")
             strSQL.AppendLine(" R31.SOUKO_CD = WLZ21_SONEKI.SOUKO_CD AND ")
-            If (gunyZAIKO_KJN = InventoryBasis.HaitYmd) Then
+            If (gunyZAIKO_KJN = genmZaikoKjn.HaitYmd) Then
                 '入出庫日
                 strSQL.AppendLine(" R31.INOUT_YMD > WLZ21_SONEKI.ST_KAZN_YMD AND")
                 strSQL.AppendLine(" R31.INOUT_YMD <= '" & m_Joken.KikanTo & "'")
@@ -156,7 +156,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" R31.KAISYA_CD = WLZ21_SONEKI.KAISYA_CD AND")
             strSQL.AppendLine(" R31.HIN_CD = WLZ21_SONEKI.HIN_CD AND")
             strSQL.AppendLine(" R31.SOUKO_CD = WLZ21_SONEKI.SOUKO_CD AND ")
-            If (gunyZAIKO_KJN = InventoryBasis.HaitYmd) Then
+            If (gunyZAIKO_KJN = genmZaikoKjn.HaitYmd) Then
                 '入出庫日
                 strSQL.AppendLine(" R31.INOUT_YMD > WLZ21_SONEKI.ST_KAZN_YMD AND")
                 strSQL.AppendLine(" R31.INOUT_YMD <= '" & m_Joken.KikanTo & "'")
@@ -215,7 +215,7 @@ Partial Module BalanceUpdateQueries
 
             strSQL.AppendLine(" R31.HIN_CD = WLZ21_SONEKI.HIN_CD AND")
             strSQL.AppendLine(" R31.SOUKO_CD = WLZ21_SONEKI.SOUKO_CD AND ")
-            If (gunyZAIKO_KJN = InventoryBasis.HaitYmd) Then
+            If (gunyZAIKO_KJN = genmZaikoKjn.HaitYmd) Then
                 '入出庫日
                 strSQL.AppendLine(" R31.INOUT_YMD <= '" & m_Joken.KikanFrZen & "'")
             Else
@@ -272,7 +272,7 @@ Partial Module BalanceUpdateQueries
 
             strSQL.AppendLine(" R31.HIN_CD = WLZ21_SONEKI.HIN_CD AND")
             strSQL.AppendLine(" R31.SOUKO_CD = WLZ21_SONEKI.SOUKO_CD AND ")
-            If (gunyZAIKO_KJN = InventoryBasis.HaitYmd) Then
+            If (gunyZAIKO_KJN = genmZaikoKjn.HaitYmd) Then
                 '入出庫日
                 strSQL.AppendLine(" R31.INOUT_YMD <= '" & m_Joken.KikanTo & "'")
             Else
@@ -335,7 +335,7 @@ Partial Module BalanceUpdateQueries
 
             strSQL.AppendLine(" R31.HIN_CD = WLZ21_SONEKI.HIN_CD AND")
             strSQL.AppendLine(" R31.SOUKO_CD = WLZ21_SONEKI.SOUKO_CD AND ")
-            If (gunyZAIKO_KJN = InventoryBasis.HaitYmd) Then
+            If (gunyZAIKO_KJN = genmZaikoKjn.HaitYmd) Then
                 '入出庫日
                 strSQL.AppendLine(" R31.INOUT_YMD <= '" & m_Joken.KikanFrZen & "'")
             Else
@@ -412,7 +412,7 @@ Partial Module BalanceUpdateQueries
 
             strSQL.AppendLine(" R31.HIN_CD = WLZ21_SONEKI.HIN_CD AND")
             strSQL.AppendLine(" R31.SOUKO_CD = WLZ21_SONEKI.SOUKO_CD AND ")
-            If (gunyZAIKO_KJN = InventoryBasis.HaitYmd) Then
+            If (gunyZAIKO_KJN = genmZaikoKjn.HaitYmd) Then
                 '入出庫日
                 strSQL.AppendLine(" R31.INOUT_YMD <= '" & m_Joken.KikanTo & "'")
             Else

@@ -227,9 +227,9 @@ Public Class FRM_LZ21_002
             End If
             ' InitControl sets the layout from m_Joken.Reyout, not from this key.
             If m_Joken.Reyout = Reyout.Keiri Then
-                Call IniFileHelper.Com05_IniSet(SessionState.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Reyout", "0")
+                Call IniFileHelper.Com05_IniSet(SessionState.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Layout", "0")
             Else
-                Call IniFileHelper.Com05_IniSet(SessionState.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Reyout", "1")
+                Call IniFileHelper.Com05_IniSet(SessionState.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Layout", "1")
             End If
 
             '   10/07/16 Add e

@@ -143,7 +143,7 @@ Partial Public Class ProductProfitListForm
             ' follow that enum; an index in neither case leaves iRtn at 0 and continues with an
             ' empty data set.
             Select Case m_Joken.Tyohyo
-                Case PrintTargetKind.Bnr10, PrintTargetKind.Bnr11, PrintTargetKind.Bnr12, PrintTargetKind.Bnr13, PrintTargetKind.Bnr14, PrintTargetKind.Bnr15
+                Case PrintTargetKind.Bnr1, PrintTargetKind.Bnr2, PrintTargetKind.Bnr3, PrintTargetKind.Bnr4, PrintTargetKind.Bnr5, PrintTargetKind.Bnr6
                     iRtn = GetData_Bnr(_dataSet, sMsg)
                 Case PrintTargetKind.Hin
                     iRtn = GetData_Hin(_dataSet, sMsg)

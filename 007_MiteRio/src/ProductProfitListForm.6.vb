@@ -5,7 +5,7 @@ Imports AdvanceSoftware.VBReport8
 Imports FarPoint.Win.Spread
 
 Partial Public Class ProductProfitListForm
-    Inherits MiteRio.CommonFormBase
+    Inherits MiteRio.FRM_COM01_001
 
 #Region "定数"
 
@@ -54,7 +54,7 @@ Partial Public Class ProductProfitListForm
             ' column 3. In the other layout, sales quantity and amount take columns 3 and 4, and
             ' previous stock moves to 5. With NyuSyu the row fills columns 0 to 17, adding in/out
             ' and production pairs. Without it the row ends at column 13.
-            If m_Joken.Reyout = ReyouFlg.Shuuk Then      '2009/05/08 ADD Start
+            If m_Joken.Reyout = Reyout.Keiri Then      '2009/05/08 ADD Start
                 If m_Joken.NyuSyu = True Then
                     ' Quantity columns and the margin column use stySur, amount columns use
                     ' styCurrency, and columns 0 to 2 use text.
@@ -463,7 +463,7 @@ Partial Public Class ProductProfitListForm
 
             '出力するデザインの選定
             If ReportTypeCombo.SelectedIndex = 6 Then '品
-                If m_Joken.Reyout = ReyouFlg.Shuuk Then      '2009/05/08 ADD Start
+                If m_Joken.Reyout = Reyout.Keiri Then      '2009/05/08 ADD Start
                     ' NyuSyu adds the in/out and production columns. It uses 63 rows per page
                     ' instead of 56 and four more columns (18 vs 14 for products, 17 vs 13 for
                     ' classification). Classification layouts always have one column fewer than
@@ -489,7 +489,7 @@ Partial Public Class ProductProfitListForm
                     End If
                 End If
             Else '分類
-                If m_Joken.Reyout = ReyouFlg.Shuuk Then      '2009/05/08 ADD Start
+                If m_Joken.Reyout = Reyout.Keiri Then      '2009/05/08 ADD Start
                     If m_Joken.NyuSyu = True Then   '入出庫
                         m_Design_PageRow = C_DSN_PAGEROW_NS
                         m_Design_ShtNm = C_XLS_SHEET_NM_BNR_NS

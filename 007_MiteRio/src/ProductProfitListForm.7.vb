@@ -67,7 +67,7 @@ Partial Public Class ProductProfitListForm
                 .Cell("**帳票種類").Value = ReportTypeCombo.Text
 
                 '並び順
-                If m_Joken.Sort = Sort.Cd Then
+                If m_Joken.Sort = Sort.ByCode Then
                     .Cell("**並び順").Value = "ｺｰﾄﾞ順"
                 ElseIf m_Joken.Sort = Sort.SonekiKin Then
                     .Cell("**並び順").Value = "損益金額"
@@ -438,7 +438,7 @@ Partial Public Class ProductProfitListForm
 
                 .Cell("**条件").Value = m_prtJoken
                 '並び順
-                If m_Joken.Sort = Sort.Cd Then
+                If m_Joken.Sort = Sort.ByCode Then
                     .Cell("**並び順").Value = "ｺｰﾄﾞ順"
                 ElseIf m_Joken.Sort = Sort.SonekiKin Then
                     .Cell("**並び順").Value = "損益金額"

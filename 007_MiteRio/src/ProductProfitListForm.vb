@@ -134,7 +134,7 @@ Partial Public Class ProductProfitListForm
     ''' The name keeps its leading backslash, so it is joined straight onto a folder path with no
     ''' separator added.
     ''' </summary>
-    Public Const C_XLS_CONVERT_FILENM As String = "\SeldaFen_HenkanMacro.xlsm"
+    Public Const C_XLS_CONVERT_FILENM As String = "\FkHb_HenkanMacro.xlsm"
     ''' <summary>
     ''' This must match a macro name in the workbook named above.
     ''' </summary>
