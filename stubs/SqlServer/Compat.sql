@@ -83,6 +83,15 @@ BEGIN
   END LOOP;
 END $$;
 
+-- A string stored into a datetime column is converted, as T-SQL does (INSERT … SELECT DISTINCT
+-- '2026/12/14 10:00:00' would otherwise be text). A cast is not part of schema tsql: made once.
+DO $$
+BEGIN
+  IF NOT EXISTS (SELECT 1 FROM pg_cast WHERE castsource = 'text'::regtype AND casttarget = 'timestamp'::regtype) THEN
+    CREATE CAST (text AS timestamp) WITH INOUT AS ASSIGNMENT;
+  END IF;
+END $$;
+
 -- The old catalog views: user tables (xtype 'U') and views ('V') of the database, and their columns.
 CREATE VIEW tsql.sysobjects AS
   SELECT upper(c.relname)::varchar(128) AS name, c.oid::int AS id,
