@@ -65,7 +65,7 @@ CREATE TABLE C15_UNYO (
     UNYO_VAL               nvarchar(1000) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_C15_UNYO PRIMARY KEY (KAISYA_CD, PG_ID, TAN_CD, UNYO_KEY)
 );
@@ -85,6 +85,7 @@ CREATE TABLE D06_JYU_HD (
     JIGYOU_CD              varchar(20) DEFAULT '',
     JYU_NO                 varchar(20) DEFAULT '',
     KENMEI                 nvarchar(100) DEFAULT '',
+    MEI_SEQ                int DEFAULT 0,
     MEMO                   nvarchar(200) DEFAULT '',
     NOUKI_YMD              varchar(8) DEFAULT '',
     NOUNYU_CD              varchar(20) DEFAULT '',
@@ -106,7 +107,7 @@ CREATE TABLE D06_JYU_HD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D06_JYU_HD PRIMARY KEY (KAISYA_CD, JDATA_NO)
 );
@@ -144,7 +145,7 @@ CREATE TABLE D07_JYU_BD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D07_JYU_BD PRIMARY KEY (KAISYA_CD, JDATA_NO, JMEI_SEQ)
 );
@@ -160,7 +161,7 @@ CREATE TABLE D08_JYU_SYUKKA (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -228,7 +229,7 @@ CREATE TABLE D11_URI_HD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D11_URI_HD PRIMARY KEY (KAISYA_CD, DATA_NO)
 );
@@ -278,7 +279,7 @@ CREATE TABLE D12_URI_BD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D12_URI_BD PRIMARY KEY (KAISYA_CD, DATA_NO, MEI_SEQ)
 );
@@ -291,7 +292,7 @@ CREATE TABLE D16_URI_KESI (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -332,7 +333,7 @@ CREATE TABLE D21_HTU_HD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D21_HTU_HD PRIMARY KEY (KAISYA_CD, HDATA_NO)
 );
@@ -370,7 +371,7 @@ CREATE TABLE D22_HTU_BD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D22_HTU_BD PRIMARY KEY (KAISYA_CD, HDATA_NO, HMEI_SEQ)
 );
@@ -385,7 +386,7 @@ CREATE TABLE D23_HTU_NYUUKA (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -445,7 +446,7 @@ CREATE TABLE D31_SIR_HD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D31_SIR_HD PRIMARY KEY (KAISYA_CD, DATA_NO)
 );
@@ -483,7 +484,7 @@ CREATE TABLE D32_SIR_BD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D32_SIR_BD PRIMARY KEY (KAISYA_CD, DATA_NO, MEI_SEQ)
 );
@@ -518,7 +519,7 @@ CREATE TABLE D41_NYUSYU_HD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D41_NYUSYU_HD PRIMARY KEY (KAISYA_CD, DATA_NO)
 );
@@ -561,7 +562,7 @@ CREATE TABLE D42_NYUSYU_BD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D42_NYUSYU_BD PRIMARY KEY (KAISYA_CD, DATA_NO, MEI_SEQ)
 );
@@ -601,7 +602,7 @@ CREATE TABLE D61_PRD_HD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D61_PRD_HD PRIMARY KEY (KAISYA_CD, DATA_NO)
 );
@@ -625,6 +626,7 @@ CREATE TABLE D62_PRD_BD (
     KIN                    decimal(19,4) DEFAULT 0,
     KOUSEI_SUR             decimal(19,4) DEFAULT 0,
     LINE_NO                int DEFAULT 0,
+    LOG_FL                 int DEFAULT 0,
     LOT_NO                 nvarchar(40) DEFAULT '',
     LOT_RENBAN             int DEFAULT 0,
     SELL_BY_YMD            varchar(8) DEFAULT '',
@@ -635,7 +637,7 @@ CREATE TABLE D62_PRD_BD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D62_PRD_BD PRIMARY KEY (KAISYA_CD, DATA_NO, MEI_SEQ)
 );
@@ -666,7 +668,7 @@ CREATE TABLE D71_NYUKN_HD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D71_NYUKN_HD PRIMARY KEY (KAISYA_CD, DATA_NO)
 );
@@ -684,7 +686,7 @@ CREATE TABLE D72_NYUKN_BD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -699,7 +701,7 @@ CREATE TABLE D81_SHA_HD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_D81_SHA_HD PRIMARY KEY (KAISYA_CD, DATA_NO)
 );
@@ -711,7 +713,7 @@ CREATE TABLE D82_SHA_BD (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -731,6 +733,7 @@ CREATE TABLE DR06_JYU_HD_LOG (
     KAISYA_CD              varchar(10) DEFAULT '',
     KENMEI                 nvarchar(100) DEFAULT '',
     LOG_FL                 int DEFAULT 0,
+    MEI_SEQ                int DEFAULT 0,
     MEMO                   nvarchar(200) DEFAULT '',
     NOUKI_YMD              varchar(8) DEFAULT '',
     NOUNYU_CD              varchar(20) DEFAULT '',
@@ -752,16 +755,19 @@ CREATE TABLE DR06_JYU_HD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
 CREATE TABLE DR07_JYU_BD_LOG (
+    DENKU_CD               varchar(10) DEFAULT '',
     HIN_CD                 varchar(30) DEFAULT '',
+    HIN_SYU_CD             varchar(20) DEFAULT '',
     JDATA_NO               int DEFAULT 0,
     JMEI_SEQ               int DEFAULT 0,
     JUR                    decimal(19,4) DEFAULT 0,
     KAISYA_CD              varchar(10) DEFAULT '',
+    KIN                    decimal(19,4) DEFAULT 0,
     LINE_NO                int DEFAULT 0,
     LOG_FL                 int DEFAULT 0,
     LOT_NO                 nvarchar(40) DEFAULT '',
@@ -772,7 +778,7 @@ CREATE TABLE DR07_JYU_BD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -841,7 +847,7 @@ CREATE TABLE DR11_URI_HD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -891,7 +897,7 @@ CREATE TABLE DR12_URI_BD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -933,7 +939,7 @@ CREATE TABLE DR21_HTU_HD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -971,7 +977,7 @@ CREATE TABLE DR22_HTU_BD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1032,7 +1038,7 @@ CREATE TABLE DR31_SIR_HD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1070,7 +1076,7 @@ CREATE TABLE DR32_SIR_BD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1105,7 +1111,7 @@ CREATE TABLE DR41_NYUSYU_HD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1148,7 +1154,7 @@ CREATE TABLE DR42_NYUSYU_BD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1188,7 +1194,7 @@ CREATE TABLE DR61_PRD_HD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1222,7 +1228,7 @@ CREATE TABLE DR62_PRD_BD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1253,7 +1259,7 @@ CREATE TABLE DR71_NYUKN_HD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1271,7 +1277,7 @@ CREATE TABLE DR72_NYUKN_BD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1287,7 +1293,7 @@ CREATE TABLE DR81_SHA_HD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1299,7 +1305,7 @@ CREATE TABLE DR82_SHA_BD_LOG (
     TRK_YMD                datetime,
     MNT_YMD                datetime,
     CHG_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1326,7 +1332,7 @@ CREATE TABLE M01_KAZEI_BD (
     ZEIRIT                 decimal(9,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M01_KAZEI_BD PRIMARY KEY (KAZEI, ZEIBUN, SEKOU)
 );
@@ -1338,7 +1344,7 @@ CREATE TABLE M01_KAZEI_HD (
     ZEIRIT_KBN             int DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M01_KAZEI_HD PRIMARY KEY (KAZEI, ZEIBUN)
 );
@@ -1349,7 +1355,7 @@ CREATE TABLE M09_TOKSK_HIN_INSATU (
     TOKSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1359,7 +1365,7 @@ CREATE TABLE M10_SIRSK_HIN_INSATU (
     SIRSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1369,7 +1375,7 @@ CREATE TABLE M20_JIGYOUSYO (
     JIGYOU_RM              nvarchar(40) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M20_JIGYOUSYO PRIMARY KEY (KAISYA_CD, JIGYOU_CD)
 );
@@ -1382,7 +1388,7 @@ CREATE TABLE M23_KAISYU (
     KAISYU_SYU_FL_1        int DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M23_KAISYU PRIMARY KEY (KAISYA_CD, KAISYU_CD, GYO_NO)
 );
@@ -1394,7 +1400,7 @@ CREATE TABLE M24_KOZA (
     SIYO_KBN               int DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M24_KOZA PRIMARY KEY (KAISYA_CD, KOZA_CD)
 );
@@ -1405,7 +1411,7 @@ CREATE TABLE M27_TIKU (
     TIKU_NM                nvarchar(60) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M27_TIKU PRIMARY KEY (KAISYA_CD, TIKU_CD)
 );
@@ -1417,7 +1423,7 @@ CREATE TABLE M28_BUKA (
     JIGYOU_CD              varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M28_BUKA PRIMARY KEY (KAISYA_CD, BUKA_CD)
 );
@@ -1432,7 +1438,7 @@ CREATE TABLE M29_TANTO (
     TAN_RM                 nvarchar(40) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M29_TANTO PRIMARY KEY (KAISYA_CD, TAN_CD)
 );
@@ -1444,7 +1450,7 @@ CREATE TABLE M30_KENGEN (
     KYOKA_KBN              int DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M30_KENGEN PRIMARY KEY (KAISYA_CD, TAN_CD, PG_ID)
 );
@@ -1456,7 +1462,7 @@ CREATE TABLE M31_TOKSK_BNR (
     TOKSK_BNR_NM           nvarchar(60) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M31_TOKSK_BNR PRIMARY KEY (KAISYA_CD, TOKSK_BNR_KBN, TOKSK_BNR_CD)
 );
@@ -1549,7 +1555,7 @@ CREATE TABLE M32_TOKSK (
     YSN_T_GAK              decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M32_TOKSK PRIMARY KEY (KAISYA_CD, TOKSK_CD)
 );
@@ -1580,7 +1586,7 @@ CREATE TABLE M33_NOUNYUSAKI (
     URL                    varchar(200) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M33_NOUNYUSAKI PRIMARY KEY (KAISYA_CD, NOUNYU_CD)
 );
@@ -1595,7 +1601,7 @@ CREATE TABLE M34_CHOKUSOSAKI (
     SIYO_KBN               int DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M34_CHOKUSOSAKI PRIMARY KEY (KAISYA_CD, CHOKUSO_CD)
 );
@@ -1606,7 +1612,7 @@ CREATE TABLE M35_UNSOU (
     UNSOU_NM               nvarchar(60) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M35_UNSOU PRIMARY KEY (KAISYA_CD, UNSOU_CD)
 );
@@ -1618,7 +1624,7 @@ CREATE TABLE M36_SOUFU (
     SOUFU_RM               nvarchar(40) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M36_SOUFU PRIMARY KEY (KAISYA_CD, SOUFU_CD)
 );
@@ -1630,7 +1636,7 @@ CREATE TABLE M41_SIRSK_BNR (
     SIRSK_BNR_NM           nvarchar(60) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M41_SIRSK_BNR PRIMARY KEY (KAISYA_CD, SIRSK_BNR_KBN, SIRSK_BNR_CD)
 );
@@ -1712,7 +1718,7 @@ CREATE TABLE M42_SIRSK (
     YAYOI_HJO              nvarchar(60) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M42_SIRSK PRIMARY KEY (KAISYA_CD, SIRSK_CD)
 );
@@ -1728,7 +1734,7 @@ CREATE TABLE M50_SOUKO (
     SOUKO_RM               nvarchar(40) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M50_SOUKO PRIMARY KEY (KAISYA_CD, SOUKO_CD)
 );
@@ -1740,7 +1746,7 @@ CREATE TABLE M51_HIN_BNR (
     HIN_BNR_NM             nvarchar(60) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M51_HIN_BNR PRIMARY KEY (KAISYA_CD, HIN_BNR_KBN, HIN_BNR_CD)
 );
@@ -1849,7 +1855,7 @@ CREATE TABLE M52_HIN (
     ZAIKO_YOUHI            int DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M52_HIN PRIMARY KEY (KAISYA_CD, HIN_CD)
 );
@@ -1871,7 +1877,7 @@ CREATE TABLE M53_SOUKO_HIN (
     TEKISEI_ZAI            decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M53_SOUKO_HIN PRIMARY KEY (KAISYA_CD, SOUKO_CD, HIN_CD)
 );
@@ -1886,7 +1892,7 @@ CREATE TABLE M54_TOKSK_HIN_TNK (
     URI_TNK_NUKI           decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M54_TOKSK_HIN_TNK PRIMARY KEY (KAISYA_CD, TOKSK_CD, HIN_CD, TANKA_FL)
 );
@@ -1900,7 +1906,7 @@ CREATE TABLE M55_SIRSK_HIN_TNK (
     SIR_TNK_NUKI           decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M55_SIRSK_HIN_TNK PRIMARY KEY (KAISYA_CD, SIRSK_CD, HIN_CD, TANKA_FL)
 );
@@ -1916,7 +1922,7 @@ CREATE TABLE M56_T_N_HIN_SUR_TNK (
     URI_TNK_NUKI           decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M56_T_N_HIN_SUR_TNK PRIMARY KEY (KAISYA_CD, TOKSK_CD, NOUNYU_CD, HIN_CD, TANKA_FL, TO_SUR)
 );
@@ -1927,7 +1933,7 @@ CREATE TABLE M59_KOUSEI_BD (
     KANSEIHIN_CD           varchar(30) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1936,7 +1942,7 @@ CREATE TABLE M59_KOUSEI_HD (
     KANSEIHIN_CD           varchar(30) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1947,7 +1953,7 @@ CREATE TABLE M62_HIN_SYU (
     HIN_SYU_RM             nvarchar(40) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_M62_HIN_SYU PRIMARY KEY (KAISYA_CD, HIN_SYU_CD)
 );
@@ -1957,7 +1963,7 @@ CREATE TABLE M63_SEQSK_ZAN (
     SEQSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1966,7 +1972,7 @@ CREATE TABLE M64_SIHSK_ZAN (
     SIHSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1975,7 +1981,7 @@ CREATE TABLE M91_TOKSK_YOSAN (
     TOKSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1984,7 +1990,7 @@ CREATE TABLE M93_TANTO_YOSAN (
     TAN_CD                 varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -1993,7 +1999,7 @@ CREATE TABLE M95_HIN_YOSAN (
     KAISYA_CD              varchar(10) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2087,7 +2093,7 @@ CREATE TABLE MR32_TOKSK_LOG (
     YSN_T_GAK              decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2170,7 +2176,7 @@ CREATE TABLE MR42_SIRSK_LOG (
     YAYOI_HJO              nvarchar(60) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2280,7 +2286,7 @@ CREATE TABLE MR52_HIN_LOG (
     ZAIKO_YOUHI            int DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2291,7 +2297,7 @@ CREATE TABLE R11_URINYUKN (
     TOKSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2302,7 +2308,7 @@ CREATE TABLE R12_SEIQ (
     TOKSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2315,7 +2321,7 @@ CREATE TABLE R13_KAISYU_YOTEI (
     YOTEI_YMD              varchar(8) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2326,7 +2332,7 @@ CREATE TABLE R14_URINYUKNMAE (
     TOKSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2337,7 +2343,7 @@ CREATE TABLE R21_SIRSHA (
     SIRSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2348,7 +2354,7 @@ CREATE TABLE R22_SIHA (
     SIRSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2361,7 +2367,7 @@ CREATE TABLE R23_KESAI_YOTEI (
     YOTEI_YMD              varchar(8) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2372,7 +2378,7 @@ CREATE TABLE R24_SIRSHAMAE (
     SIRSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 
@@ -2401,7 +2407,7 @@ CREATE TABLE R31_SOUKO_HIN (
     ZEIOFF                 decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT '',
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0,
     CONSTRAINT PK_R31_SOUKO_HIN PRIMARY KEY (KAISYA_CD, SOUKO_CD, HIN_CD, LOT_RENBAN, DEN_BNR_CD, DATA_NO, DENKU_CD)
 );
@@ -2508,7 +2514,7 @@ CREATE TABLE WLZ11_ZAIKO_1 (
     ZEN_ZAN_SUR            decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT ''
+    INPMAN                 varchar(20) DEFAULT ''
 );
 
 CREATE TABLE WLZ11_ZAIKO_2_LOT (
@@ -2579,7 +2585,7 @@ CREATE TABLE WLZ21_SONEKI (
     ZEN_ZAN_SUR_KEI_LOT    decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT ''
+    INPMAN                 varchar(20) DEFAULT ''
 );
 
 CREATE TABLE WLZ21_SONEKI_2 (
@@ -2607,7 +2613,7 @@ CREATE TABLE WLZ21_SONEKI_2 (
     ZEN_ZAN_SUR            decimal(19,4) DEFAULT 0,
     TRK_YMD                datetime,
     MNT_YMD                datetime,
-    INPMAN                 varchar(10) DEFAULT ''
+    INPMAN                 varchar(20) DEFAULT ''
 );
 
 CREATE TABLE WLZ31_TANALIST (
