@@ -493,7 +493,7 @@ Public Class FRM_LZ11_001
                     sv1.ColumnHeader.Cells(0, enmCol.HinCd).Text = gstrHIN_BNR6 & "ｺｰﾄﾞ"
                     sv1.ColumnHeader.Cells(0, enmCol.HinNm).Text = gstrHIN_BNR6 & "名"
                 Case Else
-                    If m_Joken.HinJun = HinNarabi.HinCd Then
+                    If m_Joken.HinJun = HinNarabi.Cd Then
                         sv1.ColumnHeader.Cells(0, enmCol.HinCd).Text = "商品コード"
                     Else
                         sv1.ColumnHeader.Cells(0, enmCol.HinCd).Text = "商品カナ"
@@ -546,11 +546,11 @@ Public Class FRM_LZ11_001
                         Exit Try
                     End If
 
-                    ' Main and Bnr1_2 to Bnr6_2 sheets are named with a full-width space. Other
+                    ' Hin and Bnr1 to Bnr6 sheets are named with a full-width space. Other
                     ' reports use the first row's GROUP_NM, falling back to the full-width space
                     ' when it is blank.
                     Select Case m_Joken.Tyohyo
-                        Case TyohyoSyu.Main, TyohyoSyu.Bnr1_2 To TyohyoSyu.Bnr6_2
+                        Case TyohyoSyu.Hin, TyohyoSyu.Bnr1 To TyohyoSyu.Bnr6
                             'シート名は全角スペース
                             svCopy.SheetName = CheckSameSheetNm(spdMain, "　", False, 0)
                         Case Else
@@ -599,13 +599,13 @@ Public Class FRM_LZ11_001
                             .Cells(crrRow2, enmCol.GrpCd).Text = dtWk.Rows(crrRow).Item("GROUP_CD").ToString    'グループコード
                             .Cells(crrRow2, enmCol.GrpNm).Text = dtWk.Rows(crrRow).Item("GROUP_NM").ToString    'グループ名
                             ' The code column shows MEISAI_CD, or HIN_KM with kana ordering.
-                            ' Bnr1_2 to Bnr6_2 always show MEISAI_CD.
+                            ' Bnr1 to Bnr6 always show MEISAI_CD.
                             Select Case m_Joken.Tyohyo
-                                Case TyohyoSyu.Main, TyohyoSyu.SoukoHin, TyohyoSyu.SoukoHinLot, _
-                                    TyohyoSyu.Bnr1, TyohyoSyu.Bnr2, TyohyoSyu.Bnr3, _
-                                    TyohyoSyu.Bnr4, TyohyoSyu.Bnr5, TyohyoSyu.Bnr6
+                                Case TyohyoSyu.Hin, TyohyoSyu.SoukoHin, TyohyoSyu.SoukoHinLot, _
+                                    TyohyoSyu.Bnr1Hin, TyohyoSyu.Bnr2Hin, TyohyoSyu.Bnr3Hin, _
+                                    TyohyoSyu.Bnr4Hin, TyohyoSyu.Bnr5Hin, TyohyoSyu.Bnr6Hin
 
-                                    If m_Joken.HinJun = HinNarabi.HinCd Then
+                                    If m_Joken.HinJun = HinNarabi.Cd Then
                                         .Cells(crrRow2, enmCol.HinCd).Text = dtWk.Rows(crrRow).Item("MEISAI_CD").ToString  '商品コード
                                     Else
                                         .Cells(crrRow2, enmCol.HinCd).Text = dtWk.Rows(crrRow).Item("HIN_KM").ToString  '商品カナ
@@ -661,7 +661,7 @@ Public Class FRM_LZ11_001
                                 Case GokeiRowFl.Meisai
                                     .Cells(.RowCount - 1, 0, .RowCount - 1, .ColumnCount - 1).BackColor = Color.LightGray
                                     .Cells(.RowCount - 1, 0, .RowCount - 1, .ColumnCount - 1).ForeColor = Color.Blue
-                                Case GokeiRowFl.SoukoHinGokei, GokeiRowFl.HinGokei
+                                Case GokeiRowFl.Gropu, GokeiRowFl.Kaisya
                                     .Cells(.RowCount - 1, 0, .RowCount - 1, .ColumnCount - 1).BackColor = gcolorGokeiBack
                                     .Cells(.RowCount - 1, 0, .RowCount - 1, .ColumnCount - 1).ForeColor = gcolorGokeiFore
                             End Select
@@ -671,7 +671,7 @@ Public Class FRM_LZ11_001
                         ' Pins the last row at the bottom while scrolling. For grouped reports,
                         ' the sheet of the last table pins its last two rows.
                         Select Case m_Joken.Tyohyo
-                            Case TyohyoSyu.Main, TyohyoSyu.Bnr1_2 To TyohyoSyu.Bnr6_2
+                            Case TyohyoSyu.Hin, TyohyoSyu.Bnr1 To TyohyoSyu.Bnr6
                                 .FrozenTrailingRowCount = 1
                             Case Else
                                 If idx = m_ds.Tables.Count - 1 Then
@@ -737,11 +737,11 @@ Public Class FRM_LZ11_001
 
             '倉庫
             Select Case m_Joken.Tyohyo
-                Case TyohyoSyu.Main, TyohyoSyu.Bnr1, _
-                        TyohyoSyu.Bnr2, TyohyoSyu.Bnr3, _
-                        TyohyoSyu.Bnr4, TyohyoSyu.Bnr5, TyohyoSyu.Bnr6, _
-                        TyohyoSyu.Bnr1_2, TyohyoSyu.Bnr2_2, TyohyoSyu.Bnr3_2, _
-                        TyohyoSyu.Bnr4_2, TyohyoSyu.Bnr5_2, TyohyoSyu.Bnr6_2
+                Case TyohyoSyu.Hin, TyohyoSyu.Bnr1Hin, _
+                        TyohyoSyu.Bnr2Hin, TyohyoSyu.Bnr3Hin, _
+                        TyohyoSyu.Bnr4Hin, TyohyoSyu.Bnr5Hin, TyohyoSyu.Bnr6Hin, _
+                        TyohyoSyu.Bnr1, TyohyoSyu.Bnr2, TyohyoSyu.Bnr3, _
+                        TyohyoSyu.Bnr4, TyohyoSyu.Bnr5, TyohyoSyu.Bnr6
                     wkSoukoCd = Trim(txtSoukoCd.Text)
                 ' For warehouse reports, the hidden GrpCd cell of the clicked row supplies the
                 ' warehouse. The other reports use the warehouse box.
@@ -1036,21 +1036,21 @@ Public Class FRM_LZ11_001
             m_ds = New DataSet
 
             Select Case m_Joken.Tyohyo
-                Case TyohyoSyu.Main         ' 倉庫集計ではなく、商品単位の総合計を表示したとき
+                Case TyohyoSyu.Hin         ' 倉庫集計ではなく、商品単位の総合計を表示したとき
                     ret = RTN_ERR
                     fncRet = GetData_Hin(m_ds, retMsg)
                 Case TyohyoSyu.SoukoHin
                     fncRet = GetData_SoukoHin(m_ds, retMsg)
                 Case TyohyoSyu.SoukoHinLot
                     fncRet = GetData_SoukoHinLot(m_ds, retMsg)
-                Case TyohyoSyu.Bnr1, TyohyoSyu.Bnr2, TyohyoSyu.Bnr3, TyohyoSyu.Bnr4, _
-                     TyohyoSyu.Bnr5, TyohyoSyu.Bnr6
-                    ' Bnr1 to Bnr6 map to numbers 1 to 6; for example Bnr3 gives (Bnr3 - Bnr1) + 1
-                    ' = 3. Bnr1_2 to Bnr6_2 use the same offset, which relies on the members being
+                Case TyohyoSyu.Bnr1Hin, TyohyoSyu.Bnr2Hin, TyohyoSyu.Bnr3Hin, TyohyoSyu.Bnr4Hin, _
+                     TyohyoSyu.Bnr5Hin, TyohyoSyu.Bnr6Hin
+                    ' Bnr1Hin to Bnr6Hin map to numbers 1 to 6; for example Bnr3Hin gives (Bnr3Hin - Bnr1Hin) + 1
+                    ' = 3. Bnr1 to Bnr6 use the same offset, which relies on the members being
                     ' consecutive.
-                    fncRet = GetData_BnrHin((m_Joken.Tyohyo - TyohyoSyu.Bnr1) + 1, m_ds, retMsg)
-                Case TyohyoSyu.Bnr1_2 To TyohyoSyu.Bnr6_2
-                    fncRet = GetData_Bnr((m_Joken.Tyohyo - TyohyoSyu.Bnr1_2) + 1, m_ds, retMsg)
+                    fncRet = GetData_BnrHin((m_Joken.Tyohyo - TyohyoSyu.Bnr1Hin) + 1, m_ds, retMsg)
+                Case TyohyoSyu.Bnr1 To TyohyoSyu.Bnr6
+                    fncRet = GetData_Bnr((m_Joken.Tyohyo - TyohyoSyu.Bnr1) + 1, m_ds, retMsg)
             End Select
 
             ' Only a negative result stops here.
@@ -1072,11 +1072,11 @@ Public Class FRM_LZ11_001
             If m_Joken.Keta <> "" Then
                 '商品単位の合計
                 Select Case m_Joken.Tyohyo
-                    ' Keta merging is skipped for the lot report and for Bnr1_2 to Bnr6_2.
-                    Case TyohyoSyu.Main, _
+                    ' Keta merging is skipped for the lot report and for Bnr1 to Bnr6.
+                    Case TyohyoSyu.Hin, _
                          TyohyoSyu.SoukoHin, _
-                         TyohyoSyu.Bnr1, TyohyoSyu.Bnr2, TyohyoSyu.Bnr3, _
-                         TyohyoSyu.Bnr4, TyohyoSyu.Bnr5, TyohyoSyu.Bnr6
+                         TyohyoSyu.Bnr1Hin, TyohyoSyu.Bnr2Hin, TyohyoSyu.Bnr3Hin, _
+                         TyohyoSyu.Bnr4Hin, TyohyoSyu.Bnr5Hin, TyohyoSyu.Bnr6Hin
 
                         EditData_KetaSyukei()
                 End Select
@@ -1349,7 +1349,7 @@ Public Class FRM_LZ11_001
                             .Cell("**作成日", 0, 0).Value = Now.ToString("yyyy/MM/dd", System.Globalization.DateTimeFormatInfo.InvariantInfo) & "作成"
                             .Cell("**グループコード", 0, 0).Value = dt.Rows(0).Item("GROUP_CD")        '並び順が「商品台帳」以外の場合使用
                             .Cell("**グループ略名", 0, 0).Value = dt.Rows(0).Item("GROUP_NM")        '並び順が「商品台帳」以外の場合使用
-                            If m_Joken.HinJun = HinNarabi.HinCd Then
+                            If m_Joken.HinJun = HinNarabi.Cd Then
                                 .Cell("**商品コードタイトル", 0, 0).Value = "商品コード"
                             Else
                                 .Cell("**商品コードタイトル", 0, 0).Value = "商品カナ"

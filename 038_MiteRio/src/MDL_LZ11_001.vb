@@ -1712,7 +1712,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" HN.SIYO_KBN, ")
             ' EditData_Tanka matches these label texts, so keep both in step. A costing method not
             ' listed becomes 'なし', and FncMakeWk1_ZaikoTanka gives it TANKA 0.
-            strSql.AppendLine(" (CASE HN.TANA_HOU WHEN " & FKDef.genmHenkanTanhajime.Kihon & " THEN '標準原価' WHEN " & FKDef.genmHenkanTanhajime.Sisyo_Saisin & " THEN '最終仕入' WHEN " & FKDef.genmHenkanTanhajime.Kuso_IdouHeikin & " THEN '倉庫移動平均' WHEN " & FKDef.genmHenkanTanhajime.Zaiko & " THEN '在庫単価' ELSE 'なし' END) AS TANA_HOU_NM,")
+            strSql.AppendLine(" (CASE HN.TANA_HOU WHEN " & FKDef.genmTanaHou.StandardCost & " THEN '標準原価' WHEN " & FKDef.genmTanaHou.LastSir & " THEN '最終仕入' WHEN " & FKDef.genmTanaHou.SoukoMovingAvg & " THEN '倉庫移動平均' WHEN " & FKDef.genmTanaHou.ZaikoTnk & " THEN '在庫単価' ELSE 'なし' END) AS TANA_HOU_NM,")
 
             ' The carried balance is written to ZEN_ZAN_* and also to ST_KAZN_*. ZEN_ZAN_* is
             ' later increased by FncMakeWk1_ZenZanSur, while ST_KAZN_* stays as the base for the
@@ -1751,8 +1751,8 @@ Module MDL_LZ11_001
 
             strSql.AppendLine("WHERE ")
             ' Only products that count toward stock (ZAIKO_YOUHI Plus) and carry no lot.
-            strSql.AppendLine(" HN.ZAIKO_YOUHI = " & FKDef.genmZaikoYouhi.Plus & " AND")
-            strSql.AppendLine(" HN.LOT_FL = " & FKDef.genmLotFl.Non & " AND")
+            strSql.AppendLine(" HN.ZAIKO_YOUHI = " & FKDef.genmZaikoYouhi.Need & " AND")
+            strSql.AppendLine(" HN.LOT_FL = " & FKDef.genmLotFl.Normal & " AND")
 
             ' An empty condition means no filter. The product code bounds are inclusive.
             If m_Joken.HinCdFr <> "" Then
@@ -1856,9 +1856,9 @@ Module MDL_LZ11_001
                 strSql.AppendLine(" D31_SIR_HD AS SH ")
                 strSql.AppendLine(" INNER JOIN D32_SIR_BD AS SB ON ")
                 If lCnt = 0 Then
-                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.Moto & " AND")
+                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.parSur & " AND")
                 Else
-                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.Ura1 & " AND")
+                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.parCase & " AND")
                 End If
 
                 strSql.AppendLine(" SH.DATA_NO = SB.DATA_NO AND ")
@@ -1870,7 +1870,7 @@ Module MDL_LZ11_001
 
                 strSql.AppendLine(" INNER JOIN WLZ11_ZAIKO_1 AS WK ON ")
                 ' Only rows costed by last purchase price take part.
-                strSql.AppendLine(" WK.TANA_HOU = " & FKDef.genmHenkanTanhajime.Sisyo_Saisin & " AND")
+                strSql.AppendLine(" WK.TANA_HOU = " & FKDef.genmTanaHou.LastSir & " AND")
                 strSql.AppendLine(" WK.TANID = '" & gstrTanmatu & "' AND ")
                 strSql.AppendLine(" WK.HIN_CD = SB.HIN_CD AND ")
                 strSql.AppendLine(" WK.SOUKO_CD = SB.SOUKO_CD AND  ")
@@ -1953,9 +1953,9 @@ Module MDL_LZ11_001
                 strSql.AppendLine(" D31_SIR_HD AS SH ")
                 strSql.AppendLine(" INNER JOIN D32_SIR_BD AS SB ON ")
                 If lCnt = 0 Then
-                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.Moto & " AND")
+                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.parSur & " AND")
                 Else
-                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.Ura1 & " AND")
+                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.parCase & " AND")
                 End If
                 strSql.AppendLine(" SH.DATA_NO = SB.DATA_NO AND SH.KAISYA_CD = SB.KAISYA_CD ")
 
@@ -1968,9 +1968,9 @@ Module MDL_LZ11_001
                 strSql.AppendLine(" D31_SIR_HD AS SH ")
                 strSql.AppendLine(" INNER JOIN D32_SIR_BD AS SB ON ")
                 If lCnt = 0 Then
-                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.Moto & " AND")
+                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.parSur & " AND")
                 Else
-                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.Ura1 & " AND")
+                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.parCase & " AND")
                 End If
 
                 strSql.AppendLine(" SH.DATA_NO = SB.DATA_NO AND SB.KAISYA_CD = '" & gstrKaiCd & "' ")
@@ -1980,7 +1980,7 @@ Module MDL_LZ11_001
                 strSql.AppendLine(" DN.DENKU_CD = SB.DENKU_CD AND DN.KAISYA_CD = '" & gstrKaiCd & "' ")
 
                 strSql.AppendLine(" INNER JOIN WLZ11_ZAIKO_1 AS WK ON ")
-                strSql.AppendLine(" WK.TANA_HOU = " & FKDef.genmHenkanTanhajime.Sisyo_Saisin & " AND")
+                strSql.AppendLine(" WK.TANA_HOU = " & FKDef.genmTanaHou.LastSir & " AND")
                 If lCnt = 0 Then
                     ' Rows without a last purchase date are left out.
                     strSql.AppendLine(" RTRIM(WK.LSR_SIR_YMD) <> '' AND")
@@ -2075,9 +2075,9 @@ Module MDL_LZ11_001
                 strSql.AppendLine(" D31_SIR_HD AS SH ")
                 strSql.AppendLine(" INNER JOIN D32_SIR_BD AS SB ON ")
                 If lCnt = 0 Then
-                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.Moto & " AND")
+                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.parSur & " AND")
                 Else
-                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.Ura1 & " AND")
+                    strSql.AppendLine(" SB.TANKA_FL = " & FKDef.genmTankaFl.parCase & " AND")
                 End If
 
                 strSql.AppendLine(" SH.DATA_NO = SB.DATA_NO AND SB.KAISYA_CD = '" & gstrKaiCd & "' ")
@@ -2087,7 +2087,7 @@ Module MDL_LZ11_001
                 strSql.AppendLine(" DN.DENKU_CD = SB.DENKU_CD AND DN.KAISYA_CD = '" & gstrKaiCd & "' ")
 
                 strSql.AppendLine(" INNER JOIN WLZ11_ZAIKO_1 AS WK ON ")
-                strSql.AppendLine(" WK.TANA_HOU = " & FKDef.genmHenkanTanhajime.Sisyo_Saisin & " AND")
+                strSql.AppendLine(" WK.TANA_HOU = " & FKDef.genmTanaHou.LastSir & " AND")
 
                 If lCnt = 0 Then
                     strSql.AppendLine(" RTRIM(WK.LSR_DATA_NO) <> 0 AND")
@@ -2164,7 +2164,7 @@ Module MDL_LZ11_001
             strSql.AppendLine("  SH.DATA_NO = SB.DATA_NO AND ")
             strSql.AppendLine("  SH.KAISYA_CD = SB.KAISYA_CD ")
             strSql.AppendLine("WHERE")
-            strSql.AppendLine(" WK1.TANA_HOU = " & FKDef.genmHenkanTanhajime.Sisyo_Saisin & " AND")
+            strSql.AppendLine(" WK1.TANA_HOU = " & FKDef.genmTanaHou.LastSir & " AND")
             strSql.AppendLine(" WK1.TANID = '" & gstrTanmatu & "' AND WK1.KAISYA_CD = '" & gstrKaiCd & "' ")
             If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの最終仕入単価更新に失敗しました。（数量）"
@@ -2365,7 +2365,7 @@ Module MDL_LZ11_001
             strSql.AppendLine("FROM")
             strSql.AppendLine(" R31_SOUKO_HIN AS SHR ")
             strSql.AppendLine(" INNER JOIN WLZ11_ZAIKO_1 AS WK ON ")
-            strSql.AppendLine(" WK.TANA_HOU = " & FKDef.genmHenkanTanhajime.Kuso_IdouHeikin & " AND")
+            strSql.AppendLine(" WK.TANA_HOU = " & FKDef.genmTanaHou.SoukoMovingAvg & " AND")
             strSql.AppendLine(" WK.SOUKO_CD = SHR.SOUKO_CD AND ")
             strSql.AppendLine(" WK.HIN_CD = SHR.HIN_CD AND ")
             strSql.AppendLine(" WK.TANID = '" & gstrTanmatu & "' AND WK.KAISYA_CD = '" & gstrKaiCd & "' ")
@@ -2448,7 +2448,7 @@ Module MDL_LZ11_001
             strSql.AppendLine("END")
             strSql.AppendLine(") ")
             strSql.AppendLine("WHERE")
-            strSql.AppendLine(" TANA_HOU = " & FKDef.genmHenkanTanhajime.Kuso_IdouHeikin & " AND")
+            strSql.AppendLine(" TANA_HOU = " & FKDef.genmTanaHou.SoukoMovingAvg & " AND")
             strSql.AppendLine(" TANID = '" & gstrTanmatu & "' AND KAISYA_CD = '" & gstrKaiCd & "' ")
 
             If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
@@ -2488,16 +2488,16 @@ Module MDL_LZ11_001
             strSql.AppendLine("UPDATE WLZ11_ZAIKO_1 SET")
             strSql.AppendLine(" TANKA = (")
             strSql.AppendLine("CASE TANA_HOU")
-            strSql.AppendLine(" WHEN " & FKDef.genmHenkanTanhajime.Kihon & " THEN HGEN_TNK_NUKI")
-            strSql.AppendLine(" WHEN " & FKDef.genmHenkanTanhajime.Zaiko & " THEN ZAIKO_TNK_NUKI")
-            strSql.AppendLine(" WHEN " & FKDef.genmHenkanTanhajime.Sisyo_Saisin & " THEN (")
+            strSql.AppendLine(" WHEN " & FKDef.genmTanaHou.StandardCost & " THEN HGEN_TNK_NUKI")
+            strSql.AppendLine(" WHEN " & FKDef.genmTanaHou.ZaikoTnk & " THEN ZAIKO_TNK_NUKI")
+            strSql.AppendLine(" WHEN " & FKDef.genmTanaHou.LastSir & " THEN (")
             strSql.AppendLine("CASE LSR_TANKA")
             ' 0 means no last purchase price was found, so standard cost is used.
             strSql.AppendLine(" WHEN 0 THEN HGEN_TNK_NUKI")
             strSql.AppendLine(" ELSE LSR_TANKA ")
             strSql.AppendLine("END")
             strSql.AppendLine(" )")
-            strSql.AppendLine(" WHEN " & FKDef.genmHenkanTanhajime.Kuso_IdouHeikin & " THEN (")
+            strSql.AppendLine(" WHEN " & FKDef.genmTanaHou.SoukoMovingAvg & " THEN (")
             strSql.AppendLine("CASE AVG_TANKA")
             ' A zero average price falls back to standard cost.
             strSql.AppendLine(" WHEN 0 THEN HGEN_TNK_NUKI")
@@ -2749,7 +2749,7 @@ Module MDL_LZ11_001
             ' Closing amount = quantity × TANKA, e.g. 140 × 106.5 = 14910.
             strSql.AppendLine(" KON_ZAN_KIN = (KON_ZAN_SUR * TANKA) ")
             strSql.AppendLine("WHERE")
-            strSql.AppendLine(" TANA_HOU <> " & FKDef.genmHenkanTanhajime.Kuso_IdouHeikin & " AND")
+            strSql.AppendLine(" TANA_HOU <> " & FKDef.genmTanaHou.SoukoMovingAvg & " AND")
             strSql.AppendLine(" TANID = '" & gstrTanmatu & "' AND KAISYA_CD = '" & gstrKaiCd & "'")
 
             If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
@@ -2765,7 +2765,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" KON_ZAN_KIN = (CASE WHEN KON_ZAN_SUR = 0 THEN 0 ELSE (ST_KAZN_KIN_NUKI + AVG_RUI_ZEIOFF) END) ")
 
             strSql.AppendLine("WHERE")
-            strSql.AppendLine(" TANA_HOU = " & FKDef.genmHenkanTanhajime.Kuso_IdouHeikin & " AND")
+            strSql.AppendLine(" TANA_HOU = " & FKDef.genmTanaHou.SoukoMovingAvg & " AND")
             strSql.AppendLine(" TANID = '" & gstrTanmatu & "' AND KAISYA_CD = '" & gstrKaiCd & "'")
 
             If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
@@ -3107,7 +3107,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" LEFT JOIN M52_HIN AS HN ON HN.HIN_CD = A.HIN_CD AND HN.KAISYA_CD = '" & gstrKaiCd & "' ")
 
             strSql.AppendLine("WHERE ")
-            strSql.AppendLine(" HN.ZAIKO_YOUHI = " & FKDef.genmZaikoYouhi.Plus & " AND")
+            strSql.AppendLine(" HN.ZAIKO_YOUHI = " & FKDef.genmZaikoYouhi.Need & " AND")
             strSql.AppendLine(" HN.LOT_FL = " & FKDef.genmLotFl.Lot & " AND")
 
             For i As Integer = 1 To 6
