@@ -213,7 +213,7 @@ Partial Public Class CustomerEntryForm
         Me.Label24 = NewTitle(Me.Panel2, "Label24", "入力担当者", 926, 8, 76)
         Me.lblInpman = NewValueLabel(Me.Panel2, "lblInpman", 1004, 5, 60)
         Me.Label25 = NewTitle(Me.Panel2, "Label25", "更新回数", 1074, 8, 64)
-        Me.lblCnter = NewValueLabel(Me.Panel2, "lblCnter", 1140, 5, 60)
+        Me.lblCnter = NewValueLabel(Me.Panel2, "lblCnter", 1140, 5, 80)
         Me.lblCnter.TextAlign = ContentAlignment.MiddleRight
 
         InitKobetuKihon()

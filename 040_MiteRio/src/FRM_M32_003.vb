@@ -61,9 +61,9 @@ Public Class FRM_M32_003
         Me.pnlSime = New Panel()
         Me.pnlSime.SetBounds(110, y - 3, 260, 24)
         Me.Controls.Add(Me.pnlSime)
-        Me.radSimeTuki = NewRadio("radSimeTuki", "月締", 0)
-        Me.radSimeSyu = NewRadio("radSimeSyu", "週締", 70)
-        Me.radSimeTudo = NewRadio("radSimeTudo", "都度請求", 140)
+        Me.radSimeTuki = NewRadio("radSimeTuki", "月締", 0, 68)
+        Me.radSimeSyu = NewRadio("radSimeSyu", "週締", 70, 68)
+        Me.radSimeTudo = NewRadio("radSimeTudo", "都度請求", 140, 110)
         y += 30
         AddTitle("回収方法(都度)", 12, y)
         Me.txtKaisyuCdTudo = NewKaisyu("txtKaisyuCdTudo", 110, y, Me.lblKaisyuNmTudo)
@@ -109,7 +109,7 @@ Public Class FRM_M32_003
         Me.FormBorderStyle = FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.StartPosition = FormStartPosition.CenterParent
+        Me.StartPosition = FormStartPosition.CenterScreen
         Me.CancelButton = Me.btnCancel
         Me.ResumeLayout(False)
     End Sub
@@ -121,11 +121,11 @@ Public Class FRM_M32_003
         Me.Controls.Add(lbl)
     End Sub
 
-    Private Function NewRadio(ByVal PI_Name As String, ByVal PI_Text As String, ByVal PI_X As Integer) As Ctl_ColorRadio
+    Private Function NewRadio(ByVal PI_Name As String, ByVal PI_Text As String, ByVal PI_X As Integer, ByVal PI_Width As Integer) As Ctl_ColorRadio
         Dim rad As New Ctl_ColorRadio()
         rad.Name = PI_Name
         rad.Text = PI_Text
-        rad.SetBounds(PI_X, 2, 68, 20)
+        rad.SetBounds(PI_X, 2, PI_Width, 20)
         Me.pnlSime.Controls.Add(rad)
         Return rad
     End Function

@@ -325,7 +325,9 @@ Partial Public Class CustomerEntryForm
                                       txtItiranNum.KeyDown, txtItiranNum.KeyDownArrow, txtItiranDate.KeyDown,
                                       txtItiranMstCd.KeyDown,
                                       txtItiranStr.KeyDown,
-                                      cboItiranCombo.KeyDown
+                                      cboItiranCombo.KeyDown,
+                                      cboItiranKeisyoNm.KeyDown, cboItiranNyukinGrpKbn.KeyDown,
+                                      txtItiranYayoiHjo.KeyDown, txtItiranBugyoTorisk.KeyDown, txtItiranDaijinHjo.KeyDown
         FncItiranKeyDown(sender, e)
     End Sub
 
