@@ -33,7 +33,8 @@ Public Module Com08
 
     ''' <summary>
     ''' マクロブック PI_Dir\PI_File を開いてマクロ PI_Macro を引数 PI_Args で実行する。マクロは作成済みの
-    ''' ファイル PI_OutPath を編集する。0 または -255（PO_ErrMsg）。
+    ''' ファイル PI_OutPath を編集する。0 または -255（PO_ErrMsg）。PI_File は "\FkHb_HenkanMacro.xlsm" のように
+    ''' 区切りから始めて渡される。
     ''' </summary>
     Public Function COM08_RunMacro2(ByVal PI_Dir As String, ByVal PI_File As String, ByVal PI_Macro As String,
                                     ByVal PI_OutPath As String, ByRef PO_ErrMsg As String, ByVal PI_Args As String()) As Integer
@@ -42,7 +43,7 @@ Public Module Com08
             PO_ErrMsg = "編集するファイルがありません" & vbCrLf & PI_OutPath
             Return -255
         End If
-        Return RunMacro(Path.Combine(PI_Dir, PI_File), PI_Macro, PI_Args, PO_ErrMsg)
+        Return RunMacro(Path.Combine(PI_Dir, PI_File.TrimStart("\"c, "/"c)), PI_Macro, PI_Args, PO_ErrMsg)
     End Function
 
     ''' <summary>
