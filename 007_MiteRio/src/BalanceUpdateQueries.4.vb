@@ -48,7 +48,7 @@ Partial Module BalanceUpdateQueries
 
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -108,7 +108,7 @@ Partial Module BalanceUpdateQueries
 
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高数量(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -168,7 +168,7 @@ Partial Module BalanceUpdateQueries
 
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -225,7 +225,7 @@ Partial Module BalanceUpdateQueries
 
             strSQL.AppendLine(" ) ,0)")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -282,7 +282,7 @@ Partial Module BalanceUpdateQueries
 
             strSQL.AppendLine(" ) ,0)")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高数量(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -359,7 +359,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" ) ,0)")
 
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -435,7 +435,7 @@ Partial Module BalanceUpdateQueries
 
             strSQL.AppendLine(" ) ,0)")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -477,7 +477,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" KAISYA_CD ='" & gstrKaiCd & "'")
 
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -519,7 +519,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" KAISYA_CD ='" & gstrKaiCd & "'")
 
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -603,7 +603,7 @@ Partial Module BalanceUpdateQueries
                 strSQL.AppendLine("  AND WK.HIN_CD=URI_DATA.HIN_CD")
 
 
-                If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
+                If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
                     PO_ErrMsg = "商品損益ワーク売上数量の更新に失敗しました。"
                     Exit Function
                 End If

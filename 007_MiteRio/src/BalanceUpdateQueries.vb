@@ -148,16 +148,16 @@ Partial Module BalanceUpdateQueries
             If m_Joken.Ritubasui = True Then
                 If m_Joken.RituSwitch = 0 Then
                     If m_Joken.NyuSyu Then
-                        l_sql.AppendLine(" ROUND(ISNULL((URI_KIN-(ZEN_ZAN_KIN + SIR_KIN + NYUSYU_KIN + PRD_KIN - KON_ZAN_KIN))/NULLIF(URI_KIN,0),0),3)*100 >=" & m_Joken.Ritu & " ")
+                        l_sql.AppendLine(" ROUND(ISNULL((URI_KIN-(ZEN_ZAN_KIN + SIR_KIN + NYUSYU_KIN + PRD_KIN - KON_ZAN_KIN))/NULLIF(URI_KIN,0),0),3)*100 >=" & m_Joken.Ritu & " AND")
                     Else
-                        l_sql.AppendLine(" ROUND(ISNULL((URI_KIN-(ZEN_ZAN_KIN + SIR_KIN - KON_ZAN_KIN))/NULLIF(URI_KIN,0),0),3)*100 >=" & m_Joken.Ritu & " ")
+                        l_sql.AppendLine(" ROUND(ISNULL((URI_KIN-(ZEN_ZAN_KIN + SIR_KIN - KON_ZAN_KIN))/NULLIF(URI_KIN,0),0),3)*100 >=" & m_Joken.Ritu & " AND")
                     End If
 
                 Else
                     If m_Joken.NyuSyu Then
-                        l_sql.AppendLine(" ROUND(ISNULL((URI_KIN-(ZEN_ZAN_KIN + SIR_KIN + NYUSYU_KIN + PRD_KIN - KON_ZAN_KIN))/NULLIF(URI_KIN,0),0),3)*100 <=" & m_Joken.Ritu & " ")
+                        l_sql.AppendLine(" ROUND(ISNULL((URI_KIN-(ZEN_ZAN_KIN + SIR_KIN + NYUSYU_KIN + PRD_KIN - KON_ZAN_KIN))/NULLIF(URI_KIN,0),0),3)*100 <=" & m_Joken.Ritu & " AND")
                     Else
-                        l_sql.AppendLine(" ROUND(ISNULL((URI_KIN-(ZEN_ZAN_KIN + SIR_KIN - KON_ZAN_KIN))/NULLIF(URI_KIN,0),0),3)*100 <=" & m_Joken.Ritu & " ")
+                        l_sql.AppendLine(" ROUND(ISNULL((URI_KIN-(ZEN_ZAN_KIN + SIR_KIN - KON_ZAN_KIN))/NULLIF(URI_KIN,0),0),3)*100 <=" & m_Joken.Ritu & " AND")
                     End If
                 End If
             End If

@@ -531,7 +531,7 @@ Partial Public Class ProductProfitListForm
 
             '先頭シート　表示
             If spdMain.Sheets.Count > 4 Then
-                spdMain.ActiveSheet = spdMain.Sheets(0)
+                spdMain.ActiveSheet = spdMain.Sheets(4)
                 spdMain.ActiveSheet.SetActiveCell(0, 1)
                 ' Scrolls row 0 to the top-left first, then moves the cursor to column 0 without
                 ' scrolling again.
