@@ -2520,6 +2520,7 @@ CREATE TABLE WLZ11_ZAIKO_2_LOT (
     KON_ZAN_JUR            decimal(19,4) DEFAULT 0,
     KON_ZAN_KIN            decimal(19,4) DEFAULT 0,
     KON_ZAN_SUR            decimal(19,4) DEFAULT 0,
+    LAST_SIR_YMD           varchar(8) DEFAULT '',
     LAST_URI_YMD           varchar(8) DEFAULT '',
     LOT_IN_YMD             varchar(8) DEFAULT '',
     LOT_NO                 nvarchar(40) DEFAULT '',
