@@ -2,7 +2,8 @@
 -- Every table and column that the programs read or write. Dates are yyyyMMdd strings; TRK_YMD,
 -- MNT_YMD and CHG_YMD hold date-times; amounts and quantities are decimal. Columns default to
 -- '' or 0 so that rows written with part of the columns read back without NULLs. Primary keys
--- are the columns the code addresses one row by; history (…_LOG) and work (W…) tables have none.
+-- are the columns the code addresses one row by; history (…_LOG) and work (W…) tables, and the
+-- tables that only the code change (F70) and the product delete touch, have none.
 -- db/start.sh loads this file, then db/seed.sql.
 
 CREATE TABLE C01_KAISYA (
