@@ -40,7 +40,7 @@ Public Class FRM_LZ31_001
                     ' CStr of an enum gives its number, so this compares with "2". The value
                     ' stored by FormClosing must be the number, not the name.
                     Me.WindowState = FormWindowState.Maximized
-                ElseIf strvalue <> CStr(FormWindowState.Normal) Then
+                ElseIf strvalue <> CStr(FormWindowState.Minimized) Then
                     'iniファイルに書き込む対象は最小化されたときにnormalにする。
                     '最小化を記憶してiniファイルに書くと、2回めからこのフォームだけ開かなくなる。
                     'このメソッドの中で他の前処理用フォームに制御が移ることは無いため、ここでコードを
@@ -699,7 +699,7 @@ Public Class FRM_LZ31_001
             Application.DoEvents()
 
             '中止
-            If Me.m_frmSyori.CancelClicked = True Then
+            If m_frmSyori.CancelClicked = True Then
                 ' Reached only if cancel was clicked by the time the fetch ended. The DoEvents
                 ' above lets the progress form process that click.
                 strErrMsg = "処理を中止しました。"
@@ -714,7 +714,7 @@ Public Class FRM_LZ31_001
             If strErrMsg <> "" Then
                 ' Matched on the exact text, so this wording and the message set by the data fetch
                 ' must stay identical. Only that message gets the Information icon.
-                If strErrMsg = "指定した倉庫、棚卸日の棚卸データはありませんでした" Then
+                If strErrMsg = "指定した倉庫、棚卸日での棚卸データはありませんでした" Then
                     MessageBox.Show(strErrMsg, C_XLS_SHEET_NM_TANA, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Else
                     MessageBox.Show(strErrMsg, C_XLS_SHEET_NM_TANA, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -866,7 +866,7 @@ Public Class FRM_LZ31_001
                 'メッセージキュー呼び出し　2017/08
                 Application.DoEvents()
                 '中止
-                If Me.m_frmSyori.CancelClicked = True Then
+                If m_frmSyori.CancelClicked = True Then
                     ' Cancel is checked once per table. Sheets added before the cancel stay in the
                     ' grid, but the caller exits before making the grid visible.
                     strErrMsg = "処理を中止しました。"
@@ -1384,7 +1384,7 @@ Public Class FRM_LZ31_001
                 'メッセージキュー呼び出し
                 Application.DoEvents()
                 '中止
-                If Me.m_frmSyori.CancelClicked = True Then
+                If m_frmSyori.CancelClicked = True Then
                     strErrMsg = "処理を中止しました。"
                     Exit Try
                 End If
