@@ -1254,7 +1254,7 @@ Module MDL_LZ12_001
 
             '倉庫
             If MDL_LZ12_Main.m_Joken.SoukoCd <> "" Then
-                m_Sql.AppendLine(" H.SYUSOUKO_CD = '" & Com06.Com06_ForSql(MDL_LZ12_Main.m_Joken.SoukoCd, False) & "' AND")
+                m_Sql.AppendLine(" H.IDOSOUKO_CD = '" & Com06.Com06_ForSql(MDL_LZ12_Main.m_Joken.SoukoCd, False) & "' AND")
 
             End If
 
@@ -1420,7 +1420,7 @@ Module MDL_LZ12_001
 
             '倉庫
             If MDL_LZ12_Main.m_Joken.SoukoCd <> "" Then
-                m_Sql.AppendLine(" H.SYUSOUKO_CD = '" & Com06.Com06_ForSql(MDL_LZ12_Main.m_Joken.SoukoCd, False) & "' AND")
+                m_Sql.AppendLine(" H.IDOSOUKO_CD = '" & Com06.Com06_ForSql(MDL_LZ12_Main.m_Joken.SoukoCd, False) & "' AND")
 
             End If
 
