@@ -804,13 +804,14 @@ Module MDL_LZ14_001
             l_Sql.AppendLine(" 4 AS SORT_KEY,")                     'ソート順
             l_Sql.AppendLine(" '711_KeiyuIn' AS DATA_TYPE,")                'データ区分
             ' For a 710 transfer with different dates, this row books the receipt under
-            ' IDOSOUKO_CD on IN_YMD, and ReadNsk_KeiyuSyukko books the issue under the same
-            ' warehouse on OUT_YMD. Over a span holding both dates the warehouse nets to zero.
+            ' IDOSOUKO_CD on OUT_YMD, when the goods leave the sender, and ReadNsk_KeiyuSyukko
+            ' books the issue under the same warehouse on IN_YMD, as the stock ledger posts them.
+            ' Over a span holding both dates the warehouse nets to zero.
             ' Example: 10 in and 10 out leaves no change.
             l_Sql.AppendLine(" H.IDOSOUKO_CD AS SOUKO_CD, ")                       '移動元＝倉庫（経由）
             l_Sql.AppendLine(" B.HIN_CD, ")                         '品コード
             l_Sql.AppendLine(" '' AS HIN_KM, ")
-            l_Sql.AppendLine(" H.IN_YMD AS YMD, ")
+            l_Sql.AppendLine(" H.OUT_YMD AS YMD, ")
             l_Sql.AppendLine(" H.DATA_NO,")                         'データ№
             l_Sql.AppendLine(" H.DEN_NO,")                          '伝票№
             l_Sql.AppendLine(" B.LINE_NO,")                           '行№
@@ -877,12 +878,12 @@ Module MDL_LZ14_001
             ' Transfers whose IN_YMD equals OUT_YMD are left out here. They appear only as the
             ' receipt and issue pair from ReadNsk_Nyuko and ReadNsk_Syukko, which both take 710.
             l_Sql.AppendLine(" H.IN_YMD <> H.OUT_YMD AND ")     '入庫と出庫日が異なる経由明細はここで出力
-            ' The period is tested on DEN_YMD while YMD shows IN_YMD, so a row can carry a YMD
+            ' The period is tested on DEN_YMD while YMD shows OUT_YMD, so a row can carry a YMD
             ' outside KikanFr to KikanTo.
             l_Sql.AppendLine(" (H.DEN_YMD BETWEEN '" & Com06.Com06_ForSql(m_Joken.KikanFr, False) & "' AND '" & Com06.Com06_ForSql(m_Joken.KikanTo, False) & "') AND")
-            ' The warehouse filter compares SYUSOUKO_CD, not the IDOSOUKO_CD the row is reported
-            ' under. The business-site filter goes through SO, which is joined on IDOSOUKO_CD.
-            If m_Joken.SoukoCd <> "" Then l_Sql.AppendLine(" H.SYUSOUKO_CD = '" & Com06.Com06_ForSql(m_Joken.SoukoCd, False) & "' AND")
+            ' The warehouse filter compares IDOSOUKO_CD, the warehouse the row is reported under.
+            ' The business-site filter goes through SO, which is joined on IDOSOUKO_CD.
+            If m_Joken.SoukoCd <> "" Then l_Sql.AppendLine(" H.IDOSOUKO_CD = '" & Com06.Com06_ForSql(m_Joken.SoukoCd, False) & "' AND")
             If m_Joken.SokJigyouCd <> "" Then l_Sql.AppendLine(" SO.JIGYOU_CD = '" & Com06.Com06_ForSql(m_Joken.SokJigyouCd, False) & "' AND")
             If m_Joken.HinCd <> "" Then l_Sql.AppendLine(" B.HIN_CD = '" & Com06.Com06_ForSql(m_Joken.HinCd, False) & "' AND")
             If m_Joken.LotNo <> "" Then l_Sql.AppendLine(" B.LOT_NO = '" & Com06.Com06_ForSql(m_Joken.LotNo, False) & "' AND")
@@ -928,11 +929,11 @@ Module MDL_LZ14_001
             l_Sql.AppendLine(" 4 AS SORT_KEY,")                     'ソート順
             l_Sql.AppendLine(" '712_KeiyuOut' AS DATA_TYPE,")                'データ区分
             ' This is the issue half of the same transfer, under the same IDOSOUKO_CD and dated
-            ' OUT_YMD. DATA_TYPE 712_KeiyuOut keeps it apart from plain 712 issues.
+            ' IN_YMD. DATA_TYPE 712_KeiyuOut keeps it apart from plain 712 issues.
             l_Sql.AppendLine(" H.IDOSOUKO_CD AS SOUKO_CD, ")                       '移動元＝倉庫（経由）
             l_Sql.AppendLine(" B.HIN_CD, ")                         '品コード
             l_Sql.AppendLine(" '' AS HIN_KM, ")
-            l_Sql.AppendLine(" H.OUT_YMD AS YMD, ")
+            l_Sql.AppendLine(" H.IN_YMD AS YMD, ")
             l_Sql.AppendLine(" H.DATA_NO,")                         'データ№
             l_Sql.AppendLine(" H.DEN_NO,")                          '伝票№
             l_Sql.AppendLine(" B.LINE_NO,")                           '行№
@@ -995,7 +996,7 @@ Module MDL_LZ14_001
             ' The period, warehouse and slip conditions match those of ReadNsk_KeiyuNyuko, so both
             ' halves of a transfer are picked or dropped together. Keep the two reads in step.
             l_Sql.AppendLine(" (H.DEN_YMD BETWEEN '" & Com06.Com06_ForSql(m_Joken.KikanFr, False) & "' AND '" & Com06.Com06_ForSql(m_Joken.KikanTo, False) & "') AND")
-            If m_Joken.SoukoCd <> "" Then l_Sql.AppendLine(" H.SYUSOUKO_CD = '" & Com06.Com06_ForSql(m_Joken.SoukoCd, False) & "' AND")
+            If m_Joken.SoukoCd <> "" Then l_Sql.AppendLine(" H.IDOSOUKO_CD = '" & Com06.Com06_ForSql(m_Joken.SoukoCd, False) & "' AND")
             If m_Joken.SokJigyouCd <> "" Then l_Sql.AppendLine(" SO.JIGYOU_CD = '" & Com06.Com06_ForSql(m_Joken.SokJigyouCd, False) & "' AND")
             If m_Joken.HinCd <> "" Then l_Sql.AppendLine(" B.HIN_CD = '" & Com06.Com06_ForSql(m_Joken.HinCd, False) & "' AND")
             If m_Joken.LotNo <> "" Then l_Sql.AppendLine(" B.LOT_NO = '" & Com06.Com06_ForSql(m_Joken.LotNo, False) & "' AND")
