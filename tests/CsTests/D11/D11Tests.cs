@@ -25,14 +25,16 @@ namespace MiteRio.Tests.D11
             Exec("INSERT INTO M27_TIKU (KAISYA_CD, TIKU_CD, TIKU_NM) VALUES (@KAISYA_CD, 'U11K', N'試験地区')");
             Exec("INSERT INTO M50_SOUKO (KAISYA_CD, SOUKO_CD, SOUKO_NM, SOUKO_RM, JIGYOU_CD, SIYO_KBN) VALUES (@KAISYA_CD, 'U11S', N'試験倉庫', N'試験倉庫', 'U11J', 1)");
             Exec("INSERT INTO M62_HIN_SYU (KAISYA_CD, HIN_SYU_CD, HIN_SYU_BNR, HIN_SYU_RM) VALUES (@KAISYA_CD, 'U11Y', 0, N'試験品種')");
+            Exec("INSERT INTO M01_KAZEI_HD (KAZEI, ZEIBUN, KAZEI_RM, ZEIRIT_KBN) VALUES ('U1', 1, N'試験課税', 0)");
+            Exec("INSERT INTO M01_KAZEI_BD (KAZEI, ZEIBUN, SEKOU, ZEIRIT) VALUES ('U1', 1, '20000101', 10)");
             Exec("INSERT INTO M32_TOKSK (KAISYA_CD, TOKSK_CD, TOKSK_NM1, TOKSK_NM2, SIYO_KBN, SIME_TYPE, SIME_YMD1, TAX_PROC_FL, TAX_HSU_FL, KNG_HSU_FL, " +
                  "TKA_SYURUI, TKA_KAKE_RATE, EIG_TNT_CD, TIKU_CD, GOTANTOU, SEQSK_CD) VALUES " +
                  "(@KAISYA_CD, 'U11C1', N'試験得意先一', N'本店', 1, 0, 99, 1, 0, 0, 0, 100, 'U11T', 'U11K', N'山田', 'U11C1'), " +
                  "(@KAISYA_CD, 'U11C2', N'試験得意先二', N'', 1, 0, 20, 3, 0, 0, 1, 90, 'U11T', 'U11K', N'佐藤', 'U11C2')");
             Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_NM, HIN_NM2, SIYO_KBN, LOT_FL, ZAIKO_YOUHI, GENKA_HOU, TANKA_FL, KAZEI_URICD, HIN_SYU_CD_URI, " +
                  "TANI_NM, JUR_TANI_NM, SOUKO_CD, JIGYOU_CD, HGEN_TNK_NUKI, HURI_TNK_NUKI, URI_TNK1_NUKI, TANI_JUR, KAKERITU_YOUHI, HGEN_JUR_TNK_NUKI, HURI_JUR_TNK_NUKI) VALUES " +
-                 "(@KAISYA_CD, 'U11H1', N'試験商品一', N'規格一', 1, 0, 1, 0, 0, '1', 'U11Y', N'個', 'kg', 'U11S', 'U11J', 600, 1000, 980, 0.5, 1, 120, 200), " +
-                 "(@KAISYA_CD, 'U11H2', N'試験ロット品', N'箱', 1, 1, 1, 21, 0, '1', 'U11Y', N'箱', 'kg', 'U11S', 'U11J', 1500, 2000, 1950, 0, 1, 0, 0)");
+                 "(@KAISYA_CD, 'U11H1', N'試験商品一', N'規格一', 1, 0, 1, 0, 0, 'U1', 'U11Y', N'個', 'kg', 'U11S', 'U11J', 600, 1000, 980, 0.5, 1, 120, 200), " +
+                 "(@KAISYA_CD, 'U11H2', N'試験ロット品', N'箱', 1, 1, 1, 21, 0, 'U1', 'U11Y', N'箱', 'kg', 'U11S', 'U11J', 1500, 2000, 1950, 0, 1, 0, 0)");
             Exec("INSERT INTO M54_TOKSK_HIN_TNK (KAISYA_CD, TOKSK_CD, HIN_CD, TANKA_FL, KAKE_RATE, URI_TNK_NUKI, URI_TNK_KOMI) VALUES (@KAISYA_CD, 'U11C1', 'U11H1', 0, 0, 950, 1045)");
             Exec("INSERT INTO M56_T_N_HIN_SUR_TNK (KAISYA_CD, TOKSK_CD, NOUNYU_CD, HIN_CD, TANKA_FL, TO_SUR, URI_TNK_NUKI, URI_TNK_KOMI) VALUES " +
                  "(@KAISYA_CD, 'U11C1', '              ', 'U11H1', 0, 10, 920, 1012), (@KAISYA_CD, 'U11C1', '              ', 'U11H1', 0, 100, 900, 990)");
@@ -47,11 +49,11 @@ namespace MiteRio.Tests.D11
                  C_JDATA_NO, C_JDATA_NO + 1);
             Exec("INSERT INTO D07_JYU_BD (KAISYA_CD, JDATA_NO, JMEI_SEQ, LINE_NO, DENKU_CD, HIN_CD, HIN_NM1, SOUKO_CD, TANKA_FL, SUR, JUR, TANI_NM, GENTANKA, " +
                  "GENKA, TANKA, KIN, KAZEI_CD, HIN_SYU_CD, SYUKKA_FL) VALUES " +
-                 "(@KAISYA_CD, @p0, 1, 1, '410', 'U11H1', N'試験商品一', 'U11S', 0, 10, 5, N'個', 600, 6000, 1000, 10000, '1', 'U11Y', 0), " +
-                 "(@KAISYA_CD, @p0, 2, 2, '410', 'U11H1', N'試験商品一', 'U11S', 0, 4, 2, N'個', 600, 2400, 1000, 4000, '1', 'U11Y', 1), " +
-                 "(@KAISYA_CD, @p0, 3, 3, '410', 'U11H1', N'試験商品一', 'U11S', 0, 3, 1.5, N'個', 600, 1800, 1000, 3000, '1', 'U11Y', 2), " +
-                 "(@KAISYA_CD, @p0, 4, 4, '412', 'U11H1', N'試験商品一', 'U11S', 0, 2, 1, N'個', 600, 1200, 500, 1000, '1', 'U11Y', 0), " +
-                 "(@KAISYA_CD, @p1, 1, 1, '410', 'U11H1', N'試験商品一', 'U11S', 0, 7, 3.5, N'個', 600, 4200, 990, 6930, '1', 'U11Y', 0)",
+                 "(@KAISYA_CD, @p0, 1, 1, '410', 'U11H1', N'試験商品一', 'U11S', 0, 10, 5, N'個', 600, 6000, 1000, 10000, 'U1', 'U11Y', 0), " +
+                 "(@KAISYA_CD, @p0, 2, 2, '410', 'U11H1', N'試験商品一', 'U11S', 0, 4, 2, N'個', 600, 2400, 1000, 4000, 'U1', 'U11Y', 1), " +
+                 "(@KAISYA_CD, @p0, 3, 3, '410', 'U11H1', N'試験商品一', 'U11S', 0, 3, 1.5, N'個', 600, 1800, 1000, 3000, 'U1', 'U11Y', 2), " +
+                 "(@KAISYA_CD, @p0, 4, 4, '412', 'U11H1', N'試験商品一', 'U11S', 0, 2, 1, N'個', 600, 1200, 500, 1000, 'U1', 'U11Y', 0), " +
+                 "(@KAISYA_CD, @p1, 1, 1, '410', 'U11H1', N'試験商品一', 'U11S', 0, 7, 3.5, N'個', 600, 4200, 990, 6930, 'U1', 'U11Y', 0)",
                  C_JDATA_NO, C_JDATA_NO + 1);
             Exec("INSERT INTO D08_JYU_SYUKKA (KAISYA_CD, JDATA_NO, JMEI_SEQ, URI_DATA_NO, URI_SUR, URI_JUR, URI_KIN) VALUES " +
                  "(@KAISYA_CD, @p0, 2, 1, 1, 0.5, 1000), (@KAISYA_CD, @p0, 3, 1, 3, 1.5, 3000)", C_JDATA_NO);
@@ -61,9 +63,9 @@ namespace MiteRio.Tests.D11
                  "'20261231', 'U11C1', N'試験得意先一', N'本店', 'U11C1', 1, 1, 1, 'U11T', 'U11J', 'U11K', N'山田', N'売上件名', N'売上メモ', 2)", C_DATA_NO);
             Exec("INSERT INTO D12_URI_BD (KAISYA_CD, DATA_NO, MEI_SEQ, LINE_NO, DENKU_CD, HIN_CD, HIN_NM1, SOUKO_CD, TANKA_FL, SUR, JUR, TANI_NM, GENTANKA, " +
                  "GEN_ZEIOFF, TANKA, KIN, ZEIOFF, ZEI, ZEIRIT, KAZEI_CD, HIN_SYU_CD, IKKATUZEI) VALUES " +
-                 "(@KAISYA_CD, @p0, 1, 1, '510', 'U11H1', N'試験商品一', 'U11S', 0, 12, 6, N'個', 600, 7200, 950, 11400, 11400, 1140, 10, '1', 'U11Y', 0), " +
-                 "(@KAISYA_CD, @p0, 2, 2, '510', 'U11H2', N'試験ロット品', 'U11S', 0, 2, 0, N'箱', 1450, 2900, 2000, 4000, 4000, 400, 10, '1', 'U11Y', 0), " +
-                 "(@KAISYA_CD, @p0, 3, 999, '510', '', N'消費税', '', 0, 0, 0, '', 0, 0, 0, 0, 0, 0, 10, '1', '', 1540)", C_DATA_NO);
+                 "(@KAISYA_CD, @p0, 1, 1, '510', 'U11H1', N'試験商品一', 'U11S', 0, 12, 6, N'個', 600, 7200, 950, 11400, 11400, 1140, 10, 'U1', 'U11Y', 0), " +
+                 "(@KAISYA_CD, @p0, 2, 2, '510', 'U11H2', N'試験ロット品', 'U11S', 0, 2, 0, N'箱', 1450, 2900, 2000, 4000, 4000, 400, 10, 'U1', 'U11Y', 0), " +
+                 "(@KAISYA_CD, @p0, 3, 999, '510', '', N'消費税', '', 0, 0, 0, '', 0, 0, 0, 0, 0, 0, 10, 'U1', '', 1540)", C_DATA_NO);
         }
 
         public void Dispose()
@@ -79,6 +81,8 @@ namespace MiteRio.Tests.D11
             Exec("DELETE FROM M52_HIN WHERE HIN_CD LIKE 'U11%' AND KAISYA_CD = @KAISYA_CD");
             Exec("DELETE FROM M32_TOKSK WHERE TOKSK_CD LIKE 'U11%' AND KAISYA_CD = @KAISYA_CD");
             Exec("DELETE FROM M62_HIN_SYU WHERE HIN_SYU_CD = 'U11Y' AND KAISYA_CD = @KAISYA_CD");
+            Exec("DELETE FROM M01_KAZEI_BD WHERE KAZEI = 'U1'");
+            Exec("DELETE FROM M01_KAZEI_HD WHERE KAZEI = 'U1'");
             Exec("DELETE FROM M50_SOUKO WHERE SOUKO_CD = 'U11S' AND KAISYA_CD = @KAISYA_CD");
             Exec("DELETE FROM M27_TIKU WHERE TIKU_CD = 'U11K' AND KAISYA_CD = @KAISYA_CD");
             Exec("DELETE FROM M29_TANTO WHERE TAN_CD = 'U11T' AND KAISYA_CD = @KAISYA_CD");
