@@ -55,26 +55,26 @@ Partial Class FRM_LZ31_002
         '
         'radMarkAll
         '
-        Me.radMarkAll.AutoSize = True
         Me.radMarkAll.Location = New System.Drawing.Point(3, 4)
         Me.radMarkAll.Name = "radMarkAll"
+        Me.radMarkAll.Size = New System.Drawing.Size(80, 17)
         Me.radMarkAll.TabIndex = 0
         Me.radMarkAll.TabStop = True
         Me.radMarkAll.Text = "すべて"
         '
         'radMarkOn
         '
-        Me.radMarkOn.AutoSize = True
         Me.radMarkOn.Location = New System.Drawing.Point(93, 4)
         Me.radMarkOn.Name = "radMarkOn"
+        Me.radMarkOn.Size = New System.Drawing.Size(95, 17)
         Me.radMarkOn.TabIndex = 1
         Me.radMarkOn.Text = "マークあり"
         '
         'radMarkOff
         '
-        Me.radMarkOff.AutoSize = True
-        Me.radMarkOff.Location = New System.Drawing.Point(193, 4)
+        Me.radMarkOff.Location = New System.Drawing.Point(198, 4)
         Me.radMarkOff.Name = "radMarkOff"
+        Me.radMarkOff.Size = New System.Drawing.Size(95, 17)
         Me.radMarkOff.TabIndex = 2
         Me.radMarkOff.Text = "マークなし"
         '
@@ -89,17 +89,17 @@ Partial Class FRM_LZ31_002
         '
         'chkJogai_Sur0
         '
-        Me.chkJogai_Sur0.AutoSize = True
         Me.chkJogai_Sur0.Location = New System.Drawing.Point(119, 57)
         Me.chkJogai_Sur0.Name = "chkJogai_Sur0"
+        Me.chkJogai_Sur0.Size = New System.Drawing.Size(180, 17)
         Me.chkJogai_Sur0.TabIndex = 1
         Me.chkJogai_Sur0.Text = "在庫数量0を除く"
         '
         'chkJogai_ThoboSur0
         '
-        Me.chkJogai_ThoboSur0.AutoSize = True
         Me.chkJogai_ThoboSur0.Location = New System.Drawing.Point(119, 82)
         Me.chkJogai_ThoboSur0.Name = "chkJogai_ThoboSur0"
+        Me.chkJogai_ThoboSur0.Size = New System.Drawing.Size(180, 17)
         Me.chkJogai_ThoboSur0.TabIndex = 2
         Me.chkJogai_ThoboSur0.Text = "帳簿在庫数量0を除く"
         '
