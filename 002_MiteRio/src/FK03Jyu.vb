@@ -13,7 +13,7 @@ Public Module FK03Jyu
     Public m_SansyoInfo As gtypFK03JyuInfo              '   FRM_FK03_JYUフォームより戻される値
 
     ''' <summary>
-    ''' Shows the order picker modally. Returns C_NORMAL when something was picked, 100 when nothing
+    ''' Shows the order picker modally. Returns FNC_OK when something was picked, 100 when nothing
     ''' was, and -255 on abort or exception. The form is kept between calls, and the initial
     ''' conditions take effect only when the form is first created.
     ''' </summary>
@@ -65,7 +65,7 @@ Public Module FK03Jyu
                 ' of the list cleared above does not see the picks.
                 PO_SelLst = m_SansyoInfo.SelLst
 
-                WW_RetVal = C_NORMAL
+                WW_RetVal = FNC_OK
             Else
                 WW_RetVal = 100
             End If
@@ -120,7 +120,7 @@ Public Module FK03Jyu
 
     ''' <summary>
     ''' Loads a single order header by data number from the current and history tables. Returns
-    ''' C_NORMAL on success, 15 on Inv, and -255 with PO_ErrMsg set on any other failure.
+    ''' FNC_OK on success, 15 on Inv, and -255 with PO_ErrMsg set on any other failure.
     ''' </summary>
     Public Function GetOneDenpyoWithLog(ByVal PI_DataNo As Integer, ByRef PO_Struct As gtypFK03Jyu, ByRef PO_ErrMsg As String) As Integer
         Dim WW_Sql As String
@@ -161,7 +161,7 @@ Public Module FK03Jyu
             ' throws, and the Catch turns that into -255 with the exception text.
             SetToStruct(WW_Ds.Tables(0).Rows(0), PO_Struct)
 
-            GetOneDenpyoWithLog = C_NORMAL
+            GetOneDenpyoWithLog = FNC_OK
         Catch ex As Exception
             Dim WW_Trace As New StackTrace
             Dim WW_Frame As StackFrame = WW_Trace.GetFrame(0)
@@ -181,7 +181,7 @@ Public Module FK03Jyu
 
     ''' <summary>
     ''' Loads every current and history header for one order number, in the query's sort order. No
-    ''' matching row gives an empty list with C_NORMAL. A Nothing list returns -255 without touching
+    ''' matching row gives an empty list with FNC_OK. A Nothing list returns -255 without touching
     ''' it.
     ''' </summary>
     Public Function GetDenpyoLstWithLog(ByVal PI_JyuNo As String, ByRef PO_DataList As List(Of gtypFK03Jyu), ByRef PO_ErrMsg As String) As Integer
@@ -240,7 +240,7 @@ Public Module FK03Jyu
                 Next
             End With
 
-            GetDenpyoLstWithLog = C_NORMAL
+            GetDenpyoLstWithLog = FNC_OK
         Catch ex As Exception
             Dim WW_Trace As New StackTrace
             Dim WW_Frame As StackFrame = WW_Trace.GetFrame(0)

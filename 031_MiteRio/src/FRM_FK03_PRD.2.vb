@@ -169,7 +169,7 @@ Partial Public Class FRM_FK03_PRD
 
             If DispSetting_By_DenpyoKinou(PO_ErrMsg) <> 0 Then Exit Try
 
-            If m_InitialCond.Default_LogData = FK03Prd.genmLogData.None Then
+            If m_InitialCond.Default_LogData = FK03Prd.genmFK03PrdInitialCond_LogData.OutOfUse Then
                 Me.lblLogData_Title.Visible = False
                 With Me.pnlLogData
                     .Enabled = False
@@ -422,9 +422,13 @@ Partial Public Class FRM_FK03_PRD
 
                 ' Closing by the user is cancelled and the form is only hidden, so the same
                 ' instance, its data set and its last query survive until the owner disposes it.
-                e.Cancel = True
+                ' A modal dialog's close goes through: it only hides the form all the same, and
+                ' it is what enables the calling screen again.
+                If Not Me.Modal Then
+                    e.Cancel = True
 
-                Me.Hide()
+                    Me.Hide()
+                End If
 
         End Select
 

@@ -30,10 +30,6 @@ Partial Public Class FRM_FK03_PRD
         ColCnt
     End Enum
 
-    ''' <summary>
-    ''' Called only from bgwKick_DoWork, so the wait blocks the worker thread rather than the UI.
-    ''' </summary>
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Int32)
 #End Region
 
 #Region "入力選択処理"

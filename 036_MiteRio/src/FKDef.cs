@@ -111,6 +111,9 @@ namespace MiteRio
 		/// <summary>LOG_FL of the slip history tables; the current rows read as 0.</summary>
 		public enum genmLogKbn { Insert = 1, Update = 2, Delete = 4 }
 
+		/// <summary>Off value of a 0/1 flag column (the lookups' ISNULL default of LOT_FL, KNG_HSU_FL).</summary>
+		public enum emOnOff { Off = 0 }
+
 		public enum genmNhnPrnFl { Common = 1, WithSeq = 2 }
 
 		public enum genmSekPrnFl { Hituyou = 1 }

@@ -57,7 +57,7 @@ namespace GrapeCity.Win.Editors
         /// <summary>The value in the input pattern ("" when empty); while focused, the text as typed.</summary>
         public override string Text
         {
-            get { return _editing ? base.Text : _notADate ?? Format(_value, Fields.Pattern); }
+            get { return _editing || IsSettingText ? base.Text : _notADate ?? Format(_value, Fields.Pattern); }
             set { SetValue(Parse(value, true), false); }
         }
 
