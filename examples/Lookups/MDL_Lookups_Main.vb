@@ -34,6 +34,7 @@ Module MDL_Lookups_Main
         Finally
             FK03Jyu.EndSansyo()
             FK03Htu.EndSansyo()
+            FK03Uri.EndSansyo()
             FK03Prd.EndSansyo()
             RemoveSlips()
             FK01.FK01_Finalize()
@@ -56,6 +57,7 @@ Module MDL_Lookups_Main
             Dim pnl As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 72}
             AddButton(pnl, "&1 受注参照", AddressOf ShowJyu)
             AddButton(pnl, "&2 発注検索", AddressOf ShowHtu)
+            AddButton(pnl, "&3 売上伝票検索", AddressOf ShowUri)
             AddButton(pnl, "&7 商品振替伝票検索", AddressOf ShowPrd)
             Me.Controls.Add(m_Lst)
             Me.Controls.Add(pnl)
@@ -87,6 +89,12 @@ Module MDL_Lookups_Main
             Dim lst As New List(Of FK03Htu.gtypFK03Htu)
             Dim ret As Integer = FK03Htu.ShowSansyo(Me, lst, FK03Htu.genmFK03InitialCond_NyuukaFl.Mi, True, False, FK03Htu.genmFK03HtuInitialCond_LogData.Declude)
             Print("発注検索", ret, lst.Select(Function(d) "発注No " & d.HTU_NO & " " & d.DEN_YMD & " " & d.SIRSK_CD & " " & d.SIRSK_NM1 & " " & d.KENMEI & If(d.LOG_FL = FKDef.genmLogKbn.Delete, " (削除)", "")))
+        End Sub
+
+        Private Sub ShowUri()
+            Dim lst As New List(Of FK03Uri.gtypFK03Uri)
+            Dim ret As Integer = FK03Uri.ShowSansyo(Me, lst, FK03Uri.genmFK03InitialCond_KeijoFl.Any, False, False, FK03Uri.genmFK03UriInitialCond_LogData.Include)
+            Print("売上伝票検索", ret, lst.Select(Function(d) "伝票No " & d.DEN_NO & " " & d.DEN_YMD & " " & d.TOKSK_CD & " " & d.TOKSK_NM1 & " " & d.KENMEI & " 計上 " & CInt(d.KEIJO_FL) & If(d.LOG_FL = FKDef.genmLogKbn.Delete, " (削除)", "")))
         End Sub
 
         Private Sub ShowPrd()
@@ -150,6 +158,9 @@ Module MDL_Lookups_Main
             '発注
             PutRow("D21_HTU_HD", isLog, "HDATA_NO, HTU_NO, DEN_YMD, SIRSK_CD, SIRSK_NM1, KENMEI, TAN_CD", no, CStr(no).PadLeft(9), m_Ymd, "EXS1", "例仕入先株式会社", "例の発注" & (ii + 1), "EX01")
             PutRow("D22_HTU_BD", isLog, "HDATA_NO, HMEI_SEQ, LINE_NO, HIN_CD, SUR, NYUUKA_FL", no, 1, 1, "EXH2", 8, done)
+            '売上
+            PutRow("D11_URI_HD", isLog, "DATA_NO, DEN_NO, DEN_YMD, TOKSK_CD, TOKSK_NM1, KENMEI, TAN_CD, KEIJO_FL", no, no, m_Ymd, "EXT1", "例得意先株式会社", "例の売上" & (ii + 1), "EX01", done)
+            PutRow("D12_URI_BD", isLog, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, SUR", no, 1, 1, "EXH1", 3)
             '商品振替: 完成品 EXH1、部材 EXH2
             PutRow("D61_PRD_HD", isLog, "DATA_NO, DEN_NO, DEN_YMD, KANSEIHIN_CD, TAN_CD, SOUKO_CD, SUR, KIN, LINE_CNT, PRD_STATE, BIKOU", no, no, m_Ymd, "EXH1", "EX01", "EXW1", 10 + ii, 10000 * (ii + 1), 1, 2, "振替の例" & (ii + 1))
             PutRow("D62_PRD_BD", isLog, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, SUR", no, 1, 1, "EXH2", 2)
@@ -157,7 +168,7 @@ Module MDL_Lookups_Main
     End Sub
 
     Private Sub RemoveSlips()
-        For Each tbl As String In New String() {"D06_JYU_HD JDATA_NO", "D07_JYU_BD JDATA_NO", "D21_HTU_HD HDATA_NO", "D22_HTU_BD HDATA_NO", "D61_PRD_HD DATA_NO", "D62_PRD_BD DATA_NO"}
+        For Each tbl As String In New String() {"D06_JYU_HD JDATA_NO", "D07_JYU_BD JDATA_NO", "D21_HTU_HD HDATA_NO", "D22_HTU_BD HDATA_NO", "D11_URI_HD DATA_NO", "D12_URI_BD DATA_NO", "D61_PRD_HD DATA_NO", "D62_PRD_BD DATA_NO"}
             Dim a As String() = tbl.Split(" "c)
             Exec("DELETE FROM " & a(0) & " WHERE " & a(1) & " BETWEEN @p0 AND @p1 AND KAISYA_CD = @KAISYA_CD", C_DATA_NO, C_LOG_DATA_NO)
             Exec("DELETE FROM DR" & a(0).Substring(1) & "_LOG WHERE " & a(1) & " BETWEEN @p0 AND @p1 AND KAISYA_CD = @KAISYA_CD", C_DATA_NO, C_LOG_DATA_NO)
