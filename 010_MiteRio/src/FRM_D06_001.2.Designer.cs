@@ -5,7 +5,6 @@ using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using MiteRio;
 using GrapeCity.Win.Editors;
-using SIZV_Library;
 
 namespace MiteRio
 {

@@ -3,12 +3,7 @@ using System.Diagnostics;
 using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using LornefenFkOp;
-using FkDb.Comn;
 using GrapeCity.Win.Editors;
-using LornefenColumHeaderCtl;
-using LornefenFkOp.Ctrl;
-using LornefenFkCommCtl;
 
 namespace MiteRio
 {
@@ -281,7 +276,7 @@ namespace MiteRio
 
                                 if (mnuRowDown.Enabled)
                                 {
-                                    mnuRowDown_Click(mnuRowUp, null);
+                                    mnuRowDown_Click(mnuRowDown, null);
                                 }
                             }
 

@@ -2329,7 +2329,7 @@ namespace MiteRio
 			this.Icon = ((System.Drawing.Icon)(resources.GetObject("$this.Icon")));
 			this.MinimumSize = new System.Drawing.Size(600, 560);
 			this.Name = "FRM_D06_001";
-			this.Text = "売上入力";
+			this.Text = "受注入力";
 			this.Controls.SetChildIndex(this.pnlTitle, 0);
 			this.Controls.SetChildIndex(this.pnlFoot, 0);
 			this.Controls.SetChildIndex(this.pnlSokuden, 0);
