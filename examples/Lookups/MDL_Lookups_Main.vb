@@ -35,6 +35,7 @@ Module MDL_Lookups_Main
             FK03Jyu.EndSansyo()
             FK03Htu.EndSansyo()
             FK03Uri.EndSansyo()
+            FK03Sir.EndSansyo()
             FK03Prd.EndSansyo()
             RemoveSlips()
             FK01.FK01_Finalize()
@@ -50,21 +51,22 @@ Module MDL_Lookups_Main
         Public Sub New()
             Me.Name = "FRM_Lookups"
             Me.Text = "伝票参照の例"
-            Me.ClientSize = New Size(640, 360)
+            Me.ClientSize = New Size(1100, 300)
             Me.StartPosition = FormStartPosition.Manual
             Me.Location = New Point(0, 0)
             Me.KeyPreview = True
-            Dim pnl As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 72}
+            Dim pnl As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 40}
             AddButton(pnl, "&1 受注参照", AddressOf ShowJyu)
             AddButton(pnl, "&2 発注検索", AddressOf ShowHtu)
             AddButton(pnl, "&3 売上伝票検索", AddressOf ShowUri)
+            AddButton(pnl, "&4 仕入伝票参照", AddressOf ShowSir)
             AddButton(pnl, "&7 商品振替伝票検索", AddressOf ShowPrd)
             Me.Controls.Add(m_Lst)
             Me.Controls.Add(pnl)
         End Sub
 
         Private Sub AddButton(ByVal PI_Pnl As FlowLayoutPanel, ByVal PI_Text As String, ByVal PI_Job As Action)
-            Dim btn As New Button With {.Text = PI_Text, .Width = 150, .Height = 28}
+            Dim btn As New Button With {.Text = PI_Text, .Width = 150, .Height = 28, .Name = "btn" & PI_Text.Substring(1, 1)}
             AddHandler btn.Click, Sub() Me.BeginInvoke(PI_Job)
             PI_Pnl.Controls.Add(btn)
         End Sub
@@ -95,6 +97,12 @@ Module MDL_Lookups_Main
             Dim lst As New List(Of FK03Uri.gtypFK03Uri)
             Dim ret As Integer = FK03Uri.ShowSansyo(Me, lst, FK03Uri.genmFK03InitialCond_KeijoFl.Any, False, False, FK03Uri.genmFK03UriInitialCond_LogData.Include)
             Print("売上伝票検索", ret, lst.Select(Function(d) "伝票No " & d.DEN_NO & " " & d.DEN_YMD & " " & d.TOKSK_CD & " " & d.TOKSK_NM1 & " " & d.KENMEI & " 計上 " & CInt(d.KEIJO_FL) & If(d.LOG_FL = FKDef.genmLogKbn.Delete, " (削除)", "")))
+        End Sub
+
+        Private Sub ShowSir()
+            Dim lst As New List(Of FK03Sir.gtypFK03Sir)
+            Dim ret As Integer = FK03Sir.ShowSansyo(Me, lst, FK03Sir.genmFK03SirDenTypeBit.Normal, FK03Sir.genmFK03HaifuZumiJogaiBit.Checked, FK03Sir.genmFK03InitialCond_KeijoFl.Any, True, False, FK03Sir.genmFK03SirInitialCond_LogData.Include)
+            Print("仕入伝票参照", ret, lst.Select(Function(d) "伝票No " & d.DEN_NO & " " & d.DEN_YMD & " " & d.SIRSK_CD & " " & d.SIRSK_NM1 & " " & d.KENMEI & " 配賦済 " & d.HAIFU_SUMI_FL & If(d.LOG_FL = FKDef.genmLogKbn.Delete, " (削除)", "")))
         End Sub
 
         Private Sub ShowPrd()
@@ -161,6 +169,9 @@ Module MDL_Lookups_Main
             '売上
             PutRow("D11_URI_HD", isLog, "DATA_NO, DEN_NO, DEN_YMD, TOKSK_CD, TOKSK_NM1, KENMEI, TAN_CD, KEIJO_FL", no, no, m_Ymd, "EXT1", "例得意先株式会社", "例の売上" & (ii + 1), "EX01", done)
             PutRow("D12_URI_BD", isLog, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, SUR", no, 1, 1, "EXH1", 3)
+            '仕入（2 件目は計上済で配賦済）
+            PutRow("D31_SIR_HD", isLog, "DATA_NO, DEN_NO, DEN_YMD, SIRSK_CD, SIRSK_NM1, KENMEI, TAN_CD, KEIJO_FL, HAIFU_SUMI_FL", no, no, m_Ymd, "EXS1", "例仕入先株式会社", "例の仕入" & (ii + 1), "EX01", done, done)
+            PutRow("D32_SIR_BD", isLog, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, SUR", no, 1, 1, "EXH2", 4)
             '商品振替: 完成品 EXH1、部材 EXH2
             PutRow("D61_PRD_HD", isLog, "DATA_NO, DEN_NO, DEN_YMD, KANSEIHIN_CD, TAN_CD, SOUKO_CD, SUR, KIN, LINE_CNT, PRD_STATE, BIKOU", no, no, m_Ymd, "EXH1", "EX01", "EXW1", 10 + ii, 10000 * (ii + 1), 1, 2, "振替の例" & (ii + 1))
             PutRow("D62_PRD_BD", isLog, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, SUR", no, 1, 1, "EXH2", 2)
@@ -168,7 +179,7 @@ Module MDL_Lookups_Main
     End Sub
 
     Private Sub RemoveSlips()
-        For Each tbl As String In New String() {"D06_JYU_HD JDATA_NO", "D07_JYU_BD JDATA_NO", "D21_HTU_HD HDATA_NO", "D22_HTU_BD HDATA_NO", "D11_URI_HD DATA_NO", "D12_URI_BD DATA_NO", "D61_PRD_HD DATA_NO", "D62_PRD_BD DATA_NO"}
+        For Each tbl As String In New String() {"D06_JYU_HD JDATA_NO", "D07_JYU_BD JDATA_NO", "D21_HTU_HD HDATA_NO", "D22_HTU_BD HDATA_NO", "D11_URI_HD DATA_NO", "D12_URI_BD DATA_NO", "D31_SIR_HD DATA_NO", "D32_SIR_BD DATA_NO", "D61_PRD_HD DATA_NO", "D62_PRD_BD DATA_NO"}
             Dim a As String() = tbl.Split(" "c)
             Exec("DELETE FROM " & a(0) & " WHERE " & a(1) & " BETWEEN @p0 AND @p1 AND KAISYA_CD = @KAISYA_CD", C_DATA_NO, C_LOG_DATA_NO)
             Exec("DELETE FROM DR" & a(0).Substring(1) & "_LOG WHERE " & a(1) & " BETWEEN @p0 AND @p1 AND KAISYA_CD = @KAISYA_CD", C_DATA_NO, C_LOG_DATA_NO)
