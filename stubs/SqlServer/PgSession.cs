@@ -150,6 +150,7 @@ sealed class PgSession : IDisposable
         if (tx != null) tx.Save("tsql_stmt");
         try
         {
+            if (sql.Contains("@tsql_blank")) sql = Blanks(sql, prms);
             ResultSet rs;
             try { rs = RunOnce(sql, prms, spellings, false, out count); }
             catch (PostgresException e) when (e.SqlState is "42P08" or "42P18" && prms.Count > 0)
@@ -172,6 +173,36 @@ sealed class PgSession : IDisposable
             else tx.Rollback("tsql_stmt");
             throw;
         }
+    }
+
+    static readonly System.Text.RegularExpressions.Regex BlankMarker = new(@"@(tsql_blank\d+)_(\d+)");
+
+    /// <summary>Puts back the translator's blank strings (@tsql_blankN_L): as T-SQL converts '' to the
+    /// type that PostgreSQL infers in their place, 1900-01-01 for a date, 0 for a number, else the string.</summary>
+    string Blanks(string sql, IList<Param> prms)
+    {
+        var types = new Dictionary<string, NpgsqlDbType>();
+        try
+        {
+            using var cmd = new NpgsqlCommand(sql, conn);
+            foreach (var p in prms) cmd.Parameters.Add(new NpgsqlParameter(p.Name, p.Type));
+            foreach (System.Text.RegularExpressions.Match m in BlankMarker.Matches(sql))
+                cmd.Parameters.Add(new NpgsqlParameter(m.Value[1..], NpgsqlDbType.Unknown));
+            NpgsqlCommandBuilder.DeriveParameters(cmd);
+            foreach (NpgsqlParameter p in cmd.Parameters) types[p.ParameterName] = p.NpgsqlDbType;
+        }
+        catch (PostgresException)
+        {
+            // The statement itself fails: it runs with the strings as they were and reports why.
+            if (tx != null) tx.Rollback("tsql_stmt");
+        }
+        return BlankMarker.Replace(sql, m => (types.TryGetValue(m.Value[1..], out var type) ? type : NpgsqlDbType.Unknown) switch
+        {
+            NpgsqlDbType.Timestamp or NpgsqlDbType.TimestampTz or NpgsqlDbType.Date => "'1900-01-01'",
+            NpgsqlDbType.Smallint or NpgsqlDbType.Integer or NpgsqlDbType.Bigint or NpgsqlDbType.Numeric
+                or NpgsqlDbType.Real or NpgsqlDbType.Double => "0",
+            _ => "'" + new string(' ', int.Parse(m.Groups[2].Value)) + "'",
+        });
     }
 
     ResultSet RunOnce(string sql, IList<Param> prms, Dictionary<string, string> spellings, bool textParams, out long count)

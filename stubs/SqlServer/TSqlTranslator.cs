@@ -271,6 +271,7 @@ static class TSqlTranslator
         t = Names(t);
         if (verb is "CREATE" or "ALTER") t = Ddl(t);
         t = TopAndHints(t);
+        t = Blanks(t);
         if (verb == "UPDATE") t = Update(t);
         else if (verb == "DELETE") t = Delete(t);
         else if (verb == "INSERT" && t.Count > 1 && !t[1].Is("INTO")) t.Insert(1, W("INTO"));
@@ -313,22 +314,28 @@ static class TSqlTranslator
         return t;
     }
 
-    /// <summary>ISNULL(x, y) becomes COALESCE; a string y is first converted to x's type the way
-    /// T-SQL converts it (tsql.dflt: '' is 1900-01-01 for a datetime, 0 for a number).</summary>
+    /// <summary>ISNULL(x, y) becomes COALESCE; a string or number y is first converted to x's type the
+    /// way T-SQL converts it (tsql.dflt: '' is 1900-01-01 for a datetime, 0 for a number; 0 is '0' for
+    /// a string). A number beside a subquery x stays as it is, so that the subquery runs once.</summary>
     static void IsNull(List<Tok> t, int i)
     {
         t[i].Text = "COALESCE";
         int close = Close(t, i + 1);
         if (close >= t.Count) return;
         var args = SplitTop(t, i + 2, close);
-        if (args.Count != 2 || args[1].Count != 1 || args[1][0].Kind != TK.Str || args[0].Count == 0 || (args[0].Count == 1 && args[0][0].Is("NULL"))) return;
+        if (args.Count != 2 || args[0].Count == 0 || (args[0].Count == 1 && args[0][0].Is("NULL"))) return;
+        var y = args[1];
+        string lit = y.Count == 1 && y[0].Kind == TK.Str ? y[0].Text
+            : !args[0].Any(x => x.Is("SELECT")) && y[^1].Kind == TK.Num && (y.Count == 1 || (y.Count == 2 && (y[0].IsOp("-") || y[0].IsOp("+"))))
+                ? "'" + string.Concat(y.Select(x => x.Text)) + "'" : null;
+        if (lit == null) return;
         var repl = new List<Tok> { W("tsql", " "), O("."), W("dflt", ""), O("(") };
         repl.AddRange(args[0].Select(x => new Tok(x.Kind, x.Text, x.Pre)));
         repl.Add(O(","));
-        repl.Add(new Tok(TK.Str, args[1][0].Text, " "));
+        repl.Add(new Tok(TK.Str, lit, " "));
         repl.Add(O(")"));
-        t.RemoveAt(close - 1);
-        t.InsertRange(close - 1, repl);
+        t.RemoveRange(close - y.Count, y.Count);
+        t.InsertRange(close - y.Count, repl);
     }
 
     static bool InCast(List<Tok> t, int i)
@@ -512,6 +519,89 @@ static class TSqlTranslator
             else if (d == 0 && t[j].IsAny(words)) found = j;
         }
         return found;
+    }
+
+    // ---------------------------------------------------------------- blank strings beside other types
+
+    /// <summary>A blank string ('' or spaces) takes the type of the values beside it in T-SQL: a
+    /// select item of one branch of a UNION, or a result of a CASE whose other results are not all
+    /// strings. T-SQL converts it (1900-01-01 beside a datetime, 0 beside a number), PostgreSQL
+    /// refuses it. It becomes the marker @tsql_blankN_L (L its length), which PgSession replaces once
+    /// PostgreSQL has said the type it takes there.</summary>
+    static List<Tok> Blanks(List<Tok> t)
+    {
+        int n = 0;
+        void Mark(List<Tok> item)
+        {
+            if (item.Count > 0 && item[0].Kind == TK.Str && item[0].Text.Length >= 2 && item[0].Text[1..^1].Trim(' ').Length == 0)
+            {
+                item[0].Kind = TK.Word;
+                item[0].Text = $"@tsql_blank{n++}_{item[0].Text.Length - 2}";
+            }
+        }
+        for (int i = 0; i < t.Count; i++)
+        {
+            if (t[i].Is("CASE"))
+            {
+                var results = CaseResults(t, i);
+                if (results.Any(r => !(r.Count == 1 && (r[0].Kind == TK.Str || r[0].Is("NULL")))))
+                    foreach (var r in results.Where(r => r.Count == 1)) Mark(r);
+            }
+            else if (t[i].Is("SELECT") && IsBranch(t, i))
+            {
+                int e = ScopeEnd(t, i);
+                int end = FindTop(t, i + 1, e, "FROM", "INTO", "WHERE", "GROUP", "HAVING", "ORDER", "LIMIT", "FOR", "UNION", "EXCEPT", "INTERSECT");
+                foreach (var item in SplitTop(t, i + 1, end < 0 ? e : end))
+                {
+                    if (item.Count > 0 && item[0].IsAny("ALL", "DISTINCT")) item.RemoveAt(0);
+                    if (item.Count == 1 || (item.Count == 2 && item[1].IsName) || (item.Count == 3 && item[1].Is("AS") && item[2].IsName)) Mark(item);
+                }
+            }
+        }
+        return t;
+    }
+
+    /// <summary>The result expressions (after THEN and ELSE) of the CASE at <paramref name="i"/>.</summary>
+    static List<List<Tok>> CaseResults(List<Tok> t, int i)
+    {
+        var res = new List<List<Tok>>();
+        List<Tok> cur = null;
+        int d = 0, cases = 0;
+        for (int j = i + 1; j < t.Count; j++)
+        {
+            var k = t[j];
+            if (k.IsOp("(")) d++;
+            else if (k.IsOp(")")) { if (--d < 0) break; }
+            else if (k.Is("CASE")) cases++;
+            else if (k.Is("END") && cases > 0) cases--;
+            else if (d == 0 && cases == 0 && k.IsAny("WHEN", "THEN", "ELSE", "END"))
+            {
+                if (cur != null) res.Add(cur);
+                cur = k.IsAny("THEN", "ELSE") ? new List<Tok>() : null;
+                if (k.Is("END")) break;
+                continue;
+            }
+            cur?.Add(k);
+        }
+        return res;
+    }
+
+    /// <summary>Whether the SELECT at <paramref name="sel"/> is one branch of a UNION, EXCEPT or
+    /// INTERSECT, also when the branch stands in its own parentheses.</summary>
+    static bool IsBranch(List<Tok> t, int sel)
+    {
+        int s = ScopeStart(t, sel), e = ScopeEnd(t, sel), at = sel;
+        while (true)
+        {
+            if (LastTop(t, s, at, SetOps) >= 0 || FindTop(t, at == sel ? sel + 1 : ScopeEnd(t, at + 1) + 1, e, SetOps) >= 0) return true;
+            if (s == 0 || e >= t.Count || !t[s - 1].IsOp("(") || !t[e].IsOp(")")) return false;
+            bool before = s - 1 == 0 || t[s - 2].IsOp("(") || t[s - 2].IsAny("UNION", "EXCEPT", "INTERSECT", "ALL", "DISTINCT");
+            bool after = e + 1 >= t.Count || t[e + 1].IsOp(")") || t[e + 1].IsAny("UNION", "EXCEPT", "INTERSECT", "ORDER");
+            if (!before || !after) return false;
+            at = s - 1;
+            s = ScopeStart(t, at);
+            e = ScopeEnd(t, at);
+        }
     }
 
     // ---------------------------------------------------------------- UPDATE ... FROM, DELETE ... FROM
