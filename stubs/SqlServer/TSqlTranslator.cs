@@ -4,7 +4,8 @@
 // string `+`, text compared with numbers, sysobjects/syscolumns); this file rewrites the syntax:
 // N'..', [names], dbo., ISNULL, CONVERT, type names, LIKE (case-insensitive as under a CI
 // collation), TOP n, table hints (UPDLOCK becomes FOR UPDATE), UPDATE/DELETE ... FROM, `+=`,
-// INSERT without INTO, the storage clauses of CREATE TABLE, and splits a batch into statements.
+// INSERT without INTO, the storage clauses of CREATE TABLE, marks the blank strings that T-SQL
+// converts to the type beside them (PgSession puts them back), and splits a batch into statements.
 using System.Text;
 
 namespace SqlServerStandIn;
