@@ -75,8 +75,8 @@ Public Module SpdComm
     End Function
 
     ''' <summary>
-    ''' 数値のスタイル：小数 PI_Decimals 桁、PI_Min～PI_Max。PI_Separator で 3 桁区切り、PI_NegativeRed で負の数を赤。
-    ''' PI_ShowZero（False で 0 を表示しない）はスプレッドの数値セルに 0 を隠す設定がないため使わない。
+    ''' 数値のスタイル：小数 PI_Decimals 桁、PI_Min～PI_Max。PI_Separator で 3 桁区切り、PI_NegativeRed で負の数を赤、
+    ''' PI_ShowZero が False なら 0 を表示しない。
     ''' 0、または -255（PO_ErrMsg）。
     ''' </summary>
     Public Function AddNamedStyle_Currency(ByRef PI_Spd As FpSpread, ByVal PI_Name As String, ByVal PI_Decimals As Integer,
@@ -92,6 +92,7 @@ Public Module SpdComm
         ct.MaximumValue = PI_Max
         ct.ShowSeparator = PI_Separator
         ct.NegativeRed = PI_NegativeRed
+        ct.ShowZero = PI_ShowZero
         ct.LeadingZero = PI_LeadingZero
         Return AddStyle(PI_Spd, PI_Name, ct, PI_Locked, PI_HAlign, PI_VAlign, PO_ErrMsg)
     End Function

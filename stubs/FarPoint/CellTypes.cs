@@ -94,6 +94,8 @@ namespace FarPoint.Win.Spread.CellType
         public double MaximumValue { get; set; } = 99999999999999;
         public LeadingZero LeadingZero { get; set; } = LeadingZero.UseRegional;
         public bool NegativeRed { get; set; }
+        /// <summary>False: a zero value shows as an empty cell.</summary>
+        public bool ShowZero { get; set; } = true;
 
         internal virtual string Prefix => "";
 
@@ -125,6 +127,7 @@ namespace FarPoint.Win.Spread.CellType
         internal override string Format(object value, IFormatProvider info, string format)
         {
             if (!TryNumber(value, out decimal d)) return value is string s ? s : "";
+            if (d == 0 && !ShowZero) return "";
             string t = Digits(Math.Abs(d), ShowSeparator);
             return (d < 0 && t.Trim('0', '.', ',') != "" ? "-" : "") + Prefix + t;
         }

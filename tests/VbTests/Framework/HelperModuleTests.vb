@@ -179,6 +179,23 @@ Namespace Framework
             Assert.Equal(-1, fld)
         End Sub
 
+        <Fact>
+        Public Sub NumberStyleWithoutZeroShowsAZeroAsAnEmptyCell()
+            ' 010 and 030 show their quantities with such a style (INTEGER_HIDE_ZERO).
+            Dim spd As New FpSpread()
+            Dim sheet As New SheetView()
+            spd.Sheets.Add(sheet)
+            Dim msg As String = ""
+            Assert.Equal(0, SpdComm.AddNamedStyle_Currency(spd, "HIDE_ZERO", 0, -999999999.0, 999999999.0, False, msg, False))
+            sheet.RowCount = 1
+            sheet.ColumnCount = 1
+            sheet.Cells(0, 0).StyleName = "HIDE_ZERO"
+            sheet.Cells(0, 0).Value = 0
+            Assert.Equal("", sheet.Cells(0, 0).Text)
+            sheet.Cells(0, 0).Value = -1234
+            Assert.Equal("-1,234", sheet.Cells(0, 0).Text)
+        End Sub
+
     End Class
 
 End Namespace
