@@ -525,6 +525,8 @@ namespace FarPoint.Win.Spread
 
         void PaintCell(Graphics gr, SheetView s, CellArea a, int r, int c, Rectangle rect, bool header)
         {
+            // A hidden row or column has no room: its text is not drawn over its neighbour.
+            if (rect.Width <= 0 || rect.Height <= 0) return;
             Color back = a.Resolve(r, c, st => st.backColor, Color.Empty);
             if (back.IsEmpty) back = header ? SystemColors.Control : Color.White;
             using (var b = new SolidBrush(back)) gr.FillRectangle(b, rect);
