@@ -112,20 +112,20 @@ Public Class Ctl_GcCdBox
         Select Case orgTargetMaster
             Case CdBoxMstType.Toksk
                 ret = FK02.FK02_Search_Toksk(PI_Cd, False, siyo)
-                SetNames(gusrFK02_Toksk.TOKSK_NM1, gusrFK02_Toksk.TOKSK_NM2, gusrFK02_Toksk.TOKSK_NM1)
+                SetNames(gusrFK02_Toksk.TOKSK_NM1, gusrFK02_Toksk.TOKSK_NM2, gusrFK02_Toksk.TOKSK_RM)
             Case CdBoxMstType.Seqsk
                 ret = FK02.FK02_Search_Seqsk(PI_Cd, False, siyo)
-                SetNames(gusrFK02_Seqsk.TOKSK_NM1, gusrFK02_Seqsk.TOKSK_NM2, gusrFK02_Seqsk.TOKSK_NM1)
+                SetNames(gusrFK02_Seqsk.TOKSK_NM1, gusrFK02_Seqsk.TOKSK_NM2, gusrFK02_Seqsk.TOKSK_RM)
             Case CdBoxMstType.Sirsk
                 ret = FK02.FK02_Search_Sirsk(PI_Cd, False, siyo)
-                SetNames(gusrFK02_Sirsk.SIRSK_NM1, gusrFK02_Sirsk.SIRSK_NM2, gusrFK02_Sirsk.SIRSK_NM1)
+                SetNames(gusrFK02_Sirsk.SIRSK_NM1, gusrFK02_Sirsk.SIRSK_NM2, gusrFK02_Sirsk.SIRSK_RM)
             Case CdBoxMstType.Sihsk
                 ret = FK02.FK02_Search_Sihsk(PI_Cd, False, siyo)
-                SetNames(gusrFK02_Sihsk.SIRSK_NM1, gusrFK02_Sihsk.SIRSK_NM2, gusrFK02_Sihsk.SIRSK_NM1)
+                SetNames(gusrFK02_Sihsk.SIRSK_NM1, gusrFK02_Sihsk.SIRSK_NM2, gusrFK02_Sihsk.SIRSK_RM)
             Case CdBoxMstType.Hin
                 ret = FK02.FK02_Search_Hin(PI_Cd, False, siyo)
                 If ret = 0 AndAlso orgNeedZaikoYou AndAlso gusrFK02_Hin.ZAIKO_YOUHI = 0 Then ret = 15
-                SetNames(gusrFK02_Hin.HIN_NM, gusrFK02_Hin.HIN_NM2, gusrFK02_Hin.HIN_NM)
+                SetNames(gusrFK02_Hin.HIN_NM, gusrFK02_Hin.HIN_NM2, gusrFK02_Hin.HIN_RM)
             Case CdBoxMstType.Souko
                 ret = FK02.FK02_Search_Souko(PI_Cd, False, siyo)
                 SetNames(gusrFK02_Souko.SOUKO_NM, "", gusrFK02_Souko.SOUKO_RM)
@@ -137,7 +137,7 @@ Public Class Ctl_GcCdBox
                 SetNames(gusrFK02_Buka.BUKA_NM, "", gusrFK02_Buka.BUKA_NM)
             Case CdBoxMstType.Nounyu
                 ret = FK02.FK02_Search_Nounyusaki("", PI_Cd, False, siyo)
-                SetNames(gusrFK02_Nounyu.NOUNYU_NM1, gusrFK02_Nounyu.NOUNYU_NM2, gusrFK02_Nounyu.NOUNYU_NM1)
+                SetNames(gusrFK02_Nounyu.NOUNYU_NM1, gusrFK02_Nounyu.NOUNYU_NM2, gusrFK02_Nounyu.NOUNYU_RM)
             Case CdBoxMstType.Tiku
                 ret = FK02.FK02_Search_Tiku(PI_Cd, False)
                 SetNames(gusrFK02_Tiku.BNR_NM, "", gusrFK02_Tiku.BNR_NM)

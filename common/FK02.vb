@@ -19,18 +19,21 @@ Public Module FK02
         Public TOKSK_CD As String
         Public TOKSK_NM1 As String
         Public TOKSK_NM2 As String
+        Public TOKSK_RM As String
     End Structure
 
     Public Structure gtypSirsk_Rec
         Public SIRSK_CD As String
         Public SIRSK_NM1 As String
         Public SIRSK_NM2 As String
+        Public SIRSK_RM As String
     End Structure
 
     Public Structure gtypHin_Rec
         Public HIN_CD As String
         Public HIN_NM As String
         Public HIN_NM2 As String
+        Public HIN_RM As String
         Public JIGYOU_CD As String
         Public SOUKO_CD As String
         Public M50_SOUKO_RM As String
@@ -90,7 +93,7 @@ Public Module FK02
             URI_TNK4_KOMI = 0 : URI_JUR_TNK1_NUKI = 0 : URI_JUR_TNK1_KOMI = 0 : URI_JUR_TNK2_NUKI = 0
             URI_JUR_TNK2_KOMI = 0 : URI_JUR_TNK3_NUKI = 0 : URI_JUR_TNK3_KOMI = 0 : URI_JUR_TNK4_NUKI = 0
             URI_JUR_TNK4_KOMI = 0
-            HIN_CD = "" : HIN_NM = "" : HIN_NM2 = "" : JIGYOU_CD = "" : SOUKO_CD = "" : M50_SOUKO_RM = ""
+            HIN_CD = "" : HIN_NM = "" : HIN_NM2 = "" : HIN_RM = "" : JIGYOU_CD = "" : SOUKO_CD = "" : M50_SOUKO_RM = ""
             M50_JIGYOU_CD = "" : TANI_NM = "" : JUR_TANI_NM = "" : CASE_TANI_NM = "" : KAZEI_URICD = "" : HIN_SYU_CD_URI = ""
         End Sub
     End Structure
@@ -115,6 +118,7 @@ Public Module FK02
         Public NOUNYU_CD As String
         Public NOUNYU_NM1 As String
         Public NOUNYU_NM2 As String
+        Public NOUNYU_RM As String
         Public POST_NO As String
         Public ADR1 As String
         Public ADR2 As String
@@ -178,7 +182,7 @@ Public Module FK02
                                       Optional ByVal PI_Cond1 As String = "", Optional ByVal PI_Cond2 As Integer = 0,
                                       Optional ByVal PI_Cond3 As Integer = 0) As Integer
         Dim row As DataRow = Nothing
-        Dim ret As Integer = ReadOne("SELECT TOKSK_CD, TOKSK_NM1, TOKSK_NM2 FROM M32_TOKSK WHERE TOKSK_CD = @CD", PI_Cd, PI_Siyo, row)
+        Dim ret As Integer = ReadOne("SELECT TOKSK_CD, TOKSK_NM1, TOKSK_NM2, TOKSK_RM FROM M32_TOKSK WHERE TOKSK_CD = @CD", PI_Cd, PI_Siyo, row)
         gusrFK02_Toksk = ToToksk(row)
         Return ret
     End Function
@@ -188,7 +192,7 @@ Public Module FK02
                                       Optional ByVal PI_Cond1 As String = "", Optional ByVal PI_Cond2 As Integer = 0,
                                       Optional ByVal PI_Cond3 As Integer = 0) As Integer
         Dim row As DataRow = Nothing
-        Dim ret As Integer = ReadOne("SELECT TOKSK_CD, TOKSK_NM1, TOKSK_NM2 FROM M32_TOKSK WHERE TOKSK_CD = @CD", PI_Cd, PI_Siyo, row)
+        Dim ret As Integer = ReadOne("SELECT TOKSK_CD, TOKSK_NM1, TOKSK_NM2, TOKSK_RM FROM M32_TOKSK WHERE TOKSK_CD = @CD", PI_Cd, PI_Siyo, row)
         gusrFK02_Seqsk = ToToksk(row)
         Return ret
     End Function
@@ -198,7 +202,7 @@ Public Module FK02
                                       Optional ByVal PI_Cond1 As String = "", Optional ByVal PI_Cond2 As Integer = 0,
                                       Optional ByVal PI_Cond3 As Integer = 0) As Integer
         Dim row As DataRow = Nothing
-        Dim ret As Integer = ReadOne("SELECT SIRSK_CD, SIRSK_NM1, SIRSK_NM2 FROM M42_SIRSK WHERE SIRSK_CD = @CD", PI_Cd, PI_Siyo, row)
+        Dim ret As Integer = ReadOne("SELECT SIRSK_CD, SIRSK_NM1, SIRSK_NM2, SIRSK_RM FROM M42_SIRSK WHERE SIRSK_CD = @CD", PI_Cd, PI_Siyo, row)
         gusrFK02_Sirsk = ToSirsk(row)
         Return ret
     End Function
@@ -208,7 +212,7 @@ Public Module FK02
                                       Optional ByVal PI_Cond1 As String = "", Optional ByVal PI_Cond2 As Integer = 0,
                                       Optional ByVal PI_Cond3 As Integer = 0) As Integer
         Dim row As DataRow = Nothing
-        Dim ret As Integer = ReadOne("SELECT SIRSK_CD, SIRSK_NM1, SIRSK_NM2 FROM M42_SIRSK WHERE SIRSK_CD = @CD", PI_Cd, PI_Siyo, row)
+        Dim ret As Integer = ReadOne("SELECT SIRSK_CD, SIRSK_NM1, SIRSK_NM2, SIRSK_RM FROM M42_SIRSK WHERE SIRSK_CD = @CD", PI_Cd, PI_Siyo, row)
         gusrFK02_Sihsk = ToSirsk(row)
         Return ret
     End Function
@@ -232,6 +236,7 @@ Public Module FK02
                 .HIN_CD = Str(row, "HIN_CD")
                 .HIN_NM = Str(row, "HIN_NM")
                 .HIN_NM2 = Str(row, "HIN_NM2")
+                .HIN_RM = Str(row, "HIN_RM")
                 .JIGYOU_CD = Str(row, "JIGYOU_CD")
                 .SOUKO_CD = Str(row, "SOUKO_CD")
                 .M50_SOUKO_RM = Str(row, "M50_SOUKO_RM")
@@ -316,10 +321,10 @@ Public Module FK02
     Public Function FK02_Search_Nounyusaki(ByVal PI_Cond1 As String, ByVal PI_Cd As String, ByVal PI_Flg As Boolean,
                                            ByVal PI_Siyo As FK02Siyokbn, Optional ByVal PI_Cond2 As String = "") As Integer
         Dim row As DataRow = Nothing
-        Dim ret As Integer = ReadOne("SELECT NOUNYU_CD, NOUNYU_NM1, NOUNYU_NM2, POST_NO, ADR1, ADR2, TELNO, FAXNO FROM M33_NOUNYUSAKI WHERE NOUNYU_CD = @CD",
+        Dim ret As Integer = ReadOne("SELECT NOUNYU_CD, NOUNYU_NM1, NOUNYU_NM2, NOUNYU_RM, POST_NO, ADR1, ADR2, TELNO, FAXNO FROM M33_NOUNYUSAKI WHERE NOUNYU_CD = @CD",
                                      PI_Cd, PI_Siyo, row)
         gusrFK02_Nounyu = New gtypNounyu_Rec With {.NOUNYU_CD = Str(row, "NOUNYU_CD"), .NOUNYU_NM1 = Str(row, "NOUNYU_NM1"),
-            .NOUNYU_NM2 = Str(row, "NOUNYU_NM2"), .POST_NO = Str(row, "POST_NO"), .ADR1 = Str(row, "ADR1"), .ADR2 = Str(row, "ADR2"),
+            .NOUNYU_NM2 = Str(row, "NOUNYU_NM2"), .NOUNYU_RM = Str(row, "NOUNYU_RM"), .POST_NO = Str(row, "POST_NO"), .ADR1 = Str(row, "ADR1"), .ADR2 = Str(row, "ADR2"),
             .TELNO = Str(row, "TELNO"), .FAXNO = Str(row, "FAXNO")}
         Return ret
     End Function
@@ -419,11 +424,13 @@ Public Module FK02
     End Function
 
     Private Function ToToksk(ByVal PI_Row As DataRow) As gtypToksk_Rec
-        Return New gtypToksk_Rec With {.TOKSK_CD = Str(PI_Row, "TOKSK_CD"), .TOKSK_NM1 = Str(PI_Row, "TOKSK_NM1"), .TOKSK_NM2 = Str(PI_Row, "TOKSK_NM2")}
+        Return New gtypToksk_Rec With {.TOKSK_CD = Str(PI_Row, "TOKSK_CD"), .TOKSK_NM1 = Str(PI_Row, "TOKSK_NM1"), .TOKSK_NM2 = Str(PI_Row, "TOKSK_NM2"),
+                                         .TOKSK_RM = Str(PI_Row, "TOKSK_RM")}
     End Function
 
     Private Function ToSirsk(ByVal PI_Row As DataRow) As gtypSirsk_Rec
-        Return New gtypSirsk_Rec With {.SIRSK_CD = Str(PI_Row, "SIRSK_CD"), .SIRSK_NM1 = Str(PI_Row, "SIRSK_NM1"), .SIRSK_NM2 = Str(PI_Row, "SIRSK_NM2")}
+        Return New gtypSirsk_Rec With {.SIRSK_CD = Str(PI_Row, "SIRSK_CD"), .SIRSK_NM1 = Str(PI_Row, "SIRSK_NM1"), .SIRSK_NM2 = Str(PI_Row, "SIRSK_NM2"),
+                                         .SIRSK_RM = Str(PI_Row, "SIRSK_RM")}
     End Function
 
     ''' <summary>列の値を前後の空白を除いた文字列で（行がない・NULL なら ""）</summary>

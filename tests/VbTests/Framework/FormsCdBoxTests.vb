@@ -23,18 +23,20 @@ Namespace Framework
         Public Sub CdCheckShowsTheNameOfAFoundCodeAndMarksOrClearsAnUnknownOne()
             Exec("DELETE FROM M42_SIRSK WHERE SIRSK_CD = @p0 AND KAISYA_CD = @KAISYA_CD", "ZTCB1")
             Exec("DELETE FROM M35_UNSOU WHERE UNSOU_CD = @p0 AND KAISYA_CD = @KAISYA_CD", "ZTCB2")
-            Exec("INSERT INTO M42_SIRSK (KAISYA_CD, SIRSK_CD, SIRSK_NM1, SIRSK_NM2, SIYO_KBN) VALUES (@KAISYA_CD, @p0, @p1, @p2, 1)", "ZTCB1", "仕入先甲", "二行目")
+            Exec("INSERT INTO M42_SIRSK (KAISYA_CD, SIRSK_CD, SIRSK_NM1, SIRSK_NM2, SIRSK_RM, SIYO_KBN) VALUES (@KAISYA_CD, @p0, @p1, @p2, @p3, 1)", "ZTCB1", "仕入先甲", "二行目", "甲")
             Exec("INSERT INTO M35_UNSOU (KAISYA_CD, UNSOU_CD, UNSOU_NM) VALUES (@KAISYA_CD, @p0, @p1)", "ZTCB2", "運送乙")
             Try
-                Using box As New Ctl_GcCdBox(), lblRm As New Label(), lblNm2 As New Label()
+                Using box As New Ctl_GcCdBox(), lblRm As New Label(), lblNm1 As New Label(), lblNm2 As New Label()
                     box.orgTargetMaster = Ctl_GcCdBox.CdBoxMstType.Sirsk
                     box.orgLabelRm = lblRm
+                    box.orgLabelNm1 = lblNm1
                     box.orgLabelNm2 = lblNm2
                     Dim normal As Drawing.Color = box.BackColor
 
                     box.Text = "ZTCB1"
                     box.CdCheck()
-                    Assert.Equal("仕入先甲", lblRm.Text)
+                    Assert.Equal("甲", lblRm.Text)
+                    Assert.Equal("仕入先甲", lblNm1.Text)
                     Assert.Equal("二行目", lblNm2.Text)
                     Assert.Equal(normal, box.BackColor)
 
