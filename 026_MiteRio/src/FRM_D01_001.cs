@@ -242,7 +242,7 @@ namespace MiteRio
 									if (ChangeMenuEnabled(m_curRow, ref strErrMsg) == 0)
 									{
 										if (mnuRowDown.Enabled)
-											mnuRowDown_Click(mnuRowUp, null);
+											mnuRowDown_Click(mnuRowDown, null);
 									}
 								}
 								break;
@@ -566,21 +566,21 @@ namespace MiteRio
 								{
 									// The pieces-per-case columns show help only when that feature
 									// is enabled in the settings.
-									if (FK01.gunyUSE_IRISU_CASE == (int)FKDef.genmKyokaKbn.Ari)
+									if (FK01.gunyUSE_IRISU_CASE == FKDef.genmKyokaKbn.Ari)
 										lblSetumei.Text = "【入数】商品コード入力時にマスタの標準入数が自動設定されます";
 									break;
 								}
 
 							case var case51 when case51 == caseSu:
 								{
-									if (FK01.gunyUSE_IRISU_CASE == (int)FKDef.genmKyokaKbn.Ari)
+									if (FK01.gunyUSE_IRISU_CASE == FKDef.genmKyokaKbn.Ari)
 										lblSetumei.Text = "【ケース数】商品コード入力時に1が自動設定されます";
 									break;
 								}
 
 							case var case52 when case52 == caseTani:
 								{
-									if (FK01.gunyUSE_IRISU_CASE == (int)FKDef.genmKyokaKbn.Ari)
+									if (FK01.gunyUSE_IRISU_CASE == FKDef.genmKyokaKbn.Ari)
 										lblSetumei.Text = "【ケース単位】商品コード入力時にマスタのケース単位が自動表示されます";
 									break;
 								}
@@ -589,7 +589,7 @@ namespace MiteRio
 								{
 									// The codes are built from the enum values at run time, so the
 									// help text stays in step with any renumbering.
-									lblSetumei.Text = "【単価区分】" + Conversions.ToString((int)FKDef.genmKakeTanka.Suu) + "=数量×単価、" + Conversions.ToString((int)FKDef.genmKakeTanka.Case) + "=ケース×単価、" + Conversions.ToString((int)FKDef.genmKakeTanka.Jyuryo) + "=重量×単価のいずれかを指定できます。この指定に応じて受注金額が自動計算されます";
+									lblSetumei.Text = "【単価区分】" + Conversions.ToString((int)FKDef.genmTankaFl.parSur) + "=数量×単価、" + Conversions.ToString((int)FKDef.genmTankaFl.parCase) + "=ケース×単価、" + Conversions.ToString((int)FKDef.genmTankaFl.parJur) + "=重量×単価のいずれかを指定できます。この指定に応じて受注金額が自動計算されます";
 									break;
 								}
 
@@ -657,7 +657,7 @@ namespace MiteRio
 								{
 									// The warehouse column shows help only when warehouse use is
 									// enabled in the settings.
-									if (FK01.gunyUSE_SOUKO == (int)FKDef.genmKyokaKbn.Ari)
+									if (FK01.gunyUSE_SOUKO == FKDef.genmKyokaKbn.Ari)
 										lblSetumei.Text = "【倉庫】商品コード入力時にマスタの倉庫が自動設定されます";
 									break;
 								}
