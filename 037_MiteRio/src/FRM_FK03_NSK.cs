@@ -567,7 +567,7 @@ namespace MiteRio
                         }
                     }
                 }
-                else if (radSortField_DenYmd.Checked == true)
+                else if (radSortField_ChgYmd.Checked == true)
                 {
 
                     // 降順

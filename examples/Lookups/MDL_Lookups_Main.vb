@@ -36,6 +36,7 @@ Module MDL_Lookups_Main
             FK03Htu.EndSansyo()
             FK03Uri.EndSansyo()
             FK03Sir.EndSansyo()
+            FK03Nsk.EndSansyo()
             FK03Prd.EndSansyo()
             RemoveSlips()
             FK01.FK01_Finalize()
@@ -60,6 +61,7 @@ Module MDL_Lookups_Main
             AddButton(pnl, "&2 発注検索", AddressOf ShowHtu)
             AddButton(pnl, "&3 売上伝票検索", AddressOf ShowUri)
             AddButton(pnl, "&4 仕入伝票参照", AddressOf ShowSir)
+            AddButton(pnl, "&5 入出庫伝票検索", AddressOf ShowNsk)
             AddButton(pnl, "&7 商品振替伝票検索", AddressOf ShowPrd)
             Me.Controls.Add(m_Lst)
             Me.Controls.Add(pnl)
@@ -103,6 +105,12 @@ Module MDL_Lookups_Main
             Dim lst As New List(Of FK03Sir.gtypFK03Sir)
             Dim ret As Integer = FK03Sir.ShowSansyo(Me, lst, FK03Sir.genmFK03SirDenTypeBit.Normal, FK03Sir.genmFK03HaifuZumiJogaiBit.Checked, FK03Sir.genmFK03InitialCond_KeijoFl.Any, True, False, FK03Sir.genmFK03SirInitialCond_LogData.Include)
             Print("仕入伝票参照", ret, lst.Select(Function(d) "伝票No " & d.DEN_NO & " " & d.DEN_YMD & " " & d.SIRSK_CD & " " & d.SIRSK_NM1 & " " & d.KENMEI & " 配賦済 " & d.HAIFU_SUMI_FL & If(d.LOG_FL = FKDef.genmLogKbn.Delete, " (削除)", "")))
+        End Sub
+
+        Private Sub ShowNsk()
+            Dim lst As New List(Of FK03Nsk.gtypFK03Nsk)
+            Dim ret As Integer = FK03Nsk.ShowSansyo(Me, lst, True, FK03Nsk.genmFK03NskInitialCond_LogData.Include)
+            Print("入出庫伝票検索", ret, lst.Select(Function(d) "伝票No " & d.DEN_NO & " " & d.DEN_YMD & " " & d.DENKU_RM & " " & d.SYUSOUKO_RM & "→" & d.NYUSOUKO_RM & " 金額 " & d.DENPYO_KIN.ToString("#,##0") & If(d.LOG_FL = FKDef.genmLogKbn.Delete, " (削除)", "")))
         End Sub
 
         Private Sub ShowPrd()
@@ -172,6 +180,9 @@ Module MDL_Lookups_Main
             '仕入（2 件目は計上済で配賦済）
             PutRow("D31_SIR_HD", isLog, "DATA_NO, DEN_NO, DEN_YMD, SIRSK_CD, SIRSK_NM1, KENMEI, TAN_CD, KEIJO_FL, HAIFU_SUMI_FL", no, no, m_Ymd, "EXS1", "例仕入先株式会社", "例の仕入" & (ii + 1), "EX01", done, done)
             PutRow("D32_SIR_BD", isLog, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, SUR", no, 1, 1, "EXH2", 4)
+            '入出庫（入庫 711: EXW1 へ、移動 710: EXW1 → EXW2）
+            PutRow("D41_NYUSYU_HD", isLog, "DATA_NO, DEN_NO, DEN_YMD, IN_YMD, OUT_YMD, DENKU_CD, NYUSOUKO_CD, SYUSOUKO_CD, TAN_CD, TEKI_NM1, TOTAL_KIN, LINE_CNT", no, no, m_Ymd, m_Ymd, If(ii = 0, "", m_Ymd), If(ii = 0, "711", "710"), If(ii = 0, "EXW1", "EXW2"), If(ii = 0, "", "EXW1"), "EX01", "入出庫の例" & (ii + 1), 5000 * (ii + 1), 1)
+            PutRow("D42_NYUSYU_BD", isLog, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, HIN_NM1, SUR, LOT_NO", no, 1, 1, "EXH1", "例商品Ａ", 5, "EX-LOT-" & (ii + 1))
             '商品振替: 完成品 EXH1、部材 EXH2
             PutRow("D61_PRD_HD", isLog, "DATA_NO, DEN_NO, DEN_YMD, KANSEIHIN_CD, TAN_CD, SOUKO_CD, SUR, KIN, LINE_CNT, PRD_STATE, BIKOU", no, no, m_Ymd, "EXH1", "EX01", "EXW1", 10 + ii, 10000 * (ii + 1), 1, 2, "振替の例" & (ii + 1))
             PutRow("D62_PRD_BD", isLog, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, SUR", no, 1, 1, "EXH2", 2)
@@ -179,7 +190,7 @@ Module MDL_Lookups_Main
     End Sub
 
     Private Sub RemoveSlips()
-        For Each tbl As String In New String() {"D06_JYU_HD JDATA_NO", "D07_JYU_BD JDATA_NO", "D21_HTU_HD HDATA_NO", "D22_HTU_BD HDATA_NO", "D11_URI_HD DATA_NO", "D12_URI_BD DATA_NO", "D31_SIR_HD DATA_NO", "D32_SIR_BD DATA_NO", "D61_PRD_HD DATA_NO", "D62_PRD_BD DATA_NO"}
+        For Each tbl As String In New String() {"D06_JYU_HD JDATA_NO", "D07_JYU_BD JDATA_NO", "D21_HTU_HD HDATA_NO", "D22_HTU_BD HDATA_NO", "D11_URI_HD DATA_NO", "D12_URI_BD DATA_NO", "D31_SIR_HD DATA_NO", "D32_SIR_BD DATA_NO", "D41_NYUSYU_HD DATA_NO", "D42_NYUSYU_BD DATA_NO", "D61_PRD_HD DATA_NO", "D62_PRD_BD DATA_NO"}
             Dim a As String() = tbl.Split(" "c)
             Exec("DELETE FROM " & a(0) & " WHERE " & a(1) & " BETWEEN @p0 AND @p1 AND KAISYA_CD = @KAISYA_CD", C_DATA_NO, C_LOG_DATA_NO)
             Exec("DELETE FROM DR" & a(0).Substring(1) & "_LOG WHERE " & a(1) & " BETWEEN @p0 AND @p1 AND KAISYA_CD = @KAISYA_CD", C_DATA_NO, C_LOG_DATA_NO)
