@@ -46,6 +46,7 @@ Public Module FK02
         Public TANI_JUR As Decimal
         Public LOT_FL As Integer
         Public JUR_HISSU_FL As Integer
+        Public KNG_HSU_FL As Integer
         Public ZAIKO_YOUHI As Integer
         Public KAKERITU_YOUHI As Integer
         Public GENKA_HOU As FKDef.genmGenkaHou
@@ -83,7 +84,7 @@ Public Module FK02
 
         ''' <summary>文字の項目を ""、数値を 0 にする</summary>
         Public Sub Initialize()
-            TANKA_FL = 0 : LOT_FL = 0 : JUR_HISSU_FL = 0 : ZAIKO_YOUHI = 0
+            TANKA_FL = 0 : LOT_FL = 0 : JUR_HISSU_FL = 0 : ZAIKO_YOUHI = 0 : KNG_HSU_FL = 0
             KAKERITU_YOUHI = 0 : GENKA_HOU = FKDef.genmGenkaHou.StandardCost : HIRI_SUR = 0 : TANI_JUR = 0
             HGEN_TNK_NUKI = 0 : HGEN_CASE_TNK_NUKI = 0 : HGEN_JUR_TNK_NUKI = 0 : HSIR_TNK_NUKI = 0
             HSIR_TNK_KOMI = 0 : HSIR_CASE_TNK_NUKI = 0 : HSIR_CASE_TNK_KOMI = 0 : HURI_TNK_NUKI = 0
@@ -249,6 +250,7 @@ Public Module FK02
                 .TANKA_FL = CInt(Num(row, "TANKA_FL"))
                 .LOT_FL = CInt(Num(row, "LOT_FL"))
                 .JUR_HISSU_FL = CInt(Num(row, "JUR_HISSU_FL"))
+                .KNG_HSU_FL = CInt(Num(row, "KNG_HSU_FL"))
                 .ZAIKO_YOUHI = CInt(Num(row, "ZAIKO_YOUHI"))
                 .KAKERITU_YOUHI = CInt(Num(row, "KAKERITU_YOUHI"))
                 .GENKA_HOU = CType(CInt(Num(row, "GENKA_HOU")), FKDef.genmGenkaHou)
