@@ -20,7 +20,7 @@ Namespace M42
         Public ReadOnly Messages As New List(Of String)
 
         Private ReadOnly m_Answers As New Queue(Of DialogResult)
-        Private ReadOnly m_Dialogs As New List(Of Func(Of Form, Boolean))
+        Private ReadOnly m_Dialogs As New List(Of KeyValuePair(Of Type, Action(Of Form)))
         Private ReadOnly m_Timer As New Timer With {.Interval = 40}
         Private ReadOnly m_Seen As New HashSet(Of Form)
 
@@ -152,11 +152,7 @@ Namespace M42
 
         ''' <summary>The next dialog of type T is handed to PI_Handler once it shows (which closes it).</summary>
         Public Sub OnDialog(Of T As Form)(ByVal PI_Handler As Action(Of T))
-            m_Dialogs.Add(Function(f As Form)
-                              If Not TypeOf f Is T Then Return False
-                              PI_Handler(CType(f, T))
-                              Return True
-                          End Function)
+            m_Dialogs.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f As Form) PI_Handler(CType(f, T))))
         End Sub
 
         ''' <summary>Finds a control of an open dialog by name</summary>
@@ -182,10 +178,14 @@ Namespace M42
                 End If
                 m_Seen.Add(f)
                 For ii As Integer = 0 To m_Dialogs.Count - 1
-                    Dim handler As Func(Of Form, Boolean) = m_Dialogs(ii)
+                    Dim handler As KeyValuePair(Of Type, Action(Of Form)) = m_Dialogs(ii)
+                    If Not handler.Key.IsInstanceOfType(f) Then Continue For
                     m_Dialogs.RemoveAt(ii)
-                    If handler(f) Then Exit Sub
-                    m_Dialogs.Insert(ii, handler)
+                    ' Run in the dialog's own message loop, so a window it opens in turn is answered too.
+                    Dim dlg As Form = f
+                    Dim act As Action(Of Form) = handler.Value
+                    f.BeginInvoke(New MethodInvoker(Sub() act.Invoke(dlg)))
+                    Exit Sub
                 Next
                 ' A window the test did not expect is closed, and told in Messages.
                 Messages.Add("(" & f.Text & ")")

@@ -175,6 +175,202 @@ Namespace M42
             Assert.Equal(0, Count("MR42_SIRSK_LOG", "SIRSK_CD IN ('T42A', 'T42B')"))
         End Sub
 
+        <Fact>
+        Public Sub F5ChecksTheListRowsBeforeWriting()
+            Exec("UPDATE M42_SIRSK SET FB_KOZA_SYU = 0 WHERE SIRSK_CD = 'T42A' AND KAISYA_CD = @KAISYA_CD")
+            Using scr As M42Screen = Open()
+                SearchT42(scr)
+                Dim r As Integer = scr.Sheet.RowCount - 1
+                scr.EditCell(r, 2, "T42N")
+                scr.Press(Keys.F5)
+                Assert.Equal("仕入先名を入力して下さい。", scr.Messages.Last())
+
+                scr.EditCell(r, 2, "T42A")
+                scr.EditCell(r, 3, "重複T")
+                scr.EditCell(r, 35, "T4201")
+                scr.Press(Keys.F5)
+                Assert.StartsWith("指定されたｺｰﾄﾞは既に登録されています。", scr.Messages.Last())
+
+                scr.Sheet.Cells(r, 1).Value = True
+                Dim a As Integer = scr.RowOf("T42A")
+                scr.EditCell(a, 80, "作成する")
+                For Each cv As String() In {New String() {"81", "0001"}, New String() {"83", "ｷﾞﾝｺｳ"}, New String() {"84", "001"},
+                                            New String() {"86", "ｼﾃﾝ"}, New String() {"87", "1234567"}, New String() {"90", "ｱｵﾔﾏｼﾖｳｼﾞ"}}
+                    scr.EditCell(a, CInt(cv(0)), cv(1))
+                Next
+                scr.Press(Keys.F5)
+                Assert.Equal("FBデータを作成する場合は" & vbNewLine & "FB口座種別を指定してください", scr.Messages.Last())
+                Assert.Equal(3, scr.Messages.Count)
+                Assert.Equal(0, CInt(Sirsk("T42A", "FB_FL")))
+
+                scr.EditCell(a, 89, "普通")
+                scr.Press(Keys.F5)
+                Assert.Equal(3, scr.Messages.Count)
+            End Using
+
+            Assert.Equal(1, CInt(Sirsk("T42A", "FB_FL")))
+            Assert.Equal(1, CInt(Sirsk("T42A", "FB_KOZA_SYU")))
+            Assert.Equal("ｱｵﾔﾏｼﾖｳｼﾞ", Sirsk("T42A", "FB_KOZA_KN"))
+            Assert.Null(Sirsk("T42N", "SIRSK_CD"))
+        End Sub
+
+        <Fact>
+        Public Sub F5AddsTheSupplierEnteredInTheDetailView()
+            Using scr As M42Screen = Open()
+                LoadDetail(scr, "T42D")
+                Assert.Equal("新規", scr.Ctl(Of Label)("lblMode").Text)
+                Assert.True(scr.Form.btnF5.Enabled)
+                scr.Ctl(Of Control)("txtNm1").Text = "江藤製作所T"
+                scr.Run("txtKobetuNm1_Validated", Nothing, EventArgs.Empty)
+                Dim tanto As Ctl_GcCdBox = scr.Ctl(Of Ctl_GcCdBox)("txtEigTntCd")
+                tanto.Text = "T4201"
+                tanto.CdCheck()
+                scr.Ctl(Of Control)("txtKaisyuCd1").Text = "T4201"
+                FK04_GetComboSelectIndex(scr.Ctl(Of Ctl_GcColorCombo)("cboSimeYmd1"), "25", True, 0, 1)
+
+                scr.Press(Keys.F5)
+                Assert.Empty(scr.Messages)
+                Assert.Equal("", scr.Ctl(Of Control)("txtCd").Text)
+            End Using
+
+            Assert.Equal("江藤製作所T", Sirsk("T42D", "SIRSK_RM"))
+            Assert.Equal(1, CInt(Sirsk("T42D", "OYA_FL")))
+            Assert.Equal("T42D", Sirsk("T42D", "SIHSK_CD"))
+            Assert.Equal(25, CInt(Sirsk("T42D", "SIME_YMD1")))
+            Assert.Equal("T4201", Sirsk("T42D", "KAISYU_CD1"))
+            Assert.Equal(100, CInt(Sirsk("T42D", "TKA_KAKE_RATE")))
+            Assert.Equal(1, CInt(Sirsk("T42D", "SIYO_KBN")))
+        End Sub
+
+        <Fact>
+        Public Sub F6DiscardsTheListOnlyWhenConfirmed()
+            Using scr As M42Screen = Open()
+                SearchT42(scr)
+                Dim a As Integer = scr.RowOf("T42A")
+                scr.EditCell(a, 3, "捨てる名前")
+
+                scr.Answer(DialogResult.No)
+                scr.Press(Keys.F6)
+                Assert.Equal("表示内容を破棄してよろしいですか？", scr.Messages.Last())
+                Assert.Equal("捨てる名前", scr.Cell(a, 3))
+
+                scr.Press(Keys.F6)
+                Assert.Equal(1, scr.Sheet.RowCount)
+                Assert.Equal("", scr.Cell(0, 2))
+                Assert.False(scr.Form.btnF5.Enabled)
+            End Using
+            Assert.Equal("青山商事T", Sirsk("T42A", "SIRSK_NM1"))
+        End Sub
+
+        <Fact>
+        Public Sub F8TogglesBetweenTheListAndTheCurrentRowsDetail()
+            Using scr As M42Screen = Open()
+                SearchT42(scr)
+                Assert.True(scr.Ctl(Of Panel)("pnl1").Visible)
+                Assert.Equal("個別表示", scr.Form.btnF8.Text)
+                scr.Run("ShowEditor", scr.RowOf("T42C"), 3)
+
+                scr.Press(Keys.F8)
+                Assert.True(scr.Ctl(Of Panel)("pnlKobetu").Visible)
+                Assert.Equal("一覧表示", scr.Form.btnF8.Text)
+                Assert.Equal("上田物産T", scr.Ctl(Of Control)("txtNm1").Text)
+                Assert.True(scr.Ctl(Of RadioButton)("radSimeSyu").Checked)
+
+                scr.Press(Keys.F8)
+                Assert.True(scr.Ctl(Of Panel)("pnl1").Visible)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub F9DeletesTheShownSupplierAfterConfirmation()
+            Using scr As M42Screen = Open()
+                LoadDetail(scr, "T42C")
+                scr.Answer(DialogResult.No)
+                scr.Press(Keys.F9)
+                Assert.Equal("表示中の仕入先を削除してもよろしいですか？", scr.Messages.Last())
+                Assert.NotNull(Sirsk("T42C", "SIRSK_CD"))
+
+                scr.Press(Keys.F9)
+                Assert.Equal(2, scr.Messages.Count)
+                Assert.Equal("", scr.Ctl(Of Control)("txtCd").Text)
+
+                ' A payee that another supplier pays through stays.
+                LoadDetail(scr, "T42A")
+                scr.Press(Keys.F9)
+                Assert.StartsWith("この仕入先は他の仕入先の支払先に指定されているため削除できません", scr.Messages.Last())
+            End Using
+            Assert.Null(Sirsk("T42C", "SIRSK_CD"))
+            Assert.Equal(1, Count("MR42_SIRSK_LOG", "SIRSK_CD = 'T42C'"))
+            Assert.NotNull(Sirsk("T42A", "SIRSK_CD"))
+        End Sub
+
+        <Fact>
+        Public Sub F10PrintsTheSupplierListOfTheCodeRange()
+            Dim pages As DataTable = Nothing
+            Using scr As M42Screen = Open()
+                scr.OnDialog(Of Form)(
+                    Sub(dlg)
+                        Assert.Equal("FRM_M42_002", dlg.Name)
+                        M42Screen.DlgCtl(Of Control)(dlg, "txtCdFr").Text = "T42A"
+                        M42Screen.DlgCtl(Of Control)(dlg, "txtCdTo").Text = "T42B"
+                        scr.OnDialog(Of FRM_COM01_Preview)(
+                            Sub(prv)
+                                pages = CType(M42Screen.DlgCtl(Of DataGridView)(prv, "dgvPage").DataSource, DataTable).Copy()
+                                prv.Close()
+                            End Sub)
+                        M42Screen.DlgCtl(Of Button)(dlg, "btnOutput").PerformClick()
+                        dlg.Close()
+                    End Sub)
+                scr.Press(Keys.F10)
+                Assert.Empty(scr.Messages)
+                Assert.True(scr.Form.btnF10.Enabled)
+            End Using
+
+            Dim text As String = String.Join("|", pages.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+            Assert.Contains("仕入先一覧表", text)
+            Assert.Contains("T42A,青山商事T", text)
+            Assert.Contains("T42B,井上工業T", text)
+            Assert.Contains("月締 20日", text)
+            Assert.DoesNotContain("T42C", text)
+        End Sub
+
+        <Fact>
+        Public Sub F11CopiesTheListRowAndTheDetailToANewCode()
+            Using scr As M42Screen = Open()
+                SearchT42(scr)
+                Dim a As Integer = scr.RowOf("T42A")
+                Dim last As Integer = scr.Sheet.RowCount - 1
+                scr.Run("ShowEditor", a, 3)
+                scr.Press(Keys.F11)
+                Assert.Equal("T42A", scr.Cell(last, 2))
+                Assert.Equal("青山商事T", scr.Cell(last, 3))
+                Assert.Equal(scr.Cell(a, 45), scr.Cell(last, 45))
+                Assert.Equal("", scr.Cell(last, 99))
+                Assert.Equal(last + 2, scr.Sheet.RowCount)
+                Assert.True(scr.Form.btnF5.Enabled)
+                scr.Press(Keys.F6)
+
+                scr.Press(Keys.F8)
+                LoadDetail(scr, "T42A")
+                scr.OnDialog(Of Form)(
+                    Sub(dlg)
+                        Dim cd As Control = M42Screen.DlgCtl(Of Control)(dlg, "txtNewSirskCd")
+                        Assert.Equal("T42A", cd.Text)
+                        cd.Text = "T42E"
+                        M42Screen.DlgCtl(Of Button)(dlg, "btnOK").PerformClick()
+                    End Sub)
+                scr.Press(Keys.F11)
+                Assert.Equal("新規", scr.Ctl(Of Label)("lblMode").Text)
+                Assert.Equal("T42E", scr.Ctl(Of Control)("txtCd").Text)
+                Assert.Equal("0回", scr.Ctl(Of Label)("lblCnter").Text)
+                scr.Press(Keys.F5)
+                Assert.Equal(1, scr.Messages.Count)
+            End Using
+            Assert.Equal("青山商事T", Sirsk("T42E", "SIRSK_NM1"))
+            Assert.Equal(20, CInt(Sirsk("T42E", "SIME_YMD1")))
+            Assert.Equal("T42E", Sirsk("T42E", "SIHSK_CD"))
+        End Sub
+
     End Class
 
 End Namespace
