@@ -42,6 +42,11 @@ namespace MiteRio
 			// （削除）編集
 			Delete_1,
 
+			// 入力（新規・修正・削除の伝票）
+			Add_2,
+			Edit_2,
+			Delete_2,
+
 
 			//商品選択
 			Choice,
