@@ -371,6 +371,140 @@ Namespace M42
             Assert.Equal("T42E", Sirsk("T42E", "SIHSK_CD"))
         End Sub
 
+        <Fact>
+        Public Sub Column45OpensTheClosingTypeDialogAndWritesItsChoice()
+            Using scr As M42Screen = Open()
+                SearchT42(scr)
+                Dim a As Integer = scr.RowOf("T42A")
+                scr.Run("ShowEditor", a, 45)
+                Dim cbo As Ctl_GcColorCombo = scr.Ctl(Of Ctl_GcColorCombo)("cboItiranCombo")
+                Assert.Equal("変更、確認", cbo.Items(1).Text)
+                scr.OnDialog(Of Form)(
+                    Sub(dlg)
+                        Assert.True(M42Screen.DlgCtl(Of RadioButton)(dlg, "radSimeTuki").Checked)
+                        Assert.Equal("20", M42Screen.DlgCtl(Of Control)(dlg, "cboSimeYmd1").Text)
+                        Assert.Equal("翌月末振込", M42Screen.DlgCtl(Of Label)(dlg, "lblKaisyuNm1").Text)
+                        M42Screen.DlgCtl(Of RadioButton)(dlg, "radSimeSyu").Checked = True
+                        FK04_GetComboSelectIndex(M42Screen.DlgCtl(Of Ctl_GcColorCombo)(dlg, "cboSimeYmd1"), "93", True, 0, 1)
+                        Dim box As Ctl_GcCdBox = M42Screen.DlgCtl(Of Ctl_GcCdBox)(dlg, "txtKaisyuCd1")
+                        box.Text = "T4202"
+                        box.CdCheck()
+                        M42Screen.DlgCtl(Of Button)(dlg, "btnOK").PerformClick()
+                    End Sub)
+                cbo.SelectedIndex = 1
+                scr.Run("cboItiranCombo_DropDownClose", cbo, EventArgs.Empty)
+
+                Assert.Equal("1", scr.Cell(a, 44))
+                Assert.Equal("93", scr.Cell(a, 48))
+                Assert.Equal("T4202", scr.Cell(a, 49))
+                Assert.Equal("手形", scr.Cell(a, 50))
+                Assert.Equal("週締 93水曜締め 決済方法:T4202", scr.Cell(a, 45))
+                Assert.True(scr.Form.btnF5.Enabled)
+                scr.Press(Keys.F5)
+                Assert.Empty(scr.Messages)
+            End Using
+            Assert.Equal(1, CInt(Sirsk("T42A", "SIME_TYPE")))
+            Assert.Equal(93, CInt(Sirsk("T42A", "SIME_YMD1")))
+            Assert.Equal("T4202", Sirsk("T42A", "KAISYU_CD1"))
+        End Sub
+
+        <Fact>
+        Public Sub ColumnLookupsFillTheNameColumnNextToTheCode()
+            Using scr As M42Screen = Open()
+                SearchT42(scr)
+                Dim a As Integer = scr.RowOf("T42A")
+
+                ' The offset customer picked in the lookup: its name goes next to the code (73), not over it.
+                scr.Run("ShowEditor", a, 72)
+                Dim box As Ctl_GcCdBox = scr.Ctl(Of Ctl_GcCdBox)("txtItiranMstCd")
+                Assert.Equal(Ctl_GcCdBox.CdBoxMstType.Toksk, box.orgTargetMaster)
+                box.Text = "T4201"
+                box.CdCheck()
+                scr.Run("txtItiranMstCd_SansyoSelected", box, "T4201")
+                Assert.Equal("相殺商店", scr.Cell(a, 73))
+                Assert.Equal("", scr.Cell(a, 72))
+                scr.Run("HideEditor", True)
+                Assert.Equal("T4201", scr.Cell(a, 72))
+                Assert.Equal("相殺商店", scr.Cell(a, 73))
+
+                ' A payee typed on T42C's row brings the payee's closing; using the row as its own payee puts its code back.
+                Dim c As Integer = scr.RowOf("T42C")
+                scr.EditCell(c, 42, "使用しない")
+                Assert.Equal("", scr.Cell(c, 43))
+                scr.EditCell(c, 43, "T42A")
+                Assert.Equal(0, CInt(scr.Sheet.Cells(c, 44).Value))
+                Assert.Equal("月締 締１=20日締め 決済方法:T4201", scr.Cell(c, 45))
+                scr.EditCell(c, 42, "使用する")
+                Assert.Equal("T42C", scr.Cell(c, 43))
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub YoteiKakuninShowsThePayeesPaymentSchedule()
+            Exec("INSERT INTO R23_KESAI_YOTEI (KAISYA_CD, SIHSK_CD, SIME_YMD, YOTEI_YMD, KAISYU_CD, YOTEI_KIN) VALUES " &
+                 "(@KAISYA_CD, 'T42A', '20261120', '20261231', 'T4201', 125000), (@KAISYA_CD, 'T42A', '20261020', '20261130', 'T4202', 98000)")
+            Dim lines As New List(Of String)
+            Using scr As M42Screen = Open()
+                LoadDetail(scr, "T42B")
+                scr.OnDialog(Of FRM_FK17)(
+                    Sub(dlg)
+                        lines.Add(M42Screen.DlgCtl(Of Label)(dlg, "lblOyaCd").Text & " " & M42Screen.DlgCtl(Of Label)(dlg, "lblOyaNm").Text)
+                        For Each row As DataGridViewRow In M42Screen.DlgCtl(Of DataGridView)(dlg, "dgvYotei").Rows
+                            lines.Add(String.Join(",", row.Cells.Cast(Of DataGridViewCell)().Select(Function(cl) CStr(cl.Value))))
+                        Next
+                        dlg.Close()
+                    End Sub)
+                scr.Ctl(Of Button)("btnYoteiKakunin").PerformClick()
+                scr.Pump()
+                Assert.Empty(scr.Messages)
+            End Using
+            Assert.Equal(New String() {"T42A 青山商事T", "2026/10/20,2026/11/30,T4202 手形,98,000", "2026/11/20,2026/12/31,T4201 翌月末振込,125,000"}, lines.ToArray())
+
+            ' Given a supplier's own code, the dialog shows its payee's schedule.
+            Using dlg As New FRM_FK17(False, "T42B", False)
+                dlg.Show()
+                Application.DoEvents()
+                Assert.Equal("T42A", M42Screen.DlgCtl(Of Label)(dlg, "lblOyaCd").Text)
+                Assert.Equal(2, M42Screen.DlgCtl(Of DataGridView)(dlg, "dgvYotei").Rows.Count)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub ClosingAsksWhileUnsavedAndTheIniKeepsTheView()
+            Using scr As M42Screen = Open()
+                scr.Press(Keys.F8)
+                scr.Form.Width = 1100
+                scr.Press(Keys.F12)
+                Assert.Empty(scr.Messages)
+                Assert.True(scr.Form.IsDisposed)
+            End Using
+            Dim ini As String = File.ReadAllText(m_Ini)
+            Assert.Contains("SyokiGamen=0", ini)
+            Assert.Contains("GamenWidth=1100", ini)
+
+            Using scr As M42Screen = Open()
+                Assert.True(scr.Ctl(Of Panel)("pnl1").Visible)
+                Assert.Equal(1100, scr.Form.Width)
+                scr.Press(Keys.F8)
+                LoadDetail(scr, "T42A")
+                Dim nm2 As Ctl_GcColorText = scr.Ctl(Of Ctl_GcColorText)("txtNm2")
+                nm2.Text = "未登録"
+                nm2.Modified = True
+                Assert.True(scr.Form.btnF5.Enabled)
+
+                scr.Answer(DialogResult.No)
+                scr.Press(Keys.F12)
+                Assert.Equal("終了してよろしいですか？", scr.Messages.Last())
+                Assert.False(scr.Form.IsDisposed)
+
+                scr.Press(Keys.F12)
+                Assert.Equal(2, scr.Messages.Count)
+                Assert.True(scr.Form.IsDisposed)
+            End Using
+            Assert.Contains("SyokiGamen=1", File.ReadAllText(m_Ini))
+            Assert.Equal("", Sirsk("T42A", "SIRSK_NM2"))
+        End Sub
+
     End Class
 
 End Namespace
