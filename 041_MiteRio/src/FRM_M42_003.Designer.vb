@@ -83,6 +83,10 @@ Partial Class FRM_M42_003
         For Each lbl As Label In New Label() {Me.lblKaisyuNm1, Me.lblKaisyuNm2, Me.lblKaisyuNm3, Me.lblKaisyuNmTudo}
             lbl.BorderStyle = BorderStyle.FixedSingle
         Next
+        Me.txtKaisyuCd1.orgLabelNm1 = Me.lblKaisyuNm1
+        Me.txtKaisyuCd2.orgLabelNm1 = Me.lblKaisyuNm2
+        Me.txtKaisyuCd3.orgLabelNm1 = Me.lblKaisyuNm3
+        Me.txtKaisyuCdTudo.orgLabelNm1 = Me.lblKaisyuNmTudo
 
         Me.AutoScaleMode = AutoScaleMode.None
         Me.CancelButton = Me.btnCancel

@@ -110,23 +110,6 @@ Public Class FRM_M42_003
         Next
     End Sub
 
-    Private Sub txtKaisyuCd_Validated(sender As Object, e As EventArgs) Handles txtKaisyuCd1.Validated, txtKaisyuCd2.Validated, txtKaisyuCd3.Validated, txtKaisyuCdTudo.Validated
-        Dim box As Ctl_GcCdBox = CType(sender, Ctl_GcCdBox)
-        NameLabel(box).Text = box.m_Nm1
-    End Sub
-
-    Private Sub txtKaisyuCd_SansyoSelected(ByRef sender As Object, ByVal Cd As String) Handles txtKaisyuCd1.SansyoSelected, txtKaisyuCd2.SansyoSelected, txtKaisyuCd3.SansyoSelected, txtKaisyuCdTudo.SansyoSelected
-        Dim box As Ctl_GcCdBox = CType(sender, Ctl_GcCdBox)
-        NameLabel(box).Text = box.m_Nm1
-    End Sub
-
-    Private Function NameLabel(ByVal PI_Box As Ctl_GcCdBox) As Label
-        If PI_Box Is txtKaisyuCd1 Then Return lblKaisyuNm1
-        If PI_Box Is txtKaisyuCd2 Then Return lblKaisyuNm2
-        If PI_Box Is txtKaisyuCd3 Then Return lblKaisyuNm3
-        Return lblKaisyuNmTudo
-    End Function
-
     ''' <summary>締日は 締日1＜締日2＜締日3（0 は使わない締日）、使う締日と都度支払には決済方法が要る</summary>
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         Dim strMsg As String = ""
