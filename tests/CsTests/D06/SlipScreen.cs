@@ -1,0 +1,95 @@
+using System;
+using System.Collections.Generic;
+using System.Reflection;
+using System.Windows.Forms;
+using FarPoint.Win.Spread;
+using Xunit;
+
+namespace MiteRio.Tests
+{
+    /// <summary>
+    /// A slip-entry screen (D06, D01, D61) opened as its Sub Main opens it, driven through its own members, and the
+    /// texts of the message boxes it shows (answered OK) while the test runs.
+    /// </summary>
+    internal sealed class SlipScreen<T> : IDisposable where T : Form, new()
+    {
+        private const BindingFlags C_ANY = BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic;
+
+        public readonly T Form;
+        public readonly List<string> Messages = new List<string>();
+        private readonly Timer m_Timer = new Timer { Interval = 40 };
+
+        public SlipScreen()
+        {
+            m_Timer.Tick += (s, e) =>
+            {
+                foreach (Form f in Application.OpenForms)
+                {
+                    if (f.GetType().Name == "MessageBoxForm" && f.Visible && f.DialogResult == DialogResult.None)
+                    {
+                        Messages.Add(Convert.ToString(f.GetType().GetField("msgbox_text", C_ANY).GetValue(f)));
+                        f.DialogResult = DialogResult.OK;
+                        return;
+                    }
+                }
+            };
+            m_Timer.Start();
+            Form = new T();
+            Assert.NotEqual(DialogResult.Abort, Form.DialogResult);
+            Form.Show();
+            Application.DoEvents();
+        }
+
+        public object Call(string PI_Name, params object[] PI_Args)
+        {
+            foreach (MethodInfo m in typeof(T).GetMethods(C_ANY))
+            {
+                if (m.Name == PI_Name && m.GetParameters().Length == PI_Args.Length)
+                {
+                    object ret = m.Invoke(Form, PI_Args);
+                    Application.DoEvents();
+                    return ret;
+                }
+            }
+            throw new MissingMethodException(PI_Name);
+        }
+
+        public TV Get<TV>(string PI_Name)
+        {
+            FieldInfo f = typeof(T).GetField(PI_Name, C_ANY);
+            return (TV)(f != null ? f.GetValue(Form) : typeof(T).GetProperty(PI_Name, C_ANY).GetValue(Form));
+        }
+
+        public void Set(string PI_Name, object PI_Value)
+        {
+            typeof(T).GetField(PI_Name, C_ANY).SetValue(Form, PI_Value);
+        }
+
+        public string Mode => Get<object>("m_Mode").ToString();
+
+        public SheetView Sheet => Get<SheetView>("spd1_Main");
+
+        public int Records => Sheet.RowCount / Get<SpdComm2.gtypSpdInfo>("m_SpdInfo").DanSuu;
+
+        /// <summary>The cell of field PI_Fld in record PI_Rec</summary>
+        public Cell Cell(int PI_Rec, int PI_Fld)
+        {
+            SpdComm2.gtypSpdInfo info = Get<SpdComm2.gtypSpdInfo>("m_SpdInfo");
+            return Sheet.Cells[PI_Rec * info.DanSuu + info.Fld[PI_Fld].Dan, info.Fld[PI_Fld].Retu];
+        }
+
+        /// <summary>Gives a control the focus, as the user's click or Tab does</summary>
+        public void Focus(string PI_Name)
+        {
+            Get<Control>(PI_Name).Focus();
+            Application.DoEvents();
+        }
+
+        public void Dispose()
+        {
+            m_Timer.Stop();
+            m_Timer.Dispose();
+            Form.Dispose();
+        }
+    }
+}
