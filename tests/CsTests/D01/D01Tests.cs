@@ -7,17 +7,25 @@ using static MiteRio.Tests.Framework.FrameworkDb;
 namespace MiteRio.Tests.D01
 {
     /// <summary>見積入力（FkHb_D01）：開く（設定で隠す列）、F7・F8・F9、明細の行の操作とキー。</summary>
-    public class D01Tests
+    public class D01Tests : IDisposable
     {
         // 明細の項目（FRM_D01_001.fldId）
         private const int C_DENKU = 2;
         private const int C_HIN_CD = 4;
         private const int C_BIKOU1 = 20;
 
+        private readonly string m_PgId;
+
         public D01Tests()
         {
             StartSession();
+            m_PgId = FK01.gstrPgID;
             FK01.gstrPgID = "D01";
+        }
+
+        public void Dispose()
+        {
+            FK01.gstrPgID = m_PgId;
         }
 
         private static void Key(SlipScreen<FRM_D01_001> PI_Scr, Keys PI_Key)

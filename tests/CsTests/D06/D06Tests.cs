@@ -7,7 +7,7 @@ using static MiteRio.Tests.Framework.FrameworkDb;
 namespace MiteRio.Tests.D06
 {
     /// <summary>受注入力（FkHb_D06）：開く、F7・F8・F9、明細のエディタのキーと行の操作。</summary>
-    public class D06Tests
+    public class D06Tests : IDisposable
     {
         // 明細の項目（FRM_D06_001.fldId）
         private const int C_DENKU = 1;
@@ -15,10 +15,18 @@ namespace MiteRio.Tests.D06
         private const int C_HIN_CD = 3;
         private const int C_BIKOU = 25;
 
+        private readonly string m_PgId;
+
         public D06Tests()
         {
             StartSession();
+            m_PgId = FK01.gstrPgID;
             FK01.gstrPgID = "D06";
+        }
+
+        public void Dispose()
+        {
+            FK01.gstrPgID = m_PgId;
         }
 
         private static void Key(SlipScreen<FRM_D06_001> PI_Scr, Keys PI_Key)
