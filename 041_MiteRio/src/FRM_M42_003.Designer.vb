@@ -102,7 +102,7 @@ Partial Class FRM_M42_003
         Me.MinimizeBox = False
         Me.Name = "FRM_M42_003"
         Me.ShowInTaskbar = False
-        Me.StartPosition = FormStartPosition.CenterParent
+        Me.StartPosition = FormStartPosition.CenterScreen
         Me.Text = "締切形式"
         Me.pnlSime.ResumeLayout(False)
         Me.ResumeLayout(False)
