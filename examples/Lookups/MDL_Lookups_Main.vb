@@ -37,6 +37,7 @@ Module MDL_Lookups_Main
             FK03Uri.EndSansyo()
             FK03Sir.EndSansyo()
             FK03Nsk.EndSansyo()
+            FK03Nyk.EndSansyo()
             FK03Prd.EndSansyo()
             RemoveSlips()
             FK01.FK01_Finalize()
@@ -62,9 +63,16 @@ Module MDL_Lookups_Main
             AddButton(pnl, "&3 売上伝票検索", AddressOf ShowUri)
             AddButton(pnl, "&4 仕入伝票参照", AddressOf ShowSir)
             AddButton(pnl, "&5 入出庫伝票検索", AddressOf ShowNsk)
+            AddButton(pnl, "&6 入金伝票検索", AddressOf ShowNyk)
             AddButton(pnl, "&7 商品振替伝票検索", AddressOf ShowPrd)
             Me.Controls.Add(m_Lst)
             Me.Controls.Add(pnl)
+        End Sub
+
+        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+            ' Esc ends the example (the lookups are closed and the slips taken out in Main).
+            If e.KeyCode = Keys.Escape Then Me.Close()
+            MyBase.OnKeyDown(e)
         End Sub
 
         Private Sub AddButton(ByVal PI_Pnl As FlowLayoutPanel, ByVal PI_Text As String, ByVal PI_Job As Action)
@@ -111,6 +119,12 @@ Module MDL_Lookups_Main
             Dim lst As New List(Of FK03Nsk.gtypFK03Nsk)
             Dim ret As Integer = FK03Nsk.ShowSansyo(Me, lst, True, FK03Nsk.genmFK03NskInitialCond_LogData.Include)
             Print("入出庫伝票検索", ret, lst.Select(Function(d) "伝票No " & d.DEN_NO & " " & d.DEN_YMD & " " & d.DENKU_RM & " " & d.SYUSOUKO_RM & "→" & d.NYUSOUKO_RM & " 金額 " & d.DENPYO_KIN.ToString("#,##0") & If(d.LOG_FL = FKDef.genmLogKbn.Delete, " (削除)", "")))
+        End Sub
+
+        Private Sub ShowNyk()
+            Dim lst As New List(Of FK03Nyk.gtypFK03Nyk)
+            Dim ret As Integer = FK03Nyk.ShowSansyo(Me, lst, False, FK03Nyk.genmFK03NykInitialCond_LogData.Include)
+            Print("入金伝票検索", ret, lst.Select(Function(d) "伝票No " & d.DEN_NO & " " & d.DEN_YMD & " " & d.TOKSK_CD & " " & d.TOKSK_NM1 & " 入金額 " & d.DENPYO_KIN.ToString("#,##0") & If(d.LOG_FL = FKDef.genmLogKbn.Delete, " (削除)", "")))
         End Sub
 
         Private Sub ShowPrd()
@@ -183,6 +197,9 @@ Module MDL_Lookups_Main
             '入出庫（入庫 711: EXW1 へ、移動 710: EXW1 → EXW2）
             PutRow("D41_NYUSYU_HD", isLog, "DATA_NO, DEN_NO, DEN_YMD, IN_YMD, OUT_YMD, DENKU_CD, NYUSOUKO_CD, SYUSOUKO_CD, TAN_CD, TEKI_NM1, TOTAL_KIN, LINE_CNT", no, no, m_Ymd, m_Ymd, If(ii = 0, "", m_Ymd), If(ii = 0, "711", "710"), If(ii = 0, "EXW1", "EXW2"), If(ii = 0, "", "EXW1"), "EX01", "入出庫の例" & (ii + 1), 5000 * (ii + 1), 1)
             PutRow("D42_NYUSYU_BD", isLog, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, HIN_NM1, SUR, LOT_NO", no, 1, 1, "EXH1", "例商品Ａ", 5, "EX-LOT-" & (ii + 1))
+            '入金（口座 EXK1 への振込、2 件目は手形）
+            PutRow("D71_NYUKN_HD", isLog, "DATA_NO, DEN_NO, DEN_YMD, TOKSK_CD, SEQSK_CD, TAN_CD, TEKI_NM1, TOTAL_KIN, LINE_CNT", no, no, m_Ymd, "EXT1", "EXT1", "EX01", "入金の例" & (ii + 1), 20000 * (ii + 1), 1)
+            PutRow("D72_NYUKN_BD", isLog, "DATA_NO, KOZA_CD, TEG_NO, BIKOU", no, "EXK1", If(ii = 1, "TEG-0002", ""), "入金明細" & (ii + 1))
             '商品振替: 完成品 EXH1、部材 EXH2
             PutRow("D61_PRD_HD", isLog, "DATA_NO, DEN_NO, DEN_YMD, KANSEIHIN_CD, TAN_CD, SOUKO_CD, SUR, KIN, LINE_CNT, PRD_STATE, BIKOU", no, no, m_Ymd, "EXH1", "EX01", "EXW1", 10 + ii, 10000 * (ii + 1), 1, 2, "振替の例" & (ii + 1))
             PutRow("D62_PRD_BD", isLog, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, SUR", no, 1, 1, "EXH2", 2)
@@ -190,7 +207,7 @@ Module MDL_Lookups_Main
     End Sub
 
     Private Sub RemoveSlips()
-        For Each tbl As String In New String() {"D06_JYU_HD JDATA_NO", "D07_JYU_BD JDATA_NO", "D21_HTU_HD HDATA_NO", "D22_HTU_BD HDATA_NO", "D11_URI_HD DATA_NO", "D12_URI_BD DATA_NO", "D31_SIR_HD DATA_NO", "D32_SIR_BD DATA_NO", "D41_NYUSYU_HD DATA_NO", "D42_NYUSYU_BD DATA_NO", "D61_PRD_HD DATA_NO", "D62_PRD_BD DATA_NO"}
+        For Each tbl As String In New String() {"D06_JYU_HD JDATA_NO", "D07_JYU_BD JDATA_NO", "D21_HTU_HD HDATA_NO", "D22_HTU_BD HDATA_NO", "D11_URI_HD DATA_NO", "D12_URI_BD DATA_NO", "D31_SIR_HD DATA_NO", "D32_SIR_BD DATA_NO", "D41_NYUSYU_HD DATA_NO", "D42_NYUSYU_BD DATA_NO", "D71_NYUKN_HD DATA_NO", "D72_NYUKN_BD DATA_NO", "D61_PRD_HD DATA_NO", "D62_PRD_BD DATA_NO"}
             Dim a As String() = tbl.Split(" "c)
             Exec("DELETE FROM " & a(0) & " WHERE " & a(1) & " BETWEEN @p0 AND @p1 AND KAISYA_CD = @KAISYA_CD", C_DATA_NO, C_LOG_DATA_NO)
             Exec("DELETE FROM DR" & a(0).Substring(1) & "_LOG WHERE " & a(1) & " BETWEEN @p0 AND @p1 AND KAISYA_CD = @KAISYA_CD", C_DATA_NO, C_LOG_DATA_NO)
