@@ -225,7 +225,7 @@ Partial Public Class FRM_D14_001
     End Sub
 
     'GotFocusイベント(各テキストボックスのフォーカスを取得した時に発生するイベント）
-    Private Sub NrmCtl_GotFocus(sender As Object, e As System.EventArgs) Handles txtDenYmd_Fr.GotFocus, txtDenYmd_To.GotFocus, btnF5.GotFocus, btnF6.GotFocus, btnF7.GotFocus, btnF8.GotFocus, btnF9.GotFocus, btnF10.GotFocus, btnF11.GotFocus, btnF12.GotFocus
+    Private Sub NrmCtl_GotFocus(sender As Object, e As System.EventArgs) Handles cboJigyou.GotFocus, txtDenYmd_Fr.GotFocus, txtDenYmd_To.GotFocus, btnF5.GotFocus, btnF6.GotFocus, btnF7.GotFocus, btnF8.GotFocus, btnF9.GotFocus, btnF10.GotFocus, btnF11.GotFocus, btnF12.GotFocus
         ShowSetumei(CType(sender, Control).Name)
 
         ' The exact class name is required; a derived date control does not match.
@@ -436,7 +436,7 @@ Partial Public Class FRM_D14_001
             'まず、入力項目に対してエラーチェックを行う-----------------------------------------------
             intRtn = ErrCheck_Joken(objFocusCtl, strErrMsg)
             If intRtn <> 0 Then Exit Try
-            FK01_WriteOpeLog("実行", ", 事業所: " + CStr(2) + " " + CStr(20) + ", 売上日: " + txtDenYmd_Fr.Text + " ～ " + txtDenYmd_To.Text)
+            FK01_WriteOpeLog("実行", ", 事業所: " + CStr(cboJigyou.SelectedItem.Tag) + " " + cboJigyou.Text + ", 売上日: " + txtDenYmd_Fr.Text + " ～ " + txtDenYmd_To.Text)
 
             Com05_PathBuild(gstrMyLogDirNm, C_JIKKOLOG_FILENAME, strJikkoLogFullPath)
 

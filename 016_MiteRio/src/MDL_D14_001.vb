@@ -866,6 +866,7 @@ Module MDL_D14_001
                 Case 15
                     ' データ無し→エラー
                     PO_ErrMsg = "更新対象の売上データを取得できませんでした。(データNo＝" & PI_UriHd.DATA_NO & ")"
+                    Exit Try
                 Case Else
                     ' エラー
                     Exit Try
@@ -1591,6 +1592,7 @@ Next_i:
                 Case 15
                     ' データ無し→エラー
                     PO_ErrMsg = "更新対象の入出庫データを取得できませんでした。(データNo＝" & PI_NskHd.DATA_NO & ")"
+                    Exit Try
                 Case Else
                     ' エラー
                     Exit Try
@@ -1621,7 +1623,7 @@ Next_i:
             Next i
             ' 入出庫伝票明細更新
             WW_NskHdData.KousinSiji = CLS_D41_Nsk.enmKouSiji.Upd
-            WW_RetUpd = g_clsNsk.UpdateOneDenpyo(WW_NskHdData, WW_SvrTime, True, PO_ErrMsg, True)
+            WW_RetUpd = g_clsNsk.UpdateOneDenpyo(WW_NskHdData, WW_SvrTime, True, PO_ErrMsg)
             Select Case WW_RetUpd
                 Case 0
                     ' 処理なし
