@@ -160,8 +160,19 @@ Partial Public Class FRM_COM01_001
             Dim right As Integer = Me.mnuTitle.Right
             Me.mnuTitle.Width = Me.mnuTitle.PreferredSize.Width
             Me.mnuTitle.Left = right - Me.mnuTitle.Width
+            ' Load で復元した画面位置を、その後の中央寄せ（Mono は Load の後に行う）で動かさない
+            m_LoadLocation = Me.Location
+            AddHandler Me.Load, AddressOf KeepLoadLocation
         End If
         MyBase.OnLoad(e)
+    End Sub
+
+    Private m_LoadLocation As Point
+
+    ''' <summary>Load の最後のハンドラ：画面の Load が位置を変えたら、その位置のままにする</summary>
+    Private Sub KeepLoadLocation(ByVal sender As Object, ByVal e As EventArgs)
+        RemoveHandler Me.Load, AddressOf KeepLoadLocation
+        If Me.Location <> m_LoadLocation Then Me.StartPosition = FormStartPosition.Manual
     End Sub
 
     Private Sub mnuTitle_DropDownItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs)
