@@ -56,7 +56,6 @@ Module MDL_Lookups_Main
             Me.ClientSize = New Size(1100, 300)
             Me.StartPosition = FormStartPosition.Manual
             Me.Location = New Point(0, 0)
-            Me.KeyPreview = True
             Dim pnl As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 40}
             AddButton(pnl, "&1 受注参照", AddressOf ShowJyu)
             AddButton(pnl, "&2 発注検索", AddressOf ShowHtu)
@@ -69,11 +68,14 @@ Module MDL_Lookups_Main
             Me.Controls.Add(pnl)
         End Sub
 
-        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
             ' Esc ends the example (the lookups are closed and the slips taken out in Main).
-            If e.KeyCode = Keys.Escape Then Me.Close()
-            MyBase.OnKeyDown(e)
-        End Sub
+            If keyData = Keys.Escape Then
+                Me.Close()
+                Return True
+            End If
+            Return MyBase.ProcessCmdKey(msg, keyData)
+        End Function
 
         Private Sub AddButton(ByVal PI_Pnl As FlowLayoutPanel, ByVal PI_Text As String, ByVal PI_Job As Action)
             Dim btn As New Button With {.Text = PI_Text, .Width = 150, .Height = 28, .Name = "btn" & PI_Text.Substring(1, 1)}
