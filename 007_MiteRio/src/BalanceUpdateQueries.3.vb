@@ -517,7 +517,8 @@ SUB_EXIT:
             ' most one row. The subquery stays a single value that totals every matching movement
             ' for the row's warehouse.
             sSQLcmn.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
-            If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) < 0 Then
+            sSQLcmn.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
+            If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高数量(計算用)の更新に失敗しました。"
                 GoTo SUB_EXIT
             End If

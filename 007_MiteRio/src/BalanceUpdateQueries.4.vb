@@ -47,8 +47,9 @@ Partial Module BalanceUpdateQueries
             End If
 
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
+            strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -107,8 +108,9 @@ Partial Module BalanceUpdateQueries
             End If
 
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
+            strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高数量(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -167,8 +169,9 @@ Partial Module BalanceUpdateQueries
             End If
 
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
+            strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -224,8 +227,9 @@ Partial Module BalanceUpdateQueries
             End If
 
             strSQL.AppendLine(" ) ,0)")
+            strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -281,8 +285,9 @@ Partial Module BalanceUpdateQueries
             End If
 
             strSQL.AppendLine(" ) ,0)")
+            strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高数量(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -357,9 +362,10 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" R31_K.LOT_IN_YMD <> '' ")
 
             strSQL.AppendLine(" ) ,0)")
+            strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -434,8 +440,9 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" R31_K.LOT_IN_YMD <> '' ")
 
             strSQL.AppendLine(" ) ,0)")
+            strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
