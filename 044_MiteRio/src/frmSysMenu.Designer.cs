@@ -41,7 +41,7 @@ namespace MiteRio
                     return;
                 }
                 //会計情報なしライセンスの場合は、振替伝票入力を表示しない
-                if (FK01.gunyKAIKEI_SOFT == FKDef.genmKaikeiSoft.SOFT_NULL)
+                if (FK01.gunyKAIKEI_SOFT == FKDef.genmKaikeiSoft.Nasi)
                 {
                     btnMenuKai.Visible = false;
                 }
@@ -294,7 +294,7 @@ namespace MiteRio
                         }
 
                         // 未払金フラグ
-                        if (FK01.gunyMIHARAI_OPTION == FKDef.genmUnyMiharaiOption.AdRoa_Off && m_mihaPgID.Contains(strPG))
+                        if (FK01.gunyMIHARAI_OPTION != FKDef.genmMiharaiOption.Ari && m_mihaPgID.Contains(strPG))
                         {
                             strPG = "99999999";
                         }
