@@ -131,8 +131,8 @@ Partial Public Class ProductProfitListForm
                         .Cell("**ｺｰﾄﾞﾀｲﾄﾙ").Value = gstrHIN_BNR5 & "ｺｰﾄﾞ"
                         .Cell("**ｺｰﾄﾞ略名ﾀｲﾄﾙ").Value = gstrHIN_BNR5 & "名"
                     Case PrintTargetKind.Bnr6
-                        .Cell("**ｺｰﾄﾞﾀｲﾄﾙ").Value = gstrHIN_BNR5 & "ｺｰﾄﾞ"
-                        .Cell("**ｺｰﾄﾞ略名ﾀｲﾄﾙ").Value = gstrHIN_BNR5 & "名"
+                        .Cell("**ｺｰﾄﾞﾀｲﾄﾙ").Value = gstrHIN_BNR6 & "ｺｰﾄﾞ"
+                        .Cell("**ｺｰﾄﾞ略名ﾀｲﾄﾙ").Value = gstrHIN_BNR6 & "名"
                     Case PrintTargetKind.Hin
                         .Cell("**ｺｰﾄﾞﾀｲﾄﾙ").Value = "商品ｺｰﾄﾞ"
                         .Cell("**ｺｰﾄﾞ略名ﾀｲﾄﾙ").Value = "商品略名"
@@ -500,8 +500,8 @@ Partial Public Class ProductProfitListForm
                         .Cell("**ｺｰﾄﾞﾀｲﾄﾙ").Value = gstrHIN_BNR5 & "ｺｰﾄﾞ"
                         .Cell("**ｺｰﾄﾞ略名ﾀｲﾄﾙ").Value = gstrHIN_BNR5 & "名"
                     Case PrintTargetKind.Bnr6
-                        .Cell("**ｺｰﾄﾞﾀｲﾄﾙ").Value = gstrHIN_BNR5 & "ｺｰﾄﾞ"
-                        .Cell("**ｺｰﾄﾞ略名ﾀｲﾄﾙ").Value = gstrHIN_BNR5 & "名"
+                        .Cell("**ｺｰﾄﾞﾀｲﾄﾙ").Value = gstrHIN_BNR6 & "ｺｰﾄﾞ"
+                        .Cell("**ｺｰﾄﾞ略名ﾀｲﾄﾙ").Value = gstrHIN_BNR6 & "名"
                     Case PrintTargetKind.Hin
                         .Cell("**ｺｰﾄﾞﾀｲﾄﾙ").Value = "商品ｺｰﾄﾞ"
                         .Cell("**ｺｰﾄﾞ略名ﾀｲﾄﾙ").Value = "商品略名"

@@ -245,7 +245,9 @@ Namespace LZ21
             Dim out As String = Path.Combine(Path.GetTempPath(), "LZ21Tests.xlsx")
             File.Delete(out)
             Using scr As ReportScreen = Open()
-                Conditions(scr, 6)
+                ' By category 6, which none of the products has: one row for all of class Q.
+                Conditions(scr, 5)
+                Joken("HinKbn1", "Q")
                 scr.Press(Keys.F1)
                 scr.OnSaveDialog(out)
                 scr.Press(Keys.F11)
@@ -254,9 +256,10 @@ Namespace LZ21
             Using wb As New XLWorkbook(out)
                 Dim ws As IXLWorksheet = wb.Worksheets.Single()
                 Assert.Equal("LZ21Tests", ws.Name)
-                Assert.Equal("PL21D", ws.Cell("B12").GetString())
-                Assert.Equal(-300D, ws.Cell("M12").GetValue(Of Decimal)())
-                Assert.Equal(4710D, ws.Cell("L14").GetValue(Of Decimal)())
+                Assert.Equal(FK01.gstrHIN_BNR6 & "ｺｰﾄﾞ", ws.Cell("B8").GetString())
+                Assert.Equal(2455D, ws.Cell("L9").GetValue(Of Decimal)())
+                Assert.Equal(2095D, ws.Cell("M9").GetValue(Of Decimal)())
+                Assert.Equal(4710D, ws.Cell("K10").GetValue(Of Decimal)())
             End Using
         End Sub
 
