@@ -1,5 +1,6 @@
 using System;
 using System.Data;
+using System.Runtime.InteropServices;
 using System.Windows.Forms;
 
 namespace MiteRio
@@ -108,8 +109,8 @@ namespace MiteRio
 		}
 
 		/// <summary>
-		/// Brings a window to the front, restoring it when minimised. Only the windows of this
-		/// process can be reached; another handle is left as it is. Returns 0.
+		/// Brings a window to the front, restoring it when minimised. A window of another program
+		/// is reached on X11 (its handle is the X window of the screen's client area). Returns 0.
 		/// </summary>
 		public static int FK01_FncToTopGamen(ref IntPtr PI_Hwnd, ref string PO_ErrMsg)
 		{
@@ -123,10 +124,74 @@ namespace MiteRio
 						frm.WindowState = FormWindowState.Normal;
 					}
 					frm.Activate();
-					break;
+					return 0;
 				}
 			}
+			if (Environment.OSVersion.Platform == PlatformID.Unix && PI_Hwnd != IntPtr.Zero)
+			{
+				X11Raise(PI_Hwnd);
+			}
 			return 0;
+		}
+
+		[DllImport("libX11.so.6")] private static extern IntPtr XOpenDisplay(IntPtr PI_Name);
+		[DllImport("libX11.so.6")] private static extern int XCloseDisplay(IntPtr PI_Dpy);
+		[DllImport("libX11.so.6")] private static extern int XQueryTree(IntPtr PI_Dpy, IntPtr PI_Win, out IntPtr PO_Root, out IntPtr PO_Parent, out IntPtr PO_Children, out int PO_Cnt);
+		[DllImport("libX11.so.6")] private static extern int XFree(IntPtr PI_Data);
+		[DllImport("libX11.so.6")] private static extern int XMapRaised(IntPtr PI_Dpy, IntPtr PI_Win);
+		[DllImport("libX11.so.6")] private static extern int XSync(IntPtr PI_Dpy, bool PI_Discard);
+		[DllImport("libX11.so.6")] private static extern IntPtr XSetErrorHandler(XErrorHandler PI_Handler);
+		[DllImport("libX11.so.6", EntryPoint = "XSetErrorHandler")] private static extern IntPtr XSetErrorHandlerPtr(IntPtr PI_Handler);
+		private delegate int XErrorHandler(IntPtr PI_Dpy, IntPtr PI_Event);
+		private static readonly XErrorHandler m_XIgnoreError = (d, e) => 0;
+
+		/// <summary>Maps and raises the top-level window (the root's child) that holds PI_Win; a window that is gone is ignored.</summary>
+		private static void X11Raise(IntPtr PI_Win)
+		{
+			IntPtr dpy = IntPtr.Zero;
+			IntPtr oldHandler = IntPtr.Zero;
+			bool blnHandler = false;
+			try
+			{
+				dpy = XOpenDisplay(IntPtr.Zero);
+				if (dpy == IntPtr.Zero)
+				{
+					return;
+				}
+				oldHandler = XSetErrorHandler(m_XIgnoreError);
+				blnHandler = true;
+				IntPtr win = PI_Win, root, parent, children;
+				int cnt;
+				while (XQueryTree(dpy, win, out root, out parent, out children, out cnt) != 0)
+				{
+					if (children != IntPtr.Zero)
+					{
+						XFree(children);
+					}
+					if (parent == root || parent == IntPtr.Zero)
+					{
+						XMapRaised(dpy, win);
+						break;
+					}
+					win = parent;
+				}
+				XSync(dpy, false);
+			}
+			catch (Exception)
+			{
+				// no X11 here: the window stays where it is
+			}
+			finally
+			{
+				if (blnHandler)
+				{
+					XSetErrorHandlerPtr(oldHandler);
+				}
+				if (dpy != IntPtr.Zero)
+				{
+					XCloseDisplay(dpy);
+				}
+			}
 		}
 
 		/// <summary>FK01_FncToTopGamen for a handle passed by value.</summary>

@@ -241,12 +241,12 @@ namespace MiteRio
             InitSyoriBtn(this.TabPageMst, this.Button23, "Button23", "F70", "コード変更", 0, 2);
             InitSyoriBtn(this.TabPageMst, this.Button39, "Button39", "C15", "運用設定", 1, 2);
             InitSyoriBtn(this.TabPageMst, this.Button42, "Button42", "F15", "DBバックアップ", 0, 3);
-            InitSyoriLink(this.TabPageMst, this.LinkLabel1, "LinkLabel1", "MR32", "得意先履歴照会", 4);
-            InitSyoriLink(this.TabPageMst, this.LinkLabel2, "LinkLabel2", "MR42", "仕入先履歴照会", 5);
-            InitSyoriLink(this.TabPageMst, this.LinkLabel3, "LinkLabel3", "MR52", "商品履歴照会", 6);
+            InitSyoriLink(this.TabPageMst, this.LinkLabel1, "LinkLabel1", "MR32", "得意先履歴照会", 184);
+            InitSyoriLink(this.TabPageMst, this.LinkLabel2, "LinkLabel2", "MR42", "仕入先履歴照会", 210);
+            InitSyoriLink(this.TabPageMst, this.LinkLabel3, "LinkLabel3", "MR52", "商品履歴照会", 236);
             // 会計（会計ソフトの PG_ID は SetSyoriBtn_Saiki が運用設定の会計ソフトに合わせる）
-            InitSyoriLink(this.TabPageKai, this.LinkLabel4, "LinkLabel4", C_PGID_YAYOI_SETTEI, "会計連携設定", 0);
-            InitSyoriLink(this.TabPageKai, this.LinkLabel5, "LinkLabel5", C_PGID_YAYOI_SAKUSEI, "会計データ作成", 1);
+            InitSyoriLink(this.TabPageKai, this.LinkLabel4, "LinkLabel4", C_PGID_YAYOI_SETTEI, "会計連携設定", 8);
+            InitSyoriLink(this.TabPageKai, this.LinkLabel5, "LinkLabel5", C_PGID_YAYOI_SAKUSEI, "会計データ作成", 34);
             this.btnEnd.Location = new Point(8, 432);
             this.btnEnd.Name = "btnEnd";
             this.btnEnd.Size = new Size(90, 42);
@@ -396,10 +396,10 @@ namespace MiteRio
         }
 
         /// <summary>起動ボタンの下に並ぶ起動リンク</summary>
-        private static void InitSyoriLink(TabPage PI_Page, LinkLabel PI_Lbl, string PI_Name, string PI_PgId, string PI_Text, int PI_Row)
+        private static void InitSyoriLink(TabPage PI_Page, LinkLabel PI_Lbl, string PI_Name, string PI_PgId, string PI_Text, int PI_Top)
         {
             PI_Lbl.LinkColor = Color.MidnightBlue;
-            PI_Lbl.Location = new Point(14, 190 + PI_Row * 26);
+            PI_Lbl.Location = new Point(14, PI_Top);
             PI_Lbl.Name = PI_Name;
             PI_Lbl.Size = new Size(290, 20);
             PI_Lbl.Tag = PI_PgId;
