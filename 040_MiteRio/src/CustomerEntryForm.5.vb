@@ -105,11 +105,12 @@ Partial Public Class CustomerEntryForm
                 If (chkFindSimeSyu.Checked = True) Then .SimeType += 2
                 If (chkFindSimeTudo.Checked = True) Then .SimeType += 4
                 ' The bits do not follow the order of the boxes: chkFindTaxProcIkkatu 1, Soto
-                ' 2, Uti 4, Nasi 8. For example, Soto and Nasi together give 10.
+                ' 2, Uti 4, Nasi 16 (8 is the per-line tax, which has no box). For example, Soto
+                ' and Nasi together give 18.
                 If (chkFindTaxProcSoto.Checked = True) Then .TaxProcKbn += 2
                 If (chkFindTaxProcUti.Checked = True) Then .TaxProcKbn += 4
                 If (chkFindTaxProcIkkatu.Checked = True) Then .TaxProcKbn += 1
-                If (chkFindTaxProcNasi.Checked = True) Then .TaxProcKbn += 8
+                If (chkFindTaxProcNasi.Checked = True) Then .TaxProcKbn += 16
                 ' When neither box is checked, GaikokuFl keeps the value Initialize gave it.
                 If (chkFindGakikokuUti.Checked = True And chkFindGakikokuSoto.Checked = True) Then
                     .GaikokuFl = CLS_M32_Toksk.enmFindGaikokuFl.All

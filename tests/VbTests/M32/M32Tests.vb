@@ -128,6 +128,15 @@ Namespace M32
                 Assert.True(scr.Sheet.Cells(scr.RowOf("T32B"), 27).Locked)
                 Assert.False(scr.Sheet.Cells(scr.RowOf("T32B"), 24).Locked)
                 Assert.Equal("", scr.Cell(scr.Sheet.RowCount - 1, 2))
+
+                ' 税計算なし selects the customers without tax calculation.
+                Exec("UPDATE M32_TOKSK SET TAX_PROC_FL = @p0 WHERE TOKSK_CD = 'T32B' AND KAISYA_CD = @KAISYA_CD", CInt(FKDef.genmTaxProcFl.Nasi))
+                scr.Press(Keys.F1)
+                Assert.Equal("税計算なし", scr.Cell(scr.RowOf("T32B"), 73))
+                scr.Ctl(Of CheckBox)("chkFindTaxProcNasi").Checked = False
+                scr.Press(Keys.F1)
+                Assert.Equal(-1, scr.RowOf("T32B"))
+                Assert.True(scr.RowOf("T32A") >= 0)
                 Assert.Empty(scr.Messages)
             End Using
         End Sub
