@@ -1321,8 +1321,15 @@ CREATE TABLE LS10_SIHA (
 CREATE TABLE LU10_SEIQ (
     EIG_TNT_CD             varchar(20) DEFAULT '',
     KAISYA_CD              varchar(10) DEFAULT '',
+    JIGYOU_CD              varchar(20) DEFAULT '',
     SEQSK_CD               varchar(20) DEFAULT '',
+    SIME_YMD               varchar(8) DEFAULT '',
     TIKU_CD                varchar(20) DEFAULT '',
+    URI_ZEIOFF             decimal(19,4) DEFAULT 0,
+    URI_ZEI                decimal(19,4) DEFAULT 0,
+    TRK_YMD                datetime,
+    MNT_YMD                datetime,
+    INPMAN                 varchar(20) DEFAULT '',
     CNTER                  int DEFAULT 0
 );
 

@@ -28,6 +28,7 @@ namespace MiteRio
 
         /// <summary>
         /// 伝票一覧の条件（空・0 は条件にしない）。SeqskCd は請求先コード一つ、または 'A','B' のように引用符付きでカンマ区切り。
+        /// 締日（yyyyMMdd）の月末は yyyyMM99 として比べる。
         /// </summary>
         public struct gtypSearch
         {
@@ -275,8 +276,8 @@ namespace MiteRio
             if ((m_Joken.DenNo_To ?? "").Trim() != "") { sql += "AND D11.DEN_NO <= @DEN_NO_TO "; prms.Add(new SqlParameter("@DEN_NO_TO", Convert.ToInt32(m_Joken.DenNo_To.Trim()))); }
             if ((m_Joken.DenYmd_Fr ?? "").Trim() != "") { sql += "AND D11.DEN_YMD >= @DEN_YMD_FR "; prms.Add(new SqlParameter("@DEN_YMD_FR", m_Joken.DenYmd_Fr.Trim())); }
             if ((m_Joken.DenYmd_To ?? "").Trim() != "") { sql += "AND D11.DEN_YMD <= @DEN_YMD_TO "; prms.Add(new SqlParameter("@DEN_YMD_TO", m_Joken.DenYmd_To.Trim())); }
-            if ((m_Joken.SimeYmd_Fr ?? "").Trim() != "") { sql += "AND D11.SIME_YMD >= @SIME_YMD_FR "; prms.Add(new SqlParameter("@SIME_YMD_FR", m_Joken.SimeYmd_Fr.Trim())); }
-            if ((m_Joken.SimeYmd_To ?? "").Trim() != "") { sql += "AND D11.SIME_YMD <= @SIME_YMD_TO "; prms.Add(new SqlParameter("@SIME_YMD_TO", m_Joken.SimeYmd_To.Trim())); }
+            if ((m_Joken.SimeYmd_Fr ?? "").Trim() != "") { sql += "AND D11.SIME_YMD >= @SIME_YMD_FR "; prms.Add(new SqlParameter("@SIME_YMD_FR", Com06.Com06_DDto99(m_Joken.SimeYmd_Fr.Trim()))); }
+            if ((m_Joken.SimeYmd_To ?? "").Trim() != "") { sql += "AND D11.SIME_YMD <= @SIME_YMD_TO "; prms.Add(new SqlParameter("@SIME_YMD_TO", Com06.Com06_DDto99(m_Joken.SimeYmd_To.Trim()))); }
             if ((m_Joken.TokskCd ?? "").Trim() != "") { sql += "AND D11.TOKSK_CD = @TOKSK_CD "; prms.Add(new SqlParameter("@TOKSK_CD", m_Joken.TokskCd.Trim())); }
             if (m_Joken.GenkakeFl != FKDef.genmGenKakeFl.Vacant) { sql += "AND D11.GENKAKE_FL = @GENKAKE_FL "; prms.Add(new SqlParameter("@GENKAKE_FL", (int)m_Joken.GenkakeFl)); }
             if ((m_Joken.SeqskCd ?? "").Trim() != "")

@@ -5,12 +5,11 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.Windows.Forms;
 using System.Data;
-using Common;
 using FarPoint.Win.Spread;
 using FarPoint.Win.Spread.Model;
 using FarPoint.Win.Spread.CellType;
-using static MiteRio.FK01_Common_Param;
-using static MiteRio.FK02_Common_Param;
+using static MiteRio.FK01;
+using static MiteRio.FK02;
 using GrapeCity.Win.Editors;
 
 namespace MiteRio
@@ -156,7 +155,7 @@ namespace MiteRio
 				// 回収予定データを作成
 				// ※ワークテーブル作成時に対象入力区分のデータのみ抽出するようにしたので
 				// 回収予定取り込みのみ処理を残してあります
-				this.m_frmSyori.ShowProgress(4, 0, 1);  // プログレスバーを表示
+				this.m_frmSyori.ShowProgress(3, 0, 1);  // プログレスバーを表示
                 if (Insert_R13_KAISYU_YOTEI(strNow, ref strSaiWrnMsg, ref strW_ErrMsg) != 0)
 				{
 					return;
@@ -406,7 +405,7 @@ namespace MiteRio
 				// 2019/10/01 消費税
 				objSQL.AppendLine(" UH.TAX_PROC_FL = " + Conversions.ToString(0) + " AND ");
 				objSQL.AppendLine(" UH.GENKAKE_FL IN (" + Conversions.ToString(FKDef.genmGenKakeFl.Kake) + "," + Conversions.ToString(FKDef.genmGenKakeFl.Mae) + ") AND ");
-				objSQL.AppendLine(" UH.KEIJO_FL = " + Conversions.ToString(FKDef.genmKeijoFl.Keijo) + " AND ");
+				objSQL.AppendLine(" UH.KEIJO_FL = " + Conversions.ToString(FKDef.genmKeijoFl.Sumi) + " AND ");
 				// NULLは入ってないはず
 				if (this.txtKariSimeYmd.Value.HasValue)
 				{
