@@ -51,7 +51,7 @@ Namespace LZ21
             For Each t As String In {"D31_SIR_HD", "D32_SIR_BD", "D11_URI_HD", "D12_URI_BD", "D61_PRD_HD", "D62_PRD_BD"}
                 Exec("DELETE FROM " & t & " WHERE DATA_NO BETWEEN 9721000 AND 9721999 AND KAISYA_CD = @KAISYA_CD")
             Next
-            For Each t As String In {"WLZ21_SONEKI", "WLZ21_SONEKI_2"}
+            For Each t As String In {"WLZ21_SONEKI", "WLZ21_SONEKI_2", "C14_ACTIVE_PG"}
                 Exec("DELETE FROM " & t & " WHERE TANID LIKE 'TPL21%' AND KAISYA_CD = @KAISYA_CD")
             Next
         End Sub
