@@ -684,7 +684,7 @@ Public Class FRM_LS41_001
             m_Joken.SubJokenJuni.KikanFr_Zen = ymdWork.ToString("yyyyMMdd", System.Globalization.DateTimeFormatInfo.InvariantInfo)
             ymdWork = Com06_ToDate(m_Joken.KikanTo, DATESTR_TYPE.YMD)
             ymdWork = ymdWork.AddYears(-1)
-            m_Joken.SubJokenJuni.KikanFr_Zen = ymdWork.ToString("yyyyMMdd", System.Globalization.DateTimeFormatInfo.InvariantInfo)
+            m_Joken.SubJokenJuni.KikanTo_Zen = ymdWork.ToString("yyyyMMdd", System.Globalization.DateTimeFormatInfo.InvariantInfo)
 
             'データの読込み
             If m_ds IsNot Nothing Then
