@@ -5,7 +5,7 @@ using System;
 namespace FarPoint.Win
 {
     /// <summary>Visual style switch that designers set on the grid, sheets and styles; drawing is plain either way.</summary>
-    public enum VisualStyles { Auto, On, Off }
+    public enum VisualStyles { Auto, On, Off, True, False }
 }
 
 namespace FarPoint.Win.Spread
