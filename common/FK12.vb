@@ -68,6 +68,43 @@ Public Module FK12
         Return If(ret = Com01Def.Com01Err.Inv, 15, 0)
     End Function
 
+    ''' <summary>この画面の保存条件の名前を保存番号の順に PO_Names に。0、エラーは -255（PO_ErrMsg）。</summary>
+    Public Function GetJokenNmList(ByRef PO_Names As List(Of String), ByRef PO_ErrMsg As String) As Integer
+        PO_ErrMsg = ""
+        Dim dt As DataTable = Nothing
+        If ReadJokenNames(dt, PO_ErrMsg) < 0 Then Return -255
+        PO_Names = dt.Rows.Cast(Of DataRow)().Where(Function(r) KeyNo(r("UNYO_KEY").ToString()) > 0) _
+            .OrderBy(Function(r) KeyNo(r("UNYO_KEY").ToString())).Select(Function(r) r("UNYO_VAL").ToString().Trim()).ToList()
+        Return 0
+    End Function
+
+    ''' <summary>条件名 PI_JokenNm の保存行（Joken&lt;番号&gt;_ の行すべて）を消す。0、保存されていなければ 15、エラーは -255（PO_ErrMsg）。</summary>
+    Public Function DeleteUserJoken(ByVal PI_JokenNm As String, ByRef PO_ErrMsg As String) As Integer
+        Dim no As Integer
+        Dim ret As Integer = GetJokenNo(PI_JokenNm, no, PO_ErrMsg)
+        If ret <> 0 Then Return ret
+        Dim prefix As String = "Joken" & no & "_"
+        If FK01.gcnnMain.RunSql(
+            "DELETE FROM C15_UNYO WHERE KAISYA_CD = @KAISYA_CD AND PG_ID = @PG_ID AND TAN_CD = '' AND LEFT(UNYO_KEY, @LEN) = @PREFIX", 0,
+            New SqlParameter("@KAISYA_CD", FK01.gstrKaiCd), New SqlParameter("@PG_ID", FK01.gstrPgID),
+            New SqlParameter("@LEN", prefix.Length), New SqlParameter("@PREFIX", prefix)) < 0 Then
+            PO_ErrMsg = "運用設定マスタの削除に失敗しました" & vbCrLf & FK01.gcnnMain.ErrMsg
+            Return -255
+        End If
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' 出力する列（チェックした順）と並べ替え（3 つ、昇順・降順）を FRM_FK12 で選ばせ、gusrFK12_ColSelect・
+    ''' gintFK12_SortCol・gstrFK12_SortType に入れる。PI_Cols(i, 0) は項目の見出し、(i, 1) は SELECT 句に置く列。
+    ''' 選んだら 0、やめたら 100。
+    ''' </summary>
+    Public Function FK12_SelectCol(ByVal PI_Owner As IWin32Window, ByVal PI_Title As String, ByVal PI_Cols As String(,)) As Integer
+        Using dlg As New FRM_FK12(PI_Title, PI_Cols)
+            Return If(dlg.ShowDialog(PI_Owner) = DialogResult.OK, 0, 100)
+        End Using
+    End Function
+
     ''' <summary>この画面の保存条件の名前の行（UNYO_KEY が Joken&lt;番号&gt;_JokenNm）</summary>
     Private Function ReadJokenNames(ByRef PO_Dt As DataTable, ByRef PO_ErrMsg As String) As Integer
         Dim ds As New DataSet

@@ -145,6 +145,10 @@ Module TransferReport
                             strSQL.Append("B.HIN_CD ASC ")
                             m_Joken.ColNm_Key(i) = "HIN_CD"
                             m_Joken.ColNm_KeyRm(i) = "HIN_RM"
+                        Case "振替元LotNo"
+                            strSQL.Append("B.LOT_NO ASC ")
+                            m_Joken.ColNm_Key(i) = "LOT_NO"
+                            m_Joken.ColNm_KeyRm(i) = "LOT_NO"
                     End Select
                 End If
             Next i
