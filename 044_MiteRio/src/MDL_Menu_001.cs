@@ -67,7 +67,7 @@ namespace MiteRio
                 PO_ErrMsg = "選べる会社がありません。";
                 return 15;
             }
-            ListBox lst = new ListBox { Dock = DockStyle.Fill, IntegralHeight = false };
+            ListBox lst = new ListBox { Name = "lstKaisya", Dock = DockStyle.Fill, IntegralHeight = false };
             foreach (DataRow row in ds.Tables[0].Rows)
             {
                 string strCd = Convert.ToString(row["KAISYA_CD"]).Trim();
