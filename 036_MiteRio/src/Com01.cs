@@ -85,9 +85,9 @@ namespace MiteRio
 		}
 
 		/// <summary>
-		/// Runs a statement and puts the number of rows it changed into PO_RecCnt. Returns Inv when
-		/// an INSERT, UPDATE or DELETE changed no row, PrKeyErr on a duplicate key, LockErr when
-		/// another session holds the rows.
+		/// Runs a statement and puts the number of rows it changed into PO_RecCnt (callers that need a
+		/// row read the count: a statement that changes no row is no failure). Returns PrKeyErr on a
+		/// duplicate key, LockErr when another session holds the rows.
 		/// </summary>
 		public Com01Def.Com01Err RunSql(string PI_Sql, ref int PO_RecCnt, params SqlParameter[] PI_Params)
 		{
@@ -105,7 +105,7 @@ namespace MiteRio
 						cmd.Parameters.Clear();
 					}
 				}
-				return cnt == 0 ? Com01Def.Com01Err.Inv : Com01Def.Com01Err.Ok;
+				return Com01Def.Com01Err.Ok;
 			});
 			PO_RecCnt = Math.Max(cnt, 0);
 			return ret;

@@ -19,7 +19,7 @@ namespace MiteRio
 			int cnt = 0;
 			Com01Def.Com01Err ret = gcnnMain.RunSql("UPDATE C14_ACTIVE_PG SET HWND = @HWND WHERE PG_ID = @PG_ID AND TANID = @TANID AND KAISYA_CD = @KAISYA_CD", ref cnt,
 				Prm("@HWND", PI_Hwnd.ToInt64()), Prm("@PG_ID", PI_PgId), Prm("@TANID", gstrTanmatu), Prm("@KAISYA_CD", gstrKaiCd));
-			if (ret == Com01Def.Com01Err.Inv)
+			if (ret == Com01Def.Com01Err.Ok && cnt == 0)
 			{
 				ret = InsertActivePG(PI_PgId, PI_Hwnd.ToInt64());
 			}

@@ -345,7 +345,7 @@ namespace MiteRio
 			int cnt = 0;
 			Com01Def.Com01Err ret = gcnnMain.RunSql("UPDATE C15_UNYO SET UNYO_VAL = @UNYO_VAL, HENKO_OK = @HENKO_OK, HYOJI_OK = @HYOJI_OK, BIKOU_1 = @BIKOU_1, BIKOU_2 = @BIKOU_2, BIKOU_3 = @BIKOU_3, MNT_YMD = GETDATE(), INPMAN = @INPMAN, CNTER = CNTER + 1 " +
 				"WHERE PG_ID = @PG_ID AND TAN_CD = @TAN_CD AND UNYO_KEY = @UNYO_KEY AND KAISYA_CD = @KAISYA_CD", ref cnt, prms());
-			if (ret == Com01Def.Com01Err.Inv)
+			if (ret == Com01Def.Com01Err.Ok && cnt == 0)
 			{
 				ret = gcnnMain.RunSql("INSERT INTO C15_UNYO (KAISYA_CD, PG_ID, TAN_CD, UNYO_KEY, UNYO_VAL, HENKO_OK, HYOJI_OK, BIKOU_1, BIKOU_2, BIKOU_3, TRK_YMD, MNT_YMD, INPMAN, CNTER) " +
 					"VALUES (@KAISYA_CD, @PG_ID, @TAN_CD, @UNYO_KEY, @UNYO_VAL, @HENKO_OK, @HYOJI_OK, @BIKOU_1, @BIKOU_2, @BIKOU_3, GETDATE(), GETDATE(), @INPMAN, 0)", ref cnt, prms());

@@ -207,7 +207,8 @@ namespace MiteRio.Tests.Framework
 			{
 				Assert.Equal(Com01Def.Com01Err.Ok, FK01.gcnnMain.RunSql("INSERT INTO C12_PROGRAM (PG_ID, PG_NM) VALUES ('ZT1', 'A')", ref cnt));
 				Assert.Equal(Com01Def.Com01Err.PrKeyErr, FK01.gcnnMain.RunSql("INSERT INTO C12_PROGRAM (PG_ID, PG_NM) VALUES ('ZT1', 'B')", ref cnt));
-				Assert.Equal(Com01Def.Com01Err.Inv, FK01.gcnnMain.RunSql("UPDATE C12_PROGRAM SET PG_NM = 'C' WHERE PG_ID = 'ZT-NONE'", ref cnt));
+				Assert.Equal(Com01Def.Com01Err.Ok, FK01.gcnnMain.RunSql("UPDATE C12_PROGRAM SET PG_NM = 'C' WHERE PG_ID = 'ZT-NONE'", ref cnt));
+				Assert.Equal(0, cnt);
 				FK01.gcnnMain.BeginTrans();
 				FK01.gcnnMain.RunSql("DELETE FROM C12_PROGRAM WHERE PG_ID = 'ZT1'");
 				FK01.gcnnMain.RollBack();
