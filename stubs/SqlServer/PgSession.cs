@@ -191,7 +191,7 @@ sealed class PgSession : IDisposable
             NpgsqlCommandBuilder.DeriveParameters(cmd);
             foreach (NpgsqlParameter p in cmd.Parameters) types[p.ParameterName] = p.NpgsqlDbType;
         }
-        catch (PostgresException)
+        catch (Exception e) when (e is NpgsqlException or InvalidOperationException or NotSupportedException or ArgumentException)
         {
             // The statement itself fails: it runs with the strings as they were and reports why.
             if (tx != null) tx.Rollback("tsql_stmt");
