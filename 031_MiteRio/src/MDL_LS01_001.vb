@@ -11,6 +11,10 @@ Imports GrapeCity.Win.InputMan.Primitives
 Imports GrapeCity.Win.InputMan.Validation
 Module MDL_LS01_001
     ''' <summary>
+    ''' 生産No（PH.DEN_NO）の生産伝票：発注明細と同じ受注明細の生産（商品振替）ヘッダ。生産Noの条件と「生産No-行No」の列が読む。
+    ''' </summary>
+    Private Const C_JOIN_PH As String = "LEFT JOIN D61_PRD_HD AS PH ON PH.JDATA_NO = B.JDATA_NO AND PH.JMEI_SEQ = B.JMEI_SEQ AND B.JDATA_NO <> 0 AND PH.KAISYA_CD = H.KAISYA_CD "
+    ''' <summary>
     ''' Running totals for one control-break level of the totals listing. It is a Structure, so
     ''' assigning it to another variable copies the totals. SetOtherValue keeps one variable per
     ''' level and calls these methods on it directly.
@@ -240,6 +244,7 @@ Module MDL_LS01_001
 
             strSql.AppendLine(" B.KAZEI_CD, ")
             strSql.AppendLine(" (CASE WHEN B.JYU_NO <> '' THEN B.JYU_NO + '-' + RIGHT('000' + IsNull(CONVERT(VARCHAR(3), JB.LINE_NO), '') , 3) ELSE '' END) AS JYU_NO_LINE_NO, ")
+            strSql.AppendLine(" ISNULL(CAST(PH.DEN_NO AS varchar) + '-' + RIGHT('000' + CONVERT(VARCHAR(3), JB.LINE_NO), 3), '') AS PRD_NO_LINE_NO, ")
 
             strSql.AppendLine(" (CASE WHEN H.IMPORT_FL = 1 THEN '伝票ｲﾝﾎﾟｰﾄ' ELSE '' END) AS IMPORT_STR, ")
 
@@ -793,6 +798,7 @@ Module MDL_LS01_001
         strSql.AppendLine("LEFT JOIN M01_KAZEI_HD AS KZ ON " &
                              " KZ.ZEIBUN = 2 AND KZ.KAZEI = B.KAZEI_CD ")
         strSql.AppendLine("LEFT JOIN D07_JYU_BD AS JB ON JB.JDATA_NO = B.JDATA_NO AND JB.JMEI_SEQ = B.JMEI_SEQ AND JB.KAISYA_CD = '" & gstrKaiCd & "' ")
+        strSql.AppendLine(C_JOIN_PH)
         strSql.AppendLine("LEFT JOIN M29_TANTO AS SirTN ON SirTN.TAN_CD = SK.EIG_TNT_CD AND SirTN.KAISYA_CD = '" & gstrKaiCd & "' ")
 
         Return strSql.ToString
@@ -862,7 +868,7 @@ Module MDL_LS01_001
                               " SK.SIRSK_CD = H.SIRSK_CD AND SK.KAISYA_CD = '" & gstrKaiCd & "' ")
             strSql.AppendLine("INNER JOIN C06_DENKU AS DN ON " &
                               " DN.DENKU_CD = B.DENKU_CD AND DN.KAISYA_CD = '" & gstrKaiCd & "' ")
-            ' These joins provide the aliases MakeJokenSQL may use (H, B, SK, DN, HN, SirTN), so
+            ' These joins provide the aliases MakeJokenSQL may use (H, B, SK, DN, HN, SirTN, PH), so
             ' the work table is limited by the same filters as the listing.
             strSql.AppendLine("LEFT JOIN M52_HIN AS HN ON " &
                               " HN.HIN_CD = B.HIN_CD AND HN.KAISYA_CD = '" & gstrKaiCd & "' ")
@@ -892,6 +898,7 @@ Module MDL_LS01_001
                               " HNB6.HIN_BNR_CD = HN.HIN_BNR_CD6 AND HNB6.KAISYA_CD = '" & gstrKaiCd & "' ")
             strSql.AppendLine(" LEFT JOIN M29_TANTO AS SirTN ON")
             strSql.AppendLine(" SirTN.TAN_CD = SK.EIG_TNT_CD AND SirTN.KAISYA_CD = '" & gstrKaiCd & "' ")
+            strSql.AppendLine(C_JOIN_PH)
             ' Because the listing's filters apply, the 残 filter also limits this table to lines
             ' that are not fully received.
             strSql.AppendLine("WHERE " & MakeJokenSQL())
@@ -2602,7 +2609,7 @@ Module MDL_LS01_001
                 typCellDef.cellType = enmCellType.Kin
                 typCellDef.cellWidth = 80
             Case "単価区分"
-                typCellDef.fieldNm = "TANKA_FL_NM"
+                typCellDef.fieldNm = "TANKAFL_NM"
                 typCellDef.cellWidth = 90
             Case "倉庫"
                 typCellDef.fieldNm = "SOUKO_RM"
@@ -3179,6 +3186,7 @@ Module MDL_LS01_001
                               " SirTN.TAN_CD = SK.EIG_TNT_CD AND SirTN.KAISYA_CD = '" & gstrKaiCd & "' ")
 
             strSql.AppendLine("LEFT JOIN D07_JYU_BD AS JB ON JB.JDATA_NO = B.JDATA_NO AND JB.JMEI_SEQ = B.JMEI_SEQ AND JB.KAISYA_CD = '" & gstrKaiCd & "' ")
+            strSql.AppendLine(C_JOIN_PH)
 
             ' The joins above define the aliases MakeJokenSQL may use. Its trailing "AND " is
             ' closed by the company test below.
