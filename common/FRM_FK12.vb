@@ -26,7 +26,10 @@ Public Class FRM_FK12
         Next
         RefreshSortItems()
         For i As Integer = 0 To 2
-            Dim idx As Integer = IndexOfCol(FK12.gintFK12_SortCol(i))
+            Dim idx As Integer = -1
+            For j As Integer = 0 To m_Cols.GetLength(0) - 1
+                If FK12.gintFK12_SortCol(i) <> "" AndAlso SortExpr(m_Cols(j, 1)) = FK12.gintFK12_SortCol(i) Then idx = j
+            Next
             If idx >= 0 AndAlso m_Order.Contains(idx) Then
                 SortCombo(i).SelectedIndex = m_Order.IndexOf(idx) + 1
                 TypeCombo(i).SelectedIndex = If(FK12.gstrFK12_SortType(i) = "DESC", 1, 0)
@@ -39,6 +42,11 @@ Public Class FRM_FK12
             If m_Cols(i, 1) = PI_SqlColNm Then Return i
         Next
         Return -1
+    End Function
+
+    ''' <summary>並べ替えに使う式：列の別名（末尾の「AS 名前」）を除いたもの</summary>
+    Private Shared Function SortExpr(ByVal PI_SqlColNm As String) As String
+        Return System.Text.RegularExpressions.Regex.Replace(PI_SqlColNm, "\s+AS\s+\w+\s*$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
     End Function
 
     Private Function SortCombo(ByVal PI_No As Integer) As ComboBox
@@ -92,7 +100,7 @@ Public Class FRM_FK12
         FK12.gusrFK12_ColSelect = cols
         For i As Integer = 0 To 2
             If SortCombo(i).SelectedIndex > 0 Then
-                FK12.gintFK12_SortCol(i) = m_Cols(m_Order(SortCombo(i).SelectedIndex - 1), 1)
+                FK12.gintFK12_SortCol(i) = SortExpr(m_Cols(m_Order(SortCombo(i).SelectedIndex - 1), 1))
                 FK12.gstrFK12_SortType(i) = If(TypeCombo(i).SelectedIndex = 1, "DESC", "ASC")
             Else
                 FK12.gintFK12_SortCol(i) = ""

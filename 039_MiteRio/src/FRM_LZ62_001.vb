@@ -51,6 +51,9 @@ Public Class FRM_LZ62_001
         {"払出単価", "B.TANKA"}, {"払出金額", "B.KIN"}, {"種別", "HNS.HIN_SYU_RM"}, {"備考１", "B.BIKOU"}, {"備考２", "B.BIKOU2"},
         {"商品分類１", "KanHNB1.HIN_BNR_NM"}, {"商品分類２", "KanHNB2.HIN_BNR_NM"}, {"商品分類３", "KanHNB3.HIN_BNR_NM"}}
 
+    ''' <summary>合計表の値の列：結果の列名|見出し（帳票の名前付きセル「**見出し」）。結果にある列だけ出す。</summary>
+    Private Shared ReadOnly C_GOKEI_VALUES As String() = {"SUR|数量", "TARGET_KIN|金額", "TARGET_ZEI|消費税", "ARARI|粗利", "ARARI_RITU|粗利率"}
+
     Private m_mode As MyMode
     ''' <summary>一覧に出したデータ（印刷・エクセルも）</summary>
     Private m_ds As DataSet
@@ -159,7 +162,7 @@ Public Class FRM_LZ62_001
     ''' </summary>
     Private Function SetCboJoken(ByVal PI_SelNm As String, ByRef PO_ErrMsg As String) As Integer
         Dim names As New List(Of String)
-        If FK12_Joken.GetJokenNmList(names, PO_ErrMsg) < 0 Then Return -255
+        If FK12.GetJokenNmList(names, PO_ErrMsg) < 0 Then Return -255
         m_defaultJoken.RemoveRange(m_DefaultJokenCount, m_defaultJoken.Count - m_DefaultJokenCount)
         m_defaultJoken.AddRange(names)
         cboJoken.Items.Clear()
@@ -238,7 +241,7 @@ Public Class FRM_LZ62_001
             If idx < m_DefaultJokenCount Then Exit Try
             Dim nm As String = m_defaultJoken(idx)
             If MessageBox.Show("条件「" & nm & "」を削除しますか？", C_MSGBOX_TITLE, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Try
-            If FK12_Joken.DeleteUserJoken(nm, retMsg) < 0 Then Exit Try
+            If FK12.DeleteUserJoken(nm, retMsg) < 0 Then Exit Try
             SetCboJoken("", retMsg)
         Catch ex As Exception
             retMsg = ErrText(ex)
@@ -264,7 +267,7 @@ Public Class FRM_LZ62_001
                 If C_JOKEN_ITEMS(r, c) <> "" Then sv.Cells(r, c).Value = JokenValue(C_JOKEN_ITEMS(r, c))
             Next
         Next
-        lblLayout.Text = If(m_Joken.SyukeiGokei, "合計表", If(m_Joken.LineCount = 1, "明細表（１行形式）", "明細表（２行形式）")) &
+        lblLayout.Text = If(IsGokei(), "合計表", If(m_Joken.LineCount = 1, "明細表（１行形式）", "明細表（２行形式）")) &
             If(m_Joken.DesignSheetNm = "", "", "　デザイン：" & m_Joken.DesignSheetNm)
     End Sub
 
@@ -306,7 +309,8 @@ Public Class FRM_LZ62_001
 
     ''' <summary>m_Joken の項目 PI_Field の値（文字はそのまま、True/False はチェック）</summary>
     Private Function JokenValue(ByVal PI_Field As String) As Object
-        Return GetType(TransferReport.Joken).GetField(PI_Field).GetValue(m_Joken)
+        Dim v As Object = GetType(TransferReport.Joken).GetField(PI_Field).GetValue(m_Joken)
+        Return If(TypeOf v Is [Enum], CObj(CStr(CInt(v))), v)
     End Function
 
     ''' <summary>m_Joken の項目 PI_Field に、一覧のセルの値を入れる</summary>
@@ -315,6 +319,8 @@ Public Class FRM_LZ62_001
         Dim boxed As ValueType = m_Joken
         If fld.FieldType Is GetType(Boolean) Then
             fld.SetValue(boxed, PI_Value IsNot Nothing AndAlso CBool(PI_Value))
+        ElseIf fld.FieldType.IsEnum Then
+            fld.SetValue(boxed, [Enum].ToObject(fld.FieldType, CInt(Val(PI_Value))))
         Else
             fld.SetValue(boxed, If(PI_Value Is Nothing, "", CStr(PI_Value).Trim()))
         End If
@@ -362,7 +368,7 @@ Public Class FRM_LZ62_001
             m_frmSyori = New FRM_COM09_001(Me, True, "データ取得中")
             m_frmSyori.SetBarValue(1, 0, 0)
             m_ds = New DataSet
-            If m_Joken.SyukeiGokei Then
+            If IsGokei() Then
                 If GetGokeiData(m_ds, retMsg) < 0 Then
                     ' 集計中の中止・エラーは GetGokeiData（SetOtherValue）が知らせている
                     If m_ds.Tables.Count > 0 AndAlso m_ds.Tables(0).Rows.Count > 0 Then retMsg = ""
@@ -378,7 +384,7 @@ Public Class FRM_LZ62_001
                 retMsg = "該当するデータがありません"
                 Exit Try
             End If
-            If m_Joken.SyukeiGokei Then
+            If IsGokei() Then
                 ShowGokei()
             Else
                 ShowMeisai()
@@ -453,10 +459,9 @@ Public Class FRM_LZ62_001
         If PI_ColNm.StartsWith("KEY") Then
             Return If(PI_ColNm.EndsWith("_CD"), m_Joken.Key(CInt(PI_ColNm.Substring(3, 1))), "名称")
         End If
-        Select Case PI_ColNm
-            Case "SUR" : Return "数量"
-            Case "TARGET_KIN" : Return "金額"
-        End Select
+        For Each v As String In C_GOKEI_VALUES
+            If v.Split("|"c)(0) = PI_ColNm Then Return v.Split("|"c)(1)
+        Next
         Return PI_ColNm
     End Function
 
@@ -507,7 +512,7 @@ Public Class FRM_LZ62_001
         Dim retMsg As String = ""
         Try
             If ReadJoken(retMsg) < 0 Then Exit Try
-            If FK12_Joken.FK12_SelectCol(Me, C_MSGBOX_TITLE, C_EXPORT_COLS) <> 0 Then Exit Try
+            If FK12.FK12_SelectCol(Me, C_MSGBOX_TITLE, C_EXPORT_COLS) <> 0 Then Exit Try
             Dim outPath As String = ""
             If COM08_ShowOpenFileDialog("保存先のファイルを指定してください", C_MSGBOX_TITLE & ".csv", gstrMyTmpDirNm, outPath, retMsg) < 0 Then Exit Try
             Me.Enabled = False
@@ -532,7 +537,7 @@ Public Class FRM_LZ62_001
     ''' <summary>選んだ項目（先頭の伝票・行の番号の後の列）を見出しつきの CSV（Shift_JIS）に書く</summary>
     Private Shared Sub WriteCsv(ByVal PI_Dt As DataTable, ByVal PI_Path As String)
         Dim heads As New List(Of String)
-        For Each sel As FK12_Joken.gtypFK12_ColSelect In ExportSettings.gusrFK12_ColSelect
+        For Each sel As FK12.gtypFK12_ColSelect In FK12.gusrFK12_ColSelect
             For i As Integer = 0 To C_EXPORT_COLS.GetLength(0) - 1
                 If C_EXPORT_COLS(i, 1) = sel.SqlColNm Then heads.Add(C_EXPORT_COLS(i, 0))
             Next
@@ -634,7 +639,7 @@ Public Class FRM_LZ62_001
         m_prtJoken.Length = 0
         m_prtJoken.Append(m_Joken.JokenNm & "　" & lblDenYmd.Text & ": " & Com06_DayFmt(m_Joken.DenYmdFr) & "～" & Com06_DayFmt(m_Joken.DenYmdTo))
         m_prtJoken.Append("　並べ替え: " & String.Join("・", m_Joken.Key.Skip(1).Where(Function(k) k <> "")))
-        m_Design_StartRow = If(m_Joken.SyukeiGokei, C_DSN_GOKEI_START_ROW, C_DSN_START_ROW)
+        m_Design_StartRow = If(IsGokei(), C_DSN_GOKEI_START_ROW, C_DSN_START_ROW)
         Dim ret As Integer = -255
         Try
             With XlsxReport1
@@ -647,7 +652,7 @@ Public Class FRM_LZ62_001
                 Dim dt As DataTable = m_ds.Tables(0)
                 PrintHeader(dt.Rows(0))
                 For i As Integer = 0 To dt.Rows.Count - 1
-                    If m_Joken.SyukeiGokei Then
+                    If IsGokei() Then
                         Dim newKey1 As Boolean = i = 0 OrElse CStr(dt.Rows(i)("KEY1_CD")) <> CStr(dt.Rows(i - 1)("KEY1_CD"))
                         Dim newKey2 As Boolean = newKey1 OrElse CStr(dt.Rows(i)("KEY2_CD")) <> CStr(dt.Rows(i - 1)("KEY2_CD"))
                         If KaiPage(dt.Rows(i), i > 0 AndAlso i < dt.Rows.Count - 1 AndAlso newKey1) Then
@@ -694,7 +699,7 @@ Public Class FRM_LZ62_001
             .Cell("**会社略名").Value = gstrKaiRyk
             .Cell("**条件").Value = m_prtJoken.ToString()
             .Cell("**作成日").Value = Now.ToString("yyyy/MM/dd", Globalization.DateTimeFormatInfo.InvariantInfo) & "作成"
-            If m_Joken.SyukeiGokei Then
+            If IsGokei() Then
                 For i As Integer = 1 To 3
                     .Cell("**並べ替え" & "１２３".Substring(i - 1, 1) & "タイトル").Value = m_Joken.Key(i)
                 Next
@@ -714,7 +719,7 @@ Public Class FRM_LZ62_001
     ''' とき。改ページしたら True。
     ''' </summary>
     Private Function KaiPage(ByVal PI_Row As DataRow, ByVal PI_KeyChanged As Boolean) As Boolean
-        Dim lines As Integer = If(m_Joken.SyukeiGokei, 1, m_Joken.LineCount)
+        Dim lines As Integer = If(IsGokei(), 1, m_Joken.LineCount)
         If Not ((m_Joken.KaiPage AndAlso PI_KeyChanged) OrElse m_Design_StartRow + m_xlsOutRowCount + lines - 1 > C_DSN_PAGEROW) Then Return False
         XlsxReport1.Page.Next(True)
         XlsxReport1.Page.Repeat(1, C_DSN_PAGEROW)
@@ -757,12 +762,18 @@ Public Class FRM_LZ62_001
                     .Cell("**並べ替え" & no & "名称", 0, row).Value = "計"
                 End If
             Next
-            .Cell("**数量", 0, row).Attr.Format = gstrFmtSurSyosuDisp
-            .Cell("**数量", 0, row).Value = CDec(PI_Row("SUR"))
-            .Cell("**金額", 0, row).Attr.Format = "#,##0"
-            .Cell("**金額", 0, row).Value = CDec(PI_Row("TARGET_KIN"))
+            Dim cols As Integer = 6
+            For Each v As String In C_GOKEI_VALUES
+                Dim nm() As String = v.Split("|"c)
+                If Not PI_Row.Table.Columns.Contains(nm(0)) Then Continue For
+                cols += 1
+                If TypeOf PI_Row(nm(0)) Is Decimal Then
+                    .Cell("**" & nm(1), 0, row).Attr.Format = If(nm(0) = "SUR", gstrFmtSurSyosuDisp, "#,##0")
+                End If
+                .Cell("**" & nm(1), 0, row).Value = PI_Row(nm(0))
+            Next
             If IsKeiRow(PI_Row) Then
-                .Pos(1, m_Design_StartRow + row - 1, 8, m_Design_StartRow + row - 1).Attr.FontStyle = AdvanceSoftware.VBReport8.FontStyle.Bold
+                .Pos(1, m_Design_StartRow + row - 1, cols, m_Design_StartRow + row - 1).Attr.FontStyle = AdvanceSoftware.VBReport8.FontStyle.Bold
             End If
         End With
         m_xlsOutRowCount += 1
@@ -782,6 +793,11 @@ Public Class FRM_LZ62_001
         End Try
         m_frmSyori = Nothing
     End Sub
+
+    ''' <summary>合計表（GetGokeiData）の帳票か</summary>
+    Private Function IsGokei() As Boolean
+        Return m_Joken.SyukeiGokei
+    End Function
 
     Private Shared Function ErrText(ByVal ex As Exception) As String
         Dim m As Reflection.MethodBase = New StackTrace().GetFrame(1).GetMethod()
