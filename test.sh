@@ -12,7 +12,7 @@ status=0
 for dll in bin/MiteRio.VbTests.dll bin/MiteRio.CsTests.dll; do
   [ -f "$dll" ] || continue
   name=$(basename "$dll" .dll)
-  xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "bin/testresults/$name.xml" || status=1
+  timeout 3000 xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "bin/testresults/$name.xml" || status=1
 done
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET
