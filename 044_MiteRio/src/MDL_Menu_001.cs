@@ -176,7 +176,7 @@ namespace MiteRio
         private static Form NewDialog(string PI_Title, int PI_Height, Control PI_Body)
         {
             Form frm = new Form { Text = PI_Title, FormBorderStyle = FormBorderStyle.FixedDialog, MaximizeBox = false, MinimizeBox = false,
-                ShowInTaskbar = false, StartPosition = FormStartPosition.CenterParent, ClientSize = new Size(300, PI_Height + 44) };
+                ShowInTaskbar = false, StartPosition = FormStartPosition.CenterScreen, ClientSize = new Size(300, PI_Height + 44) };
             Button btnOk = new Button { Text = "OK", DialogResult = DialogResult.OK, Location = new Point(128, PI_Height + 10), Size = new Size(80, 26) };
             Button btnCancel = new Button { Text = "キャンセル", DialogResult = DialogResult.Cancel, Location = new Point(212, PI_Height + 10), Size = new Size(80, 26) };
             Panel pnl = new Panel { Location = new Point(4, 4), Size = new Size(292, PI_Height) };
