@@ -1800,7 +1800,7 @@ Module MDL_LZ11_001
 
             strSql.AppendLine(" SHM.KAISYA_CD = '" & gstrKaiCd & "' ")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの更新に失敗しました。(残高データ)"
                 Exit Function
             End If
@@ -1889,7 +1889,7 @@ Module MDL_LZ11_001
                 strSql.AppendLine("WHERE ")
                 strSql.AppendLine(" WK1.TANID = '" & gstrTanmatu & "' AND WK1.KAISYA_CD = '" & gstrKaiCd & "' ")
 
-                If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+                If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                     If lCnt = 0 Then
                         PO_ErrMsg = "在庫1次ワークの最終仕入日更新に失敗しました。（数量）"
                     Else
@@ -2012,7 +2012,7 @@ Module MDL_LZ11_001
                 strSql.AppendLine("WHERE ")
                 strSql.AppendLine(" WK1.TANID = '" & gstrTanmatu & "' AND WK1.KAISYA_CD = '" & gstrKaiCd & "' ")
 
-                If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+                If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                     If lCnt = 0 Then
                         PO_ErrMsg = "在庫1次ワークの最終仕入ﾃﾞｰﾀNo更新に失敗しました。（数量）"
                     Else
@@ -2108,7 +2108,7 @@ Module MDL_LZ11_001
                 strSql.AppendLine("WHERE ")
                 strSql.AppendLine(" WK1.TANID = '" & gstrTanmatu & "' AND WK1.KAISYA_CD = '" & gstrKaiCd & "' ")
 
-                If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+                If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                     If lCnt = 0 Then
                         PO_ErrMsg = "在庫1次ワークの最終仕入行No更新に失敗しました。（数量）"
                     Else
@@ -2166,7 +2166,7 @@ Module MDL_LZ11_001
             strSql.AppendLine("WHERE")
             strSql.AppendLine(" WK1.TANA_HOU = " & FKDef.genmTanaHou.LastSir & " AND")
             strSql.AppendLine(" WK1.TANID = '" & gstrTanmatu & "' AND WK1.KAISYA_CD = '" & gstrKaiCd & "' ")
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの最終仕入単価更新に失敗しました。（数量）"
                 Exit Function
             End If
@@ -2240,7 +2240,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" WK1.KAISYA_CD = '" & gstrKaiCd & "' ")
 
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの最終仕入日更新に失敗しました"
                 Exit Function
             End If
@@ -2311,7 +2311,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" WK1.TANID = '" & gstrTanmatu & "' AND ")
             strSql.AppendLine(" WK1.KAISYA_CD = '" & gstrKaiCd & "' ")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの最終売上日更新に失敗しました"
                 Exit Function
             End If
@@ -2389,7 +2389,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" WK1.HIN_CD = R1.HIN_CD AND ")
             strSql.AppendLine(" WK1.TANID = '" & gstrTanmatu & "' AND WK1.KAISYA_CD = '" & gstrKaiCd & "' ")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの累計更新に失敗しました。"
                 Exit Function
             End If
@@ -2451,7 +2451,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" TANA_HOU = " & FKDef.genmTanaHou.SoukoMovingAvg & " AND")
             strSql.AppendLine(" TANID = '" & gstrTanmatu & "' AND KAISYA_CD = '" & gstrKaiCd & "' ")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの移動平均単価更新に失敗しました。"
                 Exit Function
             End If
@@ -2513,7 +2513,7 @@ Module MDL_LZ11_001
             strSql.AppendLine("WHERE")
             strSql.AppendLine(" TANID = '" & gstrTanmatu & "' AND KAISYA_CD = '" & gstrKaiCd & "' ")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの更新に失敗しました。（在庫単価算出）"
                 Exit Function
             End If
@@ -2581,7 +2581,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" WK1.HIN_CD = R1.HIN_CD AND ")
             strSql.AppendLine(" WK1.TANID = '" & gstrTanmatu & "' AND WK1.KAISYA_CD = '" & gstrKaiCd & "'")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの更新に失敗しました。（期間FROMまでの発生数量加算）"
                 Exit Function
             End If
@@ -2696,7 +2696,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" WK1.TANID = '" & gstrTanmatu & "' AND WK1.KAISYA_CD = '" & gstrKaiCd & "'")
 
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの更新に失敗しました。（今回発生数量）"
                 Exit Function
             End If
@@ -2738,7 +2738,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" TANID = '" & gstrTanmatu & "' AND KAISYA_CD = '" & gstrKaiCd & "'")
 
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの更新に失敗しました。（今回残高数量）"
                 Exit Function
             End If
@@ -2752,7 +2752,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" TANA_HOU <> " & FKDef.genmTanaHou.SoukoMovingAvg & " AND")
             strSql.AppendLine(" TANID = '" & gstrTanmatu & "' AND KAISYA_CD = '" & gstrKaiCd & "'")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの更新に失敗しました。（今回残高金額）"
                 Exit Function
             End If
@@ -2768,7 +2768,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" TANA_HOU = " & FKDef.genmTanaHou.SoukoMovingAvg & " AND")
             strSql.AppendLine(" TANID = '" & gstrTanmatu & "' AND KAISYA_CD = '" & gstrKaiCd & "'")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの更新に失敗しました。（今回残高金額　倉庫移動平均）"
                 Exit Function
             End If
@@ -2808,7 +2808,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" TANID = '" & gstrTanmatu & "' AND KAISYA_CD = '" & gstrKaiCd & "'")
 
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの更新に失敗しました。（商品コード頭X桁）"
                 Exit Function
             End If
@@ -3144,7 +3144,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" A.KAISYA_CD = '" & gstrKaiCd & "' ")
 
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫2ワーク（ﾛｯﾄ商品分）の更新に失敗しました。(残高データ)"
                 Exit Function
             End If
@@ -3203,7 +3203,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" WK2.TANID = '" & gstrTanmatu & "' AND ")
             strSql.AppendLine(" WK2.KAISYA_CD = '" & gstrKaiCd & "' ")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫2次ワーク(ﾛｯﾄ商品)の最終売上日更新に失敗しました"
                 Exit Function
             End If
@@ -3267,7 +3267,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" WK2.TANID = '" & gstrTanmatu & "' AND WK2.KAISYA_CD = '" & gstrKaiCd & "'")
 
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫2次ワークの更新に失敗しました。（期間FROMまでの発生数量加算）"
                 Exit Function
             End If
@@ -3369,7 +3369,7 @@ Module MDL_LZ11_001
             strSql.AppendLine(" WK2.LOT_RENBAN = R1.LOT_RENBAN AND ")
             strSql.AppendLine(" WK2.TANID = '" & gstrTanmatu & "' AND WK2.KAISYA_CD = '" & gstrKaiCd & "'")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫2次ワークの更新に失敗しました。（今回発生数量）"
                 Exit Function
             End If
@@ -3408,7 +3408,7 @@ Module MDL_LZ11_001
             strSql.AppendLine("WHERE")
             strSql.AppendLine(" TANID = '" & gstrTanmatu & "' AND KAISYA_CD = '" & gstrKaiCd & "'")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫2次ワークの更新に失敗しました。（今回残高数量）"
                 Exit Function
             End If
@@ -3420,7 +3420,7 @@ Module MDL_LZ11_001
             strSql.AppendLine("WHERE")
             strSql.AppendLine(" TANID = '" & gstrTanmatu & "' AND KAISYA_CD = '" & gstrKaiCd & "'")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫2次ワークの更新に失敗しました。（今回残高金額）"
                 Exit Function
             End If
