@@ -61,7 +61,8 @@ static class TSqlTranslator
         while (i < n)
         {
             char c = s[i];
-            if (char.IsWhiteSpace(c)) { pre.Append(c); i++; continue; }
+            // T-SQL also separates words by a full-width space (U+3000), which PostgreSQL does not: it goes on as a space.
+            if (char.IsWhiteSpace(c)) { pre.Append(c < 128 ? c : ' '); i++; continue; }
             if (c == '-' && i + 1 < n && s[i + 1] == '-') { while (i < n && s[i] != '\n') i++; pre.Append(' '); continue; }
             if (c == '/' && i + 1 < n && s[i + 1] == '*')
             {
