@@ -314,6 +314,7 @@ namespace MiteRio
             this.pnlInfo.Visible = false;
             InitTitleLabel(this.Label3, "Label3", "お知らせ");
             this.pnlInfoMain.AutoScroll = true;
+            this.pnlInfoMain.Font = new Font("ＭＳ ゴシック", 7.5F, FontStyle.Regular, GraphicsUnit.Point, 128);
             this.pnlInfoMain.Location = new Point(0, 30);
             this.pnlInfoMain.Name = "pnlInfoMain";
             this.pnlInfoMain.Size = new Size(210, 460);
