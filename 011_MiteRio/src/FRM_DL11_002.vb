@@ -136,6 +136,7 @@ Exit_f:
       txtJyuNoTo_Validated(Nothing, Nothing)
       ' Only the From date handler runs here. It may copy From into To.
       txtDenYmdFr_Validated(Nothing, Nothing)
+      If ErrCheck(strErrMsg) < 0 Then Exit Try
 
       ' On failure, Finally shows the message and the dialog stays open. The ini and shared items
       ' are not written.
@@ -227,6 +228,21 @@ Exit_f:
   End Function
 
   ''' <summary>
+  ''' Writes the shared items of m_Joken (the 共有設定 group) to the operation settings of DL11,
+  ''' shared by all users. A failed write throws, so btnOk shows it and the dialog stays open.
+  ''' </summary>
+  Private Sub WriteUnyo_Kyoyu()
+    Dim strErrMsg As String = ""
+    For Each key As String In C_KYOYU_KEYS
+      Dim val As Object = GetType(Joken).GetField(key).GetValue(m_Joken)
+      Dim strVal As String = If(TypeOf val Is Boolean, If(CBool(val), "1", "0"), CStr(CInt(val)))
+      If FK01.FK01_WriteUnyoInfo(C_PG_ID, "", key, strVal, strErrMsg, True, True, "", "", "") < 0 Then
+        Throw New Exception(strErrMsg)
+      End If
+    Next
+  End Sub
+
+  ''' <summary>
   ''' Fills the printer combo and selects the printer saved in the ini. Returns 0, or -255 with
   ''' PO_ErrMsg set.
   ''' </summary>
@@ -261,7 +277,7 @@ Exit_f:
       Dim bLoginPrinter As Boolean = False
 
       '共有プリンタ取得
-      Dim strWanPrinter As String = Com03.Com03_CheckWanPrinter(pPrinter, strDefaultPrinter, bLoginPrinter)
+      Dim strWanPrinter As String = Com02.Com02_CheckWanPrinter(pPrinter, strDefaultPrinter, bLoginPrinter)
       'PrtName
       Dim strList() As String = FK04.FK04_GetPrinter(strErrMsg)
 
@@ -275,7 +291,7 @@ Exit_f:
       If strWanPrinter <> "" Then
         FK04.FK04_GetComboSelectIndex(cboPrinter, strWanPrinter, True, 0, 1)
       Else
-        FK04.FK04_GetComboSelectIndex(cboPrinter, strErrMsg, True, 0, 1)
+        FK04.FK04_GetComboSelectIndex(cboPrinter, strDefaultPrinter, True, 0, 1)
         ' When nothing matched, the first printer is chosen. An empty list leaves no selection.
         If cboPrinter.SelectedIndex = -1 And cboPrinter.Items.Count > 0 Then
           cboPrinter.SelectedIndex = 0
