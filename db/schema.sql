@@ -247,6 +247,7 @@ CREATE TABLE D12_URI_BD (
     DENKU_CD               varchar(10) DEFAULT '',
     GAI_KIN                decimal(19,4) DEFAULT 0,
     GAI_TANKA              decimal(19,4) DEFAULT 0,
+    GENKA                  decimal(19,4) DEFAULT 0,
     GENTANKA               decimal(19,4) DEFAULT 0,
     GEN_ZEIOFF             decimal(19,4) DEFAULT 0,
     GEN_ZEIOFF_MOTO        decimal(19,4) DEFAULT 0,
