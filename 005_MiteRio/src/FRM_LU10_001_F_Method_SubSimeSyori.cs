@@ -423,6 +423,7 @@ namespace MiteRio
 				objSQL.AppendLine(" UB.KAZEI_CD, ");
 				objSQL.AppendLine(" UB.ZEIRIT ");
 				intRetCD = FK01.gcnnMain.RunSql(objSQL.ToString(), ref intRecCnt);
+				if (intRetCD == Com01Def.Com01Err.Ok && intRecCnt == 0) intRetCD = Com01Def.Com01Err.Inv;  // RunSql は行がなくても Ok、件数で見る
 
 				if (intRetCD != Com01Def.Com01Err.Ok)
 				{
