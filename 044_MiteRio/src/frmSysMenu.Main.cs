@@ -15,7 +15,7 @@ namespace MiteRio
     {
         private const string C_MSGBOX_TITLE = "メインメニュー";
 
-        // 会計ソフトごとの会計連携設定（F21:弥生 F23:奉行i F24:大臣）・会計データ作成（C81/C83/C84）、DBバックアップ
+        // 会計ソフトごとの会計連携設定・会計データ作成（SetSyoriBtn_Saiki の注記の PG_ID）、DBバックアップ
         private const string C_PGID_YAYOI_SETTEI = "F21";
         private const string C_PGID_BUGYO_I_SETTEI = "F23";
         private const string C_PGID_DAIJIN_SETTEI = "F24";
