@@ -1,0 +1,52 @@
+Option Explicit On
+
+Imports System.Data.SqlClient
+
+''' <summary>
+''' 商品履歴照会（MR52）のデータ取得
+''' </summary>
+Module MDL_MR52_001
+
+    ''' <summary>
+    ''' 商品の変更履歴を読む。
+    ''' "Main"：追加・変更前・削除の行（古い順）、"Sub"：変更後の行（CNTER が変更前の行の NEW_CNTER）。
+    ''' どちらも MR52_HIN_LOG の全列に、入力担当者名 INP_NM、倉庫略名 SOUKO_RM、得意先略名 TOKSK_RM、仕入先略名 SIRSK_RM を付ける。
+    ''' </summary>
+    ''' <param name="PI_Cd">商品コード</param>
+    ''' <param name="PO_Ds">結果（前の表は捨てる）</param>
+    ''' <param name="PO_ErrMsg">エラーメッセージ</param>
+    ''' <returns>0：正常、15：履歴なし、-255：エラー</returns>
+    Public Function GetData(ByVal PI_Cd As String, ByRef PO_Ds As DataSet, ByRef PO_ErrMsg As String) As Integer
+        Dim FncVal As Integer = Com01Def.FNC_NG
+        Try
+            PO_ErrMsg = ""
+            PO_Ds = New DataSet
+            Dim sql As String = "SELECT L.*, ISNULL(T1.TAN_NM, '') AS INP_NM, ISNULL(SO.SOUKO_RM, '') AS SOUKO_RM, " &
+                                "ISNULL(TK.TOKSK_RM, '') AS TOKSK_RM, ISNULL(SI.SIRSK_RM, '') AS SIRSK_RM " &
+                                "FROM MR52_HIN_LOG AS L " &
+                                "LEFT JOIN M29_TANTO AS T1 ON T1.TAN_CD = L.INPMAN AND T1.KAISYA_CD = L.KAISYA_CD " &
+                                "LEFT JOIN M50_SOUKO AS SO ON SO.SOUKO_CD = L.SOUKO_CD AND SO.KAISYA_CD = L.KAISYA_CD " &
+                                "LEFT JOIN M32_TOKSK AS TK ON TK.TOKSK_CD = L.TOKSK_CD AND TK.KAISYA_CD = L.KAISYA_CD " &
+                                "LEFT JOIN M42_SIRSK AS SI ON SI.SIRSK_CD = L.SIRSK_CD AND SI.KAISYA_CD = L.KAISYA_CD " &
+                                "WHERE L.HIN_CD = @CD AND L.KAISYA_CD = @KAISYA_CD AND "
+            '変更前・変更後は変更時の直前の更新日時を持つため、同じ日時は区分・カウンタの順
+            Dim order As String = " ORDER BY L.MNT_YMD, L.LOG_FL, L.NEW_CNTER"
+            For Each tbl As String() In {New String() {"Main", "L.LOG_FL <> @LOG_FL"}, New String() {"Sub", "L.LOG_FL = @LOG_FL"}}
+                Dim result As Com01Def.Com01Err = gcnnMain.ExecuteAdapter(sql & tbl(1) & order, PO_Ds, tbl(0),
+                                                                          New SqlParameter("@CD", PI_Cd), New SqlParameter("@KAISYA_CD", gstrKaiCd),
+                                                                          New SqlParameter("@LOG_FL", CInt(MstDef.defLogFl.UpdAfter)))
+                If result < 0 Then
+                    PO_ErrMsg = "商品履歴の読み込みに失敗しました。" & vbCrLf & gcnnMain.ErrMsg
+                    Exit Try
+                End If
+            Next
+            FncVal = If(PO_Ds.Tables("Main").Rows.Count = 0, Com01Def.FNC_INV, Com01Def.FNC_OK)
+        Catch ex As Exception
+            Dim objStack As StackFrame = New StackTrace().GetFrame(0)
+            PO_ErrMsg = ex.Message & vbCrLf & vbCrLf & objStack.GetMethod.ReflectedType.ToString & vbCrLf & objStack.GetMethod.Name
+            FncVal = Com01Def.FNC_NG
+        End Try
+        Return FncVal
+    End Function
+
+End Module
