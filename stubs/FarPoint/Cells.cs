@@ -232,7 +232,12 @@ namespace FarPoint.Win.Spread
         public Row Get(int index) => this[index];
         public Row Get(int index, int index2) => this[index, index2];
         public Row Default => new Row(area, -1, -1, true);
-        public int Count => area.RowCount;
+        /// <summary>The number of rows; setting it on the data area sets the sheet's RowCount.</summary>
+        public int Count
+        {
+            get => area.RowCount;
+            set { if (area.IsData) area.Sheet.RowCount = value; else area.RowAxis.SetCount(value); }
+        }
     }
 
     public class Columns
