@@ -59,6 +59,8 @@ Public Class FRM_C22_004
                 ' VB "And" does not short-circuit. A non-numeric saved value makes CInt throw, so
                 ' Left is skipped and the form keeps its default position.
                 Me.Top = CInt(strIniChk)
+                ' Mono centres on the owner after Load; a restored position stays where it was put.
+                Me.StartPosition = FormStartPosition.Manual
             End If
 
             '前回画面保存位置（左）
