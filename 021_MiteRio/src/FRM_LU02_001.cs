@@ -96,6 +96,14 @@ namespace MiteRio
 		private const int C_SPD_COLHD_HEIGHT = 21;
 		#endregion
 
+		/// <summary>画面のモード</summary>
+		private enum MyMode
+		{
+			InitErr,
+			Joken,
+			Kekka
+		}
+
 		private FRM_LU02_001.MyMode m_mode;               //モードを判別
 		private int m_nKyokaKbn_NknInp;
 		private string m_exePath_NknInp;
