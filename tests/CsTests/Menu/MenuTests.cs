@@ -211,11 +211,17 @@ namespace MiteRio.Tests.MainMenu
         {
             FK01.gstrExeDirNm = m_Tmp;
             File.WriteAllText(Path.Combine(m_Tmp, "FkHb.ini"), "[Menu]\r\nTitleBackColor=10,20,30\r\n");
-            Action undo = SetCommonUnyo("KAIKEI_SOFT", "2");
+            // T9P1 を未払金オプションのプログラムとして Button42 に載せる
+            Action<frmSysMenu> miharai = f =>
+            {
+                ((Button)f.Controls.Find("Button42", true)[0]).Tag = "T9P1";
+                ((List<string>)typeof(frmSysMenu).GetField("m_mihaPgID", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(f)).Add("T9P1");
+            };
+            Action undo = SetCommonUnyo("KAIKEI_SOFT", "2", "MIHARAI_OPTION", "1");
             try
             {
                 FK01.gstrInpMan = MenuData.C_USER;
-                using (MenuScreen m = new MenuScreen(f => ((Button)f.Controls.Find("Button42", true)[0]).Tag = "T9P1"))
+                using (MenuScreen m = new MenuScreen(miharai))
                 {
                     Assert.False(m.Btn("btnD11").Enabled);                 // 権限 0
                     Assert.True(m.Btn("btnD01").Enabled);                  // 権限あり
@@ -234,10 +240,12 @@ namespace MiteRio.Tests.MainMenu
                     m.Get<Button>("btnMenuSir").PerformClick();
                     Assert.Same(m.Get<TabPage>("TabPageSir"), m.Get<TabControl>("tabMenu").SelectedTab);
                     Assert.Equal(1, m.Get<TabControl>("TabTyouhyou").SelectedIndex);
+                    m.Get<Button>("btnMenuMst").PerformClick();
+                    Assert.True(m.Get<Button>("Button42").Visible);        // 未払金オプションあり
                     Assert.Empty(m.Messages);
                 }
                 FK01.gstrInpMan = "9999";
-                using (MenuScreen m = new MenuScreen(f => ((Button)f.Controls.Find("Button42", true)[0]).Tag = "T9P1"))
+                using (MenuScreen m = new MenuScreen(miharai))
                 {
                     Assert.True(m.Get<Button>("Button42").Enabled);        // 9999 はすべて使える
                 }
@@ -246,9 +254,11 @@ namespace MiteRio.Tests.MainMenu
             {
                 undo();
             }
-            using (MenuScreen m = new MenuScreen())
+            using (MenuScreen m = new MenuScreen(miharai))
             {
                 Assert.False(m.Get<Button>("btnMenuKai").Visible);        // 会計ソフトなし
+                m.Get<Button>("btnMenuMst").PerformClick();
+                Assert.False(m.Get<Button>("Button42").Visible);       // 未払金オプションなし
             }
         }
 
