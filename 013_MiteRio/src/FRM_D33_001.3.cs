@@ -5,7 +5,6 @@ using System.Windows.Forms;
 using FarPoint.Win.Spread;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using Staff;
 
 namespace MiteRio
 {
