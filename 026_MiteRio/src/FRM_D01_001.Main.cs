@@ -259,7 +259,7 @@ namespace MiteRio
         /// <summary>イベントの結び付け：開いたら新規、明細のエディタとスプレッドのキー、行のメニュー、項目の説明</summary>
         private void WireEvents()
         {
-            this.Shown += (s, e) => SubModeAdd_1();
+            this.Shown += (s, e) => { string msg = ""; if (FK01.FK01_UpdateActivePG(FK01.gstrPgID, this.Handle, ref msg) < 0) MessageBox.Show(msg, C_GAMEN_NAME); SubModeAdd_1(); };
             foreach (Control c in new Control[] { txtEditorStr_Cd, txtEditorStr_Nm, txtEditorNum, cboEditor_Denku, cboEditor_Bikou })
             {
                 c.KeyDown += (s, e) => { if (FncItiranKeyDown(s, e)) e.SuppressKeyPress = true; };

@@ -302,7 +302,7 @@ namespace MiteRio
         /// <summary>イベントの結び付け</summary>
         private void WireEvents()
         {
-            this.Shown += (s, e) => SubModeAdd_1();
+            this.Shown += (s, e) => { string msg = ""; if (FK01.FK01_UpdateActivePG(FK01.gstrPgID, this.Handle, ref msg) < 0) MessageBox.Show(msg, C_GAMEN_NAME); SubModeAdd_1(); };
             foreach (Control c in new Control[] { txtEditorStr_Cd, txtEditorStr_Nm, txtEditorNum, cboEditor_Denku, cboEditor_Kazei, cboEditor_Bikou })
             {
                 c.KeyDown += Editor_KeyDown;

@@ -216,6 +216,8 @@ namespace MiteRio
         /// <summary>開いたとき：イベントを結び付け、新規の伝票指定にする</summary>
         private void FRM_D61_001_Load(object sender, EventArgs e)
         {
+            string msg = "";
+            if (FK01.FK01_UpdateActivePG(FK01.gstrPgID, this.Handle, ref msg) < 0) MessageBox.Show(msg, C_GAMEN_NAME);
             foreach (Control c in pnlKey.Controls)
             {
                 c.KeyDown += KeyCtl_KeyDown;
