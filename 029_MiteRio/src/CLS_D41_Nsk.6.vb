@@ -59,7 +59,7 @@ Partial Public Class CLS_D41_Nsk
                     PO_ErrMsg = PO_ErrMsg + vbCrLf + "(入出庫データボディ　データNo[" & CStr(PI_DataNo) & "]　明細SEQ[全て])"
                 End If
                 Exit Function
-            ElseIf emErr <> Com01Def.Com01Err.Ok AndAlso emErr <> Com01Def.Com01Err.Inv Then
+            ElseIf emErr <> Com01Def.Com01Err.Ok Then
                 PO_ErrMsg = "入出庫データボディの更新に失敗しました。"
                 If PI_MeiSeq <> -1 Then
                     PO_ErrMsg = PO_ErrMsg + vbCrLf + "(入出庫データボディ　データNo[" & CStr(PI_DataNo) & "]　明細SEQ[" & CStr(PI_MeiSeq) & "])"
@@ -345,7 +345,7 @@ Partial Public Class CLS_D41_Nsk
                 PO_ErrMsg = "他端末もしくは自端末で処理中のため、追加処理ができませんでした。" + vbCrLf +
                             "(入出庫履歴データボディ　データNo[" & CStr(PI_DataNo) & "]　明細SEQ[全て]　更新日時[" & PI_MntYmd & "])"
                 Exit Function
-            ElseIf emErr <> Com01Def.Com01Err.Ok AndAlso emErr <> Com01Def.Com01Err.Inv Then
+            ElseIf emErr <> Com01Def.Com01Err.Ok Then
                 PO_ErrMsg = "入出庫履歴データボディの追加に失敗しました。" + vbCrLf +
                             "(入出庫履歴データボディ　データNo[" & CStr(PI_DataNo) & "]　明細SEQ[全て]　更新日時[" & PI_MntYmd & "])"
                 Exit Function
@@ -501,7 +501,7 @@ Partial Public Class CLS_D41_Nsk
                 PO_ErrMsg = "他端末もしくは自端末で処理中のため、追加処理ができませんでした。" + vbCrLf +
                             "(倉庫商品累計(通常商品分)　入出庫データNo[" & CStr(PI_DataNo) & "])"
                 Exit Function
-            ElseIf emErr <> Com01Def.Com01Err.Ok AndAlso emErr <> Com01Def.Com01Err.Inv Then
+            ElseIf emErr <> Com01Def.Com01Err.Ok Then
                 PO_ErrMsg = "倉庫商品累計の追加に失敗しました。" + vbCrLf +
                             "(倉庫商品累計(通常商品分)　入出庫データNo[" & CStr(PI_DataNo) & "])"
                 Exit Function

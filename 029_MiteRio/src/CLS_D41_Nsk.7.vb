@@ -36,8 +36,8 @@ Partial Public Class CLS_D41_Nsk
                                               ByVal PI_DenkuCd As String, ByVal PI_SurFugo As Integer,
                                               ByVal PI_ZaikFugo As Integer, ByVal PI_MntYmd As String,
                                               ByRef PO_ErrMsg As String) As Integer
-        ' The result stays -255 unless the statement reports Ok or Inv (no line to post). A key
-        ' conflict, a lock, any other status or an exception leaves -255, with PO_ErrMsg set.
+        ' The result stays -255 unless the statement reports Ok. A key conflict, a lock, any
+        ' other status or an exception leaves -255, with PO_ErrMsg set.
         Dim iRtn As Integer = -255
 
         Dim udtRet As Com01Def.Com01Err
@@ -194,7 +194,7 @@ Partial Public Class CLS_D41_Nsk
             ' PrKeyErr, LockErr and all other statuses get separate messages so the user can tell
             ' a duplicate row or a concurrent lock from a general failure.
             Select Case udtRet
-                Case Com01Def.Com01Err.Ok, Com01Def.Com01Err.Inv
+                Case Com01Def.Com01Err.Ok
                 Case Com01Def.Com01Err.PrKeyErr
                     PO_ErrMsg = "他端末もしくは自端末で同じ主キーをもつデータが登録されたため登録できませんでした。" & vbCrLf & _
                                 "(倉庫商品累計(ロット商品分)　入出庫データNo[" & PI_DataNo & "])"
@@ -352,7 +352,7 @@ Partial Public Class CLS_D41_Nsk
 
             udtRet = m_Com01.RunSql(sbSQL.ToString(), 0)
             Select Case udtRet
-                Case Com01Def.Com01Err.Ok, Com01Def.Com01Err.Inv
+                Case Com01Def.Com01Err.Ok
                 Case Com01Def.Com01Err.PrKeyErr
                     PO_ErrMsg = "他端末もしくは自端末で同じ主キーをもつデータが登録されたため登録できませんでした。" & vbCrLf & _
                                 "(倉庫商品累計(ロット入庫商品分)　入出庫データNo[" & PI_DataNo & "])"
@@ -411,11 +411,11 @@ Partial Public Class CLS_D41_Nsk
             Select Case udtRet
                 Case Com01Def.Com01Err.LockErr
                     ' LockErr means another terminal or this one is processing the same rows.
-                    ' Every other status except Ok and Inv (no row) is reported as an update failure.
+                    ' Every other status except Ok is reported as an update failure.
                     PO_ErrMsg = "他端末もしくは自端末で処理中のため、更新処理ができませんでした。"
                     PO_ErrMsg = PO_ErrMsg & vbCrLf & "(倉庫商品累計　入出庫データNo[" & PI_DataNo & "])"
                     Exit Try
-                Case Com01Def.Com01Err.Ok, Com01Def.Com01Err.Inv
+                Case Com01Def.Com01Err.Ok
                 Case Else
                     PO_ErrMsg = "倉庫商品累計の更新に失敗しました。"
                     PO_ErrMsg = PO_ErrMsg & vbCrLf & "(倉庫商品累計　入出庫データNo[" & PI_DataNo & "])"
