@@ -551,8 +551,8 @@ ExitFunc:
 
             SqlStr.AppendLine(" SHM.KAISYA_CD = '" & gstrKaiCd & "' ")
 
-            ' Only a negative RunSql result is a failure; no row inserted (Inv) is not.
-            If gcnnMain.RunSql(SqlStr.ToString, 0) < 0 Then
+            ' Here any nonzero RunSql result counts as failure, not only negative ones.
+            If gcnnMain.RunSql(SqlStr.ToString, 0) <> 0 Then
                 PO_ErrMsg = "棚卸リストワークの更新に失敗しました。(残高データ)"
                 GoTo ExitFunc
             End If
@@ -636,7 +636,7 @@ ExitFunc:
             SqlStr.AppendLine(" WK1.HIN_CD = R1.HIN_CD AND ")
             SqlStr.AppendLine(" WK1.TANID = '" & gstrTanmatu & "' AND WK1.KAISYA_CD = '" & gstrKaiCd & "'")
 
-            If gcnnMain.RunSql(SqlStr.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(SqlStr.ToString, 0) <> 0 Then
                 '<------------- 2010/03/01 変更
                 PO_ErrMsg = "棚卸リストワークの更新に失敗しました。（発生数量加算）"
                 '-------------->
@@ -714,7 +714,7 @@ ExitFunc:
             SqlStr.AppendLine(" AND WK.TANID ='" & gstrTanmatu & "'")
 
 
-            If gcnnMain.RunSql(SqlStr.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(SqlStr.ToString, 0) <> 0 Then
                 '<------------- 2010/03/01 変更
                 PO_ErrMsg = "棚卸リストワークの更新に失敗しました。（差異データ追加）"
                 '-------------->
@@ -824,7 +824,7 @@ ExitFunc:
 
 
                 Value = gcnnMain.RunSql(SqlStr.ToString, 0)
-                If Value < 0 Then
+                If Value <> 0 Then
                     PO_ErrMsg = "棚卸リストワークの更新に失敗しました。（備考）"
                     GoTo ExitFunc
                 End If
@@ -900,7 +900,7 @@ ExitFunc:
             SqlStr.AppendLine(" AND WK.KAISYA_CD ='" & gstrKaiCd & "'")
             SqlStr.AppendLine(" AND WK.TANID ='" & gstrTanmatu & "'")
 
-            If gcnnMain.RunSql(SqlStr.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(SqlStr.ToString, 0) <> 0 Then
                 PO_ErrMsg = "棚卸リストワークの更新に失敗しました。（チェックマーク）"
                 GoTo ExitFunc
             End If

@@ -586,7 +586,7 @@ Partial Module BalanceUpdateQueries
             End If
             wSQL.AppendLine(" SHM.ST_KAZN_YMD")
 
-            If gcnnMain.RunSql(wSQL.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(wSQL.ToString, 0) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク残高データの更新に失敗しました。"
                 Exit Try
             End If
@@ -670,7 +670,7 @@ Partial Module BalanceUpdateQueries
                 wSQL.AppendLine(" TANID,KAISYA_CD,KAISYA_RYK,ZAICHOKU_FL,HIN_CD,HIN_RM,TRK_YMD,MNT_YMD")
             End If
 
-            If gcnnMain.RunSql(wSQL.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(wSQL.ToString, 0) <> 0 Then
                 PO_ErrMsg = "商品損益２ワークの作成に失敗しました。"
                 Exit Try
             End If

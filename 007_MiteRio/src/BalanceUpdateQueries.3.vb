@@ -124,9 +124,9 @@ Partial Module BalanceUpdateQueries
                 sSQLcmn.AppendLine(" D32.DENKU_CD <> '190'  AND")
                 sSQLcmn.AppendLine(" D32.KAISYA_CD = '" & SessionState.gstrKaiCd & "'")
 
-                ' A negative result from RunSql is a failure; no row changed (Inv) is not. The function
-                ' then leaves -255 as its result.
-                If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) < 0 Then
+                ' A True result from RunSql is treated as failure. The function then leaves -255
+                ' as its result.
+                If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
                     PO_ErrMsg = "商品損益ワーク仕入データの追加に失敗しました。"
                     GoTo SUB_EXIT
                 End If
@@ -244,7 +244,7 @@ SUB_EXIT:
                 sSQLcmn.AppendLine(" D12.DENKU_CD <> '590'  AND")
                 sSQLcmn.AppendLine(" D12.KAISYA_CD = '" & SessionState.gstrKaiCd & "'")
 
-                If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) < 0 Then
+                If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
                     PO_ErrMsg = "商品損益ワーク売上データの追加に失敗しました。"
                     GoTo SUB_EXIT
                 End If
@@ -402,7 +402,7 @@ SUB_EXIT:
                         sSQLcmn.AppendLine(" PRD.END_YMD >= '" & Replace(m_Joken.KikanFr, "'", "''") & "'AND PRD.END_YMD <= '" & Replace(m_Joken.KikanTo, "'", "''") & "' AND")
                         sSQLcmn.AppendLine(" PRD.KAISYA_CD = '" & SessionState.gstrKaiCd & "'")
                     End If
-                    If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) < 0 Then
+                    If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
                         ' The message names the half that failed. Statements that already ran in
                         ' earlier passes are not undone here.
                         If i = 0 Then
@@ -454,7 +454,7 @@ SUB_EXIT:
             ' Only this terminal's rows are touched. Rows written by other terminals keep their
             ' names.
             sSQLcmn.AppendLine(" WLZ21.TANID = '" & SessionState.gstrTanmatu & "'")
-            If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) < 0 Then
+            If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
                 PO_ErrMsg = "商品損益ワーク商品分類名の更新に失敗しました。"
                 GoTo SUB_EXIT
             End If
@@ -518,7 +518,7 @@ SUB_EXIT:
             ' for the row's warehouse.
             sSQLcmn.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
             sSQLcmn.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
-            If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
+            If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) Then
                 PO_ErrMsg = "商品損益ワーク残高数量(計算用)の更新に失敗しました。"
                 GoTo SUB_EXIT
             End If

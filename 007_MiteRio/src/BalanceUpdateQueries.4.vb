@@ -49,7 +49,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
             strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -110,7 +110,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
             strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク残高数量(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -171,7 +171,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
             strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -229,7 +229,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" ) ,0)")
             strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク残高(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -287,7 +287,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" ) ,0)")
             strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク残高数量(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -365,7 +365,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -442,7 +442,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" ) ,0)")
             strSQL.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)(Lot商品用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -484,7 +484,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" KAISYA_CD ='" & gstrKaiCd & "'")
 
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -526,7 +526,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" KAISYA_CD ='" & gstrKaiCd & "'")
 
 
-            If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
+            If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク残高金額(計算用)の更新に失敗しました。"
                 Exit Function
             End If
@@ -610,7 +610,7 @@ Partial Module BalanceUpdateQueries
                 strSQL.AppendLine("  AND WK.HIN_CD=URI_DATA.HIN_CD")
 
 
-                If gcnnMain.RunSql(strSQL.ToString(), Nothing) < 0 Then
+                If gcnnMain.RunSql(strSQL.ToString(), Nothing) <> 0 Then
                     PO_ErrMsg = "商品損益ワーク売上数量の更新に失敗しました。"
                     Exit Function
                 End If

@@ -79,7 +79,7 @@ Partial Module BalanceUpdateQueries
                 Dim intRowCnt As Integer = 0
                 ' A nonzero result from RunSql ends the function at once, and later passes do not
                 ' run.
-                If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) < 0 Then
+                If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                     PO_ErrMsg = "商品損益ワーク売上金額の更新に失敗しました。"
                     Exit Function
                 End If
@@ -165,7 +165,7 @@ Partial Module BalanceUpdateQueries
                 strSQL.AppendLine("  AND WK.HIN_CD=SIR_DATA.HIN_CD")
 
                 Dim intRowCnt As Integer = 0
-                If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) < 0 Then
+                If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                     PO_ErrMsg = "商品損益ワーク仕入数量の更新に失敗しました。"
                     Exit Function
                 End If
@@ -249,7 +249,7 @@ Partial Module BalanceUpdateQueries
                 strSQL.AppendLine("  AND WK.HIN_CD=SIR_DATA.HIN_CD")
 
                 Dim intRowCnt As Integer = 0
-                If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) < 0 Then
+                If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                     PO_ErrMsg = "商品損益ワーク仕入金額の更新に失敗しました。"
                     Exit Function
                 End If
@@ -318,7 +318,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),NYUSYU_SUR)")
 
             Dim intRowCnt As Integer = 0
-            If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) < 0 Then
+            If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク入出庫生産数量の更新に失敗しました。"
                 Exit Function
             End If
@@ -380,7 +380,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),NYUSYU_KIN)")
 
             Dim intRowCnt As Integer = 0
-            If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) < 0 Then
+            If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク入出庫生産金額の更新に失敗しました。"
                 Exit Function
             End If
@@ -478,7 +478,7 @@ Partial Module BalanceUpdateQueries
                     Dim intRowCnt As Integer = 0
                     ' The error message names quantity or amount from the outer pass. The stock
                     ' pass is not named.
-                    If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) < 0 Then
+                    If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                         If intCnt = 0 Then
                             PO_ErrMsg = "商品損益ワーク生産数量（部材）の更新に失敗しました。"
                         Else
@@ -578,7 +578,7 @@ Partial Module BalanceUpdateQueries
                     strSQL.AppendLine("  AND WK.HIN_CD=PRD_DATA.KANSEIHIN_CD")
 
                     Dim intRowCnt As Integer = 0
-                    If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) < 0 Then
+                    If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                         If intCnt = 0 Then
                             PO_ErrMsg = "商品損益ワーク生産数量（完成品）の更新に失敗しました。"
                         Else

@@ -50,7 +50,7 @@ Partial Module BalanceUpdateQueries
             strSql.AppendLine(" WK.TANID = '" & Replace(gstrTanmatu, "'", "''") & "' AND")
             strSql.AppendLine(" WK.KAISYA_CD ='" & Replace(gstrKaiCd, "'", "''") & "'")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク在庫数量データの更新に失敗しました。"
                 Exit Try
             End If
@@ -117,7 +117,7 @@ Partial Module BalanceUpdateQueries
             strSql.AppendLine(" WK.TANID = '" & Replace(gstrTanmatu, "'", "''") & "' AND ")
             strSql.AppendLine(" WK.KAISYA_CD ='" & Replace(gstrKaiCd, "'", "''") & "' ")
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク在庫金額データの更新に失敗しました。"
                 Exit Try
             End If
@@ -195,7 +195,7 @@ Partial Module BalanceUpdateQueries
                 strSql.AppendLine(" WLZ21_SONEKI_2.TANID = '" & Replace(gstrTanmatu, "'", "''") & "' AND WLZ21_SONEKI_2.KAISYA_CD ='" & Replace(gstrKaiCd, "'", "''") & "' ")
             End If
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク棚卸評価法の更新に失敗しました。"
                 Exit Try
             End If
@@ -269,7 +269,7 @@ Partial Module BalanceUpdateQueries
                 .AppendLine(" WK1.TANID = '" & Replace(gstrTanmatu, "'", "''") & "' AND WK1.KAISYA_CD = '" & Replace(gstrKaiCd, "'", "''") & "' ")
             End With
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク最終仕入日更新に失敗しました。"
                 Exit Try
             End If
@@ -359,7 +359,7 @@ Partial Module BalanceUpdateQueries
                 .Append(" WK1.TANID = '" & Replace(gstrTanmatu, "'", "''") & "' AND WK1.KAISYA_CD = '" & Replace(gstrKaiCd, "'", "''") & "' ")
             End With
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "商品損益ワークの最終仕入ﾃﾞｰﾀNo更新に失敗しました。"
                 Exit Try
             End If
@@ -432,7 +432,7 @@ Partial Module BalanceUpdateQueries
                 .Append(" WK1.TANID = '" & Replace(gstrTanmatu, "'", "''") & "' AND WK1.KAISYA_CD = '" & Replace(gstrKaiCd, "'", "''") & "' ")
             End With
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの最終仕入行No更新に失敗しました。（数量）"
                 Exit Try
             End If
@@ -489,7 +489,7 @@ Partial Module BalanceUpdateQueries
             End With
 
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "在庫1次ワークの最終仕入単価更新に失敗しました。（数量）"
                 Exit Try
             End If
@@ -560,7 +560,7 @@ Partial Module BalanceUpdateQueries
                 .AppendLine(" WK1.TANID = '" & Replace(gstrTanmatu, "'", "''") & "' AND WK1.KAISYA_CD = '" & Replace(gstrKaiCd, "'", "''") & "' ")
             End With
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク最終仕入日更新に失敗しました。"
                 Exit Try
             End If
@@ -648,7 +648,7 @@ Partial Module BalanceUpdateQueries
                 .AppendLine(" WK1.TANID = '" & Replace(gstrTanmatu, "'", "''") & "' AND WK1.KAISYA_CD = '" & Replace(gstrKaiCd, "'", "''") & "' ")
             End With
 
-            If gcnnMain.RunSql(strSql.ToString, 0) < 0 Then
+            If gcnnMain.RunSql(strSql.ToString, 0) <> 0 Then
                 PO_ErrMsg = "商品損益ワークの最終仕入ﾃﾞｰﾀNo更新に失敗しました。"
                 Exit Try
             End If

@@ -146,7 +146,7 @@ Partial Module BalanceUpdateQueries
 
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) < 0 Then
+            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワークの最終仕入行No更新に失敗しました。（TO）"
                 Exit Try
@@ -196,7 +196,7 @@ Partial Module BalanceUpdateQueries
 
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) < 0 Then
+            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワークの最終仕入単価更新に失敗しました。（TO）"
                 Exit Try
@@ -246,7 +246,7 @@ Partial Module BalanceUpdateQueries
 
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) < 0 Then
+            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワーク標準原価単価の更新に失敗しました。"
                 Exit Try
@@ -294,7 +294,7 @@ Partial Module BalanceUpdateQueries
 
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) < 0 Then
+            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワーク在庫単価の更新に失敗しました。"
                 Exit Try
@@ -359,7 +359,7 @@ Partial Module BalanceUpdateQueries
             strSQL1.AppendLine(" WLZ21_SONEKI.KAISYA_CD = '" & SessionState.gstrKaiCd & "'")
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) < 0 Then
+            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワーク計算用金額（FROM）の更新に失敗しました。"
                 Exit Try
@@ -419,7 +419,7 @@ Partial Module BalanceUpdateQueries
 
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) < 0 Then
+            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワーク計算用金額（TO）の更新に失敗しました。"
                 Exit Try
