@@ -146,7 +146,7 @@ Partial Class FRM_LS01_001
         Me.spdJoken_Sheet1.RowHeader.Visible = False
         Me.spdJoken_Sheet1.ColumnCount = 3
         Me.spdJoken_Sheet1.Columns.Get(0).Label = "項目"
-        Me.spdJoken_Sheet1.Columns.Get(0).Width = 200.0!
+        Me.spdJoken_Sheet1.Columns.Get(0).Width = 260.0!
         Me.spdJoken_Sheet1.Columns.Get(0).Locked = True
         Me.spdJoken_Sheet1.Columns.Get(1).Label = "条件（日付は年月日8桁）"
         Me.spdJoken_Sheet1.Columns.Get(1).Width = 220.0!

@@ -409,11 +409,13 @@ Public Class FRM_LS01_001
         Dim dt As DataTable = m_ds.Tables(0)
         sv.ColumnHeader.RowCount = lines
         sv.ColumnCount = If(cells.Count = 0, 0, cells.Max(Function(c) c.pt.X) + 1)
+        ' 列の幅は１行目の項目の幅、２行目の項目のほうが広ければその幅
         For Each cd As MDL_LS01_001.CellDef In m_Joken.Hyoji_1
             sv.Columns(cd.pt.X).Width = cd.cellWidth
         Next
         For Each cd As MDL_LS01_001.CellDef In cells
             sv.ColumnHeader.Cells(cd.pt.Y, cd.pt.X).Value = cd.JpnNm
+            If cd.pt.Y = 1 AndAlso sv.Columns(cd.pt.X).Width < cd.cellWidth Then sv.Columns(cd.pt.X).Width = cd.cellWidth
         Next
         sv.RowCount = dt.Rows.Count * lines
         For r As Integer = 0 To dt.Rows.Count - 1
@@ -686,6 +688,7 @@ Public Class FRM_LS01_001
                 .Page.End()
                 .Report.End()
             End With
+            CloseSyori()
             ret = 0
         Catch ex As Exception
             PO_ErrMsg = ErrText(ex)

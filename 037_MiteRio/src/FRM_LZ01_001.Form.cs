@@ -290,6 +290,7 @@ namespace MiteRio
                 }
                 XlsxReport1.Page.End();
                 XlsxReport1.Report.End();
+                CloseSyori();
                 ret = 0;
             }
             catch (Exception ex)
