@@ -376,7 +376,7 @@ namespace MiteRio
             u.FAXNO = "";
             string sime = "";
             FK01.FK01_CalcSimeYmd(u.DEN_YMD, ref m_Toksk.SIME_TYPE, ref m_SimeYmdChkArgs.SIME_YMD, ref m_SimeYmdChkArgs.KET_MD, ref sime);
-            u.SIME_YMD = sime;
+            u.SIME_YMD = Com06.Com06_DDto99(sime);
             if (FK01.gunyINP_TAN_KBN != FKDef.genmInpTanKbn.Login && m_Toksk.EIG_TNT_CD != "")
             {
                 if (FK02.FK02_Search_Tanto(m_Toksk.EIG_TNT_CD, false, FK02.FK02Siyokbn.SiyoAll, "", "") < 0)
