@@ -70,16 +70,6 @@ Public Module MstDef
         Err_Normal = 0
     End Enum
 
-    '原価計算法
-    Public Enum defGenkaHou
-        Hyoujun = FKDef.genmGenkaHou.StandardCost
-    End Enum
-
-    '棚卸評価法
-    Public Enum defTanaHou
-        Hyoujun = FKDef.genmTanaHou.StandardCost
-    End Enum
-
 #Region "structure 内の定数定義"
 
 #End Region
