@@ -122,15 +122,16 @@ Partial Public Class FRM_LU42_001
                             lstSelectItem.Items.Add(.OutputItem(idx))
 
                             '明細行表示の出力項目
-                            If .OutputItem(idx) = "粗利率" Or _
+                            If Not (.OutputItem(idx) = "粗利率" Or _
                                 .OutputItem(idx).IndexOf("累計") >= 0 Or _
                                 (.OutputItem(idx).IndexOf("平均") >= 0 And _
-                                    .OutputItem(idx).IndexOf("単価") >= 0) Then
+                                    .OutputItem(idx).IndexOf("単価") >= 0)) Then
 
                                 For j As Integer = 0 To 3
                                     ' Each sort combo entry sits 5 places after its output-list
-                                    ' entry; e.g. output item 3 is sort entry 8. Only these
-                                    ' detail-line items are unhidden, and in all four sort combos.
+                                    ' entry; e.g. output item 3 is sort entry 8. As when an item
+                                    ' is checked, all but the detail-line items are unhidden, in
+                                    ' all four sort combos.
                                     Dim IDX2 As Integer = 5 + i
                                     m_ctlCboSortItem(j).Items(IDX2).Visible = True
                                 Next

@@ -277,7 +277,7 @@ Partial Public Class FRM_LU42_001
 
         '--------------------------------
         '稼働情報、前回選択コンボを保存
-        If (CInt(m_mode) <> CInt(MyMode.Init)) Then
+        If (CInt(m_mode) = CInt(MyMode.Init)) Then
             '前回選択コンボ（pg_code）
             FK01.FK01_WriteUnyoInfo("LU42", FK01.gstrInpMan, "ZenkaiSelectIndex", CStr(MDL_LU42_Main.m_jokenNo), MG_ErrMsg, True, True, "", "", "")
         End If
