@@ -18,6 +18,8 @@ Namespace Lookups
         Public ReadOnly Owner As Form
         Public ReadOnly Messages As New List(Of String)
         Public ReadOnly IniPath As String
+        ''' <summary>The program's ini before the test, restored at its end</summary>
+        Private ReadOnly m_IniPathBefore As String
 
         Private ReadOnly m_Timer As New Timer With {.Interval = 40}
         Private ReadOnly m_Seen As New HashSet(Of Form)
@@ -27,6 +29,7 @@ Namespace Lookups
         Public Sub New()
             DataClasses.StartSession()
             IniPath = IO.Path.Combine(IO.Path.GetTempPath(), "FkHb_LookupTests.ini")
+            m_IniPathBefore = FK01.gstrMyPgIniFullPath
             FK01.gstrMyPgIniFullPath = IniPath
             For Each f As Form In Application.OpenForms
                 m_Seen.Add(f)
@@ -41,6 +44,7 @@ Namespace Lookups
             m_Timer.Stop()
             Owner.Dispose()
             Application.DoEvents()
+            FK01.gstrMyPgIniFullPath = m_IniPathBefore
         End Sub
 
         ''' <summary>
@@ -105,9 +109,9 @@ Namespace Lookups
             Return Ctl(Of FpSpread)(PI_Dlg, "spd1").Sheets(0)
         End Function
 
-        ''' <summary>Presses a key on the dialog (its KeyPreview handler, as the key would reach it), then waits for it.</summary>
+        ''' <summary>Presses a key on the dialog (its KeyDown, as the key reaches a form with KeyPreview), then waits for it.</summary>
         Public Shared Sub Press(ByVal PI_Dlg As Form, ByVal PI_Key As Keys)
-            PI_Dlg.GetType().GetMethod(PI_Dlg.Name & "_KeyDown", C_ANY).Invoke(PI_Dlg, New Object() {PI_Dlg, New KeyEventArgs(PI_Key)})
+            GetType(Control).GetMethod("OnKeyDown", C_ANY).Invoke(PI_Dlg, New Object() {New KeyEventArgs(PI_Key)})
             Pump(PI_Dlg)
         End Sub
 
