@@ -71,13 +71,6 @@ Namespace M32
             Return New M32Screen(m_Ini)
         End Function
 
-        ''' <summary>The detail view loads the code typed into txtCd when the box is left.</summary>
-        Private Shared Sub LoadDetail(ByVal PI_Scr As M32Screen, ByVal PI_Cd As String)
-            Dim cd As Ctl_GcCdBox = PI_Scr.Ctl(Of Ctl_GcCdBox)("txtCd")
-            cd.Text = PI_Cd
-            PI_Scr.Run("txtCd_Validated", cd, EventArgs.Empty)
-        End Sub
-
         ''' <summary>The list view searched for codes containing T32</summary>
         Private Shared Sub SearchT32(ByVal PI_Scr As M32Screen)
             If PI_Scr.Ctl(Of Panel)("_detailPanel").Visible Then PI_Scr.Press(Keys.F8)
@@ -92,7 +85,7 @@ Namespace M32
                 Assert.True(scr.Ctl(Of Panel)("_detailPanel").Visible)
                 Assert.False(scr.Ctl(Of Panel)("pnlKobetuBody").Visible)
 
-                LoadDetail(scr, "T32B")
+                scr.LoadDetail("T32B")
                 Assert.Equal("修正", scr.Ctl(Of Label)("lblMode").Text)
                 Assert.Equal("井上工業T", scr.Ctl(Of Control)("txtNm1").Text)
                 Assert.False(scr.Ctl(Of CheckBox)("ParentCheck").Checked)
@@ -233,7 +226,7 @@ Namespace M32
         <Fact>
         Public Sub F5AddsTheCustomerEnteredInTheDetailViewAfterItsChecks()
             Using scr As M32Screen = Open()
-                LoadDetail(scr, "T32D")
+                scr.LoadDetail("T32D")
                 Assert.Equal("新規", scr.Ctl(Of Label)("lblMode").Text)
                 Assert.True(scr.Form.btnF5.Enabled)
                 scr.Ctl(Of Control)("txtNm1").Text = "江藤製作所T"
@@ -315,7 +308,7 @@ Namespace M32
         <Fact>
         Public Sub F9DeletesTheShownCustomerAfterConfirmation()
             Using scr As M32Screen = Open()
-                LoadDetail(scr, "T32C")
+                scr.LoadDetail("T32C")
                 scr.Answer(DialogResult.No)
                 scr.Press(Keys.F9)
                 Assert.Equal("表示中の得意先を削除してもよろしいですか？", scr.Messages.Last())
@@ -326,7 +319,7 @@ Namespace M32
                 Assert.Equal("", scr.Ctl(Of Control)("txtCd").Text)
 
                 ' A billing customer that another customer is billed to stays.
-                LoadDetail(scr, "T32A")
+                scr.LoadDetail("T32A")
                 scr.Press(Keys.F9)
                 Assert.StartsWith("この得意先は他の得意先の請求先に指定されているため削除できません", scr.Messages.Last())
             End Using
@@ -391,7 +384,7 @@ Namespace M32
                 Assert.Equal(New String() {"表示内容を破棄してよろしいですか？"}, scr.Messages.ToArray())
 
                 scr.Press(Keys.F8)
-                LoadDetail(scr, "T32A")
+                scr.LoadDetail("T32A")
                 scr.OnDialog(Of Form)(
                     Sub(dlg)
                         Dim cd As Control = M32Screen.DlgCtl(Of Control)(dlg, "txtNewTokskCd")
@@ -449,7 +442,7 @@ Namespace M32
             Dim oya As String = Nothing
             Dim lines As Integer = -1
             Using scr As M32Screen = Open()
-                LoadDetail(scr, "T32B")
+                scr.LoadDetail("T32B")
                 scr.OnDialog(Of FRM_FK17)(
                     Sub(dlg)
                         oya = M32Screen.DlgCtl(Of Label)(dlg, "lblOyaCd").Text
@@ -471,7 +464,7 @@ Namespace M32
         <Fact>
         Public Sub ClosingAsksWhileInputIsUnsavedAndKeepsTheWindowInTheIni()
             Using scr As M32Screen = Open()
-                LoadDetail(scr, "T32A")
+                scr.LoadDetail("T32A")
                 Dim rm As Ctl_GcColorText = scr.Ctl(Of Ctl_GcColorText)("txtRm")
                 rm.Text = "略名を変更"
                 rm.Modified = True

@@ -1,200 +1,23 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-Imports FarPoint.Win.Spread
+Imports MiteRio.Tests.Framework
 
 Namespace M42
 
-    ''' <summary>
-    ''' The supplier registration screen FRM_M42_001 driven as its user does: built after the FK01
-    ''' session as Sub Main builds it, its controls found by name, its function keys pressed, its
-    ''' handlers run, and the message boxes and dialogs it opens answered (<see cref="Answer"/>).
-    ''' </summary>
+    ''' <summary>The supplier registration screen FRM_M42_001; codes in column 2.</summary>
     Friend NotInheritable Class M42Screen
-        Implements IDisposable
-
-        Private Shared ReadOnly FormType As Type = GetType(MiteRio.FRM_M42_001)
-        Private Const C_ANY As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
-
-        Public ReadOnly Form As MiteRio.FRM_M42_001
-        ''' <summary>Texts of the message boxes shown so far, in order</summary>
-        Public ReadOnly Messages As New List(Of String)
-
-        Private ReadOnly m_Answers As New Queue(Of DialogResult)
-        Private ReadOnly m_Dialogs As New List(Of KeyValuePair(Of Type, Action(Of Form)))
-        Private ReadOnly m_Timer As New Timer With {.Interval = 40}
-        Private ReadOnly m_Seen As New HashSet(Of Form)
+        Inherits MasterScreen(Of MiteRio.FRM_M42_001)
 
         ''' <summary>Opens the screen with the settings in PI_Ini (a file of the test).</summary>
         Public Sub New(ByVal PI_Ini As String)
-            FK01.gstrPgID = "M42"
-            FK01.gstrMyPgIniFullPath = PI_Ini
-            ' The lists MakeSentakuList fills without clearing belong to the one screen of a run.
+            MyBase.New("M42", PI_Ini, 2, AddressOf ClearLists)
+        End Sub
+
+        ''' <summary>The lists MakeSentakuList fills without clearing belong to the one screen of a run.</summary>
+        Private Shared Sub ClearLists()
+            Dim main As Type = GetType(MiteRio.FRM_M42_001).Assembly.GetType("MiteRio.MDL_M42_Main")
             For Each nm As String In New String() {"m_listSirskSyubetu", "m_listTaxProcFl", "m_listTaxHsuFl", "m_listKngHsuFL", "m_listTkaSyurui", "m_listTesuuryoFl"}
-                CType(ModuleField(nm), IList).Clear()
-            Next
-            For Each f As Form In Application.OpenForms
-                m_Seen.Add(f)
-            Next
-            AddHandler m_Timer.Tick, AddressOf AnswerOpenForms
-            m_Timer.Start()
-            Form = New MiteRio.FRM_M42_001()
-            If Form.DialogResult = DialogResult.Abort Then
-                Dispose()
-                Throw New InvalidOperationException("the screen did not start: " & String.Join(" / ", Messages))
-            End If
-            Form.Show()
-            Pump()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            m_Timer.Stop()
-            If Not Form.IsDisposed Then Form.Dispose()
-            Pump()
-        End Sub
-
-        Private Shared Sub Assert(ByVal PI_Ok As Boolean, ByVal PI_Msg As String)
-            If Not PI_Ok Then Throw New InvalidOperationException(PI_Msg)
-        End Sub
-
-#Region "controls, fields and handlers"
-        Public Function Ctl(Of T As Control)(ByVal PI_Name As String) As T
-            Dim found() As Control = Form.Controls.Find(PI_Name, True)
-            Assert(found.Length = 1, "no control " & PI_Name)
-            Return CType(found(0), T)
-        End Function
-
-        Public ReadOnly Property Sheet As SheetView
-            Get
-                Return Ctl(Of FpSpread)("spdMaster").ActiveSheet
-            End Get
-        End Property
-
-        ''' <summary>A field of the screen or of its module MDL_M42_Main</summary>
-        Public Function Field(ByVal PI_Name As String) As Object
-            Dim fld As FieldInfo = FormType.GetField(PI_Name, C_ANY)
-            If fld IsNot Nothing Then Return fld.GetValue(Form)
-            Return FormType.GetProperty(PI_Name, C_ANY).GetValue(Form, Nothing)
-        End Function
-
-        Public Shared Function ModuleField(ByVal PI_Name As String) As Object
-            Return FormType.Assembly.GetType("MiteRio.MDL_M42_Main").GetField(PI_Name, C_ANY).GetValue(Nothing)
-        End Function
-
-        ''' <summary>Runs a method or handler of the screen, then lets the screen finish its work.</summary>
-        Public Function Run(ByVal PI_Name As String, ByVal ParamArray PI_Args() As Object) As Object
-            Dim ret As Object = FormType.GetMethod(PI_Name, C_ANY).Invoke(Form, PI_Args)
-            Pump()
-            Return ret
-        End Function
-
-        ''' <summary>Presses a function key button of the screen (F5～F12), or F1 (its search).</summary>
-        Public Sub Press(ByVal PI_Key As Keys)
-            If PI_Key = Keys.F1 Then
-                Run("FRM_M42_001_KeyDown", Form, New KeyEventArgs(Keys.F1))
-            Else
-                Dim btn As Button = Ctl(Of Button)("btn" & PI_Key.ToString())
-                Assert(btn.Enabled, PI_Key.ToString() & " is not usable")
-                btn.PerformClick()
-            End If
-            Pump()
-        End Sub
-
-        ''' <summary>Lets queued events run until the screen is idle (background work done, enabled again).</summary>
-        Public Sub Pump()
-            Dim until As Date = Now.AddSeconds(30)
-            Do
-                Application.DoEvents()
-                Threading.Thread.Sleep(10)
-                Application.DoEvents()
-                If Form.IsDisposed Then Exit Do
-                Dim busy As Boolean = CType(Field("bgWorkerHyoji"), System.ComponentModel.BackgroundWorker).IsBusy OrElse
-                                      CType(Field("bgWorkerKousin"), System.ComponentModel.BackgroundWorker).IsBusy
-                If Not busy AndAlso Form.Enabled Then Exit Do
-            Loop While Now < until
-        End Sub
-
-        ''' <summary>The grid's texts of one row and columns</summary>
-        Public Function Cell(ByVal PI_Row As Integer, ByVal PI_Col As Integer) As String
-            Return Sheet.Cells(PI_Row, PI_Col).Text
-        End Function
-
-        ''' <summary>Rows of the grid whose code (column 2) starts with PI_Prefix, by code</summary>
-        Public Function RowOf(ByVal PI_Cd As String) As Integer
-            For r As Integer = 0 To Sheet.RowCount - 1
-                If Cell(r, 2) = PI_Cd Then Return r
-            Next
-            Return -1
-        End Function
-
-        ''' <summary>Types into the grid cell as its editor does: the editor opens on the cell, takes the text and closes.</summary>
-        Public Sub EditCell(ByVal PI_Row As Integer, ByVal PI_Col As Integer, ByVal PI_Text As String)
-            Run("ShowEditor", PI_Row, PI_Col)
-            Dim editor As Control = CType(Field("m_curEditor"), Control)
-            Assert(editor IsNot Nothing, "no editor on " & PI_Row & "," & PI_Col)
-            If TypeOf editor Is GrapeCity.Win.Editors.GcComboBox Then
-                FK04_GetComboSelectIndex(editor, PI_Text, True, -1, 1)
-            ElseIf TypeOf editor Is GrapeCity.Win.Editors.GcNumber Then
-                CType(editor, GrapeCity.Win.Editors.GcNumber).Value = CDec(PI_Text)
-            Else
-                editor.Text = PI_Text
-            End If
-            Run("HideEditor", True)
-        End Sub
-#End Region
-
-#Region "message boxes and dialogs"
-        ''' <summary>The next message boxes are answered with these buttons (OK/Yes when none is left).</summary>
-        Public Sub Answer(ByVal ParamArray PI_Answers() As DialogResult)
-            For Each a As DialogResult In PI_Answers
-                m_Answers.Enqueue(a)
+                CType(main.GetField(nm, C_ANY).GetValue(Nothing), IList).Clear()
             Next
         End Sub
-
-        ''' <summary>The next dialog of type T is handed to PI_Handler once it shows (which closes it).</summary>
-        Public Sub OnDialog(Of T As Form)(ByVal PI_Handler As Action(Of T))
-            m_Dialogs.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f As Form) PI_Handler(CType(f, T))))
-        End Sub
-
-        ''' <summary>Finds a control of an open dialog by name</summary>
-        Public Shared Function DlgCtl(Of T As Control)(ByVal PI_Dlg As Form, ByVal PI_Name As String) As T
-            Return CType(PI_Dlg.Controls.Find(PI_Name, True)(0), T)
-        End Function
-
-        Private Sub AnswerOpenForms(ByVal sender As Object, ByVal e As EventArgs)
-            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                If f Is Form OrElse Not f.Visible OrElse m_Seen.Contains(f) Then Continue For
-                If f.GetType().Name = "MessageBoxForm" Then
-                    m_Seen.Add(f)
-                    Messages.Add(CStr(f.GetType().GetField("msgbox_text", C_ANY).GetValue(f)))
-                    Dim buttons As MessageBoxButtons = CType(f.GetType().GetField("msgbox_buttons", C_ANY).GetValue(f), MessageBoxButtons)
-                    Dim ans As DialogResult
-                    If m_Answers.Count > 0 Then
-                        ans = m_Answers.Dequeue()
-                    Else
-                        ans = If(buttons = MessageBoxButtons.YesNo, DialogResult.Yes, DialogResult.OK)
-                    End If
-                    f.DialogResult = ans
-                    Exit For
-                End If
-                m_Seen.Add(f)
-                For ii As Integer = 0 To m_Dialogs.Count - 1
-                    Dim handler As KeyValuePair(Of Type, Action(Of Form)) = m_Dialogs(ii)
-                    If Not handler.Key.IsInstanceOfType(f) Then Continue For
-                    m_Dialogs.RemoveAt(ii)
-                    ' Run in the dialog's own message loop, so a window it opens in turn is answered too.
-                    Dim dlg As Form = f
-                    Dim act As Action(Of Form) = handler.Value
-                    f.BeginInvoke(New MethodInvoker(Sub() act.Invoke(dlg)))
-                    Exit Sub
-                Next
-                ' A window the test did not expect is closed, and told in Messages.
-                Messages.Add("(" & f.Text & ")")
-                f.DialogResult = DialogResult.Cancel
-                f.Close()
-                Exit Sub
-            Next
-        End Sub
-#End Region
 
     End Class
 

@@ -68,13 +68,6 @@ Namespace M42
             Return New M42Screen(m_Ini)
         End Function
 
-        ''' <summary>The detail view loads the code typed into txtCd when the box is left.</summary>
-        Private Shared Sub LoadDetail(ByVal PI_Scr As M42Screen, ByVal PI_Cd As String)
-            Dim cd As Ctl_GcCdBox = PI_Scr.Ctl(Of Ctl_GcCdBox)("txtCd")
-            cd.Text = PI_Cd
-            PI_Scr.Run("txtCd_Validated", cd, EventArgs.Empty)
-        End Sub
-
         ''' <summary>The list view searched for codes starting with T42</summary>
         Private Shared Sub SearchT42(ByVal PI_Scr As M42Screen)
             If PI_Scr.Ctl(Of Panel)("pnlKobetu").Visible Then PI_Scr.Press(Keys.F8)
@@ -89,7 +82,7 @@ Namespace M42
                 Assert.True(scr.Ctl(Of Panel)("pnlKobetu").Visible)
                 Assert.False(scr.Ctl(Of Panel)("pnlKobetuBody").Visible)
 
-                LoadDetail(scr, "T42B")
+                scr.LoadDetail("T42B")
                 Assert.Equal("修正", scr.Ctl(Of Label)("lblMode").Text)
                 Assert.Equal("井上工業T", scr.Ctl(Of Control)("txtNm1").Text)
                 Assert.False(scr.Ctl(Of CheckBox)("chkOyaFl").Checked)
@@ -217,7 +210,7 @@ Namespace M42
         <Fact>
         Public Sub F5AddsTheSupplierEnteredInTheDetailView()
             Using scr As M42Screen = Open()
-                LoadDetail(scr, "T42D")
+                scr.LoadDetail("T42D")
                 Assert.Equal("新規", scr.Ctl(Of Label)("lblMode").Text)
                 Assert.True(scr.Form.btnF5.Enabled)
                 scr.Ctl(Of Control)("txtNm1").Text = "江藤製作所T"
@@ -284,7 +277,7 @@ Namespace M42
         <Fact>
         Public Sub F9DeletesTheShownSupplierAfterConfirmation()
             Using scr As M42Screen = Open()
-                LoadDetail(scr, "T42C")
+                scr.LoadDetail("T42C")
                 scr.Answer(DialogResult.No)
                 scr.Press(Keys.F9)
                 Assert.Equal("表示中の仕入先を削除してもよろしいですか？", scr.Messages.Last())
@@ -295,7 +288,7 @@ Namespace M42
                 Assert.Equal("", scr.Ctl(Of Control)("txtCd").Text)
 
                 ' A payee that another supplier pays through stays.
-                LoadDetail(scr, "T42A")
+                scr.LoadDetail("T42A")
                 scr.Press(Keys.F9)
                 Assert.StartsWith("この仕入先は他の仕入先の支払先に指定されているため削除できません", scr.Messages.Last())
             End Using
@@ -351,7 +344,7 @@ Namespace M42
                 scr.Press(Keys.F6)
 
                 scr.Press(Keys.F8)
-                LoadDetail(scr, "T42A")
+                scr.LoadDetail("T42A")
                 scr.OnDialog(Of Form)(
                     Sub(dlg)
                         Dim cd As Control = M42Screen.DlgCtl(Of Control)(dlg, "txtNewSirskCd")
@@ -445,7 +438,7 @@ Namespace M42
                  "(@KAISYA_CD, 'T42A', '20261120', '20261231', 'T4201', 125000), (@KAISYA_CD, 'T42A', '20261020', '20261130', 'T4202', 98000)")
             Dim lines As New List(Of String)
             Using scr As M42Screen = Open()
-                LoadDetail(scr, "T42B")
+                scr.LoadDetail("T42B")
                 scr.OnDialog(Of FRM_FK17)(
                     Sub(dlg)
                         lines.Add(M42Screen.DlgCtl(Of Label)(dlg, "lblOyaCd").Text & " " & M42Screen.DlgCtl(Of Label)(dlg, "lblOyaNm").Text)
@@ -486,7 +479,7 @@ Namespace M42
                 Assert.True(scr.Ctl(Of Panel)("pnl1").Visible)
                 Assert.Equal(1100, scr.Form.Width)
                 scr.Press(Keys.F8)
-                LoadDetail(scr, "T42A")
+                scr.LoadDetail("T42A")
                 Dim nm2 As Ctl_GcColorText = scr.Ctl(Of Ctl_GcColorText)("txtNm2")
                 nm2.Text = "未登録"
                 nm2.Modified = True
