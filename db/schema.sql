@@ -717,6 +717,7 @@ CREATE TABLE D81_SHA_HD (
 
 CREATE TABLE D82_SHA_BD (
     KAISYA_CD              varchar(10) DEFAULT '',
+    DATA_NO                int DEFAULT 0,
     KOZA_CD                varchar(20) DEFAULT '',
     TOKSK_CD               varchar(20) DEFAULT '',
     TRK_YMD                datetime,
