@@ -249,13 +249,12 @@ Partial Public Class FRM_LU42_001
         Try
             e.Cancel = True
             If ReadJokenNm_FromDB(m_tyohyoList, strErrMsg) < 0 Then Exit Try
-            If m_mnuJoken Is Nothing Then
-                m_mnuJoken = New ContextMenuStrip
-                AddHandler m_mnuJoken.ItemClicked, AddressOf mnuJoken_ItemClicked
-            End If
+            If m_mnuJoken Is Nothing Then m_mnuJoken = New ContextMenuStrip
             m_mnuJoken.Items.Clear()
             For Each t As MDL_LU42_001.typTyohyo In m_tyohyoList
-                m_mnuJoken.Items.Add(t.Nm).Tag = t.No
+                Dim mi As ToolStripItem = m_mnuJoken.Items.Add(t.Nm)
+                mi.Tag = t.No
+                AddHandler mi.Click, AddressOf mnuJoken_Click
             Next
             '読み込んでいる条件がなければ追加できる
             If m_jokenNo = 0 Then btnJokenAdd.Enabled = True
@@ -271,10 +270,10 @@ Partial Public Class FRM_LU42_001
     End Sub
 
     ''' <summary>一覧で選んだ条件を読み、画面に出す</summary>
-    Private Sub mnuJoken_ItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs)
+    Private Sub mnuJoken_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim strErrMsg As String = ""
         Try
-            m_jokenNo = CInt(e.ClickedItem.Tag)
+            m_jokenNo = CInt(CType(sender, ToolStripItem).Tag)
             If MDL_LU42_001.ReadJoken_FromDB(m_jokenNo, strErrMsg) < 0 Then Exit Try
             If m_jokenNo <> 0 Then InitControl_FromJoken(strErrMsg)
         Catch ex As Exception
