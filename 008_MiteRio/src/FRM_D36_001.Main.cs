@@ -21,6 +21,11 @@ namespace MiteRio
             lblFrmTitle.Text = FK01.gstrPgNm;
             Text = lblFrmTitle.Text;
             lblSetumei.Text = "";
+            // F5～F11 の処理はないので、基本画面の見出しを消す
+            foreach (Button btn in new Button[] { btnF5, btnF6, btnF7, btnF8, btnF9, btnF10, btnF11 })
+            {
+                btn.Text = "";
+            }
         }
 
         private void InitializeComponent()

@@ -12,6 +12,10 @@ Public Class FRM_DL02_001
         Me.Name = "FRM_DL02_001"
         Me.lblFrmTitle.Text = C_DOCUMENT_TITLE_SYUKKA
         Me.Text = Me.lblFrmTitle.Text
+        ' F5～F11 の処理はないので、基本画面の見出しを消す
+        For Each btn As Button In New Button() {btnF5, btnF6, btnF7, btnF8, btnF9, btnF10, btnF11}
+            btn.Text = ""
+        Next
     End Sub
 
 End Class
