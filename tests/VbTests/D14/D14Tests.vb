@@ -17,11 +17,11 @@ Namespace D14
         Implements IDisposable
 
         Private ReadOnly m_Dir As String = Path.Combine(Path.GetTempPath(), "D14Tests")
-        Private ReadOnly m_Saved() As String
+        Private ReadOnly m_Restore As Action
 
         Public Sub New()
             StartSession()
-            m_Saved = New String() {FK01.gstrPgID, FK01.gstrMyPgIniFullPath, FK01.gstrMyLogDirNm, FK01.gstrInpMan, FK01.gunyINP_MIN_YMD, FK01.gunyINP_MAX_YMD}
+            m_Restore = KeepGlobals("gstrPgID", "gstrMyPgIniFullPath", "gstrMyLogDirNm", "gstrInpMan", "gunyINP_MIN_YMD", "gunyINP_MAX_YMD")
             FK01.gstrPgID = "D14"
             If Directory.Exists(m_Dir) Then Directory.Delete(m_Dir, True)
             Directory.CreateDirectory(m_Dir)
@@ -35,12 +35,7 @@ Namespace D14
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Cleanup()
-            FK01.gstrPgID = m_Saved(0)
-            FK01.gstrMyPgIniFullPath = m_Saved(1)
-            FK01.gstrMyLogDirNm = m_Saved(2)
-            FK01.gstrInpMan = m_Saved(3)
-            FK01.gunyINP_MIN_YMD = m_Saved(4)
-            FK01.gunyINP_MAX_YMD = m_Saved(5)
+            m_Restore()
         End Sub
 
         Private Shared Sub Cleanup()

@@ -14,6 +14,17 @@ Namespace DataClasses
             If FK01.FK01_Initialize(True, msg) <> 0 Then Throw New InvalidOperationException(msg)
         End Sub
 
+        ''' <summary>Keeps the values of the FK01 session fields named; the Action returned puts them back.</summary>
+        Function KeepGlobals(ByVal ParamArray PI_Names() As String) As Action
+            Dim flds() As Reflection.FieldInfo = PI_Names.Select(Function(n) GetType(FK01).GetField(n)).ToArray()
+            Dim vals() As Object = flds.Select(Function(f) f.GetValue(Nothing)).ToArray()
+            Return Sub()
+                       For ii As Integer = 0 To flds.Length - 1
+                           flds(ii).SetValue(Nothing, vals(ii))
+                       Next
+                   End Sub
+        End Function
+
         Private Function Prms(ByVal PI_Values() As Object) As SqlParameter()
             Dim lst As New List(Of SqlParameter)
             For ii As Integer = 0 To PI_Values.Length - 1

@@ -32,13 +32,11 @@ Namespace LZ11
         Private ReadOnly QtyCols() As Integer = {13, 15, 17, 19, 21, 23, 25}
 
         Private ReadOnly m_Ini As String = Path.Combine(Path.GetTempPath(), "LZ11Tests.ini")
-        Private ReadOnly m_Saved() As String
-        Private ReadOnly m_KjnSaved As FKDef.genmZaikoKjn
+        Private ReadOnly m_Restore As Action
 
         Public Sub New()
             StartSession()
-            m_Saved = New String() {FK01.gstrPgID, FK01.gstrPgNm, FK01.gstrMyPgIniFullPath, FK01.gstrTanmatu}
-            m_KjnSaved = FK01.gunyZAIKO_KJN
+            m_Restore = KeepGlobals("gstrPgID", "gstrPgNm", "gstrMyPgIniFullPath", "gstrTanmatu", "gunyZAIKO_KJN")
             FK01.gstrPgID = "LZ11"
             FK01.gstrPgNm = "商品在庫一覧表"
             FK01.gstrMyPgIniFullPath = m_Ini
@@ -50,11 +48,7 @@ Namespace LZ11
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Cleanup()
-            FK01.gstrPgID = m_Saved(0)
-            FK01.gstrPgNm = m_Saved(1)
-            FK01.gstrMyPgIniFullPath = m_Saved(2)
-            FK01.gstrTanmatu = m_Saved(3)
-            FK01.gunyZAIKO_KJN = m_KjnSaved
+            m_Restore()
             File.Delete(m_Ini)
         End Sub
 
@@ -233,23 +227,13 @@ Namespace LZ11
             Using scr As ReportScreen = Open()
                 Conditions(scr, C_SOUKO_HIN)
                 scr.Press(Keys.F1)
-                Dim pages As DataTable = Nothing
-                scr.OnDialog(Of FRM_COM01_Preview)(
-                    Sub(prv)
-                        pages = CType(ReportScreen.DlgCtl(Of DataGridView)(prv, "dgvPage").DataSource, DataTable).Copy()
-                        prv.Close()
-                    End Sub)
-                scr.Ctl(Of CheckBox)("chkPreview").Checked = True
-                scr.Press(Keys.F10)
-                Dim text As String = String.Join("|", pages.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+                Dim text As String = scr.PreviewF10()
                 Assert.Contains(",LZT02,台帳商品Ｂ 規格B,最終仕入,", text)
 
-                scr.Ctl(Of CheckBox)("chkPreview").Checked = False
-                Dim before() As String = Directory.GetFiles(PrintDevice.PrintDir, "商品在庫一覧表_*")
-                scr.Press(Keys.F10)
+                Dim printed As String = scr.PrintF10("商品在庫一覧表")
                 Assert.Empty(scr.Messages)
                 ' A page per warehouse: the rows from row 10, the warehouse in the heading.
-                Using wb As New XLWorkbook(Directory.GetFiles(PrintDevice.PrintDir, "商品在庫一覧表_*").Except(before).Single())
+                Using wb As New XLWorkbook(printed)
                     Assert.Equal(3, wb.Worksheets.Count)
                     Dim ws As IXLWorksheet = wb.Worksheet(1)
                     Assert.Equal("LZW1", ws.Cell("B4").GetString())

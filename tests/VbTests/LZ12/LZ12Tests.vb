@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports MiteRio.Tests.DataClasses
 Imports MiteRio.Tests.LZ11
@@ -14,13 +13,11 @@ Namespace LZ12
     Public Class LZ12Tests
         Implements IDisposable
 
-        Private ReadOnly m_Saved() As String
-        Private ReadOnly m_KjnSaved As FKDef.genmZaikoKjn
+        Private ReadOnly m_Restore As Action
 
         Public Sub New()
             StartSession()
-            m_Saved = New String() {FK01.gstrPgID, FK01.gstrTanmatu}
-            m_KjnSaved = FK01.gunyZAIKO_KJN
+            m_Restore = KeepGlobals("gstrPgID", "gstrTanmatu", "gunyZAIKO_KJN")
             FK01.gstrPgID = "LZ12"
             FK01.gstrTanmatu = "TLZ12"
             FK01.gunyZAIKO_KJN = CType(0, FKDef.genmZaikoKjn)
@@ -29,9 +26,7 @@ Namespace LZ12
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Cleanup()
-            FK01.gstrPgID = m_Saved(0)
-            FK01.gstrTanmatu = m_Saved(1)
-            FK01.gunyZAIKO_KJN = m_KjnSaved
+            m_Restore()
         End Sub
 
         ''' <summary>
@@ -39,14 +34,7 @@ Namespace LZ12
         ''' arguments after company and user (terminal, terminal name, and what LZ11 adds).
         ''' </summary>
         Private Shared Function Open(ByVal ParamArray PI_AddParam() As String) As ReportScreen
-            Dim main As Type = GetType(FRM_LZ12_001).Assembly.GetType("MiteRio.MDL_LZ12_Main")
-            Dim fld As FieldInfo = main.GetField("m_Joken")
-            ' Held as ValueType so that the structure is changed in its box and not in a copy
-            Dim joken As ValueType = CType(fld.GetValue(Nothing), ValueType)
-            fld.FieldType.GetMethod("Initialize").Invoke(joken, Nothing)
-            fld.SetValue(Nothing, joken)
-            main.GetField("m_StartWithJoken").SetValue(Nothing, main.GetMethod("SetJokenFromParam").Invoke(Nothing, New Object() {PI_AddParam}))
-            Return New ReportScreen(Function() New FRM_LZ12_001())
+            Return ReportScreen.OpenWithParam(GetType(FRM_LZ12_001), "MDL_LZ12_Main", "MDL_LZ12_Main", Function() New FRM_LZ12_001(), PI_AddParam)
         End Function
 
         ''' <summary>Warehouse, product, day, slip type, purchase, sale, receipt, issue and balance of a ledger row</summary>

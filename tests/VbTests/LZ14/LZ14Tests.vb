@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports MiteRio.Tests.DataClasses
 Imports MiteRio.Tests.LZ11
@@ -15,13 +14,11 @@ Namespace LZ14
     Public Class LZ14Tests
         Implements IDisposable
 
-        Private ReadOnly m_Saved() As String
-        Private ReadOnly m_KjnSaved As FKDef.genmZaikoKjn
+        Private ReadOnly m_Restore As Action
 
         Public Sub New()
             StartSession()
-            m_Saved = New String() {FK01.gstrPgID, FK01.gstrTanmatu}
-            m_KjnSaved = FK01.gunyZAIKO_KJN
+            m_Restore = KeepGlobals("gstrPgID", "gstrTanmatu", "gunyZAIKO_KJN")
             FK01.gstrPgID = "LZ14"
             FK01.gstrTanmatu = "TLZ14"
             FK01.gunyZAIKO_KJN = CType(0, FKDef.genmZaikoKjn)
@@ -30,22 +27,12 @@ Namespace LZ14
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Cleanup()
-            FK01.gstrPgID = m_Saved(0)
-            FK01.gstrTanmatu = m_Saved(1)
-            FK01.gunyZAIKO_KJN = m_KjnSaved
+            m_Restore()
         End Sub
 
         ''' <summary>The screen as Sub Main opens it, with the start arguments after company and user</summary>
         Private Shared Function Open(ByVal ParamArray PI_AddParam() As String) As ReportScreen
-            Dim asm As Assembly = GetType(FRM_LZ14_001).Assembly
-            Dim fld As FieldInfo = asm.GetType("MiteRio.MDL_LZ14_001").GetField("m_Joken")
-            ' Held as ValueType so that the structure is changed in its box and not in a copy
-            Dim joken As ValueType = CType(fld.GetValue(Nothing), ValueType)
-            fld.FieldType.GetMethod("Initialize").Invoke(joken, Nothing)
-            fld.SetValue(Nothing, joken)
-            Dim main As Type = asm.GetType("MiteRio.MDL_LZ14_Main")
-            main.GetField("m_StartWithJoken").SetValue(Nothing, main.GetMethod("SetJokenFromParam").Invoke(Nothing, New Object() {PI_AddParam}))
-            Return New ReportScreen(Function() New FRM_LZ14_001())
+            Return ReportScreen.OpenWithParam(GetType(FRM_LZ14_001), "MDL_LZ14_001", "MDL_LZ14_Main", Function() New FRM_LZ14_001(), PI_AddParam)
         End Function
 
         ''' <summary>Warehouse, lot, day, slip type, in, out and balance of a ledger row</summary>

@@ -20,11 +20,11 @@ Namespace LZ21
 
         Private Const C_TANID As String = "TPL21"
         Private ReadOnly m_Ini As String = Path.Combine(Path.GetTempPath(), "LZ21Tests.ini")
-        Private ReadOnly m_Saved() As String
+        Private ReadOnly m_Restore As Action
 
         Public Sub New()
             StartSession()
-            m_Saved = New String() {FK01.gstrPgID, FK01.gstrPgNm, FK01.gstrMyPgIniFullPath, FK01.gstrTanmatu}
+            m_Restore = KeepGlobals("gstrPgID", "gstrPgNm", "gstrMyPgIniFullPath", "gstrTanmatu")
             FK01.gstrPgID = "LZ21"
             FK01.gstrPgNm = "商品損益一覧表"
             FK01.gstrMyPgIniFullPath = m_Ini
@@ -37,10 +37,7 @@ Namespace LZ21
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Cleanup()
-            FK01.gstrPgID = m_Saved(0)
-            FK01.gstrPgNm = m_Saved(1)
-            FK01.gstrMyPgIniFullPath = m_Saved(2)
-            FK01.gstrTanmatu = m_Saved(3)
+            m_Restore()
         End Sub
 
         Private Shared Sub Cleanup()
@@ -214,22 +211,12 @@ Namespace LZ21
             Using scr As ReportScreen = Open()
                 Conditions(scr, 6)
                 scr.Press(Keys.F1)
-                Dim pages As DataTable = Nothing
-                scr.OnDialog(Of FRM_COM01_Preview)(
-                    Sub(prv)
-                        pages = CType(ReportScreen.DlgCtl(Of DataGridView)(prv, "dgvPage").DataSource, DataTable).Copy()
-                        prv.Close()
-                    End Sub)
-                scr.Ctl(Of CheckBox)("chkPreview").Checked = True
-                scr.Press(Keys.F10)
-                Dim text As String = String.Join("|", pages.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+                Dim text As String = scr.PreviewF10()
                 Assert.Contains(",PL21B,損益Ｂ,倉庫移動平均,4,800,10,2,500,6,2,400,8,2,010,1,290,1,110,46.3", text)
 
-                scr.Ctl(Of CheckBox)("chkPreview").Checked = False
-                Dim before() As String = Directory.GetFiles(PrintDevice.PrintDir, "商品損益一覧表_*")
-                scr.Press(Keys.F10)
+                Dim printed As String = scr.PrintF10("商品損益一覧表")
                 Assert.Empty(scr.Messages)
-                Using wb As New XLWorkbook(Directory.GetFiles(PrintDevice.PrintDir, "商品損益一覧表_*").Except(before).Single())
+                Using wb As New XLWorkbook(printed)
                     Dim ws As IXLWorksheet = wb.Worksheet(1)
                     Assert.Equal("商品ｺｰﾄﾞ別", ws.Cell("E1").GetString())
                     Assert.Equal("PL21A", ws.Cell("B9").GetString())

@@ -1,5 +1,7 @@
+Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports AdvanceSoftware.VBReport8
 Imports FarPoint.Win.Spread
 
 Namespace LZ21
@@ -39,6 +41,23 @@ Namespace LZ21
             Form.Show()
             Pump()
         End Sub
+
+        ''' <summary>
+        ''' The screen as its Sub Main opens it with start arguments: the conditions m_Joken of module
+        ''' PI_JokenModule initialised, then taken by PI_MainModule.SetJokenFromParam from the arguments
+        ''' after company and user (modules of the program that holds PI_Of).
+        ''' </summary>
+        Public Shared Function OpenWithParam(ByVal PI_Of As Type, ByVal PI_JokenModule As String, ByVal PI_MainModule As String,
+                                             ByVal PI_NewForm As Func(Of FRM_COM01_001), ByVal PI_AddParam() As String) As ReportScreen
+            Dim fld As FieldInfo = PI_Of.Assembly.GetType("MiteRio." & PI_JokenModule).GetField("m_Joken")
+            ' Held as ValueType so that the structure is changed in its box and not in a copy
+            Dim joken As ValueType = CType(fld.GetValue(Nothing), ValueType)
+            fld.FieldType.GetMethod("Initialize").Invoke(joken, Nothing)
+            fld.SetValue(Nothing, joken)
+            Dim main As Type = PI_Of.Assembly.GetType("MiteRio." & PI_MainModule)
+            main.GetField("m_StartWithJoken").SetValue(Nothing, main.GetMethod("SetJokenFromParam").Invoke(Nothing, New Object() {PI_AddParam}))
+            Return New ReportScreen(PI_NewForm)
+        End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
             If Not Form Is Nothing AndAlso Not Form.IsDisposed Then Form.Dispose()
@@ -128,6 +147,27 @@ Namespace LZ21
                               Return True
                           End Function)
         End Sub
+
+        ''' <summary>F10 with the preview: its pages, a line each, the cells joined by "," and the lines by "|".</summary>
+        Public Function PreviewF10() As String
+            Dim pages As DataTable = Nothing
+            OnDialog(Of FRM_COM01_Preview)(
+                Sub(prv)
+                    pages = CType(DlgCtl(Of DataGridView)(prv, "dgvPage").DataSource, DataTable).Copy()
+                    prv.Close()
+                End Sub)
+            Ctl(Of CheckBox)("chkPreview").Checked = True
+            Press(Keys.F10)
+            Return String.Join("|", pages.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+        End Function
+
+        ''' <summary>F10 printed without the preview: the file the printer wrote (named PI_Name_*).</summary>
+        Public Function PrintF10(ByVal PI_Name As String) As String
+            Ctl(Of CheckBox)("chkPreview").Checked = False
+            Dim before() As String = Directory.GetFiles(PrintDevice.PrintDir, PI_Name & "_*")
+            Press(Keys.F10)
+            Return Directory.GetFiles(PrintDevice.PrintDir, PI_Name & "_*").Except(before).Single()
+        End Function
 
         ''' <summary>Answers the save dialog of a file choice with PI_Path.</summary>
         Public Sub OnSaveDialog(ByVal PI_Path As String)

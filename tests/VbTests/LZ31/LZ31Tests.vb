@@ -20,11 +20,11 @@ Namespace LZ31
         Private Const C_TANID As String = "TTL31"
         Private Const C_NO_DATA As String = "指定した倉庫、棚卸日での棚卸データはありませんでした"
         Private ReadOnly m_Ini As String = Path.Combine(Path.GetTempPath(), "LZ31Tests.ini")
-        Private ReadOnly m_Saved() As String
+        Private ReadOnly m_Restore As Action
 
         Public Sub New()
             StartSession()
-            m_Saved = New String() {FK01.gstrPgID, FK01.gstrPgNm, FK01.gstrMyPgIniFullPath, FK01.gstrTanmatu}
+            m_Restore = KeepGlobals("gstrPgID", "gstrPgNm", "gstrMyPgIniFullPath", "gstrTanmatu")
             FK01.gstrPgID = "LZ31"
             FK01.gstrPgNm = "棚卸リスト"
             FK01.gstrMyPgIniFullPath = m_Ini
@@ -36,10 +36,7 @@ Namespace LZ31
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Cleanup()
-            FK01.gstrPgID = m_Saved(0)
-            FK01.gstrPgNm = m_Saved(1)
-            FK01.gstrMyPgIniFullPath = m_Saved(2)
-            FK01.gstrTanmatu = m_Saved(3)
+            m_Restore()
         End Sub
 
         Private Shared Sub Cleanup()
@@ -204,22 +201,12 @@ Namespace LZ31
             Using scr As ReportScreen = Open()
                 Conditions(scr, 1, "TX31")
                 scr.Press(Keys.F1)
-                Dim pages As DataTable = Nothing
-                scr.OnDialog(Of FRM_COM01_Preview)(
-                    Sub(prv)
-                        pages = CType(ReportScreen.DlgCtl(Of DataGridView)(prv, "dgvPage").DataSource, DataTable).Copy()
-                        prv.Close()
-                    End Sub)
-                scr.Ctl(Of CheckBox)("chkPreview").Checked = True
-                scr.Press(Keys.F10)
-                Dim text As String = String.Join("|", pages.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+                Dim text As String = scr.PreviewF10()
                 Assert.Contains(",TT31A,棚卸商品Ａ,12,-2,10,破損あり,○", text)
 
-                scr.Ctl(Of CheckBox)("chkPreview").Checked = False
-                Dim before() As String = Directory.GetFiles(PrintDevice.PrintDir, "棚卸リスト_*")
-                scr.Press(Keys.F10)
+                Dim printed As String = scr.PrintF10("棚卸リスト")
                 Assert.Empty(scr.Messages)
-                Using wb As New XLWorkbook(Directory.GetFiles(PrintDevice.PrintDir, "棚卸リスト_*").Except(before).Single())
+                Using wb As New XLWorkbook(printed)
                     Dim ws As IXLWorksheet = wb.Worksheet(1)
                     Assert.Equal("TX31", ws.Cell("C3").GetString())
                     Assert.Equal("棚卸第一倉庫", ws.Cell("D3").GetString())
