@@ -28,12 +28,6 @@ namespace MiteRio.Tests.D01
             FK01.gstrPgID = m_PgId;
         }
 
-        private static void Key(SlipScreen<FRM_D01_001> PI_Scr, Keys PI_Key)
-        {
-            object sender = (object)PI_Scr.Get<Control>("m_curEditor") ?? PI_Scr.Get<Control>("spd1");
-            PI_Scr.Call("FncItiranKeyDown", sender, new KeyEventArgs(PI_Key));
-        }
-
         /// <summary>倉庫と入数・ケースの設定 PI_Use で画面を開く</summary>
         private static SlipScreen<FRM_D01_001> Open(FKDef.genmKyokaKbn PI_Use)
         {
@@ -125,35 +119,35 @@ namespace MiteRio.Tests.D01
             {
                 SpdComm2.gtypSpdInfo info = scr.Get<SpdComm2.gtypSpdInfo>("m_SpdInfo");
                 scr.Call("ShowEditor", info.Fld[C_DENKU].Dan, info.Fld[C_DENKU].Retu, true, false);
-                Key(scr, Keys.Return);
+                scr.GridKey(Keys.Return);
                 Ctl_GcColorText hinCd = scr.Get<Ctl_GcColorText>("m_curEditor");
                 Assert.Same(scr.Get<Ctl_GcColorText>("txtEditorStr_Cd"), hinCd);
                 hinCd.Text = "M1";
                 hinCd.Modified = true;
-                Key(scr, Keys.Return);
+                scr.GridKey(Keys.Return);
                 Assert.Equal("M1", scr.Cell(0, C_HIN_CD).Value);
                 Assert.Equal(info.Fld[C_BIKOU1].Retu, scr.Get<int>("m_curCol"));
 
-                Key(scr, Keys.Control | Keys.A);
+                scr.GridKey(Keys.Control | Keys.A);
                 Assert.Equal(11, scr.Records);
                 Assert.Equal("M1", scr.Cell(10, C_HIN_CD).Value);
                 Assert.Equal(info.Fld[C_HIN_CD].Retu, scr.Get<int>("m_curCol"));
                 Assert.Equal(0, scr.Get<int>("m_curRow"));
 
-                Key(scr, Keys.Control | Keys.L);
+                scr.GridKey(Keys.Control | Keys.L);
                 Assert.Equal(1, scr.Records);
                 Assert.Equal("", scr.Cell(0, C_HIN_CD).Value);
 
-                Key(scr, Keys.Control | Keys.I);
+                scr.GridKey(Keys.Control | Keys.I);
                 Assert.Equal(2, scr.Records);
                 scr.Get<Ctl_GcColorText>("m_curEditor").Text = "M2";
                 scr.Get<Ctl_GcColorText>("m_curEditor").Modified = true;
-                Key(scr, Keys.Control | Keys.D);
+                scr.GridKey(Keys.Control | Keys.D);
                 Assert.Equal("M2", scr.Cell(1, C_HIN_CD).Value);
                 Assert.Equal("", scr.Cell(0, C_HIN_CD).Value);
-                Key(scr, Keys.Control | Keys.U);
+                scr.GridKey(Keys.Control | Keys.U);
                 Assert.Equal("M2", scr.Cell(0, C_HIN_CD).Value);
-                Key(scr, Keys.Control | Keys.U);
+                scr.GridKey(Keys.Control | Keys.U);
                 Assert.Equal(0, scr.Get<int>("m_curRow"));
             }
         }

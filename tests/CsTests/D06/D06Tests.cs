@@ -29,12 +29,6 @@ namespace MiteRio.Tests.D06
             FK01.gstrPgID = m_PgId;
         }
 
-        private static void Key(SlipScreen<FRM_D06_001> PI_Scr, Keys PI_Key)
-        {
-            object sender = (object)PI_Scr.Get<Control>("m_curEditor") ?? PI_Scr.Get<Control>("spd1");
-            PI_Scr.Call("FncItiranKeyDown", sender, new KeyEventArgs(PI_Key));
-        }
-
         [Fact]
         public void Open_SetsUpCombosAndGrid_StartsANewSlip_HelpFollowsTheFocus()
         {
@@ -130,35 +124,35 @@ namespace MiteRio.Tests.D06
                 Assert.Same(scr.Get<Ctl_GcColorCombo>("cboEditor_Denku"), denku);
                 denku.SelectedIndex = 0;
                 denku.Modified = true;
-                Key(scr, Keys.Return);
+                scr.GridKey(Keys.Return);
                 Assert.Equal("商品売上", scr.Cell(0, C_DENKU).Value);
                 // Enter：次に止まる項目（商品コード → 備考１）
                 Ctl_GcColorText hinCd = scr.Get<Ctl_GcColorText>("m_curEditor");
                 Assert.Same(scr.Get<Ctl_GcColorText>("txtEditorStr_Cd"), hinCd);
                 hinCd.Text = "H1";
                 hinCd.Modified = true;
-                Key(scr, Keys.Return);
+                scr.GridKey(Keys.Return);
                 Assert.Equal("H1", scr.Cell(0, C_HIN_CD).Value);
                 Assert.Same(scr.Get<Control>("cboEditor_Bikou"), scr.Get<Control>("m_curEditor"));
                 Assert.Equal(info.Fld[C_BIKOU].Retu, scr.Get<int>("m_curCol"));
                 // ←：左の項目（入力できないセルにエディタは出ない）
-                Key(scr, Keys.Left);
+                scr.GridKey(Keys.Left);
                 Assert.Equal(info.Fld[C_BIKOU].Retu - 1, scr.Get<int>("m_curCol"));
                 Assert.Null(scr.Get<Control>("m_curEditor"));
 
                 // Ctrl+I：前に新しい明細、その商品コードへ
-                Key(scr, Keys.Control | Keys.I);
+                scr.GridKey(Keys.Control | Keys.I);
                 Assert.Equal(2, scr.Records);
                 Assert.Equal("", scr.Cell(0, C_HIN_CD).Value);
                 Assert.Equal("H1", scr.Cell(1, C_HIN_CD).Value);
                 Assert.Equal(info.Fld[C_HIN_CD].Retu, scr.Get<int>("m_curCol"));
                 // Ctrl+D：下へ、最後の明細ではそのまま、Ctrl+U：上へ
-                Key(scr, Keys.Control | Keys.D);
+                scr.GridKey(Keys.Control | Keys.D);
                 Assert.Equal("H1", scr.Cell(0, C_HIN_CD).Value);
                 Assert.Equal(2, scr.Get<int>("m_curRow"));
-                Key(scr, Keys.Control | Keys.D);
+                scr.GridKey(Keys.Control | Keys.D);
                 Assert.Equal(2, scr.Get<int>("m_curRow"));
-                Key(scr, Keys.Control | Keys.U);
+                scr.GridKey(Keys.Control | Keys.U);
                 Assert.Equal("H1", scr.Cell(1, C_HIN_CD).Value);
                 Assert.Equal(0, scr.Get<int>("m_curRow"));
                 Assert.Equal("商品売上", scr.Cell(1, C_DENKU).Value);

@@ -78,6 +78,13 @@ namespace MiteRio.Tests
             return Sheet.Cells[PI_Rec * info.DanSuu + info.Fld[PI_Fld].Dan, info.Fld[PI_Fld].Retu];
         }
 
+        /// <summary>A key in the grid: on its open editor, or on the grid when none is open</summary>
+        public void GridKey(Keys PI_Key)
+        {
+            object sender = (object)Get<Control>("m_curEditor") ?? Get<Control>("spd1");
+            Call("FncItiranKeyDown", sender, new KeyEventArgs(PI_Key));
+        }
+
         /// <summary>Gives a control the focus, as the user's click or Tab does</summary>
         public void Focus(string PI_Name)
         {

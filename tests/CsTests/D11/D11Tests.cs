@@ -94,7 +94,7 @@ namespace MiteRio.Tests.D11
     public class D11Tests : IClassFixture<D11Data>
     {
         private const BindingFlags C_ANY = BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic;
-        private FRM_D11_001 m_Frm;
+        private SlipScreen<FRM_D11_001> m_Scr;
 
         public D11Tests(D11Data data)
         {
@@ -105,59 +105,27 @@ namespace MiteRio.Tests.D11
 
         private FRM_D11_001 Open()
         {
-            m_Frm = new FRM_D11_001();
-            Assert.NotEqual(DialogResult.Abort, m_Frm.DialogResult);
-            m_Frm.Show();
-            Application.DoEvents();
-            return m_Frm;
+            m_Scr = new SlipScreen<FRM_D11_001>();
+            return m_Scr.Form;
         }
 
-        private object Call(string PI_Name, params object[] PI_Args)
-        {
-            foreach (MethodInfo m in typeof(FRM_D11_001).GetMethods(C_ANY))
-            {
-                if (m.Name == PI_Name && m.GetParameters().Length == PI_Args.Length)
-                {
-                    object ret = m.Invoke(m_Frm, PI_Args);
-                    Application.DoEvents();
-                    return ret;
-                }
-            }
-            throw new MissingMethodException(PI_Name);
-        }
+        private object Call(string PI_Name, params object[] PI_Args) => m_Scr.Call(PI_Name, PI_Args);
 
-        private T Get<T>(string PI_Name)
-        {
-            FieldInfo f = typeof(FRM_D11_001).GetField(PI_Name, C_ANY);
-            if (f != null) return (T)f.GetValue(m_Frm);
-            return (T)typeof(FRM_D11_001).GetProperty(PI_Name, C_ANY).GetValue(m_Frm);
-        }
+        private T Get<T>(string PI_Name) => m_Scr.Get<T>(PI_Name);
 
-        private void SetField(string PI_Name, object PI_Value)
-        {
-            typeof(FRM_D11_001).GetField(PI_Name, C_ANY).SetValue(m_Frm, PI_Value);
-        }
+        private void SetField(string PI_Name, object PI_Value) => m_Scr.Set(PI_Name, PI_Value);
 
-        private string Mode()
-        {
-            return Get<object>("m_Mode").ToString();
-        }
+        private string Mode() => m_Scr.Mode;
 
         private SpdComm2.gtypSpdFldInfo Fld(int PI_Fld)
         {
             return Get<SpdComm2.gtypSpdInfo>("m_SpdInfo").Fld[PI_Fld];
         }
 
-        private SheetView Sheet()
-        {
-            return Get<SheetView>("spd1_Main");
-        }
+        private SheetView Sheet() => m_Scr.Sheet;
 
         /// <summary>明細 PI_Rec（0 から）の項目 PI_Fld のセルの値</summary>
-        private object Cell(int PI_Rec, int PI_Fld)
-        {
-            return Sheet().Cells[PI_Rec * 2 + Fld(PI_Fld).Dan, Fld(PI_Fld).Retu].Value;
-        }
+        private object Cell(int PI_Rec, int PI_Fld) => m_Scr.Cell(PI_Rec, PI_Fld).Value;
 
         private decimal Dec(int PI_Rec, int PI_Fld)
         {
@@ -169,10 +137,7 @@ namespace MiteRio.Tests.D11
             return Convert.ToString(Cell(PI_Rec, PI_Fld));
         }
 
-        private int Records()
-        {
-            return Sheet().RowCount / 2;
-        }
+        private int Records() => m_Scr.Records;
 
         /// <summary>明細のセルにエディタを出す（クリックしたとき）</summary>
         private Control Edit(int PI_Rec, int PI_Fld)
@@ -301,7 +266,7 @@ namespace MiteRio.Tests.D11
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
 
@@ -326,7 +291,7 @@ namespace MiteRio.Tests.D11
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
 
@@ -346,13 +311,13 @@ namespace MiteRio.Tests.D11
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
 
             Open();
             try
             {
-                object kengen = typeof(FRM_D11_001).GetField("m_Kengen", C_ANY).GetValue(m_Frm);
+                object kengen = typeof(FRM_D11_001).GetField("m_Kengen", C_ANY).GetValue(m_Scr.Form);
                 kengen.GetType().GetField("Edit").SetValue(kengen, false);
                 SetField("m_Kengen", kengen);
                 Call("SubF8Syori");
@@ -365,7 +330,7 @@ namespace MiteRio.Tests.D11
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
 
@@ -383,7 +348,7 @@ namespace MiteRio.Tests.D11
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
 
@@ -424,7 +389,7 @@ namespace MiteRio.Tests.D11
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
 
@@ -458,7 +423,7 @@ namespace MiteRio.Tests.D11
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
 
@@ -479,7 +444,7 @@ namespace MiteRio.Tests.D11
             finally
             {
                 FK01.gunyTOKHIN_TANKA_KBN = old;
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
 
@@ -500,7 +465,7 @@ namespace MiteRio.Tests.D11
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
 
@@ -522,7 +487,7 @@ namespace MiteRio.Tests.D11
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
 
@@ -547,7 +512,7 @@ namespace MiteRio.Tests.D11
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
 
@@ -577,7 +542,7 @@ namespace MiteRio.Tests.D11
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
 
@@ -600,13 +565,13 @@ namespace MiteRio.Tests.D11
                 Assert.Equal(3m, Dec(2, 17));
 
                 ed = Get<Control>("m_curEditor");
-                m_Frm.ActiveControl = ed;
+                m_Scr.Form.ActiveControl = ed;
                 Assert.True((bool)Call("ProcessDialogKey", Keys.Tab));
-                Assert.NotSame(ed, m_Frm.ActiveControl);
+                Assert.NotSame(ed, m_Scr.Form.ActiveControl);
             }
             finally
             {
-                m_Frm.Dispose();
+                m_Scr.Dispose();
             }
         }
     }
