@@ -264,6 +264,16 @@ Partial Public Class FK03Sansyo
         TextLabel(line, "を含む", 544, 1)
     End Sub
 
+    ''' <summary>チェック (of a line): すべて・あり・なし in PI_Pnl at PI_X of detail line PI_Line.</summary>
+    Public Shared Sub CheckMkPanel(ByVal PI_Line As Panel, ByVal PI_X As Integer, ByVal PI_Tab As Integer, ByVal PI_Pnl As Panel,
+                                   ByVal PI_Any As Ctl_ColorRadio, ByVal PI_On As Ctl_ColorRadio, ByVal PI_Off As Ctl_ColorRadio)
+        TitleLabel(PI_Line, "チェック", PI_X - 80, 1)
+        RadioPanel(PI_Line, PI_Pnl, "pnlCheckMk", PI_X, 1, 200, PI_Tab)
+        Radio(PI_Pnl, PI_Any, "radCheckMk_Any", "すべて", 4, 0, 66, 0)
+        Radio(PI_Pnl, PI_On, "radCheckMk_On", "あり", 72, 0, 60, 1)
+        Radio(PI_Pnl, PI_Off, "radCheckMk_Off", "なし", 134, 0, 60, 2)
+    End Sub
+
     ''' <summary>Detail line PI_No (1 at the top) with its controls; the lines stand in the order of their numbers.</summary>
     Public Function JokenLine(ByVal PI_No As Integer, ByVal ParamArray PI_Ctls As Control()) As Panel
         Dim pnl As New Panel With {.Dock = DockStyle.Top, .Location = New Point(0, (PI_No - 1) * 22), .Name = "pnlJoken2Line_" & PI_No,

@@ -342,6 +342,18 @@ Partial Public Class FK03Sansyo
         End If
         Return 0
     End Function
+
+    ''' <summary>Fills PI_Cbo with the slip types of kind PI_Kind (FK07), after a blank entry for "all". 0, or -255 with PO_ErrMsg.</summary>
+    Public Shared Function SetDenkuCombo(ByVal PI_Cbo As Ctl_GcColorCombo, ByVal PI_Kind As String, ByRef PO_ErrMsg As String) As Integer
+        Dim lstDenku As List(Of FK07.gtypDenkuLst) = Nothing
+        If FK07.FK07_SetDenkuLst(PI_Kind, lstDenku, Nothing, PO_ErrMsg, 1, "", False) < 0 Then Return -255
+        PI_Cbo.Items.Clear()
+        PI_Cbo.AddList("", "")
+        For Each denku As FK07.gtypDenkuLst In lstDenku
+            PI_Cbo.AddList(denku.DENKU_RM, denku.DENKU_CD)
+        Next
+        Return 0
+    End Function
 #End Region
 
 #Region "検索と選択"

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Diagnostics;
 using System.Globalization;
 using System.Windows.Forms;
 
@@ -98,59 +97,13 @@ namespace MiteRio
                                      bool PI_CanMultiSelect = false,
                                      genmFK03NskInitialCond_LogData PI_InitialCond_LogData = genmFK03NskInitialCond_LogData.OutOfUse)
         {
-            string strErrMsg = "";
-            int intRtn = -255;
-            try
+            PO_SelLst.Clear();
+            m_SansyoInfo.Initialize();
+            var cond = new gtypFK03NskInitialCond { CanMultiSelect = PI_CanMultiSelect, Default_LogData = PI_InitialCond_LogData };
+            int intRtn = FK03Sansyo.ShowKept(ref m_SansyoForm, () => new FRM_FK03_NSK(cond), PI_OwnerForm, () => m_SansyoInfo.IsSelected, C_MODULE_NAME);
+            if (intRtn == 0)
             {
-                PO_SelLst.Clear();
-                m_SansyoInfo.Initialize();
-
-                if (m_SansyoForm == null)
-                {
-                    gtypFK03NskInitialCond cond;
-                    cond.CanMultiSelect = PI_CanMultiSelect;
-                    cond.Default_LogData = PI_InitialCond_LogData;
-                    m_SansyoForm = new FRM_FK03_NSK(cond);
-                    if (m_SansyoForm.DialogResult == DialogResult.Abort)
-                    {
-                        return intRtn;
-                    }
-                }
-
-                m_SansyoForm.ShowDialog(PI_OwnerForm);
-
-                if (m_SansyoInfo.IsSelected)
-                {
-                    PO_SelLst = m_SansyoInfo.SelLst;
-                    intRtn = 0;
-                }
-                else
-                {
-                    intRtn = 100;
-                }
-            }
-            catch (Exception ex)
-            {
-                var sf = new StackTrace().GetFrame(0);
-                strErrMsg = ex.Message + "\r\n\r\n" + sf.GetMethod().ReflectedType.ToString() + "\r\n" + sf.GetMethod().Name;
-            }
-            finally
-            {
-                if (intRtn < 0)
-                {
-                    try
-                    {
-                        m_SansyoForm.Dispose();
-                        m_SansyoForm = null;
-                    }
-                    catch (Exception)
-                    {
-                    }
-                }
-                if (strErrMsg != "")
-                {
-                    MessageBox.Show(strErrMsg, C_MODULE_NAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-                }
+                PO_SelLst = m_SansyoInfo.SelLst;
             }
             return intRtn;
         }
@@ -158,18 +111,7 @@ namespace MiteRio
         /// <summary>Closes the kept form; the next ShowSansyo builds a new one.</summary>
         public static void EndSansyo()
         {
-            try
-            {
-                if (m_SansyoForm != null)
-                {
-                    m_SansyoInfo.LetFormClose = true;
-                    m_SansyoForm.Close();
-                    m_SansyoForm = null;
-                }
-            }
-            catch (Exception)
-            {
-            }
+            FK03Sansyo.EndKept(ref m_SansyoForm, () => m_SansyoInfo.LetFormClose = true);
         }
 
         /// <summary>A row of the search into the structure.</summary>

@@ -28,6 +28,8 @@ namespace MiteRio.Tests.Lookups
 
         public readonly Form Owner;
         public readonly List<string> Messages = new List<string>();
+        /// <summary>The program's ini before the test, restored at its end</summary>
+        private readonly string m_IniPathBefore;
 
         private readonly Timer m_Timer = new Timer { Interval = 40 };
         private readonly HashSet<Form> m_Seen = new HashSet<Form>();
@@ -38,6 +40,7 @@ namespace MiteRio.Tests.Lookups
         public LookupCaller()
         {
             FrameworkDb.StartSession();
+            m_IniPathBefore = FK01.gstrMyPgIniFullPath;
             FK01.gstrMyPgIniFullPath = Path.Combine(Path.GetTempPath(), "FkHb_LookupTests.ini");
             foreach (Form f in Application.OpenForms)
             {
@@ -54,6 +57,7 @@ namespace MiteRio.Tests.Lookups
             m_Timer.Stop();
             Owner.Dispose();
             Application.DoEvents();
+            FK01.gstrMyPgIniFullPath = m_IniPathBefore;
         }
 
         /// <summary>Opens a lookup by PI_Show (its ShowSansyo with this owner) and runs PI_Script on its dialog once that shows.</summary>
@@ -121,10 +125,10 @@ namespace MiteRio.Tests.Lookups
             return (T)found[0];
         }
 
-        /// <summary>Presses a key on the dialog (its KeyPreview handler, as the key would reach it), then waits for it.</summary>
+        /// <summary>Presses a key on the dialog (its KeyDown, as the key reaches a form with KeyPreview), then waits for it.</summary>
         public static void Press(Form PI_Dlg, Keys PI_Key)
         {
-            PI_Dlg.GetType().GetMethod(PI_Dlg.Name + "_KeyDown", C_ANY).Invoke(PI_Dlg, new object[] { PI_Dlg, new KeyEventArgs(PI_Key) });
+            typeof(Control).GetMethod("OnKeyDown", C_ANY).Invoke(PI_Dlg, new object[] { new KeyEventArgs(PI_Key) });
             Pump(PI_Dlg);
         }
 
