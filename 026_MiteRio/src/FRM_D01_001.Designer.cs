@@ -1,5 +1,6 @@
 using System.Drawing;
 using System.Windows.Forms;
+using static MiteRio.CtlLayout;
 
 namespace MiteRio
 {
@@ -173,9 +174,9 @@ namespace MiteRio
             this.pnlMitState.Name = "pnlMitState";
             this.pnlMitState.Size = new Size(220, 24);
             this.pnlMitState.TabIndex = 1;
-            PlaceRadio(this.radMitState_Mit, "radMitState_Mit", "見積", 0);
-            PlaceRadio(this.radMitState_Kari, "radMitState_Kari", "仮見積", 1);
-            PlaceRadio(this.radMitState_Situ, "radMitState_Situ", "失注", 2);
+            PlaceRadio(this.pnlMitState, this.radMitState_Mit, "radMitState_Mit", "見積", 0, 68);
+            PlaceRadio(this.pnlMitState, this.radMitState_Kari, "radMitState_Kari", "仮見積", 1, 68);
+            PlaceRadio(this.pnlMitState, this.radMitState_Situ, "radMitState_Situ", "失注", 2, 68);
             this.pnlHd.Controls.Add(this.pnlMitState);
             AddTitle(this.pnlHd, "受注確度", 470, 6, 64);
             Place(this.pnlHd, this.txtJyuKakudo, "txtJyuKakudo", 536, 4, 80, 2);
@@ -237,16 +238,16 @@ namespace MiteRio
             this.pnlBd.Size = new Size(1216, 404);
             this.pnlBd.Anchor = AnchorStyles.Top | AnchorStyles.Bottom | AnchorStyles.Left | AnchorStyles.Right;
             this.pnlBd.TabIndex = 2;
-            PlaceEditor(this.txtEditorStr_Cd, "txtEditorStr_Cd");
-            PlaceEditor(this.txtEditorStr_Nm, "txtEditorStr_Nm");
-            PlaceEditor(this.txtEditorNum, "txtEditorNum");
+            PlaceEditor(this.pnlBd, this.txtEditorStr_Cd, "txtEditorStr_Cd");
+            PlaceEditor(this.pnlBd, this.txtEditorStr_Nm, "txtEditorStr_Nm");
+            PlaceEditor(this.pnlBd, this.txtEditorNum, "txtEditorNum");
             this.txtEditorNum.orgMinValue = -99999999999m;
             this.txtEditorNum.orgMaxValue = 99999999999m;
             this.txtEditorNum.SetInputFields(11, 4, "");
             this.txtEditorNum.SetDisplayFields(4, ",");
-            PlaceEditor(this.cboEditor_Denku, "cboEditor_Denku");
+            PlaceEditor(this.pnlBd, this.cboEditor_Denku, "cboEditor_Denku");
             this.cboEditor_Denku.DropDownStyle = ComboBoxStyle.DropDownList;
-            PlaceEditor(this.cboEditor_Bikou, "cboEditor_Bikou");
+            PlaceEditor(this.pnlBd, this.cboEditor_Bikou, "cboEditor_Bikou");
             this.cboEditor_Bikou.DropDownStyle = ComboBoxStyle.DropDown;
             this.spd1.Dock = DockStyle.Fill;
             this.spd1.Name = "spd1";
@@ -260,34 +261,34 @@ namespace MiteRio
             this.spd1_Main.ColumnHeader.Cells[0, 0, 1, 15].Text = " ";
             this.spd1_Main.ColumnHeader.Cells[0, 0].RowSpan = 2;
             this.spd1_Main.ColumnHeader.Cells[0, 1].RowSpan = 2;
-            SetHeader(0, 0, "削除", 34);
-            SetHeader(0, 1, "失注", 34);
-            SetHeader(0, 2, "伝区", 90);
-            SetHeader(1, 2, "受注済", 90);
-            SetHeader(0, 3, "商品コード", 110);
-            SetHeader(1, 3, "品名", 0);
-            SetHeader(0, 4, "型番・規格", 160);
-            SetHeader(0, 5, "単価区分", 70);
-            SetHeader(1, 5, " ", 0);
-            SetHeader(0, 6, "入数", 70);
-            SetHeader(1, 6, "ケース数", 0);
-            SetHeader(1, 7, "ケース単位", 60);
-            SetHeader(0, 8, "見積重量", 90);
-            SetHeader(1, 8, "見積数量", 0);
-            SetHeader(0, 9, "重量単位", 60);
-            SetHeader(1, 9, "単位", 0);
-            SetHeader(0, 10, "見積原単価", 90);
-            SetHeader(1, 10, "見積単価", 0);
-            SetHeader(0, 11, "見積原価", 100);
-            SetHeader(1, 11, "見積金額", 0);
-            SetHeader(0, 12, "備考１", 160);
-            SetHeader(1, 12, "備考２", 0);
-            SetHeader(0, 13, "ﾏｰｸ", 40);
-            SetHeader(1, 13, "課税区分", 0);
-            SetHeader(0, 14, "仕入先", 100);
-            SetHeader(1, 14, "仕入先名", 0);
-            SetHeader(0, 15, "倉庫", 90);
-            SetHeader(1, 15, "倉庫名", 0);
+            SetHeader(this.spd1_Main, 0, 0, "削除", 34);
+            SetHeader(this.spd1_Main, 0, 1, "失注", 34);
+            SetHeader(this.spd1_Main, 0, 2, "伝区", 90);
+            SetHeader(this.spd1_Main, 1, 2, "受注済", 90);
+            SetHeader(this.spd1_Main, 0, 3, "商品コード", 110);
+            SetHeader(this.spd1_Main, 1, 3, "品名", 0);
+            SetHeader(this.spd1_Main, 0, 4, "型番・規格", 160);
+            SetHeader(this.spd1_Main, 0, 5, "単価区分", 70);
+            SetHeader(this.spd1_Main, 1, 5, " ", 0);
+            SetHeader(this.spd1_Main, 0, 6, "入数", 70);
+            SetHeader(this.spd1_Main, 1, 6, "ケース数", 0);
+            SetHeader(this.spd1_Main, 1, 7, "ケース単位", 60);
+            SetHeader(this.spd1_Main, 0, 8, "見積重量", 90);
+            SetHeader(this.spd1_Main, 1, 8, "見積数量", 0);
+            SetHeader(this.spd1_Main, 0, 9, "重量単位", 60);
+            SetHeader(this.spd1_Main, 1, 9, "単位", 0);
+            SetHeader(this.spd1_Main, 0, 10, "見積原単価", 90);
+            SetHeader(this.spd1_Main, 1, 10, "見積単価", 0);
+            SetHeader(this.spd1_Main, 0, 11, "見積原価", 100);
+            SetHeader(this.spd1_Main, 1, 11, "見積金額", 0);
+            SetHeader(this.spd1_Main, 0, 12, "備考１", 160);
+            SetHeader(this.spd1_Main, 1, 12, "備考２", 0);
+            SetHeader(this.spd1_Main, 0, 13, "ﾏｰｸ", 40);
+            SetHeader(this.spd1_Main, 1, 13, "課税区分", 0);
+            SetHeader(this.spd1_Main, 0, 14, "仕入先", 100);
+            SetHeader(this.spd1_Main, 1, 14, "仕入先名", 0);
+            SetHeader(this.spd1_Main, 0, 15, "倉庫", 90);
+            SetHeader(this.spd1_Main, 1, 15, "倉庫名", 0);
             this.pnlBd.Controls.Add(this.spd1);
             //
             // mnuSpd（行の挿入・移動・削除）
@@ -359,66 +360,6 @@ namespace MiteRio
             this.Text = C_GAMEN_NAME;
             this.pnl1.ResumeLayout(false);
             this.ResumeLayout(false);
-        }
-
-        /// <summary>入力欄を置く</summary>
-        private static void Place(Control PI_Parent, Control PI_Ctl, string PI_Name, int PI_X, int PI_Y, int PI_Width, int PI_TabIndex)
-        {
-            PI_Ctl.Location = new Point(PI_X, PI_Y);
-            PI_Ctl.Name = PI_Name;
-            PI_Ctl.Size = new Size(PI_Width, 22);
-            PI_Ctl.TabIndex = PI_TabIndex;
-            PI_Parent.Controls.Add(PI_Ctl);
-        }
-
-        /// <summary>表示だけのラベル（枠付き）を置く</summary>
-        private static void PlaceLabel(Control PI_Parent, Label PI_Lbl, string PI_Name, int PI_X, int PI_Y, int PI_Width)
-        {
-            PI_Lbl.BorderStyle = BorderStyle.FixedSingle;
-            PI_Lbl.Location = new Point(PI_X, PI_Y);
-            PI_Lbl.Name = PI_Name;
-            PI_Lbl.Size = new Size(PI_Width, 22);
-            PI_Lbl.TextAlign = ContentAlignment.MiddleLeft;
-            PI_Parent.Controls.Add(PI_Lbl);
-        }
-
-        /// <summary>項目名を置く</summary>
-        private static void AddTitle(Control PI_Parent, string PI_Text, int PI_X, int PI_Y, int PI_Width)
-        {
-            Label lbl = new Label();
-            lbl.Location = new Point(PI_X, PI_Y);
-            lbl.Size = new Size(PI_Width, 18);
-            lbl.Text = PI_Text;
-            PI_Parent.Controls.Add(lbl);
-        }
-
-        private void PlaceRadio(Ctl_ColorRadio PI_Rad, string PI_Name, string PI_Text, int PI_Idx)
-        {
-            PI_Rad.Location = new Point(4 + PI_Idx * 72, 2);
-            PI_Rad.Name = PI_Name;
-            PI_Rad.Size = new Size(68, 20);
-            PI_Rad.TabIndex = PI_Idx;
-            PI_Rad.Text = PI_Text;
-            this.pnlMitState.Controls.Add(PI_Rad);
-        }
-
-        /// <summary>セルのエディタ：スプレッドの上に重ね、使うときだけセルの位置に表示する</summary>
-        private void PlaceEditor(Control PI_Ctl, string PI_Name)
-        {
-            PI_Ctl.Name = PI_Name;
-            PI_Ctl.Visible = false;
-            PI_Ctl.TabStop = false;
-            this.pnlBd.Controls.Add(PI_Ctl);
-        }
-
-        /// <summary>明細の見出し（段 PI_Dan、列 PI_Col）と、PI_Width が 0 でなければ列幅</summary>
-        private void SetHeader(int PI_Dan, int PI_Col, string PI_Text, int PI_Width)
-        {
-            this.spd1_Main.ColumnHeader.Cells[PI_Dan, PI_Col].Text = PI_Text;
-            if (PI_Width > 0)
-            {
-                this.spd1_Main.Columns[PI_Col].Width = PI_Width;
-            }
         }
     }
 }

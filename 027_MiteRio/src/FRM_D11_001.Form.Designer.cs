@@ -1,5 +1,6 @@
 using System.Drawing;
 using System.Windows.Forms;
+using static MiteRio.CtlLayout;
 
 namespace MiteRio
 {
@@ -193,9 +194,9 @@ namespace MiteRio
             this.pnlGenkakeFl.Name = "pnlGenkakeFl";
             this.pnlGenkakeFl.Size = new Size(200, 24);
             this.pnlGenkakeFl.TabIndex = 4;
-            PlaceRadio(this.radGenkakeFl_Kake, "radGenkakeFl_Kake", "掛", 0);
-            PlaceRadio(this.radGenkakeFl_Cash, "radGenkakeFl_Cash", "現金", 1);
-            PlaceRadio(this.radGenkakeFl_Mae, "radGenkakeFl_Mae", "前受", 2);
+            PlaceRadio(this.pnlGenkakeFl, this.radGenkakeFl_Kake, "radGenkakeFl_Kake", "掛", 0, 60);
+            PlaceRadio(this.pnlGenkakeFl, this.radGenkakeFl_Cash, "radGenkakeFl_Cash", "現金", 1, 60);
+            PlaceRadio(this.pnlGenkakeFl, this.radGenkakeFl_Mae, "radGenkakeFl_Mae", "前受", 2, 60);
             this.pnlHd.Controls.Add(this.pnlGenkakeFl);
             AddTitle(this.pnlHd, "担当者", 6, 32, 50);
             Place(this.pnlHd, this.txtTanCd, "txtTanCd", 58, 30, 60, 5);
@@ -249,18 +250,18 @@ namespace MiteRio
             this.pnlBd.Size = new Size(1216, 456);
             this.pnlBd.Anchor = AnchorStyles.Top | AnchorStyles.Bottom | AnchorStyles.Left | AnchorStyles.Right;
             this.pnlBd.TabIndex = 2;
-            PlaceEditor(this.txtEditorStr_Cd, "txtEditorStr_Cd");
-            PlaceEditor(this.txtEditorStr_Nm, "txtEditorStr_Nm");
-            PlaceEditor(this.txtEditorNum, "txtEditorNum");
+            PlaceEditor(this.pnlBd, this.txtEditorStr_Cd, "txtEditorStr_Cd");
+            PlaceEditor(this.pnlBd, this.txtEditorStr_Nm, "txtEditorStr_Nm");
+            PlaceEditor(this.pnlBd, this.txtEditorNum, "txtEditorNum");
             this.txtEditorNum.orgMinValue = -9999999999m;
             this.txtEditorNum.orgMaxValue = 9999999999m;
             this.txtEditorNum.SetInputFields(10, 4, "");
             this.txtEditorNum.SetDisplayFields(4, ",");
-            PlaceEditor(this.cboEditor_Denku, "cboEditor_Denku");
+            PlaceEditor(this.pnlBd, this.cboEditor_Denku, "cboEditor_Denku");
             this.cboEditor_Denku.DropDownStyle = ComboBoxStyle.DropDownList;
-            PlaceEditor(this.cboEditor_Kazei, "cboEditor_Kazei");
+            PlaceEditor(this.pnlBd, this.cboEditor_Kazei, "cboEditor_Kazei");
             this.cboEditor_Kazei.DropDownStyle = ComboBoxStyle.DropDownList;
-            PlaceEditor(this.cboEditor_Bikou, "cboEditor_Bikou");
+            PlaceEditor(this.pnlBd, this.cboEditor_Bikou, "cboEditor_Bikou");
             this.cboEditor_Bikou.DropDownStyle = ComboBoxStyle.DropDown;
             this.spd1.Dock = DockStyle.Fill;
             this.spd1.Name = "spd1";
@@ -341,56 +342,6 @@ namespace MiteRio
             this.mnuSpd.ResumeLayout(false);
             this.pnl1.ResumeLayout(false);
             this.ResumeLayout(false);
-        }
-
-        /// <summary>入力欄を置く</summary>
-        private static void Place(Control PI_Parent, Control PI_Ctl, string PI_Name, int PI_X, int PI_Y, int PI_Width, int PI_TabIndex)
-        {
-            PI_Ctl.Location = new Point(PI_X, PI_Y);
-            PI_Ctl.Name = PI_Name;
-            PI_Ctl.Size = new Size(PI_Width, 22);
-            PI_Ctl.TabIndex = PI_TabIndex;
-            PI_Parent.Controls.Add(PI_Ctl);
-        }
-
-        /// <summary>表示だけのラベル（枠付き）を置く</summary>
-        private static void PlaceLabel(Control PI_Parent, Label PI_Lbl, string PI_Name, int PI_X, int PI_Y, int PI_Width)
-        {
-            PI_Lbl.BorderStyle = BorderStyle.FixedSingle;
-            PI_Lbl.Location = new Point(PI_X, PI_Y);
-            PI_Lbl.Name = PI_Name;
-            PI_Lbl.Size = new Size(PI_Width, 22);
-            PI_Lbl.TextAlign = ContentAlignment.MiddleLeft;
-            PI_Parent.Controls.Add(PI_Lbl);
-        }
-
-        /// <summary>項目名を置く</summary>
-        private static void AddTitle(Control PI_Parent, string PI_Text, int PI_X, int PI_Y, int PI_Width)
-        {
-            Label lbl = new Label();
-            lbl.Location = new Point(PI_X, PI_Y);
-            lbl.Size = new Size(PI_Width, 18);
-            lbl.Text = PI_Text;
-            PI_Parent.Controls.Add(lbl);
-        }
-
-        private void PlaceRadio(Ctl_ColorRadio PI_Rad, string PI_Name, string PI_Text, int PI_Idx)
-        {
-            PI_Rad.Location = new Point(4 + PI_Idx * 64, 2);
-            PI_Rad.Name = PI_Name;
-            PI_Rad.Size = new Size(60, 20);
-            PI_Rad.TabIndex = PI_Idx;
-            PI_Rad.Text = PI_Text;
-            this.pnlGenkakeFl.Controls.Add(PI_Rad);
-        }
-
-        /// <summary>セルのエディタ：スプレッドの上に重ね、使うときだけセルの位置に表示する</summary>
-        private void PlaceEditor(Control PI_Ctl, string PI_Name)
-        {
-            PI_Ctl.Name = PI_Name;
-            PI_Ctl.Visible = false;
-            PI_Ctl.TabStop = false;
-            this.pnlBd.Controls.Add(PI_Ctl);
         }
     }
 }

@@ -1,5 +1,6 @@
 using System.Drawing;
 using System.Windows.Forms;
+using static MiteRio.CtlLayout;
 
 namespace MiteRio
 {
@@ -210,10 +211,10 @@ namespace MiteRio
             this.pnlBd.Name = "pnlBd";
             this.pnlBd.Dock = DockStyle.Fill;
             this.pnlBd.TabIndex = 2;
-            PlaceEditor(this.txtEditorYmd, "txtEditorYmd");
-            PlaceEditor(this.cboEditor_Denku, "cboEditor_Denku");
+            PlaceEditor(this.pnlBd, this.txtEditorYmd, "txtEditorYmd");
+            PlaceEditor(this.pnlBd, this.cboEditor_Denku, "cboEditor_Denku");
             this.cboEditor_Denku.DropDownStyle = ComboBoxStyle.DropDownList;
-            PlaceEditor(this.cboEditor_Bikou, "cboEditor_Bikou");
+            PlaceEditor(this.pnlBd, this.cboEditor_Bikou, "cboEditor_Bikou");
             this.spd1.Dock = DockStyle.Fill;
             this.spd1.Name = "spd1";
             this.spd1.TabIndex = 0;
@@ -224,26 +225,26 @@ namespace MiteRio
             this.spd1_Main.RowHeader.Columns[0].Width = 32;
             this.spd1_Main.ColumnHeader.Cells[0, 0, 1, 13].Text = " ";
             this.spd1_Main.ColumnHeader.Cells[0, 0].RowSpan = 2;
-            SetHeader(0, 0, "削除", 34);
-            SetHeader(0, 1, "伝区", 80);
-            SetHeader(0, 2, "振替元商品コード", 120);
-            SetHeader(1, 2, "品名", 0);
-            SetHeader(0, 3, "規格", 140);
-            SetHeader(0, 4, "倉庫", 80);
-            SetHeader(1, 4, "倉庫名", 0);
-            SetHeader(0, 5, "LOTNo", 100);
-            SetHeader(1, 5, "LOT連番", 0);
-            SetHeader(1, 6, "賞味期限", 90);
-            SetHeader(0, 7, "構成数量", 90);
-            SetHeader(1, 7, "所要数量", 0);
-            SetHeader(1, 8, "単位", 50);
-            SetHeader(0, 9, "構成重量", 90);
-            SetHeader(1, 9, "所要重量", 0);
-            SetHeader(1, 10, "払出単価", 100);
-            SetHeader(1, 11, "払出金額", 110);
-            SetHeader(0, 12, "備考１", 160);
-            SetHeader(1, 12, "備考２", 0);
-            SetHeader(0, 13, "ﾏｰｸ", 40);
+            SetHeader(this.spd1_Main, 0, 0, "削除", 34);
+            SetHeader(this.spd1_Main, 0, 1, "伝区", 80);
+            SetHeader(this.spd1_Main, 0, 2, "振替元商品コード", 120);
+            SetHeader(this.spd1_Main, 1, 2, "品名", 0);
+            SetHeader(this.spd1_Main, 0, 3, "規格", 140);
+            SetHeader(this.spd1_Main, 0, 4, "倉庫", 80);
+            SetHeader(this.spd1_Main, 1, 4, "倉庫名", 0);
+            SetHeader(this.spd1_Main, 0, 5, "LOTNo", 100);
+            SetHeader(this.spd1_Main, 1, 5, "LOT連番", 0);
+            SetHeader(this.spd1_Main, 1, 6, "賞味期限", 90);
+            SetHeader(this.spd1_Main, 0, 7, "構成数量", 90);
+            SetHeader(this.spd1_Main, 1, 7, "所要数量", 0);
+            SetHeader(this.spd1_Main, 1, 8, "単位", 50);
+            SetHeader(this.spd1_Main, 0, 9, "構成重量", 90);
+            SetHeader(this.spd1_Main, 1, 9, "所要重量", 0);
+            SetHeader(this.spd1_Main, 1, 10, "払出単価", 100);
+            SetHeader(this.spd1_Main, 1, 11, "払出金額", 110);
+            SetHeader(this.spd1_Main, 0, 12, "備考１", 160);
+            SetHeader(this.spd1_Main, 1, 12, "備考２", 0);
+            SetHeader(this.spd1_Main, 0, 13, "ﾏｰｸ", 40);
             this.pnlBd.Controls.Add(this.spd1);
             //
             // pnl1（上から伝票指定・基本情報・明細・説明）
@@ -271,56 +272,6 @@ namespace MiteRio
             this.Text = C_GAMEN_NAME;
             this.pnl1.ResumeLayout(false);
             this.ResumeLayout(false);
-        }
-
-        /// <summary>入力欄を置く</summary>
-        private static void Place(Control PI_Parent, Control PI_Ctl, string PI_Name, int PI_X, int PI_Y, int PI_Width, int PI_TabIndex)
-        {
-            PI_Ctl.Location = new Point(PI_X, PI_Y);
-            PI_Ctl.Name = PI_Name;
-            PI_Ctl.Size = new Size(PI_Width, 22);
-            PI_Ctl.TabIndex = PI_TabIndex;
-            PI_Parent.Controls.Add(PI_Ctl);
-        }
-
-        /// <summary>表示だけのラベル（枠付き）を置く</summary>
-        private static void PlaceLabel(Control PI_Parent, Label PI_Lbl, string PI_Name, int PI_X, int PI_Y, int PI_Width)
-        {
-            PI_Lbl.BorderStyle = BorderStyle.FixedSingle;
-            PI_Lbl.Location = new Point(PI_X, PI_Y);
-            PI_Lbl.Name = PI_Name;
-            PI_Lbl.Size = new Size(PI_Width, 22);
-            PI_Lbl.TextAlign = ContentAlignment.MiddleLeft;
-            PI_Parent.Controls.Add(PI_Lbl);
-        }
-
-        /// <summary>項目名を置く</summary>
-        private static void AddTitle(Control PI_Parent, string PI_Text, int PI_X, int PI_Y, int PI_Width)
-        {
-            Label lbl = new Label();
-            lbl.Location = new Point(PI_X, PI_Y);
-            lbl.Size = new Size(PI_Width, 18);
-            lbl.Text = PI_Text;
-            PI_Parent.Controls.Add(lbl);
-        }
-
-        /// <summary>セルのエディタ：スプレッドの上に重ね、使うときだけセルの位置に表示する</summary>
-        private void PlaceEditor(Control PI_Ctl, string PI_Name)
-        {
-            PI_Ctl.Name = PI_Name;
-            PI_Ctl.Visible = false;
-            PI_Ctl.TabStop = false;
-            this.pnlBd.Controls.Add(PI_Ctl);
-        }
-
-        /// <summary>明細の見出し（段 PI_Dan、列 PI_Col）と、PI_Width が 0 でなければ列幅</summary>
-        private void SetHeader(int PI_Dan, int PI_Col, string PI_Text, int PI_Width)
-        {
-            this.spd1_Main.ColumnHeader.Cells[PI_Dan, PI_Col].Text = PI_Text;
-            if (PI_Width > 0)
-            {
-                this.spd1_Main.Columns[PI_Col].Width = PI_Width;
-            }
         }
     }
 }
