@@ -54,19 +54,19 @@ namespace MiteRio
             this.grpHd.Controls.Add(this.pnlHd);
             this.pnlHd.Name = "pnlHd";
             this.pnlHd.Dock = DockStyle.Fill;
-            AddTitle(this.pnlHd, "棚卸日", 4, 8, 70);
-            Place(this.pnlHd, this.txtDenYmd, "txtDenYmd", 76, 6, 110, 0);
-            AddTitle(this.pnlHd, "倉庫", 200, 8, 50);
-            Place(this.pnlHd, this.txtSoukoCd, "txtSoukoCd", 252, 6, 100, 1);
-            AddTitle(this.pnlHd, "商品分類", 366, 8, 70);
-            Place(this.pnlHd, this.txtHinBnrCd, "txtHinBnrCd", 438, 6, 100, 2);
-            AddTitle(this.pnlHd, "商品コード", 4, 36, 70);
-            Place(this.pnlHd, this.txtHinCd_Fr, "txtHinCd_Fr", 76, 34, 140, 3);
-            AddTitle(this.pnlHd, "～", 222, 36, 20);
-            Place(this.pnlHd, this.txtHinCd_To, "txtHinCd_To", 246, 34, 140, 4);
-            Place(this.pnlHd, this.chkJogaiTyoboSurZero, "chkJogaiTyoboSurZero", 400, 34, 160, 5);
+            CtlLayout.AddTitle(this.pnlHd, "棚卸日", 4, 8, 70);
+            CtlLayout.Place(this.pnlHd, this.txtDenYmd, "txtDenYmd", 76, 6, 110, 0);
+            CtlLayout.AddTitle(this.pnlHd, "倉庫", 200, 8, 50);
+            CtlLayout.Place(this.pnlHd, this.txtSoukoCd, "txtSoukoCd", 252, 6, 100, 1);
+            CtlLayout.AddTitle(this.pnlHd, "商品分類", 366, 8, 70);
+            CtlLayout.Place(this.pnlHd, this.txtHinBnrCd, "txtHinBnrCd", 438, 6, 100, 2);
+            CtlLayout.AddTitle(this.pnlHd, "商品コード", 4, 36, 70);
+            CtlLayout.Place(this.pnlHd, this.txtHinCd_Fr, "txtHinCd_Fr", 76, 34, 140, 3);
+            CtlLayout.AddTitle(this.pnlHd, "～", 222, 36, 20);
+            CtlLayout.Place(this.pnlHd, this.txtHinCd_To, "txtHinCd_To", 246, 34, 140, 4);
+            CtlLayout.Place(this.pnlHd, this.chkJogaiTyoboSurZero, "chkJogaiTyoboSurZero", 400, 34, 160, 5);
             this.chkJogaiTyoboSurZero.Text = "帳簿数ゼロを除く";
-            Place(this.pnlHd, this.btnHyoji, "btnHyoji", 580, 20, 90, 6);
+            CtlLayout.Place(this.pnlHd, this.btnHyoji, "btnHyoji", 580, 20, 90, 6);
             this.btnHyoji.Height = 36;
             this.btnHyoji.Text = "表示";
             this.txtDenYmd.DisplayFields.Clear();
@@ -82,8 +82,8 @@ namespace MiteRio
             this.pnlBd.Name = "pnlBd";
             this.pnlBd.Dock = DockStyle.Fill;
             this.pnlBd.TabIndex = 1;
-            PlaceEditor(this.txtEditorNum, "txtEditorNum");
-            PlaceEditor(this.txtEditorStr, "txtEditorStr");
+            CtlLayout.PlaceEditor(this.pnlBd, this.txtEditorNum, "txtEditorNum");
+            CtlLayout.PlaceEditor(this.pnlBd, this.txtEditorStr, "txtEditorStr");
             this.txtEditorNum.orgDisableArrowKeys = true;
             this.txtEditorStr.ImeMode = ImeMode.Hiragana;
             this.spd1.Dock = DockStyle.Fill;
@@ -95,16 +95,16 @@ namespace MiteRio
             this.spd1_Main.RowCount = 0;
             this.spd1_Main.RowHeader.Columns[0].Width = 40;
             this.spd1_Main.FrozenColumnCount = 5;
-            SetHeader(0, "商品コード", 110);
-            SetHeader(1, "品名", 180);
-            SetHeader(2, "規格", 120);
-            SetHeader(3, "単位", 50);
-            SetHeader(4, "帳簿数", 90);
-            SetHeader(5, "棚卸数", 90);
-            SetHeader(6, "差数", 90);
-            SetHeader(7, "棚卸方法", 80);
-            SetHeader(8, "備考", 150);
-            SetHeader(9, "棚替", 40);
+            CtlLayout.SetHeader(this.spd1_Main, 0, 0, "商品コード", 110);
+            CtlLayout.SetHeader(this.spd1_Main, 0, 1, "品名", 180);
+            CtlLayout.SetHeader(this.spd1_Main, 0, 2, "規格", 120);
+            CtlLayout.SetHeader(this.spd1_Main, 0, 3, "単位", 50);
+            CtlLayout.SetHeader(this.spd1_Main, 0, 4, "帳簿数", 90);
+            CtlLayout.SetHeader(this.spd1_Main, 0, 5, "棚卸数", 90);
+            CtlLayout.SetHeader(this.spd1_Main, 0, 6, "差数", 90);
+            CtlLayout.SetHeader(this.spd1_Main, 0, 7, "棚卸方法", 80);
+            CtlLayout.SetHeader(this.spd1_Main, 0, 8, "備考", 150);
+            CtlLayout.SetHeader(this.spd1_Main, 0, 9, "棚替", 40);
             this.pnlBd.Controls.Add(this.spd1);
             //
             // pnl1（上から棚卸条件・明細）
@@ -130,42 +130,6 @@ namespace MiteRio
             this.Text = C_GAMEN_NAME;
             this.pnl1.ResumeLayout(false);
             this.ResumeLayout(false);
-        }
-
-        /// <summary>入力欄を置く</summary>
-        private static void Place(Control PI_Parent, Control PI_Ctl, string PI_Name, int PI_X, int PI_Y, int PI_Width, int PI_TabIndex)
-        {
-            PI_Ctl.Location = new Point(PI_X, PI_Y);
-            PI_Ctl.Name = PI_Name;
-            PI_Ctl.Size = new Size(PI_Width, 22);
-            PI_Ctl.TabIndex = PI_TabIndex;
-            PI_Parent.Controls.Add(PI_Ctl);
-        }
-
-        /// <summary>項目名を置く</summary>
-        private static void AddTitle(Control PI_Parent, string PI_Text, int PI_X, int PI_Y, int PI_Width)
-        {
-            Label lbl = new Label();
-            lbl.Location = new Point(PI_X, PI_Y);
-            lbl.Size = new Size(PI_Width, 18);
-            lbl.Text = PI_Text;
-            PI_Parent.Controls.Add(lbl);
-        }
-
-        /// <summary>セルのエディタ：スプレッドの上に重ね、使うときだけセルの位置に表示する</summary>
-        private void PlaceEditor(Control PI_Ctl, string PI_Name)
-        {
-            PI_Ctl.Name = PI_Name;
-            PI_Ctl.Visible = false;
-            PI_Ctl.TabStop = false;
-            this.pnlBd.Controls.Add(PI_Ctl);
-        }
-
-        /// <summary>明細の列 PI_Col の見出しと列幅</summary>
-        private void SetHeader(int PI_Col, string PI_Text, int PI_Width)
-        {
-            this.spd1_Main.ColumnHeader.Cells[0, PI_Col].Text = PI_Text;
-            this.spd1_Main.Columns[PI_Col].Width = PI_Width;
         }
     }
 }
