@@ -109,6 +109,10 @@ Namespace LZ62
             PI_Scr.OnDialog(Of FRM_FK12)(
                 Sub(dlg)
                     Dim lst As CheckedListBox = ReportScreen.DlgCtl(Of CheckedListBox)(dlg, "lstCol")
+                    ' The chooser starts from the columns chosen last time: they are cleared first.
+                    For i As Integer = 0 To lst.Items.Count - 1
+                        lst.SetItemChecked(i, False)
+                    Next
                     For Each col As String In PI_Cols
                         lst.SetItemChecked(lst.Items.IndexOf(col), True)
                     Next
