@@ -9,23 +9,17 @@ Namespace Lookups
     ''' TLKH1 (component TLKH2 in lots TL-LOT-1 and TL-LOT-2) and a deleted one in the history tables.
     ''' </summary>
     Public Class PrdLookupTests
-        Implements IDisposable
-
-        Private ReadOnly m_Caller As New LookupCaller()
+        Inherits LookupTestBase(Of FK03Prd.gtypFK03Prd)
 
         Public Sub New()
-            LookupRows.PutMasters()
-            LookupRows.RemoveRows("D61_PRD_HD DATA_NO", "D62_PRD_BD DATA_NO")
+            MyBase.New("D61_PRD_HD DATA_NO", "D62_PRD_BD DATA_NO")
             PutSlip(C_NO1, 0, 1000)
             PutSlip(C_NO2, 0, 2000)
             PutSlip(C_NO_DEL, FKDef.genmLogKbn.Delete, 9000)
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
+        Protected Overrides Sub EndSansyo()
             FK03Prd.EndSansyo()
-            m_Caller.Dispose()
-            LookupRows.RemoveRows("D61_PRD_HD DATA_NO", "D62_PRD_BD DATA_NO")
-            LookupRows.RemoveMasters()
         End Sub
 
         Private Shared Sub PutSlip(ByVal PI_No As Integer, ByVal PI_LogFl As Integer, ByVal PI_Kin As Decimal)
@@ -34,15 +28,10 @@ Namespace Lookups
             LookupRows.PutRow("D62_PRD_BD", PI_LogFl, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, SUR, LOT_NO", PI_No, 1, 1, "TLKH2", 2, "TL-LOT-" & (PI_No - C_NO1 + 1))
         End Sub
 
-        ''' <summary>The slips picked by the last Show</summary>
-        Private m_Picked As List(Of FK03Prd.gtypFK03Prd)
-
-        Private Function Show(ByVal PI_Multi As Boolean, ByVal PI_Denpyo As Boolean, ByVal PI_Log As FK03Prd.genmFK03PrdInitialCond_LogData,
-                              ByVal PI_Script As Action(Of Form)) As Integer
-            Dim lst As New List(Of FK03Prd.gtypFK03Prd)
-            Dim ret As Integer = m_Caller.Open(Function(owner) FK03Prd.ShowSansyo(owner, lst, PI_Multi, PI_Denpyo, PI_Log, "TLKH1", True), PI_Script)
-            m_Picked = lst
-            Return ret
+        Private Overloads Function Show(ByVal PI_Multi As Boolean, ByVal PI_Denpyo As Boolean, ByVal PI_Log As FK03Prd.genmFK03PrdInitialCond_LogData,
+                                        ByVal PI_Script As Action(Of Form)) As Integer
+            Return Show(Function(owner As Form, ByRef lst As List(Of FK03Prd.gtypFK03Prd)) FK03Prd.ShowSansyo(owner, lst, PI_Multi, PI_Denpyo, PI_Log,
+                            "TLKH1", True), PI_Script)
         End Function
 
         <Fact>

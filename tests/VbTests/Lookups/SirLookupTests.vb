@@ -10,25 +10,20 @@ Namespace Lookups
     ''' history table.
     ''' </summary>
     Public Class SirLookupTests
-        Implements IDisposable
+        Inherits LookupTestBase(Of FK03Sir.gtypFK03Sir)
 
         Private Const C_NO3 As Integer = 980003
-        Private ReadOnly m_Caller As New LookupCaller()
 
         Public Sub New()
-            LookupRows.PutMasters()
-            LookupRows.RemoveRows("D31_SIR_HD DATA_NO", "D32_SIR_BD DATA_NO")
+            MyBase.New("D31_SIR_HD DATA_NO", "D32_SIR_BD DATA_NO")
             PutSlip(C_NO1, 0, "TLKH1", "仕入試験1", FKDef.genmSirDenTypeFl.Normal, 0, FKDef.genmKeijoFl.Mi)
             PutSlip(C_NO2, 0, "TLKH2", "仕入試験2", FKDef.genmSirDenTypeFl.Normal, 1, FKDef.genmKeijoFl.Sumi)
             PutSlip(C_NO3, 0, "TLKH1", "仕入試験3", FKDef.genmSirDenTypeFl.ImportCost, 0, FKDef.genmKeijoFl.Mi)
             PutSlip(C_NO_DEL, FKDef.genmLogKbn.Delete, "TLKH1", "仕入試験9", FKDef.genmSirDenTypeFl.Normal, 0, FKDef.genmKeijoFl.Mi)
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
+        Protected Overrides Sub EndSansyo()
             FK03Sir.EndSansyo()
-            m_Caller.Dispose()
-            LookupRows.RemoveRows("D31_SIR_HD DATA_NO", "D32_SIR_BD DATA_NO")
-            LookupRows.RemoveMasters()
         End Sub
 
         Private Shared Sub PutSlip(ByVal PI_No As Integer, ByVal PI_LogFl As Integer, ByVal PI_HinCd As String, ByVal PI_Kenmei As String,
@@ -38,16 +33,10 @@ Namespace Lookups
             LookupRows.PutRow("D32_SIR_BD", PI_LogFl, "DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, SUR", PI_No, 1, 1, PI_HinCd, 1)
         End Sub
 
-        ''' <summary>The slips picked by the last Show</summary>
-        Private m_Picked As List(Of FK03Sir.gtypFK03Sir)
-
-        Private Function Show(ByVal PI_Type As Integer, ByVal PI_Haifu As Integer, ByVal PI_Log As FK03Sir.genmFK03SirInitialCond_LogData,
-                              ByVal PI_Script As Action(Of Form)) As Integer
-            Dim lst As New List(Of FK03Sir.gtypFK03Sir)
-            Dim ret As Integer = m_Caller.Open(Function(owner) FK03Sir.ShowSansyo(owner, lst, PI_Type, PI_Haifu, FK03Sir.genmFK03InitialCond_KeijoFl.Any,
-                                                                                   True, False, PI_Log), PI_Script)
-            m_Picked = lst
-            Return ret
+        Private Overloads Function Show(ByVal PI_Type As Integer, ByVal PI_Haifu As Integer, ByVal PI_Log As FK03Sir.genmFK03SirInitialCond_LogData,
+                                        ByVal PI_Script As Action(Of Form)) As Integer
+            Return Show(Function(owner As Form, ByRef lst As List(Of FK03Sir.gtypFK03Sir)) FK03Sir.ShowSansyo(owner, lst, PI_Type, PI_Haifu,
+                            FK03Sir.genmFK03InitialCond_KeijoFl.Any, True, False, PI_Log), PI_Script)
         End Function
 
         Private Shared Sub SearchSupplier(ByVal PI_Dlg As Form)
