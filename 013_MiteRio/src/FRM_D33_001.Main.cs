@@ -196,7 +196,7 @@ namespace MiteRio
         /// <summary>イベントの結び付け</summary>
         private void WireEvents()
         {
-            this.Shown += (s, e) => SubModeAdd_1();
+            this.Shown += (s, e) => { string msg = ""; if (FK01.FK01_UpdateActivePG(FK01.gstrPgID, this.Handle, ref msg) < 0) MessageBox.Show(msg, C_GAMEN_NAME); SubModeAdd_1(); };
             foreach (Control c in pnlKey.Controls)
             {
                 c.KeyDown += KeyCtl_KeyDown;

@@ -177,6 +177,7 @@ namespace MiteRio
                 spd1.KeyDown += Editor_KeyDown;
                 bgwKousin.DoWork += bgwKousin_DoWork;
                 bgwKousin.RunWorkerCompleted += (s, e) => SubAfterKousinBtn();
+                this.Shown += (s, e) => { string msg = ""; if (FK01.FK01_UpdateActivePG(FK01.gstrPgID, this.Handle, ref msg) < 0) MessageBox.Show(msg, C_GAMEN_NAME); };
             }
             catch (Exception ex)
             {
