@@ -1483,7 +1483,7 @@ Public Class FRM_LS41_001
                     Case MDL_LS41_001.SyukeiTaisyo.Hin
                         sb.Append("商 品 別" & ControlChars.Tab)
                 End Select
-                sb.Append("期間: " & Format(CInt(m_Joken.KikanFr), "####年##月") & "～" & Format(CInt(m_Joken.KikanTo), "####年##月") & ControlChars.Tab)
+                sb.Append("期間: " & Format(CInt(Strings.Left(m_Joken.KikanFr, 6)), "####年##月") & "～" & Format(CInt(Strings.Left(m_Joken.KikanTo, 6)), "####年##月") & ControlChars.Tab)
                 sb.Append(gstrKaiCd & ControlChars.Tab & gstrKaiRyk & ControlChars.Tab)
                 ' The month count and the item count tell the macro how many month columns follow
                 ' and how many rows make up each code.

@@ -246,6 +246,7 @@ Namespace LS41
             End Using
             Using wb As New XLWorkbook(m_Out)
                 Dim ws As IXLWorksheet = wb.Worksheets.Single()
+                Assert.Equal("期間: 2019年04月～2019年06月", ws.Cell("B1").GetString())
                 Assert.Equal(3D, ws.Cell("E1").GetValue(Of Decimal)())
                 Assert.Equal("2019年06月度", ws.Cell("I2").GetString())
                 Assert.Equal(New String() {"TS41A", "分析仕入Ａ", "仕入金額", "当年実績", "1,000"}, {"C3", "D3", "E3", "F3", "G3"}.Select(Function(a) ws.Cell(a).GetString()).ToArray())
