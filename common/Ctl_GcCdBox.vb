@@ -55,13 +55,12 @@ Public Class Ctl_GcCdBox
     Public m_SeqSansyoGamen As Boolean
 
     Private m_Nm2 As String = ""
-    Private m_NormalBackColor As Color = SystemColors.Window
-    Private m_HasFocus As Boolean
-    Private m_Error As Boolean
+    Private m_Color As CtlColor
     Private m_SansyoShown As Boolean
 
     Public Sub New()
         MyBase.New()
+        m_Color = New CtlColor(Me, Function() Me.ReadOnly, AddressOf PaintBack)
     End Sub
 
     Public Sub New(ByVal container As IContainer)
@@ -94,15 +93,15 @@ Public Class Ctl_GcCdBox
     Public Sub CdCheck()
         Dim cd As String = Me.Text.Trim()
         m_Rm = "" : m_Nm1 = "" : m_Nm2 = ""
-        m_Error = False
+        Dim isError As Boolean = False
         If cd <> "" AndAlso SearchMaster(cd) <> 0 Then
             m_Rm = "" : m_Nm1 = "" : m_Nm2 = ""
-            If orgInvalidCdClear Then Me.Text = "" Else m_Error = True
+            If orgInvalidCdClear Then Me.Text = "" Else isError = True
         End If
         If orgLabelRm IsNot Nothing Then orgLabelRm.Text = m_Rm
         If orgLabelNm1 IsNot Nothing Then orgLabelNm1.Text = m_Nm1
         If orgLabelNm2 IsNot Nothing Then orgLabelNm2.Text = m_Nm2
-        ApplyColor()
+        m_Color.IsError = isError
     End Sub
 
     ''' <summary>コードを読み、名称を入れる。0（あり）、15（なし）、負（エラー）</summary>
@@ -212,43 +211,17 @@ Public Class Ctl_GcCdBox
             Return MyBase.BackColor
         End Get
         Set(ByVal value As Color)
-            m_NormalBackColor = value
-            ApplyColor()
+            If m_Color Is Nothing Then MyBase.BackColor = value Else m_Color.Normal = value
         End Set
     End Property
 
-    Private Sub ApplyColor()
-        If Me.Enabled Then MyBase.BackColor = CtlColor.Pick(m_NormalBackColor, m_HasFocus, Me.ReadOnly, m_Error)
-    End Sub
-
-    Protected Overrides Sub OnEnter(ByVal e As EventArgs)
-        m_HasFocus = True
-        ApplyColor()
-        MyBase.OnEnter(e)
-    End Sub
-
-    Protected Overrides Sub OnLeave(ByVal e As EventArgs)
-        m_HasFocus = False
-        ApplyColor()
-        MyBase.OnLeave(e)
+    Private Sub PaintBack(ByVal PI_Color As Color)
+        MyBase.BackColor = PI_Color
     End Sub
 
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
-        If m_Error AndAlso Not IsSettingText Then
-            m_Error = False
-            ApplyColor()
-        End If
+        If m_Color IsNot Nothing AndAlso m_Color.IsError AndAlso Not IsSettingText Then m_Color.IsError = False
         MyBase.OnTextChanged(e)
-    End Sub
-
-    Protected Overrides Sub OnReadOnlyChanged(ByVal e As EventArgs)
-        ApplyColor()
-        MyBase.OnReadOnlyChanged(e)
-    End Sub
-
-    Protected Overrides Sub OnEnabledChanged(ByVal e As EventArgs)
-        MyBase.OnEnabledChanged(e)
-        ApplyColor()
     End Sub
 #End Region
 

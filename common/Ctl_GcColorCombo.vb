@@ -8,11 +8,11 @@ Imports GrapeCity.Win.Editors
 Public Class Ctl_GcColorCombo
     Inherits GcComboBox
 
-    Private m_NormalBackColor As Color = SystemColors.Window
-    Private m_HasFocus As Boolean
+    Private m_Color As CtlColor
 
     Public Sub New()
         MyBase.New()
+        m_Color = New CtlColor(Me, Function() Me.ReadOnly, AddressOf PaintBack)
     End Sub
 
     Public Sub New(ByVal container As IContainer)
@@ -32,7 +32,7 @@ Public Class Ctl_GcColorCombo
         End Get
         Set(ByVal value As Boolean)
             MyBase.ReadOnly = value
-            ApplyColor()
+            m_Color.Apply()
         End Set
     End Property
 
@@ -42,30 +42,12 @@ Public Class Ctl_GcColorCombo
             Return MyBase.BackColor
         End Get
         Set(ByVal value As Color)
-            m_NormalBackColor = value
-            ApplyColor()
+            If m_Color Is Nothing Then MyBase.BackColor = value Else m_Color.Normal = value
         End Set
     End Property
 
-    Private Sub ApplyColor()
-        If Me.Enabled Then MyBase.BackColor = CtlColor.Pick(m_NormalBackColor, m_HasFocus, MyBase.ReadOnly, False)
-    End Sub
-
-    Protected Overrides Sub OnEnter(ByVal e As EventArgs)
-        m_HasFocus = True
-        ApplyColor()
-        MyBase.OnEnter(e)
-    End Sub
-
-    Protected Overrides Sub OnLeave(ByVal e As EventArgs)
-        m_HasFocus = False
-        ApplyColor()
-        MyBase.OnLeave(e)
-    End Sub
-
-    Protected Overrides Sub OnEnabledChanged(ByVal e As EventArgs)
-        MyBase.OnEnabledChanged(e)
-        ApplyColor()
+    Private Sub PaintBack(ByVal PI_Color As Color)
+        MyBase.BackColor = PI_Color
     End Sub
 
 End Class

@@ -9,13 +9,12 @@ Imports GrapeCity.Win.Editors
 Public Class Ctl_GcColorDate
     Inherits GcDateTime
 
-    Private m_NormalBackColor As Color = SystemColors.Window
-    Private m_HasFocus As Boolean
-    Private m_Error As Boolean
+    Private m_Color As CtlColor
     Private m_EnterValue As Date?
 
     Public Sub New()
         MyBase.New()
+        m_Color = New CtlColor(Me, Function() Me.ReadOnly, AddressOf PaintBack)
         Me.Fields.Clear()
         Me.Fields.AddRange("yyyyMMdd")
         Me.DisplayFields.Clear()
@@ -43,7 +42,7 @@ Public Class Ctl_GcColorDate
     End Function
 
     Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
-        m_Error = False
+        Dim isError As Boolean = False
         Dim v As Date? = Me.Value
         ' 入力中の文字が日付にならなかった、または範囲外
         Dim invalid As Boolean = (v Is Nothing AndAlso Me.Text.Trim <> "") OrElse
@@ -57,10 +56,10 @@ Public Class Ctl_GcColorDate
                 Case ValueProcessOption.ResetValue, ValueProcessOption.RevertValue, ValueProcessOption.Restore, ValueProcessOption.ResetDefault
                     Me.Value = m_EnterValue
                 Case ValueProcessOption.Error
-                    m_Error = True
+                    isError = True
             End Select
         End If
-        ApplyColor()
+        m_Color.IsError = isError
         MyBase.OnValidating(e)
     End Sub
 
@@ -70,44 +69,22 @@ Public Class Ctl_GcColorDate
             Return MyBase.BackColor
         End Get
         Set(ByVal value As Color)
-            m_NormalBackColor = value
-            ApplyColor()
+            If m_Color Is Nothing Then MyBase.BackColor = value Else m_Color.Normal = value
         End Set
     End Property
 
-    Private Sub ApplyColor()
-        If Me.Enabled Then MyBase.BackColor = CtlColor.Pick(m_NormalBackColor, m_HasFocus, Me.ReadOnly, m_Error)
+    Private Sub PaintBack(ByVal PI_Color As Color)
+        MyBase.BackColor = PI_Color
     End Sub
 
     Protected Overrides Sub OnEnter(ByVal e As EventArgs)
-        m_HasFocus = True
         m_EnterValue = Me.Value
-        ApplyColor()
         MyBase.OnEnter(e)
     End Sub
 
-    Protected Overrides Sub OnLeave(ByVal e As EventArgs)
-        m_HasFocus = False
-        ApplyColor()
-        MyBase.OnLeave(e)
-    End Sub
-
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
-        If m_Error AndAlso Not IsSettingText Then
-            m_Error = False
-            ApplyColor()
-        End If
+        If m_Color IsNot Nothing AndAlso m_Color.IsError AndAlso Not IsSettingText Then m_Color.IsError = False
         MyBase.OnTextChanged(e)
-    End Sub
-
-    Protected Overrides Sub OnReadOnlyChanged(ByVal e As EventArgs)
-        ApplyColor()
-        MyBase.OnReadOnlyChanged(e)
-    End Sub
-
-    Protected Overrides Sub OnEnabledChanged(ByVal e As EventArgs)
-        MyBase.OnEnabledChanged(e)
-        ApplyColor()
     End Sub
 
 End Class

@@ -9,9 +9,7 @@ Imports GrapeCity.Win.Editors
 Public Class Ctl_GcColorNum
     Inherits GcNumber
 
-    Private m_NormalBackColor As Color = SystemColors.Window
-    Private m_HasFocus As Boolean
-    Private m_Error As Boolean
+    Private m_Color As CtlColor
     Private m_EnterValue As Decimal?
     Private m_MinValue As Decimal = Decimal.MinValue
     Private m_MaxValue As Decimal = Decimal.MaxValue
@@ -21,6 +19,7 @@ Public Class Ctl_GcColorNum
 
     Public Sub New()
         MyBase.New()
+        m_Color = New CtlColor(Me, Function() Me.ReadOnly, AddressOf PaintBack)
         ' 範囲は orgMinValue/orgMaxValue で確定時に調べるので、入力中は桁数だけで制限する
         MyBase.MinValue = Decimal.MinValue
         MyBase.MaxValue = Decimal.MaxValue
@@ -100,7 +99,7 @@ Public Class Ctl_GcColorNum
 
     Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
         If Me.Value Is Nothing AndAlso Not AllowDeleteToNull AndAlso Me.Modified Then Me.Value = 0D
-        m_Error = False
+        Dim isError As Boolean = False
         If Me.Value.HasValue AndAlso (Me.Value.Value < m_MinValue OrElse Me.Value.Value > m_MaxValue) Then
             Select Case orgInvalidValueAction
                 Case ValueProcessOption.Clear, ValueProcessOption.ClearValue, ValueProcessOption.SelectResetText
@@ -110,10 +109,10 @@ Public Class Ctl_GcColorNum
                 Case ValueProcessOption.ResetValue, ValueProcessOption.RevertValue, ValueProcessOption.Restore, ValueProcessOption.ResetDefault
                     Me.Value = m_EnterValue
                 Case ValueProcessOption.Error
-                    m_Error = True
+                    isError = True
             End Select
         End If
-        ApplyColor()
+        m_Color.IsError = isError
         MyBase.OnValidating(e)
     End Sub
 
@@ -123,44 +122,22 @@ Public Class Ctl_GcColorNum
             Return MyBase.BackColor
         End Get
         Set(ByVal value As Color)
-            m_NormalBackColor = value
-            ApplyColor()
+            If m_Color Is Nothing Then MyBase.BackColor = value Else m_Color.Normal = value
         End Set
     End Property
 
-    Private Sub ApplyColor()
-        If Me.Enabled Then MyBase.BackColor = CtlColor.Pick(m_NormalBackColor, m_HasFocus, Me.ReadOnly, m_Error)
+    Private Sub PaintBack(ByVal PI_Color As Color)
+        MyBase.BackColor = PI_Color
     End Sub
 
     Protected Overrides Sub OnEnter(ByVal e As EventArgs)
-        m_HasFocus = True
         m_EnterValue = Me.Value
-        ApplyColor()
         MyBase.OnEnter(e)
     End Sub
 
-    Protected Overrides Sub OnLeave(ByVal e As EventArgs)
-        m_HasFocus = False
-        ApplyColor()
-        MyBase.OnLeave(e)
-    End Sub
-
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
-        If m_Error AndAlso Not IsSettingText Then
-            m_Error = False
-            ApplyColor()
-        End If
+        If m_Color IsNot Nothing AndAlso m_Color.IsError AndAlso Not IsSettingText Then m_Color.IsError = False
         MyBase.OnTextChanged(e)
-    End Sub
-
-    Protected Overrides Sub OnReadOnlyChanged(ByVal e As EventArgs)
-        ApplyColor()
-        MyBase.OnReadOnlyChanged(e)
-    End Sub
-
-    Protected Overrides Sub OnEnabledChanged(ByVal e As EventArgs)
-        MyBase.OnEnabledChanged(e)
-        ApplyColor()
     End Sub
 
 End Class
