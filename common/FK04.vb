@@ -33,6 +33,42 @@ Public Module FK04
     End Function
 
     ''' <summary>
+    ''' 締切形式 PI_SimeType の締日１～３の選択肢：月締は 1～27・99（締日２・３は 0 から）で締日１は 99、週締は締日１が
+    ''' 91（月曜）～97（日曜）で 91、締日２・３は 0 だけ、都度は 0 だけ。締日２・３は先頭を選ぶ。
+    ''' </summary>
+    Public Sub FK04_SetSimeYmdList(ByVal PI_SimeType As FKDef.genmSimeType, ByVal PI_Cbo1 As Ctl_GcColorCombo, ByVal PI_Cbo2 As Ctl_GcColorCombo,
+                                   ByVal PI_Cbo3 As Ctl_GcColorCombo)
+        For Each cbo As Ctl_GcColorCombo In New Ctl_GcColorCombo() {PI_Cbo1, PI_Cbo2, PI_Cbo3}
+            cbo.Items.Clear()
+        Next
+        If PI_SimeType = FKDef.genmSimeType.Tuki Then
+            For i As Integer = 0 To 27
+                If i > 0 Then PI_Cbo1.Items.Add(CStr(i))
+                PI_Cbo2.Items.Add(CStr(i))
+                PI_Cbo3.Items.Add(CStr(i))
+            Next
+            PI_Cbo1.Items.Add("99")
+            PI_Cbo2.Items.Add("99")
+            PI_Cbo3.Items.Add("99")
+            PI_Cbo1.SelectedIndex = PI_Cbo1.Items.Count - 1
+        ElseIf PI_SimeType = FKDef.genmSimeType.Syu Then
+            For i As Integer = 91 To 97
+                PI_Cbo1.Items.Add(CStr(i))
+            Next
+            PI_Cbo2.Items.Add("0")
+            PI_Cbo3.Items.Add("0")
+            PI_Cbo1.SelectedIndex = 0
+        Else
+            PI_Cbo1.Items.Add("0")
+            PI_Cbo2.Items.Add("0")
+            PI_Cbo3.Items.Add("0")
+            PI_Cbo1.SelectedIndex = 0
+        End If
+        PI_Cbo2.SelectedIndex = 0
+        PI_Cbo3.SelectedIndex = 0
+    End Sub
+
+    ''' <summary>
     ''' コンボの中から PI_Key の項目を探す。PI_Col が 0 ならキー（Tag）、1 なら表示文字で比べる（前後の空白は
     ''' 無視）。PI_Select が True なら見つけた項目を選び、見つからなければ PI_NotFoundIdx の項目を選ぶ。
     ''' 見つけた位置（なければ -1）を返す。

@@ -59,40 +59,17 @@ Public Class FRM_M42_003
         SetStatus()
     End Sub
 
-    ''' <summary>
-    ''' 締日の選択肢：月締は 1～27・99（締日２・３は 0 を含む、0 は使わない）、週締は 91（月曜）～97（日曜）、
-    ''' 都度支払は 0 だけ。始めは月締が 99・0・0、ほかは先頭。
-    ''' </summary>
+    ''' <summary>締日の選択肢（FK04_SetSimeYmdList）</summary>
     Private Sub SetSimeList()
-        For Each cbo As Ctl_GcColorCombo In New Ctl_GcColorCombo() {cboSimeYmd1, cboSimeYmd2, cboSimeYmd3}
-            cbo.Items.Clear()
-        Next
-        If radSimeTuki.Checked Then
-            For ii As Integer = 0 To 27
-                If ii > 0 Then cboSimeYmd1.Items.Add(CStr(ii))
-                cboSimeYmd2.Items.Add(CStr(ii))
-                cboSimeYmd3.Items.Add(CStr(ii))
-            Next
-            cboSimeYmd1.Items.Add("99")
-            cboSimeYmd2.Items.Add("99")
-            cboSimeYmd3.Items.Add("99")
-            cboSimeYmd1.SelectedIndex = cboSimeYmd1.Items.Count - 1
-        ElseIf radSimeSyu.Checked Then
-            For ii As Integer = 91 To 97
-                cboSimeYmd1.Items.Add(CStr(ii))
-            Next
-            cboSimeYmd2.Items.Add("0")
-            cboSimeYmd3.Items.Add("0")
-            cboSimeYmd1.SelectedIndex = 0
-        Else
-            cboSimeYmd1.Items.Add("0")
-            cboSimeYmd2.Items.Add("0")
-            cboSimeYmd3.Items.Add("0")
-            cboSimeYmd1.SelectedIndex = 0
-        End If
-        cboSimeYmd2.SelectedIndex = 0
-        cboSimeYmd3.SelectedIndex = 0
+        FK04_SetSimeYmdList(SimeType(), cboSimeYmd1, cboSimeYmd2, cboSimeYmd3)
     End Sub
+
+    ''' <summary>選んだ締切形式</summary>
+    Private Function SimeType() As FKDef.genmSimeType
+        If radSimeTuki.Checked Then Return FKDef.genmSimeType.Tuki
+        If radSimeSyu.Checked Then Return FKDef.genmSimeType.Syu
+        Return FKDef.genmSimeType.Tudo
+    End Function
 
     ''' <summary>締切形式で使う欄だけを入力可にする（週締は締日１、都度支払は決済方法だけ）</summary>
     Private Sub SetStatus()
@@ -139,13 +116,7 @@ Public Class FRM_M42_003
             Exit Sub
         End If
 
-        If radSimeTuki.Checked Then
-            m_SIME_TYPE = FKDef.genmSimeType.Tuki
-        ElseIf radSimeSyu.Checked Then
-            m_SIME_TYPE = FKDef.genmSimeType.Syu
-        Else
-            m_SIME_TYPE = FKDef.genmSimeType.Tudo
-        End If
+        m_SIME_TYPE = SimeType()
         m_SIME_YMD1 = ymd1
         m_SIME_YMD2 = ymd2
         m_SIME_YMD3 = ymd3
