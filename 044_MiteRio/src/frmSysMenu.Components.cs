@@ -221,6 +221,7 @@ namespace MiteRio
             NewSyoriBtn(this.TabPageSir, "LS01", "発注明細表", 1, 2);
             NewSyoriBtn(this.TabPageSir, "LS03", "仕入明細表", 0, 3);
             NewSyoriBtn(this.TabPageSir, "LS02", "輸入経費リスト", 1, 3);
+            NewSyoriBtn(this.TabPageSir, "D36", "仕入相殺消込", 0, 4);
             InitDocBtn(this.TabPageSir, this.btnSirDoc, "btnSirDoc");
             // 在庫
             NewSyoriBtn(this.TabPageZai, "D41", "入出庫入力", 0, 0);
