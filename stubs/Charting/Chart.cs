@@ -325,7 +325,9 @@ namespace System.Windows.Forms.DataVisualization.Charting
         {
             double total = s.Points.Sum(p => Math.Max(0, p.YValues[0]));
             if (total <= 0) return;
-            float d = Math.Min(area.Width * 0.55f, area.Height - Font.Height * 2);
+            // room for the point labels on both sides
+            float labelW = s.Label == "" ? 0 : s.Points.Max(p => g.MeasureString(s.PointLabel(p), Font).Width) + 10;
+            float d = Math.Min(area.Width - labelW * 2, area.Height - Font.Height * 2);
             if (d < 10) return;
             var pie = new RectangleF(area.Left + (area.Width - d) / 2, area.Top + Font.Height + (area.Height - Font.Height * 2 - d) / 2, d, d);
             var center = new PointF(pie.Left + d / 2, pie.Top + d / 2);
