@@ -52,4 +52,31 @@ Public Module CtlDef
         Return False
     End Function
 
+    ''' <summary>
+    ''' 一覧から選ぶダイアログのキー：選択ボタン、一覧のダブルクリック、一覧での Enter、F5 で PI_Select を行い、
+    ''' 閉じるボタンと Esc で閉じる（F5・Esc はフォームの KeyPreview で受ける）。
+    ''' </summary>
+    Public Sub SetSelectKeys(ByVal PI_Form As Form, ByVal PI_Spd As FpSpread, ByVal PI_BtnSelect As Button, ByVal PI_BtnCancel As Button,
+                             ByVal PI_Select As Action)
+        AddHandler PI_BtnSelect.Click, Sub(s, e) PI_Select()
+        AddHandler PI_BtnCancel.Click, Sub(s, e) PI_Form.Close()
+        AddHandler PI_Spd.CellDoubleClick, Sub(s, e) PI_Select()
+        AddHandler PI_Spd.KeyDown, Sub(s As Object, e As KeyEventArgs)
+                                       If e.KeyCode = Keys.Enter Then
+                                           e.Handled = True
+                                           PI_Select()
+                                       End If
+                                   End Sub
+        AddHandler PI_Form.KeyDown, Sub(s As Object, e As KeyEventArgs)
+                                        Select Case e.KeyCode
+                                            Case Keys.F5
+                                                e.Handled = True
+                                                PI_Select()
+                                            Case Keys.Escape
+                                                e.Handled = True
+                                                PI_Form.Close()
+                                        End Select
+                                    End Sub
+    End Sub
+
 End Module

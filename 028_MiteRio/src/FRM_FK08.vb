@@ -21,6 +21,7 @@ Partial Public Class FRM_FK08
     Public Sub New()
 
         Call InitializeComponent()
+        SetSelectKeys(Me, spd1, btnSelect, btnCancel, AddressOf SelectData)
 
         Dim sErrMsg As String = ""
         Try
@@ -87,36 +88,6 @@ Partial Public Class FRM_FK08
         FK08.m_FK08Info.SelectedTnk = RowTnk(idx)
         FK08.m_FK08Info.IsSelected = True
         Me.Close()
-    End Sub
-
-    Private Sub btnSelect_Click(sender As Object, e As EventArgs) Handles btnSelect.Click
-        SelectData()
-    End Sub
-
-    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
-        Me.Close()
-    End Sub
-
-    Private Sub spd1_CellDoubleClick(sender As Object, e As CellClickEventArgs) Handles spd1.CellDoubleClick
-        SelectData()
-    End Sub
-
-    Private Sub spd1_KeyDown(sender As Object, e As KeyEventArgs) Handles spd1.KeyDown
-        If e.KeyCode = Keys.Enter Then
-            e.Handled = True
-            SelectData()
-        End If
-    End Sub
-
-    Private Sub FRM_FK08_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        Select Case e.KeyCode
-            Case Keys.F5
-                e.Handled = True
-                SelectData()
-            Case Keys.Escape
-                e.Handled = True
-                Me.Close()
-        End Select
     End Sub
 
 End Class
