@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
 using System.Diagnostics;
+using static MiteRio.DenRow;
 
 namespace MiteRio
 {
@@ -290,23 +291,6 @@ namespace MiteRio
                 PO_ErrMsg = ex.Message + "\r\n\r\n" + sf.GetMethod().ReflectedType.ToString() + "\r\n" + sf.GetMethod().Name;
             }
             return functionReturnValue;
-        }
-
-        private static string Str(DataRow PI_Row, string PI_Col)
-        {
-            object v = PI_Row[PI_Col];
-            return v == null || v is DBNull ? "" : Convert.ToString(v).Trim();
-        }
-
-        private static decimal Dec(DataRow PI_Row, string PI_Col)
-        {
-            object v = PI_Row[PI_Col];
-            return v == null || v is DBNull ? 0m : Convert.ToDecimal(v);
-        }
-
-        private static int Int(DataRow PI_Row, string PI_Col)
-        {
-            return (int)Dec(PI_Row, PI_Col);
         }
     }
 }

@@ -4,6 +4,7 @@ using System.Data;
 using System.Data.SqlClient;
 using System.Diagnostics;
 using System.Globalization;
+using static MiteRio.DenRow;
 
 namespace MiteRio
 {
@@ -679,9 +680,6 @@ namespace MiteRio
             return ex.Message + "\r\n\r\n" + sf.GetMethod().ReflectedType.ToString() + "\r\n" + sf.GetMethod().Name;
         }
 
-        private static string Str(DataRow r, string c) { object v = r[c]; return v is DBNull ? "" : Convert.ToString(v).Trim(); }
-        private static decimal Dec(DataRow r, string c) { object v = r[c]; return v is DBNull ? 0m : Convert.ToDecimal(v); }
-        private static int Int(DataRow r, string c) { return (int)Dec(r, c); }
         private static string Ymd(DataRow r, string c) { object v = r[c]; return v is DBNull ? "" : Convert.ToDateTime(v).ToString("yyyy/MM/dd HH:mm:ss"); }
 
         private static object ToDate(string s)
