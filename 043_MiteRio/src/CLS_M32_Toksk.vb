@@ -71,17 +71,7 @@ Public Class CLS_M32_Toksk
                 PO_ErrMsg = "得意先データを設定するリストがNothingです"
                 Exit Try
             End If
-            PO_DataList.Clear()
-
-            Dim prms As New List(Of SqlParameter)
-            Dim rows As DataRowCollection = Nothing
-            FncVal = ReadRows(m_Com01, FncMakeSqlRead(prms), rows, "得意先マスタ", PO_ErrMsg, prms.ToArray())
-            If FncVal <> Com01Def.FNC_OK Then Exit Try
-            For Each row As DataRow In rows
-                Dim data As gtypToksk = Nothing
-                SetToStruct(row, data)
-                PO_DataList.Add(data)
-            Next
+            FncVal = ReadStructs(m_Com01, Function(prms) FncMakeSqlRead(prms), AddressOf SetToStruct, "得意先マスタ", PO_DataList, PO_ErrMsg)
         Catch exp As Exception
             FncVal = Com01Def.FNC_NG
             PO_ErrMsg = ExpMsg(exp)
@@ -120,12 +110,9 @@ Public Class CLS_M32_Toksk
         m_Joken.Cd1 = PI_Cd
         m_Joken.Cd2 = PI_Cd
         m_Joken.SiyoKbn = PI_SiyoKbn
-        Dim prms As New List(Of SqlParameter)
-        Dim rows As DataRowCollection = Nothing
-        Dim FncVal As Integer = ReadRows(m_Com01, FncMakeSqlRead(prms), rows, "得意先マスタ", PO_ErrMsg, prms.ToArray())
-        If FncVal = Com01Def.FNC_OK Then
-            SetToStruct(rows(0), PO_Data)
-        End If
+        Dim lst As New List(Of gtypToksk)
+        Dim FncVal As Integer = ReadStructs(m_Com01, Function(prms) FncMakeSqlRead(prms), AddressOf SetToStruct, "得意先マスタ", lst, PO_ErrMsg)
+        If FncVal = Com01Def.FNC_OK Then PO_Data = lst(0)
         Return FncVal
     End Function
 

@@ -68,17 +68,7 @@ Public Class CLS_M42_Sirsk
                 PO_ErrMsg = "仕入先データを設定するリストがNothingです"
                 Exit Try
             End If
-            PO_DataList.Clear()
-
-            Dim prms As New List(Of SqlParameter)
-            Dim rows As DataRowCollection = Nothing
-            FncVal = ReadRows(m_Com01, FncMakeSqlRead(prms), rows, "仕入先マスタ", PO_ErrMsg, prms.ToArray())
-            If FncVal <> Com01Def.FNC_OK Then Exit Try
-            For Each row As DataRow In rows
-                Dim data As gtypSirsk = Nothing
-                SetToStruct(row, data)
-                PO_DataList.Add(data)
-            Next
+            FncVal = ReadStructs(m_Com01, Function(prms) FncMakeSqlRead(prms), AddressOf SetToStruct, "仕入先マスタ", PO_DataList, PO_ErrMsg)
         Catch exp As Exception
             FncVal = Com01Def.FNC_NG
             PO_ErrMsg = ExpMsg(exp)
@@ -117,12 +107,9 @@ Public Class CLS_M42_Sirsk
         m_Joken.Cd1 = PI_Cd
         m_Joken.Cd2 = PI_Cd
         m_Joken.SiyoKbn = PI_SiyoKbn
-        Dim prms As New List(Of SqlParameter)
-        Dim rows As DataRowCollection = Nothing
-        Dim FncVal As Integer = ReadRows(m_Com01, FncMakeSqlRead(prms), rows, "仕入先マスタ", PO_ErrMsg, prms.ToArray())
-        If FncVal = Com01Def.FNC_OK Then
-            SetToStruct(rows(0), PO_Data)
-        End If
+        Dim lst As New List(Of gtypSirsk)
+        Dim FncVal As Integer = ReadStructs(m_Com01, Function(prms) FncMakeSqlRead(prms), AddressOf SetToStruct, "仕入先マスタ", lst, PO_ErrMsg)
+        If FncVal = Com01Def.FNC_OK Then PO_Data = lst(0)
         Return FncVal
     End Function
 

@@ -55,6 +55,29 @@ Friend Module MDL_MstCls
         Return PI_Exp.Message + vbCrLf + vbCrLf + st.GetMethod().ReflectedType.ToString + vbCrLf + st.GetMethod().Name
     End Function
 
+    ''' <summary>行の値を構造体に入れる（各マスタクラスの SetToStruct）</summary>
+    Friend Delegate Sub SetStructFnc(Of T)(ByRef PI_Row As DataRow, ByRef PO_Struct As T)
+
+    ''' <summary>
+    ''' 検索の読込：PI_MakeSql が作る SQL（条件の値は渡したリストに入る）の行を PI_SetStruct で構造体にして、空にした
+    ''' PO_DataList に入れる。戻り値は ReadRows と同じ（PO_ErrMsg に PI_MstNm の読み込み失敗）。
+    ''' </summary>
+    Friend Function ReadStructs(Of T)(ByRef PI_Com01 As Com01, ByVal PI_MakeSql As Func(Of List(Of SqlParameter), String),
+                                      ByVal PI_SetStruct As SetStructFnc(Of T), ByVal PI_MstNm As String, ByVal PO_DataList As List(Of T),
+                                      ByRef PO_ErrMsg As String) As Integer
+        PO_DataList.Clear()
+        Dim prms As New List(Of SqlParameter)
+        Dim rows As DataRowCollection = Nothing
+        Dim FncVal As Integer = ReadRows(PI_Com01, PI_MakeSql(prms), rows, PI_MstNm, PO_ErrMsg, prms.ToArray())
+        If FncVal <> Com01Def.FNC_OK Then Return FncVal
+        For Each row As DataRow In rows
+            Dim data As T = Nothing
+            PI_SetStruct(row, data)
+            PO_DataList.Add(data)
+        Next
+        Return FncVal
+    End Function
+
     ''' <summary>
     ''' 一覧の読込：PI_Sql（@KAISYA_CD ほかの値は PI_Prms）の結果の行を PO_Rows に。
     ''' 戻り値 FNC_OK、行なし FNC_INV、異常 FNC_NG（PO_ErrMsg に PI_MstNm の読み込み失敗）。
