@@ -333,13 +333,23 @@ namespace MiteRio.Tests.MainMenu
                 ToolStripMenuItem manual = m.Get<ToolStripMenuItem>("マニュアルToolStripMenuItem");
                 Assert.True(manual.Available && manual.DropDownItems[0].Available);
 
-                // その他の運用設定（C15）はボタンと同じに起動する：exe がなければ起動処理のメッセージ
+                // その他の運用設定（C15）はボタンと同じに起動する
                 ToolStripMenuItem unyo = m.Get<ToolStripMenuItem>("ToolStripMenuItem1");
                 Assert.True(unyo.Available && unyo.Enabled);
-                unyo.PerformClick();
-                Assert.Contains("btnSyori_Click", Assert.Single(m.Messages));
-                Assert.True(m.Form.Enabled);
-                Assert.Equal(0, Rows("SELECT * FROM C14_ACTIVE_PG WHERE PG_ID = 'C15' AND TANID = @p0 AND KAISYA_CD = @KAISYA_CD", MenuData.C_TANMATU).Rows.Count);
+                try
+                {
+                    unyo.PerformClick();
+                    Assert.True(m.Wait(() => m.Form.Enabled, 40));
+                    Assert.Empty(m.Messages);
+                    Assert.Single(Started("FkHb_C15.exe"));
+                }
+                finally
+                {
+                    foreach (KeyValuePair<int, string[]> p in Started("FkHb_C15.exe"))
+                    {
+                        Process.GetProcessById(p.Key).Kill();
+                    }
+                }
             }
             File.Delete(Path.Combine(m_Tmp, "Manual", "操作マニュアル.pdf"));
             using (MenuScreen m = new MenuScreen())
