@@ -18,10 +18,12 @@ Namespace F70
 
         Private Const C_TOKSK As Integer = 0, C_HIN As Integer = 2, C_TANTO As Integer = 8, C_HIN_BNR3 As Integer = 22
         Private ReadOnly m_PgIdOld As String = FK01.gstrPgID
+        Private ReadOnly m_TanmatuOld As String = FK01.gstrTanmatu
         Private ReadOnly m_File As String = Path.Combine(Path.GetTempPath(), "CodeChangeTests.txt")
 
         Public Sub New()
             StartSession()
+            FK01.gstrTanmatu = "TF70"
             Cleanup()
             Exec("INSERT INTO M29_TANTO (KAISYA_CD, TAN_CD, TAN_NM, SIYO_KBN, INPMAN) VALUES (@KAISYA_CD, 'TF71', N'変更担当', 1, 'TF71')")
             Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@KAISYA_CD, 'TF71', 'F70', 31)")
@@ -56,6 +58,7 @@ Namespace F70
             Cleanup()
             File.Delete(m_File)
             FK01.gstrPgID = m_PgIdOld
+            FK01.gstrTanmatu = m_TanmatuOld
         End Sub
 
         Private Shared Sub Cleanup()
@@ -67,6 +70,7 @@ Namespace F70
                 Exec("DELETE FROM " & t(0) & " WHERE " & t(1) & " LIKE 'TF7%' AND KAISYA_CD = @KAISYA_CD")
             Next
             Exec("DELETE FROM C15_UNYO WHERE PG_ID = 'F70' AND UNYO_VAL LIKE '%TF7%' AND KAISYA_CD = @KAISYA_CD")
+            Exec("DELETE FROM C14_ACTIVE_PG WHERE TANID = 'TF70' AND KAISYA_CD = @KAISYA_CD")
             For Each t As String() In {New String() {"D11_URI_HD", "DATA_NO"}, New String() {"D12_URI_BD", "DATA_NO"}, New String() {"D06_JYU_HD", "JDATA_NO"},
                                        New String() {"D07_JYU_BD", "JDATA_NO"}, New String() {"D21_HTU_HD", "HDATA_NO"}, New String() {"D22_HTU_BD", "HDATA_NO"},
                                        New String() {"D31_SIR_HD", "DATA_NO"}, New String() {"D32_SIR_BD", "DATA_NO"}, New String() {"D81_SHA_HD", "DATA_NO"},

@@ -39,10 +39,12 @@ Namespace MR32
         Private ReadOnly m_Ini As String = Path.Combine(Path.GetTempPath(), "MasterHistoryTests.ini")
         Private ReadOnly m_PgIdOld As String = FK01.gstrPgID
         Private ReadOnly m_IniOld As String = FK01.gstrMyPgIniFullPath
+        Private ReadOnly m_TanmatuOld As String = FK01.gstrTanmatu
 
         Public Sub New()
             StartSession()
             FK01.gstrMyPgIniFullPath = m_Ini
+            FK01.gstrTanmatu = "TMR3"
             File.Delete(m_Ini)
             Cleanup()
             Exec("INSERT INTO M29_TANTO (KAISYA_CD, TAN_CD, TAN_NM, SIYO_KBN) VALUES (@KAISYA_CD, 'TR01', N'試験担当', 1)")
@@ -63,6 +65,7 @@ Namespace MR32
             File.Delete(m_Ini)
             FK01.gstrPgID = m_PgIdOld
             FK01.gstrMyPgIniFullPath = m_IniOld
+            FK01.gstrTanmatu = m_TanmatuOld
         End Sub
 
         Private Shared Sub Cleanup()
@@ -73,6 +76,7 @@ Namespace MR32
             Exec("DELETE FROM M32_TOKSK WHERE TOKSK_CD = 'TR32B' AND KAISYA_CD = @KAISYA_CD")
             Exec("DELETE FROM M42_SIRSK WHERE SIRSK_CD = 'TR42B' AND KAISYA_CD = @KAISYA_CD")
             Exec("DELETE FROM M52_HIN WHERE HIN_CD = 'TR52B' AND KAISYA_CD = @KAISYA_CD")
+            Exec("DELETE FROM C14_ACTIVE_PG WHERE TANID = 'TMR3' AND KAISYA_CD = @KAISYA_CD")
         End Sub
 
         Private Shared Sub PutLog(ByVal p As Program, ByVal cd As String, ByVal logFl As MstDef.defLogFl, ByVal newCnter As Integer, ByVal cnter As Integer,
