@@ -11,46 +11,16 @@ Module MDL_LZ14_Main
     ''' <summary>LZ11 が空の値の代わりに渡す文字</summary>
     Public Const C_NO_VALUE As String = "Blank"
 
-    Private m_mutex As System.Threading.Mutex
     ''' <summary>起動引数で条件を受け取ったとき True（画面は開くとすぐ台帳を表示する）</summary>
     Public m_StartWithJoken As Boolean = False
 
     <STAThread()> _
     Sub Main()
-        Dim strErrMsg As String = ""
-        Dim mutexFlg As Boolean = False
-        Try
-            ' 同じ場所の exe は１つだけ起動する（\ は名前の区切りになるので除く）
-            m_mutex = New System.Threading.Mutex(False, Replace(My.Application.Info.DirectoryPath & My.Application.Info.AssemblyName & ".exe", "\", ""))
-            If m_mutex.WaitOne(0, False) = False Then
-                MessageBox.Show("このアプリケーションを複数起動することはできません", C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Exit Sub
-            End If
-            mutexFlg = True
-
-            Application.EnableVisualStyles()
-            Application.SetCompatibleTextRenderingDefault(False)
-            FK01.gstrPgID = C_PG_ID
-            If FK01.FK01_Initialize(True, strErrMsg) <> 0 Then Exit Sub
-
-            m_Joken.Initialize()
-            m_StartWithJoken = SetJokenFromParam(FK01.gstrAddParam)
-
-            Using frmMain As New FRM_LZ14_001
-                If frmMain.DialogResult <> DialogResult.Abort Then
-                    Application.Run(frmMain)
-                End If
-            End Using
-
-            FK01.FK01_Finalize()
-        Catch ex As Exception
-            strErrMsg = ex.Message & vbCrLf & vbCrLf & New StackTrace().GetFrame(0).GetMethod.ToString()
-        Finally
-            If strErrMsg <> "" Then
-                MessageBox.Show(strErrMsg, C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            End If
-            If mutexFlg Then m_mutex.ReleaseMutex()
-        End Try
+        PgStart(C_PG_ID, C_MSGBOX_TITLE, Function()
+                                             m_Joken.Initialize()
+                                             m_StartWithJoken = SetJokenFromParam(FK01.gstrAddParam)
+                                             Return New FRM_LZ14_001
+                                         End Function)
     End Sub
 
     ''' <summary>

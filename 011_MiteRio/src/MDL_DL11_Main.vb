@@ -10,7 +10,6 @@ Module MDL_DL11_Main
     Public Const C_MSGBOX_TITLE As String = "納品書"
     Public Const C_PG_ID As String = "DL11"
 
-    Private m_mutex As System.Threading.Mutex
     Public m_Joken As Joken
 
     ''' <summary>小数部が 0 のときの印字（右詰め、0 を印字、空白）</summary>
@@ -76,33 +75,7 @@ Module MDL_DL11_Main
 
     <STAThread()>
     Sub Main()
-        Dim strErrMsg As String = ""
-        Dim mutexFlg As Boolean = False
-        Try
-            ' 同じ場所の exe は１つだけ起動する（\ は名前の区切りになるので除く）
-            m_mutex = New System.Threading.Mutex(False, Replace(My.Application.Info.DirectoryPath & My.Application.Info.AssemblyName & ".exe", "\", ""))
-            If m_mutex.WaitOne(0, False) = False Then
-                MessageBox.Show("このアプリケーションを複数起動することはできません", C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Exit Sub
-            End If
-            mutexFlg = True
-
-            Application.EnableVisualStyles()
-            Application.SetCompatibleTextRenderingDefault(False)
-            FK01.gstrPgID = C_PG_ID
-            If FK01.FK01_Initialize(True, strErrMsg) <> 0 Then Exit Sub
-
-            If OpenDialogs(strErrMsg) < 0 Then Exit Try
-
-            FK01.FK01_Finalize()
-        Catch ex As Exception
-            strErrMsg = ex.Message & vbCrLf & vbCrLf & New StackTrace().GetFrame(0).GetMethod.ToString()
-        Finally
-            If strErrMsg <> "" Then
-                MessageBox.Show(strErrMsg, C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            End If
-            If mutexFlg Then m_mutex.ReleaseMutex()
-        End Try
+        PgStart(C_PG_ID, C_MSGBOX_TITLE, Nothing, AddressOf OpenDialogs)
     End Sub
 
     ''' <summary>

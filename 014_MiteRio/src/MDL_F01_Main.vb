@@ -18,7 +18,6 @@ Module MDL_F01_Main
     ''' <summary>自レコードのロックでレコードがない（マスタクラスの FncLockMyRec の FNC_NG_DELETE）</summary>
     Public Const C_DLG_UNIQUEKEY_VIOLATION As Integer = Com01Def.FNC_NG_DELETE
 
-    Dim m_mutex As System.Threading.Mutex
 
     ''' <summary>取込中の処理中画面</summary>
     Public m_frmSyori As FRM_COM09_001 = Nothing
@@ -29,44 +28,6 @@ Module MDL_F01_Main
     Public m_updCnt As Integer = 0
 
     Sub Main()
-        Dim strErrMsg As String = ""
-        Dim isMutex As Boolean = False
-
-        Try
-            Dim appName As String = Replace(My.Application.Info.DirectoryPath & My.Application.Info.AssemblyName & ".exe", "\", "")
-            m_mutex = New System.Threading.Mutex(False, appName)
-            If m_mutex.WaitOne(0, False) = False Then
-                MessageBox.Show("このアプリケーションを複数起動することはできません",
-                    C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                System.Windows.Forms.Application.Exit()
-            Else
-                isMutex = True
-
-                Application.EnableVisualStyles()
-                Application.SetCompatibleTextRenderingDefault(False)
-
-                FK01.gstrPgID = ProgramId
-                If FK01.FK01_Initialize(True, strErrMsg) <> 0 Then
-                    Exit Sub
-                End If
-
-                Using frm As New FRM_F01_001
-                    If Not (frm.DialogResult = DialogResult.Abort) Then
-                        System.Windows.Forms.Application.Run(frm)
-                    End If
-                End Using
-                Call FK01.FK01_Finalize()
-            End If
-        Catch ex As Exception
-            Dim stackFrame As System.Diagnostics.StackFrame = New System.Diagnostics.StackTrace().GetFrame(0)
-            strErrMsg = ex.Message & vbCrLf & vbCrLf & stackFrame.GetMethod().ToString()
-        Finally
-            If Not strErrMsg = "" Then
-                MessageBox.Show(strErrMsg, C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            End If
-            If isMutex Then
-                m_mutex.ReleaseMutex()
-            End If
-        End Try
+        PgStart(ProgramId, C_MSGBOX_TITLE, Function() New FRM_F01_001)
     End Sub
 End Module

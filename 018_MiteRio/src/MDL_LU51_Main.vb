@@ -9,7 +9,6 @@ Module MDL_LU51_Main
     Public Const C_MSGBOX_TITLE As String = "受注No別原価表"
     Public Const C_PG_ID As String = "LU51"
 
-    Private m_mutex As System.Threading.Mutex
     Public m_Joken As Joken
 
     ''' <summary>帳票（受注No別・受注行No別の合計表と明細表）</summary>
@@ -65,33 +64,10 @@ Module MDL_LU51_Main
 
     <STAThread()>
     Sub Main()
-        Dim strErrMsg As String = ""
-        Dim mutexFlg As Boolean = False
-        Try
-            ' 同じ場所の exe は１つだけ起動する（\ は名前の区切りになるので除く）
-            m_mutex = New System.Threading.Mutex(False, Replace(My.Application.Info.DirectoryPath & My.Application.Info.AssemblyName & ".exe", "\", ""))
-            If m_mutex.WaitOne(0, False) = False Then
-                MessageBox.Show("このアプリケーションを複数起動することはできません", C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Exit Sub
-            End If
-            mutexFlg = True
-
-            Application.EnableVisualStyles()
-            Application.SetCompatibleTextRenderingDefault(False)
-            FK01.gstrPgID = C_PG_ID
-            If FK01.FK01_Initialize(True, strErrMsg) <> 0 Then Exit Sub
-
-            OpenDialog()
-
-            FK01.FK01_Finalize()
-        Catch ex As Exception
-            strErrMsg = ex.Message & vbCrLf & vbCrLf & New StackTrace().GetFrame(0).GetMethod.ToString()
-        Finally
-            If strErrMsg <> "" Then
-                MessageBox.Show(strErrMsg, C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            End If
-            If mutexFlg Then m_mutex.ReleaseMutex()
-        End Try
+        PgStart(C_PG_ID, C_MSGBOX_TITLE, Nothing, Function(ByRef PO_ErrMsg As String)
+                                                      OpenDialog()
+                                                      Return 0
+                                                  End Function)
     End Sub
 
     ''' <summary>帳票画面の代わり：条件を用意して詳細設定を開き、返ってきた条件とプリンタを表示する</summary>

@@ -1,7 +1,4 @@
 using System;
-using System.Diagnostics;
-using System.IO;
-using System.Threading;
 using System.Windows.Forms;
 
 namespace MiteRio
@@ -11,60 +8,10 @@ namespace MiteRio
     {
         private const string C_MSGBOX_TITLE = "見積入力";
 
-        private static Mutex m_mutex;
-
         [STAThread]
         public static void Main()
         {
-            string strErrMsg = "";
-            bool isMutex = false;
-
-            try
-            {
-                // 同じ exe の多重起動を防ぐ（名前の "\" は名前空間の区切りになるので除く）
-                string appName = (Path.GetDirectoryName(Application.ExecutablePath) + Path.GetFileName(Application.ExecutablePath)).Replace("\\", "");
-                m_mutex = new Mutex(false, appName);
-                if (!m_mutex.WaitOne(0, false))
-                {
-                    MessageBox.Show("このアプリケーションを複数起動することはできません", C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning);
-                    return;
-                }
-                isMutex = true;
-
-                Application.EnableVisualStyles();
-                Application.SetCompatibleTextRenderingDefault(false);
-
-                FK01.gstrPgID = "D01";
-                if (FK01.FK01_Initialize(true, ref strErrMsg) != 0)
-                {
-                    return;
-                }
-
-                using (FRM_D01_001 frm = new FRM_D01_001())
-                {
-                    if (frm.DialogResult != DialogResult.Abort)
-                    {
-                        Application.Run(frm);
-                    }
-                }
-                FK01.FK01_Finalize();
-            }
-            catch (Exception ex)
-            {
-                StackFrame sf = new StackTrace().GetFrame(0);
-                strErrMsg = ex.Message + "\r\n\r\n" + sf.GetMethod().ToString();
-            }
-            finally
-            {
-                if (strErrMsg != "")
-                {
-                    MessageBox.Show(strErrMsg, C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning);
-                }
-                if (isMutex)
-                {
-                    m_mutex.ReleaseMutex();
-                }
-            }
+            MDL_PgStart.PgStart("D01", C_MSGBOX_TITLE, () => new FRM_D01_001());
         }
     }
 }

@@ -1,7 +1,4 @@
 using System;
-using System.Diagnostics;
-using System.IO;
-using System.Threading;
 using System.Windows.Forms;
 
 namespace MiteRio
@@ -13,9 +10,6 @@ namespace MiteRio
     {
         public const string C_MSGBOX_TITLE = "売上入力";
         public const string ProgramId = "D11";
-
-        private static Mutex m_mutex;
-
         /// <summary>複写の指定：元伝票の値（Old_）と、複写先の新伝票に使う値（New_）</summary>
         public struct typCopySetting
         {
@@ -46,59 +40,11 @@ namespace MiteRio
         /// <summary>複写ダイアログ（FRM_D11_002）が設定し、SubModeCopyAdd_2 が読む</summary>
         public static typCopySetting g_CopySetting;
 
+
         [STAThread]
         public static void Main()
         {
-            string strErrMsg = "";
-            bool isMutex = false;
-
-            try
-            {
-                // 同じ exe の多重起動を防ぐ（名前の "\" は名前空間の区切りになるので除く）
-                string appName = (Path.GetDirectoryName(Application.ExecutablePath) + Path.GetFileName(Application.ExecutablePath)).Replace("\\", "");
-                m_mutex = new Mutex(false, appName);
-                if (!m_mutex.WaitOne(0, false))
-                {
-                    MessageBox.Show("このアプリケーションを複数起動することはできません", C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning);
-                    Application.Exit();
-                    return;
-                }
-                isMutex = true;
-
-                Application.EnableVisualStyles();
-                Application.SetCompatibleTextRenderingDefault(false);
-
-                FK01.gstrPgID = ProgramId;
-                if (FK01.FK01_Initialize(true, ref strErrMsg) != 0)
-                {
-                    return;
-                }
-
-                using (FRM_D11_001 frm = new FRM_D11_001())
-                {
-                    if (frm.DialogResult != DialogResult.Abort)
-                    {
-                        Application.Run(frm);
-                    }
-                }
-                FK01.FK01_Finalize();
-            }
-            catch (Exception ex)
-            {
-                StackFrame sf = new StackTrace().GetFrame(0);
-                strErrMsg = ex.Message + "\r\n\r\n" + sf.GetMethod().ToString();
-            }
-            finally
-            {
-                if (strErrMsg != "")
-                {
-                    MessageBox.Show(strErrMsg, C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning);
-                }
-                if (isMutex)
-                {
-                    m_mutex.ReleaseMutex();
-                }
-            }
+            MDL_PgStart.PgStart(ProgramId, C_MSGBOX_TITLE, () => new FRM_D11_001());
         }
     }
 }

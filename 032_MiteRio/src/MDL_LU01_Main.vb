@@ -25,9 +25,6 @@ Module MDL_LU01_Main
     Public Const C_XLS_CONVERT_FILENM As String = "\FkHb_HenkanMacro.xlsm"
     Public Const C_XLS_CONVERT_MACRONM As String = "gSubConvert_FromVBReport"
 
-    ''' <summary>1つのみ起動制御</summary>
-    Private m_mutex As System.Threading.Mutex
-
     ''' <summary>検索・印刷・保存する条件</summary>
     Public m_Joken As MDL_LU01_001.Joken
 
@@ -43,39 +40,7 @@ Module MDL_LU01_Main
 
     <STAThread()>
     Public Sub Main()
-        Dim buf As String = ""
-        Dim hasMutex As Boolean = False
-
-        Try
-            m_mutex = New System.Threading.Mutex(False, Replace(My.Application.Info.DirectoryPath & My.Application.Info.AssemblyName & ".exe", "\", ""))
-            If m_mutex.WaitOne(0, False) = False Then
-                MessageBox.Show("このアプリケーションを複数起動することはできません", C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Exit Try
-            End If
-            hasMutex = True
-
-            Application.EnableVisualStyles()
-            Application.SetCompatibleTextRenderingDefault(False)
-
-            gstrPgID = C_PG_ID
-            If FK01_Initialize(True, buf) <> 0 Then Exit Try
-
-            Using oFRM As FRM_LU01_001 = New FRM_LU01_001()
-                '初期処理でエラーがあれば実行しない
-                If oFRM.DialogResult <> DialogResult.Abort Then
-                    Application.Run(oFRM)
-                End If
-            End Using
-
-            FK01_Finalize()
-        Catch ex As Exception
-            buf = ex.Message & vbCrLf & vbCrLf & New StackTrace().GetFrame(0).GetMethod().ToString()
-        Finally
-            If buf <> "" Then
-                MessageBox.Show(buf, C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            End If
-            If hasMutex Then m_mutex.ReleaseMutex()
-        End Try
+        PgStart(C_PG_ID, C_MSGBOX_TITLE, Function() New FRM_LU01_001)
     End Sub
 
 End Module

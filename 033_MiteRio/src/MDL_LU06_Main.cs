@@ -1,9 +1,6 @@
 using System;
-using System.Diagnostics;
-using System.IO;
 using System.Linq;
 using System.Text;
-using System.Threading;
 using System.Windows.Forms;
 
 namespace MiteRio
@@ -18,53 +15,14 @@ namespace MiteRio
 
         public static MDL_LU06_001.Joken m_Joken;
 
-        private static Mutex m_mutex;
-
         [STAThread]
         public static void Main()
         {
-            string strErrMsg = "";
-            bool isMutex = false;
-            try
-            {
-                // 同じ exe の多重起動を防ぐ（名前の "\" は名前空間の区切りになるので除く）
-                string appName = (Path.GetDirectoryName(Application.ExecutablePath) + Path.GetFileName(Application.ExecutablePath)).Replace("\\", "");
-                m_mutex = new Mutex(false, appName);
-                if (!m_mutex.WaitOne(0, false))
+            MDL_PgStart.PgStart("LU06", C_MSGBOX_TITLE, null, (ref string PO_ErrMsg) =>
                 {
-                    MessageBox.Show("このアプリケーションを複数起動することはできません", C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-                    return;
-                }
-                isMutex = true;
-
-                Application.EnableVisualStyles();
-                Application.SetCompatibleTextRenderingDefault(false);
-                FK01.gstrPgID = "LU06";
-                if (FK01.FK01_Initialize(true, ref strErrMsg) != 0)
-                {
-                    return;
-                }
-
-                OpenDialog();
-
-                FK01.FK01_Finalize();
-            }
-            catch (Exception ex)
-            {
-                StackFrame sf = new StackTrace().GetFrame(0);
-                strErrMsg = ex.Message + "\r\n\r\n" + sf.GetMethod().ToString();
-            }
-            finally
-            {
-                if (strErrMsg != "")
-                {
-                    MessageBox.Show(strErrMsg, C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-                }
-                if (isMutex)
-                {
-                    m_mutex.ReleaseMutex();
-                }
-            }
+                    OpenDialog();
+                    return 0;
+                });
         }
 
         /// <summary>帳票画面の代わり：条件を用意して条件指定を開き、返ってきた条件とプリンタを表示する</summary>

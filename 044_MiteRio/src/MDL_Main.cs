@@ -2,8 +2,6 @@ using System;
 using System.Data;
 using System.Data.SqlClient;
 using System.Diagnostics;
-using System.IO;
-using System.Threading;
 using System.Windows.Forms;
 
 namespace MiteRio
@@ -26,60 +24,10 @@ namespace MiteRio
         /// <summary>処理会社の選択で選ばれた会社：メニューを閉じた後、その会社で開き直す</summary>
         public static string m_strKaiCdNext = "";
 
-        private static Mutex m_mutex;
-
         [STAThread]
         public static void Main()
         {
-            string strErrMsg = "";
-            bool isMutex = false;
-
-            try
-            {
-                // 同じ exe の多重起動を防ぐ（名前の "\" は名前空間の区切りになるので除く）
-                string appName = (Path.GetDirectoryName(Application.ExecutablePath) + Path.GetFileName(Application.ExecutablePath)).Replace("\\", "");
-                m_mutex = new Mutex(false, appName);
-                if (!m_mutex.WaitOne(0, false))
-                {
-                    MessageBox.Show("このアプリケーションを複数起動することはできません", C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning);
-                    return;
-                }
-                isMutex = true;
-
-                Application.EnableVisualStyles();
-                Application.SetCompatibleTextRenderingDefault(false);
-
-                FK01.gstrPgID = "";
-                if (FK01.FK01_Initialize(true, ref strErrMsg) != 0 || FncReadLogin(ref strErrMsg) != 0)
-                {
-                    return;
-                }
-
-                using (frmSysMenu frm = new frmSysMenu())
-                {
-                    if (frm.DialogResult != DialogResult.Abort)
-                    {
-                        Application.Run(frm);
-                    }
-                }
-                FK01.FK01_Finalize();
-            }
-            catch (Exception ex)
-            {
-                StackFrame sf = new StackTrace().GetFrame(0);
-                strErrMsg = ex.Message + "\r\n\r\n" + sf.GetMethod().ToString();
-            }
-            finally
-            {
-                if (strErrMsg != "")
-                {
-                    MessageBox.Show(strErrMsg, C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning);
-                }
-                if (isMutex)
-                {
-                    m_mutex.ReleaseMutex();
-                }
-            }
+            MDL_PgStart.PgStart("", C_MSGBOX_TITLE, () => new frmSysMenu(), FncReadLogin);
 
             // 処理会社を選び直したときは、その会社でメインメニューを起動し直す
             if (m_strKaiCdNext != "")

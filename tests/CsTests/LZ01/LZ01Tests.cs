@@ -114,7 +114,7 @@ namespace MiteRio.Tests.LZ01
         /// <summary>Presses F10 (printing straight to the printer) and opens the printed book</summary>
         private static XLWorkbook Print(SlipScreen<FRM_LZ01_001> PI_Scr)
         {
-            string[] before = Directory.GetFiles(PrintDevice.PrintDir, C_TITLE + "_*");
+            string[] before = Directory.GetFiles(Directory.CreateDirectory(PrintDevice.PrintDir).FullName, C_TITLE + "_*");
             PI_Scr.Form.btnF10.PerformClick();
             Application.DoEvents();
             return new XLWorkbook(Directory.GetFiles(PrintDevice.PrintDir, C_TITLE + "_*").Except(before).Single());

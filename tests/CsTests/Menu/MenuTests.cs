@@ -150,7 +150,7 @@ namespace MiteRio.Tests.MainMenu
     public class MenuTests : IClassFixture<MenuData>, IDisposable
     {
         private readonly string m_PgID = FK01.gstrPgID, m_InpMan = FK01.gstrInpMan, m_Tanmatu = FK01.gstrTanmatu;
-        private readonly string m_TanmatuName = FK01.gstrTanmatuName, m_ExeDir = FK01.gstrExeDirNm, m_Dir = FK01.gstrDirNm;
+        private readonly string m_TanmatuName = FK01.gstrTanmatuName, m_ExeDir = FK01.gstrExeDirNm, m_Dir = FK01.gstrDirNm, m_PgIni = FK01.gstrMyPgIniFullPath;
         private readonly string m_Tmp = Path.Combine(Path.GetTempPath(), "miterio-menu-" + Guid.NewGuid().ToString("N"));
 
         public MenuTests(MenuData data)
@@ -169,6 +169,7 @@ namespace MiteRio.Tests.MainMenu
             FK01.gstrTanmatuName = m_TanmatuName;
             FK01.gstrExeDirNm = m_ExeDir;
             FK01.gstrDirNm = m_Dir;
+            FK01.gstrMyPgIniFullPath = m_PgIni;
             MDL_Main.m_strKaiCdNext = "";
             Directory.Delete(m_Tmp, true);
         }

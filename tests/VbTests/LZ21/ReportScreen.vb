@@ -164,7 +164,7 @@ Namespace LZ21
         ''' <summary>F10 printed without the preview: the file the printer wrote (named PI_Name_*).</summary>
         Public Function PrintF10(ByVal PI_Name As String) As String
             Ctl(Of CheckBox)("chkPreview").Checked = False
-            Dim before() As String = Directory.GetFiles(PrintDevice.PrintDir, PI_Name & "_*")
+            Dim before() As String = Directory.GetFiles(Directory.CreateDirectory(PrintDevice.PrintDir).FullName, PI_Name & "_*")
             Press(Keys.F10)
             Return Directory.GetFiles(PrintDevice.PrintDir, PI_Name & "_*").Except(before).Single()
         End Function

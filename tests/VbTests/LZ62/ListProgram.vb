@@ -129,7 +129,7 @@ Namespace LZ62
         ''' <summary>Presses F10 without preview and opens the printed book</summary>
         Public Shared Function Print(ByVal PI_Scr As ReportScreen, ByVal PI_Title As String) As XLWorkbook
             PI_Scr.Ctl(Of CheckBox)("chkPreview").Checked = False
-            Dim before() As String = Directory.GetFiles(PrintDevice.PrintDir, PI_Title & "_*")
+            Dim before() As String = Directory.GetFiles(Directory.CreateDirectory(PrintDevice.PrintDir).FullName, PI_Title & "_*")
             PI_Scr.Press(Keys.F10)
             Return New XLWorkbook(Directory.GetFiles(PrintDevice.PrintDir, PI_Title & "_*").Except(before).Single())
         End Function
