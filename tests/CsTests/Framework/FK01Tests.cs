@@ -27,8 +27,20 @@ namespace MiteRio.Tests.Framework
 			Assert.Equal(Convert.ToString(kaisya.Rows[0][0]).Trim(), FK01.gstrKaiRyk);
 			DataTable tanto = Rows("SELECT JIGYOU_CD FROM M29_TANTO WHERE TAN_CD = @p0 AND KAISYA_CD = @KAISYA_CD", FK01.gstrInpMan);
 			Assert.Equal(Convert.ToString(tanto.Rows[0][0]).Trim(), FK01.gstrInpJigyou);
-			Assert.Equal(Path.Combine(FK01.gstrExeDirNm, "FkHb_" + FK01.gstrPgID + ".ini"), FK01.gstrMyPgIniFullPath);
 			Assert.True(Directory.Exists(FK01.gstrMyTmpDirNm));
+			// The program's own settings file is named after the program that starts.
+			string pgId = FK01.gstrPgID, pgIni = FK01.gstrMyPgIniFullPath, msg = "";
+			FK01.gstrPgID = "ZT1";
+			try
+			{
+				Assert.Equal(0, FK01.FK01_Initialize(false, ref msg));
+				Assert.Equal(Path.Combine(FK01.gstrExeDirNm, "FkHb_ZT1.ini"), FK01.gstrMyPgIniFullPath);
+			}
+			finally
+			{
+				FK01.gstrPgID = pgId;
+				FK01.gstrMyPgIniFullPath = pgIni;
+			}
 		}
 
 		[Fact]
