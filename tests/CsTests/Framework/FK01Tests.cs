@@ -29,7 +29,7 @@ namespace MiteRio.Tests.Framework
 			Assert.Equal(Convert.ToString(tanto.Rows[0][0]).Trim(), FK01.gstrInpJigyou);
 			Assert.True(Directory.Exists(FK01.gstrMyTmpDirNm));
 			// The program's own settings file is named after the program that starts.
-			string pgId = FK01.gstrPgID, pgIni = FK01.gstrMyPgIniFullPath, msg = "";
+			string pgId = FK01.gstrPgID, pgIni = FK01.gstrMyPgIniFullPath, termId = FK01.gstrTanmatu, msg = "";
 			FK01.gstrPgID = "ZT1";
 			try
 			{
@@ -40,6 +40,7 @@ namespace MiteRio.Tests.Framework
 			{
 				FK01.gstrPgID = pgId;
 				FK01.gstrMyPgIniFullPath = pgIni;
+				FK01.gstrTanmatu = termId;
 			}
 		}
 

@@ -11,6 +11,8 @@ namespace MiteRio.Tests.Framework
 	/// </summary>
 	internal static class FrameworkDb
 	{
+		public const string C_TANMATU = "TTEST";
+
 		public static void StartSession()
 		{
 			if (FK01.gcnnMain != null)
@@ -22,6 +24,8 @@ namespace MiteRio.Tests.Framework
 			{
 				throw new InvalidOperationException(msg);
 			}
+			// The screens the tests open register on a terminal of their own, not on the users' one.
+			FK01.gstrTanmatu = C_TANMATU;
 		}
 
 		private static SqlParameter[] Prms(object[] PI_Values)

@@ -12,6 +12,8 @@ Namespace DataClasses
             If FK01.gcnnMain IsNot Nothing Then Exit Sub
             Dim msg As String = ""
             If FK01.FK01_Initialize(True, msg) <> 0 Then Throw New InvalidOperationException(msg)
+            ' The screens the tests open register on a terminal of their own, not on the users' one.
+            FK01.gstrTanmatu = "TTEST"
         End Sub
 
         ''' <summary>Keeps the values of the FK01 session fields named; the Action returned puts them back.</summary>

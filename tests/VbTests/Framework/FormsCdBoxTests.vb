@@ -8,10 +8,7 @@ Namespace Framework
     Public Class FormsCdBoxTests
 
         Private Shared Sub Exec(ByVal PI_Sql As String, ByVal ParamArray PI_Values() As Object)
-            If FK01.gcnnMain Is Nothing Then
-                Dim msg As String = ""
-                If FK01.FK01_Initialize(True, msg) <> 0 Then Throw New InvalidOperationException(msg)
-            End If
+            DataClasses.StartSession()
             Dim prms As New List(Of SqlParameter) From {New SqlParameter("@KAISYA_CD", FK01.gstrKaiCd)}
             For ii As Integer = 0 To PI_Values.Length - 1
                 prms.Add(New SqlParameter("@p" & ii, PI_Values(ii)))

@@ -19,6 +19,7 @@ Namespace LS01
 
         Private Const C_TITLE As String = "発注明細表"
         Private ReadOnly m_Pg As New ListProgram("LS01", C_TITLE)
+        Private ReadOnly m_TanmatuOld As String = FK01.gstrTanmatu
 
         Public Sub New()
             Cleanup()
@@ -38,7 +39,7 @@ Namespace LS01
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Cleanup()
-            FK01.gstrTanmatu = "T01"
+            FK01.gstrTanmatu = m_TanmatuOld
             m_Pg.Dispose()
         End Sub
 
