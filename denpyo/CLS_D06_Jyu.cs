@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
-using System.Diagnostics;
 using static MiteRio.DenRow;
 
 namespace MiteRio
@@ -123,11 +122,7 @@ namespace MiteRio
 
         public CLS_D06_Jyu(Com01 PI_Com01)
         {
-            if (PI_Com01 == null)
-            {
-                throw new ArgumentNullException("PI_Com01");
-            }
-            m_Com01 = PI_Com01;
+            m_Com01 = CheckCom01(PI_Com01);
         }
 
         /// <summary>
@@ -152,18 +147,12 @@ namespace MiteRio
                     " LEFT JOIN M29_TANTO AS TN ON TN.TAN_CD = D06.TAN_CD AND TN.KAISYA_CD = D06.KAISYA_CD " +
                     " LEFT JOIN M20_JIGYOUSYO AS JG ON JG.JIGYOU_CD = D06.JIGYOU_CD AND JG.KAISYA_CD = D06.KAISYA_CD " +
                     "WHERE D06.JYU_NO = @JYU_NO AND D06.KAISYA_CD = @KAISYA_CD";
-                DataSet ds = new DataSet();
-                Com01Def.Com01Err ret = m_Com01.ExecuteAdapter(sql, ref ds, "",
+                DataSet ds;
+                int ret = Read(m_Com01, sql, out ds, "受注伝票ヘッダ", ref PO_ErrMsg,
                     new SqlParameter("@JYU_NO", (PI_JyuNo ?? "").Trim()), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-                if (ret == Com01Def.Com01Err.Inv)
+                if (ret != 0)
                 {
-                    functionReturnValue = 15;
-                    return functionReturnValue;
-                }
-                if (ret != Com01Def.Com01Err.Ok)
-                {
-                    PO_ErrMsg = "受注伝票ヘッダの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
-                    return functionReturnValue;
+                    return ret;
                 }
                 DataRow hd = ds.Tables[0].Rows[0];
                 PO_JyuHd.KAISYA_CD = Str(hd, "KAISYA_CD");
@@ -223,12 +212,9 @@ namespace MiteRio
                     "  ON SY.JDATA_NO = D07.JDATA_NO AND SY.JMEI_SEQ = D07.JMEI_SEQ AND SY.KAISYA_CD = D07.KAISYA_CD " +
                     "WHERE D07.JDATA_NO = @JDATA_NO AND D07.KAISYA_CD = @KAISYA_CD " +
                     "ORDER BY D07.LINE_NO, D07.JMEI_SEQ";
-                ds = new DataSet();
-                ret = m_Com01.ExecuteAdapter(sql, ref ds, "",
-                    new SqlParameter("@JDATA_NO", PO_JyuHd.JDATA_NO), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-                if (ret != Com01Def.Com01Err.Ok && ret != Com01Def.Com01Err.Inv)
+                if (Read(m_Com01, sql, out ds, "受注伝票ボディ", ref PO_ErrMsg,
+                    new SqlParameter("@JDATA_NO", PO_JyuHd.JDATA_NO), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd)) == -255)
                 {
-                    PO_ErrMsg = "受注伝票ボディの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
                     return functionReturnValue;
                 }
                 foreach (DataRow r in ds.Tables[0].Rows)
@@ -287,8 +273,7 @@ namespace MiteRio
             }
             catch (Exception ex)
             {
-                StackFrame sf = new StackTrace().GetFrame(0);
-                PO_ErrMsg = ex.Message + "\r\n\r\n" + sf.GetMethod().ReflectedType.ToString() + "\r\n" + sf.GetMethod().Name;
+                PO_ErrMsg = ErrText(ex);
             }
             return functionReturnValue;
         }

@@ -2,8 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
-using System.Diagnostics;
-using System.Globalization;
 using static MiteRio.DenRow;
 
 namespace MiteRio
@@ -231,11 +229,7 @@ namespace MiteRio
 
         public CLS_D11_Uri(Com01 PI_Com01)
         {
-            if (PI_Com01 == null)
-            {
-                throw new ArgumentNullException("PI_Com01");
-            }
-            m_Com01 = PI_Com01;
+            m_Com01 = CheckCom01(PI_Com01);
             m_Joken.Initialize();
         }
 
@@ -301,28 +295,7 @@ namespace MiteRio
             PO_ErrMsg = "";
             try
             {
-                PI_Prms.Add(new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-                DataSet ds = new DataSet();
-                Com01Def.Com01Err ret = m_Com01.ExecuteAdapter(PI_Sql, ref ds, "", PI_Prms.ToArray());
-                if (ret == Com01Def.Com01Err.Inv)
-                {
-                    return 15;
-                }
-                if (ret != Com01Def.Com01Err.Ok)
-                {
-                    PO_ErrMsg = "売上データヘッダの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
-                    return -255;
-                }
-                foreach (DataRow r in ds.Tables[0].Rows)
-                {
-                    gtypUriHd hd = ToHd(r);
-                    if (!PI_HdOnly && ReadBd(ref hd, ref PO_ErrMsg) != 0)
-                    {
-                        return -255;
-                    }
-                    PO_List.Add(hd);
-                }
-                return 0;
+                return ReadList(m_Com01, PI_Sql, PI_Prms, "売上データヘッダ", ToHd, PI_HdOnly ? null : (ReadBody<gtypUriHd>)ReadBd, PO_List, ref PO_ErrMsg);
             }
             catch (Exception ex)
             {
@@ -381,11 +354,9 @@ namespace MiteRio
                 "  ON SY.JDATA_NO = D12.JDATA_NO AND SY.JMEI_SEQ = D12.JMEI_SEQ AND SY.KAISYA_CD = D12.KAISYA_CD " +
                 "WHERE D12.DATA_NO = @DATA_NO AND D12.KAISYA_CD = @KAISYA_CD " +
                 "ORDER BY D12.LINE_NO, D12.MEI_SEQ";
-            DataSet ds = new DataSet();
-            Com01Def.Com01Err ret = m_Com01.ExecuteAdapter(sql, ref ds, "", new SqlParameter("@DATA_NO", PO_Hd.DATA_NO), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-            if (ret != Com01Def.Com01Err.Ok && ret != Com01Def.Com01Err.Inv)
+            DataSet ds;
+            if (Read(m_Com01, sql, out ds, "売上データボディ", ref PO_ErrMsg, Key(PO_Hd.DATA_NO).ToArray()) == -255)
             {
-                PO_ErrMsg = "売上データボディの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
                 return -255;
             }
             foreach (DataRow r in ds.Tables[0].Rows)
@@ -524,7 +495,7 @@ namespace MiteRio
                 PI_HdStruct.CHG_YMD = PI_MntYmd;
                 PI_HdStruct.INPMAN = FK01.gstrInpMan;
                 List<SqlParameter> hv = HdValues(PI_HdStruct);
-                if (Exec(UpdateSql("D11_URI_HD", hv, "DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD", "TRK_YMD"), ref PO_ErrMsg, hv) != 0) return Fail(inTrans);
+                if (Exec(UpdateSql("D11_URI_HD", hv, "DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD", "TRK_YMD", false), ref PO_ErrMsg, hv) != 0) return Fail(inTrans);
                 int maxSeq = 0;
                 foreach (gtypUriBd b in PI_HdStruct.Bd) maxSeq = Math.Max(maxSeq, b.MEI_SEQ);
                 for (int i = 0; i < PI_HdStruct.Bd.Count; i++)
@@ -540,7 +511,7 @@ namespace MiteRio
                             break;
                         case enmKouSiji.Upd:
                             List<SqlParameter> uv = BdValues(PI_HdStruct, b, PI_MntYmd);
-                            if (Exec(UpdateSql("D12_URI_BD", uv, "DATA_NO = @DATA_NO AND MEI_SEQ = @MEI_SEQ AND KAISYA_CD = @KAISYA_CD", ""), ref PO_ErrMsg, uv) != 0) return Fail(inTrans);
+                            if (Exec(UpdateSql("D12_URI_BD", uv, "DATA_NO = @DATA_NO AND MEI_SEQ = @MEI_SEQ AND KAISYA_CD = @KAISYA_CD", "", true), ref PO_ErrMsg, uv) != 0) return Fail(inTrans);
                             break;
                         case enmKouSiji.Del:
                             List<SqlParameter> dv = Key(PI_HdStruct.DATA_NO);
@@ -564,12 +535,7 @@ namespace MiteRio
         /// <summary>ヘッダを WITH (UPDLOCK) で読み、更新カウンタを確かめて 1 進める。0、-100、-150、-255。</summary>
         private int Lock_D11_URI_HD(int PI_DataNo, int PI_OldCnter, ref string PO_ErrMsg)
         {
-            DataSet ds = new DataSet();
-            Com01Def.Com01Err r = m_Com01.ExecuteAdapter("SELECT CNTER FROM D11_URI_HD WITH (UPDLOCK) WHERE DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD", ref ds, "", Key(PI_DataNo).ToArray());
-            if (r == Com01Def.Com01Err.Inv) { PO_ErrMsg = "売上データが他で削除されています。"; return -150; }
-            if (r != Com01Def.Com01Err.Ok) { PO_ErrMsg = "売上データの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg; return -255; }
-            if (Convert.ToInt32(ds.Tables[0].Rows[0]["CNTER"]) != PI_OldCnter) { PO_ErrMsg = "売上データが他で変更されています。"; return -100; }
-            return Exec("UPDATE D11_URI_HD SET CNTER = CNTER + 1 WHERE DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD", ref PO_ErrMsg, Key(PI_DataNo));
+            return LockHd(m_Com01, "D11_URI_HD", PI_DataNo, PI_OldCnter, "売上データ", "", ref PO_ErrMsg);
         }
 
         /// <summary>履歴（運用設定で残すとき）：ヘッダとボディを履歴の表に写す</summary>
@@ -620,50 +586,9 @@ namespace MiteRio
             return Values(C_BD_COLS, v);
         }
 
-        private static List<SqlParameter> Values(string PI_Cols, object[] PI_Values)
-        {
-            string[] cols = PI_Cols.Split(',');
-            List<SqlParameter> lst = new List<SqlParameter>();
-            for (int i = 0; i < cols.Length; i++)
-            {
-                lst.Add(new SqlParameter("@" + cols[i].Trim(), PI_Values[i] ?? (object)DBNull.Value));
-            }
-            return lst;
-        }
-
-        private static string InsertSql(string PI_Table, List<SqlParameter> PI_Values)
-        {
-            List<string> cols = new List<string>();
-            foreach (SqlParameter p in PI_Values) cols.Add(p.ParameterName.Substring(1));
-            return "INSERT INTO " + PI_Table + " (" + string.Join(", ", cols) + ") VALUES (@" + string.Join(", @", cols) + ")";
-        }
-
-        /// <summary>キー（データNo・明細Seq・会社）、更新カウンタ、PI_Keep の列は変えない UPDATE</summary>
-        private static string UpdateSql(string PI_Table, List<SqlParameter> PI_Values, string PI_Where, string PI_Keep)
-        {
-            List<string> sets = new List<string>();
-            foreach (SqlParameter p in PI_Values)
-            {
-                string c = p.ParameterName.Substring(1);
-                if (c != "KAISYA_CD" && c != "DATA_NO" && c != "MEI_SEQ" && c != "CNTER" && c != PI_Keep) sets.Add(c + " = @" + c);
-            }
-            return "UPDATE " + PI_Table + " SET " + string.Join(", ", sets) + (PI_Table == "D12_URI_BD" ? ", CNTER = CNTER + 1" : "") + " WHERE " + PI_Where;
-        }
-
         private int Exec(string PI_Sql, ref string PO_ErrMsg, List<SqlParameter> PI_Params)
         {
-            int cnt = 0;
-            if (m_Com01.RunSql(PI_Sql, ref cnt, PI_Params.ToArray()) < 0)
-            {
-                PO_ErrMsg = "売上データの書き込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
-                return -255;
-            }
-            return 0;
-        }
-
-        private static List<SqlParameter> Key(int PI_DataNo)
-        {
-            return new List<SqlParameter> { new SqlParameter("@DATA_NO", PI_DataNo), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd) };
+            return DenRow.Exec(m_Com01, PI_Sql, "売上データ", ref PO_ErrMsg, PI_Params);
         }
 
         private int Fail(bool PI_InTrans)
@@ -673,19 +598,5 @@ namespace MiteRio
         }
 
         #endregion
-
-        private static string ErrText(Exception ex)
-        {
-            StackFrame sf = new StackTrace().GetFrame(1);
-            return ex.Message + "\r\n\r\n" + sf.GetMethod().ReflectedType.ToString() + "\r\n" + sf.GetMethod().Name;
-        }
-
-        private static string Ymd(DataRow r, string c) { object v = r[c]; return v is DBNull ? "" : Convert.ToDateTime(v).ToString("yyyy/MM/dd HH:mm:ss"); }
-
-        private static object ToDate(string s)
-        {
-            DateTime d;
-            return DateTime.TryParse(s ?? "", CultureInfo.InvariantCulture, DateTimeStyles.None, out d) ? (object)d : DBNull.Value;
-        }
     }
 }

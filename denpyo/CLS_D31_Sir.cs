@@ -2,8 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
-using System.Diagnostics;
-using System.Globalization;
+using static MiteRio.DenRow;
 
 namespace MiteRio
 {
@@ -155,11 +154,7 @@ namespace MiteRio
 
         public CLS_D31_Sir(Com01 PI_Com01)
         {
-            if (PI_Com01 == null)
-            {
-                throw new ArgumentNullException("PI_Com01");
-            }
-            m_Com01 = PI_Com01;
+            m_Com01 = CheckCom01(PI_Com01);
             m_Joken.Initialize();
         }
 
@@ -205,28 +200,7 @@ namespace MiteRio
             PO_ErrMsg = "";
             try
             {
-                PI_Prms.Add(new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-                DataSet ds = new DataSet();
-                Com01Def.Com01Err ret = m_Com01.ExecuteAdapter(PI_Sql, ref ds, "", PI_Prms.ToArray());
-                if (ret == Com01Def.Com01Err.Inv)
-                {
-                    return 15;
-                }
-                if (ret != Com01Def.Com01Err.Ok)
-                {
-                    PO_ErrMsg = "仕入データヘッダの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
-                    return -255;
-                }
-                foreach (DataRow r in ds.Tables[0].Rows)
-                {
-                    gtypSirHd hd = ToHd(r);
-                    if (!PI_HdOnly && ReadBd(ref hd, ref PO_ErrMsg) != 0)
-                    {
-                        return -255;
-                    }
-                    PO_List.Add(hd);
-                }
-                return 0;
+                return ReadList(m_Com01, PI_Sql, PI_Prms, "仕入データヘッダ", ToHd, PI_HdOnly ? null : (ReadBody<gtypSirHd>)ReadBd, PO_List, ref PO_ErrMsg);
             }
             catch (Exception ex)
             {
@@ -259,14 +233,13 @@ namespace MiteRio
         /// <summary>伝票のボディ（行No、明細Seq の順）を PO_Hd.Bd に読む</summary>
         private int ReadBd(ref gtypSirHd PO_Hd, ref string PO_ErrMsg)
         {
-            DataSet ds = new DataSet();
-            Com01Def.Com01Err ret = m_Com01.ExecuteAdapter(
+            DataSet ds;
+            if (Read(m_Com01,
                 "SELECT D32.*, ISNULL(DK.DENKU_RM, '') AS DENKU_RM FROM D32_SIR_BD AS D32 " +
                 "LEFT JOIN C06_DENKU AS DK ON DK.DENKU_CD = D32.DENKU_CD AND DK.KAISYA_CD = D32.KAISYA_CD " +
-                "WHERE D32.DATA_NO = @DATA_NO AND D32.KAISYA_CD = @KAISYA_CD ORDER BY D32.LINE_NO, D32.MEI_SEQ", ref ds, "", Key(PO_Hd.DATA_NO).ToArray());
-            if (ret != Com01Def.Com01Err.Ok && ret != Com01Def.Com01Err.Inv)
+                "WHERE D32.DATA_NO = @DATA_NO AND D32.KAISYA_CD = @KAISYA_CD ORDER BY D32.LINE_NO, D32.MEI_SEQ", out ds, "仕入データボディ", ref PO_ErrMsg,
+                Key(PO_Hd.DATA_NO).ToArray()) == -255)
             {
-                PO_ErrMsg = "仕入データボディの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
                 return -255;
             }
             foreach (DataRow r in ds.Tables[0].Rows)
@@ -409,7 +382,7 @@ namespace MiteRio
                 return ret;
             }
             List<SqlParameter> hv = HdValues(PI_Hd, PI_MntYmd);
-            if (Exec(UpdateSql("D31_SIR_HD", hv, "DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD"), ref PO_ErrMsg, hv) != 0)
+            if (Exec(UpdateSql("D31_SIR_HD", hv, "DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD", "TRK_YMD", false), ref PO_ErrMsg, hv) != 0)
             {
                 return -255;
             }
@@ -423,7 +396,7 @@ namespace MiteRio
                         if (Exec(InsertSql("D32_SIR_BD", bv), ref PO_ErrMsg, bv) != 0) return -255;
                         break;
                     case enmKouSiji.Upd:
-                        if (Exec(UpdateSql("D32_SIR_BD", bv, "DATA_NO = @DATA_NO AND MEI_SEQ = @MEI_SEQ AND KAISYA_CD = @KAISYA_CD"), ref PO_ErrMsg, bv) != 0) return -255;
+                        if (Exec(UpdateSql("D32_SIR_BD", bv, "DATA_NO = @DATA_NO AND MEI_SEQ = @MEI_SEQ AND KAISYA_CD = @KAISYA_CD", "TRK_YMD", true), ref PO_ErrMsg, bv) != 0) return -255;
                         break;
                     case enmKouSiji.Del:
                         List<SqlParameter> dv = Key(PI_Hd.DATA_NO);
@@ -454,24 +427,7 @@ namespace MiteRio
         /// <summary>ヘッダを WITH (UPDLOCK) で読み、更新カウンタを確かめて 1 進める。0、-100、-150、-255。</summary>
         private int Lock_D31_SIR_HD(int PI_DataNo, int PI_OldCnter, ref string PO_ErrMsg)
         {
-            DataSet ds = new DataSet();
-            Com01Def.Com01Err r = m_Com01.ExecuteAdapter("SELECT CNTER FROM D31_SIR_HD WITH (UPDLOCK) WHERE DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD", ref ds, "", Key(PI_DataNo).ToArray());
-            if (r == Com01Def.Com01Err.Inv)
-            {
-                PO_ErrMsg = "仕入データが他で削除されています。" + "\r\n" + "(仕入データヘッダ　データNo[" + PI_DataNo + "])";
-                return -150;
-            }
-            if (r != Com01Def.Com01Err.Ok)
-            {
-                PO_ErrMsg = "仕入データの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
-                return -255;
-            }
-            if (Convert.ToInt32(ds.Tables[0].Rows[0]["CNTER"]) != PI_OldCnter)
-            {
-                PO_ErrMsg = "仕入データが他で変更されています。" + "\r\n" + "(仕入データヘッダ　データNo[" + PI_DataNo + "])";
-                return -100;
-            }
-            return Exec("UPDATE D31_SIR_HD SET CNTER = CNTER + 1 WHERE DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD", ref PO_ErrMsg, Key(PI_DataNo));
+            return LockHd(m_Com01, "D31_SIR_HD", PI_DataNo, PI_OldCnter, "仕入データ", "\r\n" + "(仕入データヘッダ　データNo[" + PI_DataNo + "])", ref PO_ErrMsg);
         }
 
         private const string C_HD_COLS = "KAISYA_CD, DATA_NO, DEN_NO, SETL_YMD, MON_SIMYMD, DEN_YMD, HAIT_YMD, SIME_YMD, SIHSK_CD, SIRSK_CD, SIRSK_NM1, " +
@@ -500,68 +456,11 @@ namespace MiteRio
             return Values(C_BD_COLS, v);
         }
 
-        private static List<SqlParameter> Values(string PI_Cols, object[] PI_Values)
-        {
-            string[] cols = PI_Cols.Split(',');
-            List<SqlParameter> lst = new List<SqlParameter>();
-            for (int i = 0; i < cols.Length; i++)
-            {
-                lst.Add(new SqlParameter("@" + cols[i].Trim(), PI_Values[i] ?? (object)DBNull.Value));
-            }
-            return lst;
-        }
-
-        private static string InsertSql(string PI_Table, List<SqlParameter> PI_Values)
-        {
-            List<string> cols = new List<string>();
-            foreach (SqlParameter p in PI_Values) cols.Add(p.ParameterName.Substring(1));
-            return "INSERT INTO " + PI_Table + " (" + string.Join(", ", cols) + ") VALUES (@" + string.Join(", @", cols) + ")";
-        }
-
-        /// <summary>キー（会社・データNo・明細Seq）、登録日時、更新カウンタを変えない UPDATE（ボディは更新カウンタを 1 進める）</summary>
-        private static string UpdateSql(string PI_Table, List<SqlParameter> PI_Values, string PI_Where)
-        {
-            List<string> sets = new List<string>();
-            foreach (SqlParameter p in PI_Values)
-            {
-                string c = p.ParameterName.Substring(1);
-                if (c != "KAISYA_CD" && c != "DATA_NO" && c != "MEI_SEQ" && c != "CNTER" && c != "TRK_YMD") sets.Add(c + " = @" + c);
-            }
-            return "UPDATE " + PI_Table + " SET " + string.Join(", ", sets) + (PI_Table == "D32_SIR_BD" ? ", CNTER = CNTER + 1" : "") + " WHERE " + PI_Where;
-        }
-
         private int Exec(string PI_Sql, ref string PO_ErrMsg, List<SqlParameter> PI_Params)
         {
-            int cnt = 0;
-            if (m_Com01.RunSql(PI_Sql, ref cnt, PI_Params.ToArray()) < 0)
-            {
-                PO_ErrMsg = "仕入データの書き込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
-                return -255;
-            }
-            return 0;
-        }
-
-        private static List<SqlParameter> Key(int PI_DataNo)
-        {
-            return new List<SqlParameter> { new SqlParameter("@DATA_NO", PI_DataNo), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd) };
+            return DenRow.Exec(m_Com01, PI_Sql, "仕入データ", ref PO_ErrMsg, PI_Params);
         }
 
         #endregion
-
-        private static string ErrText(Exception ex)
-        {
-            StackFrame sf = new StackTrace().GetFrame(1);
-            return ex.Message + "\r\n\r\n" + sf.GetMethod().ReflectedType.ToString() + "\r\n" + sf.GetMethod().Name;
-        }
-
-        private static string Str(DataRow r, string c) { object v = r[c]; return v is DBNull ? "" : Convert.ToString(v).Trim(); }
-        private static decimal Dec(DataRow r, string c) { object v = r[c]; return v is DBNull ? 0m : Convert.ToDecimal(v); }
-        private static int Int(DataRow r, string c) { return (int)Dec(r, c); }
-
-        private static object ToDate(string s)
-        {
-            DateTime d;
-            return DateTime.TryParse(s ?? "", CultureInfo.InvariantCulture, DateTimeStyles.None, out d) ? (object)d : DBNull.Value;
-        }
     }
 }

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
-using System.Diagnostics;
 using static MiteRio.DenRow;
 
 namespace MiteRio
@@ -101,11 +100,7 @@ namespace MiteRio
 
         public CLS_D61_Prd(Com01 PI_Com01)
         {
-            if (PI_Com01 == null)
-            {
-                throw new ArgumentNullException("PI_Com01");
-            }
-            m_Com01 = PI_Com01;
+            m_Com01 = CheckCom01(PI_Com01);
         }
 
         /// <summary>
@@ -135,18 +130,12 @@ namespace MiteRio
                     " LEFT JOIN M52_HIN AS HN ON HN.HIN_CD = D61.KANSEIHIN_CD AND HN.KAISYA_CD = D61.KAISYA_CD " +
                     " LEFT JOIN D07_JYU_BD AS JB ON JB.JDATA_NO = D61.JDATA_NO AND JB.JMEI_SEQ = D61.JMEI_SEQ AND JB.KAISYA_CD = D61.KAISYA_CD " +
                     "WHERE D61.DEN_NO = @DEN_NO AND D61.KAISYA_CD = @KAISYA_CD";
-                DataSet ds = new DataSet();
-                Com01Def.Com01Err ret = m_Com01.ExecuteAdapter(sql, ref ds, "",
+                DataSet ds;
+                int ret = Read(m_Com01, sql, out ds, "商品振替データ", ref PO_ErrMsg,
                     new SqlParameter("@DEN_NO", PI_DenNo), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-                if (ret == Com01Def.Com01Err.Inv)
+                if (ret != 0)
                 {
-                    functionReturnValue = 15;
-                    return functionReturnValue;
-                }
-                if (ret != Com01Def.Com01Err.Ok)
-                {
-                    PO_ErrMsg = "商品振替データの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
-                    return functionReturnValue;
+                    return ret;
                 }
                 DataRow hd = ds.Tables[0].Rows[0];
                 PO_Hd.KAISYA_CD = Str(hd, "KAISYA_CD");
@@ -195,12 +184,9 @@ namespace MiteRio
                     " LEFT JOIN M50_SOUKO AS SO ON SO.SOUKO_CD = D62.SOUKO_CD AND SO.KAISYA_CD = D62.KAISYA_CD " +
                     "WHERE D62.DATA_NO = @DATA_NO AND D62.KAISYA_CD = @KAISYA_CD " +
                     "ORDER BY D62.LINE_NO, D62.MEI_SEQ";
-                ds = new DataSet();
-                ret = m_Com01.ExecuteAdapter(sql, ref ds, "",
-                    new SqlParameter("@DATA_NO", PO_Hd.DATA_NO), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-                if (ret != Com01Def.Com01Err.Ok && ret != Com01Def.Com01Err.Inv)
+                if (Read(m_Com01, sql, out ds, "商品振替明細データ", ref PO_ErrMsg,
+                    new SqlParameter("@DATA_NO", PO_Hd.DATA_NO), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd)) == -255)
                 {
-                    PO_ErrMsg = "商品振替明細データの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
                     return functionReturnValue;
                 }
                 foreach (DataRow r in ds.Tables[0].Rows)
@@ -234,8 +220,7 @@ namespace MiteRio
             }
             catch (Exception ex)
             {
-                StackFrame sf = new StackTrace().GetFrame(0);
-                PO_ErrMsg = ex.Message + "\r\n\r\n" + sf.GetMethod().ReflectedType.ToString() + "\r\n" + sf.GetMethod().Name;
+                PO_ErrMsg = ErrText(ex);
             }
             return functionReturnValue;
         }
