@@ -308,23 +308,10 @@ namespace MiteRio
         {
             gtypUriHd hd = new gtypUriHd();
             hd.Initialize();
-            hd.KAISYA_CD = Str(r, "KAISYA_CD"); hd.DATA_NO = Int(r, "DATA_NO"); hd.DEN_NO = Int(r, "DEN_NO");
-            hd.DEN_YMD = Str(r, "DEN_YMD"); hd.HAIT_YMD = Str(r, "HAIT_YMD"); hd.SIME_YMD = Str(r, "SIME_YMD");
-            hd.TOKSK_CD = Str(r, "TOKSK_CD"); hd.TOKSK_NM1 = Str(r, "TOKSK_NM1"); hd.TOKSK_NM2 = Str(r, "TOKSK_NM2");
-            hd.SEQSK_CD = Str(r, "SEQSK_CD"); hd.TOKSK_TNO = Str(r, "TOKSK_TNO"); hd.GOTANTOU = Str(r, "GOTANTOU");
-            hd.GENKAKE_FL = (FKDef.genmGenKakeFl)Int(r, "GENKAKE_FL"); hd.TAX_PROC_FL = (FKDef.genmTaxProcFl)Int(r, "TAX_PROC_FL");
-            hd.KEIJO_FL = (FKDef.genmKeijoFl)Int(r, "KEIJO_FL"); hd.TENSO_FL = (FKDef.genmTensoFl)Int(r, "TENSO_FL");
-            hd.CHECK_FL = Int(r, "CHECK_FL"); hd.DEN_FL = Int(r, "DEN_FL"); hd.SEIQ_FL = Int(r, "SEIQ_FL");
-            hd.JDATA_NO = Int(r, "JDATA_NO"); hd.JYU_NO = Str(r, "JYU_NO"); hd.TAN_CD = Str(r, "TAN_CD");
-            hd.BUKA_CD = Str(r, "BUKA_CD"); hd.JIGYOU_CD = Str(r, "JIGYOU_CD"); hd.KENMEI = Str(r, "KENMEI");
-            hd.TIKU_CD = Str(r, "TIKU_CD"); hd.NOUNYU_CD = Str(r, "NOUNYU_CD"); hd.NOUNYU_NM1 = Str(r, "NOUNYU_NM1");
-            hd.NOUNYU_NM2 = Str(r, "NOUNYU_NM2"); hd.POST_NO = Str(r, "POST_NO"); hd.ADR1 = Str(r, "ADR1"); hd.ADR2 = Str(r, "ADR2");
-            hd.TELNO = Str(r, "TELNO"); hd.FAXNO = Str(r, "FAXNO"); hd.TEKI_CD = Str(r, "TEKI_CD"); hd.TEKI_NM1 = Str(r, "TEKI_NM1");
-            hd.TEKI_NM2 = Str(r, "TEKI_NM2"); hd.MEMO = Str(r, "MEMO"); hd.TRK_YMD = Ymd(r, "TRK_YMD"); hd.MNT_YMD = Ymd(r, "MNT_YMD");
-            hd.CHG_YMD = Ymd(r, "CHG_YMD"); hd.INPMAN = Str(r, "INPMAN"); hd.CNTER = Int(r, "CNTER");
+            Fill(r, ref hd);
+            hd.TRK_YMD = Ymd(r, "TRK_YMD"); hd.MNT_YMD = Ymd(r, "MNT_YMD"); hd.CHG_YMD = Ymd(r, "CHG_YMD");
             hd.CNTER_Jyu = Int(r, "JYU_CNTER"); hd.CNTER_Tok = Int(r, "TOK_CNTER");
             hd.KNG_HSU_FL = (FKDef.genmKngHsuFl)Int(r, "TOK_KNG_HSU_FL"); hd.TAX_HSU_FL = (FKDef.genmTaxHsuFl)Int(r, "TOK_TAX_HSU_FL");
-            hd.TIKU_NM = Str(r, "TIKU_NM"); hd.TOKSK_RM = Str(r, "TOKSK_RM"); hd.TAN_RM = Str(r, "TAN_RM"); hd.JIGYOU_RM = Str(r, "JIGYOU_RM");
             return hd;
         }
 
@@ -363,25 +350,8 @@ namespace MiteRio
             {
                 gtypUriBd b = new gtypUriBd();
                 b.Initialize();
-                b.MEI_SEQ = Int(r, "MEI_SEQ"); b.LINE_NO = Int(r, "LINE_NO"); b.DENKU_CD = Str(r, "DENKU_CD"); b.DENKU_RM = Str(r, "DENKU_RM");
-                b.TANKA_UPD_FL = Int(r, "TANKA_UPD_FL"); b.JDATA_NO = Int(r, "JDATA_NO"); b.JYU_NO = Str(r, "JYU_NO");
-                b.JMEI_SEQ = Int(r, "JMEI_SEQ"); b.JLINE_NO = Int(r, "JLINE_NO"); b.CNTER_Jyu = Int(r, "JYU_CNTER");
-                b.SOUKO_CD = Str(r, "SOUKO_CD"); b.SOUKO_RM = Str(r, "SOUKO_RM"); b.Sou_JIGYOU_CD = Str(r, "SOU_JIGYOU_CD");
-                b.HIN_CD = Str(r, "HIN_CD"); b.HIN_NM1 = Str(r, "HIN_NM1"); b.KIKAKU = Str(r, "KIKAKU"); b.LOT_NO = Str(r, "LOT_NO");
-                b.LOT_RENBAN = Int(r, "LOT_RENBAN"); b.SELL_BY_YMD = Str(r, "SELL_BY_YMD"); b.HIN_SYU_CD = Str(r, "HIN_SYU_CD");
-                b.HIN_SYU_RM = Str(r, "HIN_SYU_RM"); b.HIN_SYU_BNR = (FKDef.genmHinSyuBnr)Int(r, "HIN_SYU_BNR");
-                b.TANKA_FL = (FKDef.genmTankaFl)Int(r, "TANKA_FL"); b.IRI_SUR = Dec(r, "IRI_SUR"); b.CASE_SUR = Dec(r, "CASE_SUR");
-                b.CASE_TANI_NM = Str(r, "CASE_TANI_NM"); b.SUR = Dec(r, "SUR"); b.JUR = Dec(r, "JUR"); b.TANI_NM = Str(r, "TANI_NM");
-                b.TANI_JUR = Dec(r, "HIN_TANI_JUR"); b.GENTANKA = Dec(r, "GENTANKA"); b.GEN_ZEIOFF = Dec(r, "GEN_ZEIOFF");
-                b.GENKA = b.GEN_ZEIOFF; b.GEN_ZEIOFF_MOTO = Dec(r, "GEN_ZEIOFF_MOTO"); b.TANKA = Dec(r, "TANKA"); b.KIN = Dec(r, "KIN");
-                b.IKKATUZEI = Dec(r, "IKKATUZEI"); b.KAZEI_CD = Str(r, "KAZEI_CD"); b.KAZEI_RM = Str(r, "KAZEI_RM");
-                b.ZEIRIT = (int)Dec(r, "ZEIRIT"); b.ZEIOFF = Dec(r, "ZEIOFF"); b.ZEI = Dec(r, "ZEI"); b.BIKOU = Str(r, "BIKOU");
-                b.BIKOU2 = Str(r, "BIKOU2"); b.CHECK_MK = Int(r, "CHECK_MK"); b.UGSF_FL = Int(r, "UGSF_FL"); b.CNTER = Int(r, "CNTER");
-                b.Hin_JIGYOU_CD = Str(r, "HIN_JIGYOU_CD"); b.Hin_LOT_FL = (FKDef.genmLotFl)Int(r, "HIN_LOT_FL");
-                b.Hin_JUR_HISSU_FL = (FKDef.genmJurHissuFl)Int(r, "HIN_JUR_HISSU_FL"); b.Hin_KAZEI_URICD = Str(r, "HIN_KAZEI_URICD");
-                b.Hin_HGEN_TNK_NUKI = Dec(r, "HIN_HGEN_TNK_NUKI"); b.Hin_TANI_JUR = Dec(r, "HIN_TANI_JUR"); b.Hin_JUR_TANI_NM = Str(r, "HIN_JUR_TANI_NM");
-                b.Hin_HIRI_SUR = Dec(r, "HIN_HIRI_SUR"); b.Hin_ZAIKO_YOUHI = (FKDef.genmZaikoYouhi)Int(r, "HIN_ZAIKO_YOUHI");
-                b.Hin_GENKA_HOU = (FKDef.genmGenkaHou)Int(r, "HIN_GENKA_HOU");
+                Fill(r, ref b);
+                b.CNTER_Jyu = Int(r, "JYU_CNTER"); b.TANI_JUR = Dec(r, "HIN_TANI_JUR"); b.GENKA = b.GEN_ZEIOFF;
                 b.SyukkaCnt_Other = Int(r, "SYUKKA_CNT"); b.SyukkaSur_Other = Dec(r, "SYUKKA_SUR"); b.SyukkaJur_Other = Dec(r, "SYUKKA_JUR");
                 b.SyukkaKin_Other = Dec(r, "SYUKKA_KIN"); b.JyuSur = Dec(r, "JYU_SUR"); b.JyuJur = Dec(r, "JYU_JUR"); b.JyuKin = Dec(r, "JYU_KIN");
                 PO_Hd.Bd.Add(b);

@@ -213,20 +213,8 @@ namespace MiteRio
         {
             gtypSirHd hd = new gtypSirHd();
             hd.Initialize();
-            hd.KAISYA_CD = Str(r, "KAISYA_CD"); hd.DATA_NO = Int(r, "DATA_NO"); hd.DEN_NO = Int(r, "DEN_NO");
-            hd.SETL_YMD = Str(r, "SETL_YMD"); hd.MON_SIMYMD = Str(r, "MON_SIMYMD"); hd.DEN_YMD = Str(r, "DEN_YMD");
-            hd.HAIT_YMD = Str(r, "HAIT_YMD"); hd.SIME_YMD = Str(r, "SIME_YMD"); hd.SIHSK_CD = Str(r, "SIHSK_CD");
-            hd.SIRSK_CD = Str(r, "SIRSK_CD"); hd.SIRSK_NM1 = Str(r, "SIRSK_NM1"); hd.SIRSK_NM2 = Str(r, "SIRSK_NM2");
-            hd.GENKAKE_FL = (FKDef.genmGenKakeFl)Int(r, "GENKAKE_FL"); hd.TAX_PROC_FL = (FKDef.genmTaxProcFl)Int(r, "TAX_PROC_FL");
-            hd.KEIJO_FL = (FKDef.genmKeijoFl)Int(r, "KEIJO_FL"); hd.TENSO_FL = (FKDef.genmTensoFl)Int(r, "TENSO_FL");
-            hd.SIH_FL = Int(r, "SIH_FL"); hd.DEN_FL = Int(r, "DEN_FL"); hd.TAN_CD = Str(r, "TAN_CD"); hd.BUKA_CD = Str(r, "BUKA_CD");
-            hd.JIGYOU_CD = Str(r, "JIGYOU_CD"); hd.TEKI_CD = Str(r, "TEKI_CD"); hd.TEKI_NM1 = Str(r, "TEKI_NM1"); hd.TEKI_NM2 = Str(r, "TEKI_NM2");
-            hd.MEMO = Str(r, "MEMO"); hd.SIR_DEN_TYPE_FL = (FKDef.genmSirDenTypeFl)Int(r, "SIR_DEN_TYPE_FL");
-            hd.SIR_DATA_NO = Int(r, "SIR_DATA_NO"); hd.SIR_DEN_NO = Int(r, "SIR_DEN_NO");
-            hd.HAIFU_MEI_SEQ = Str(r, "HAIFU_MEI_SEQ"); hd.HAIFU_MEI_KANZEI = Str(r, "HAIFU_MEI_KANZEI"); hd.HAIFU_MEI_KEIHI = Str(r, "HAIFU_MEI_KEIHI");
-            hd.HAIFU_SUMI_FL = Int(r, "HAIFU_SUMI_FL"); hd.INPMAN = Str(r, "INPMAN"); hd.CNTER = Int(r, "CNTER");
-            hd.SIRSK_RM = Str(r, "SIRSK_RM"); hd.KNG_HSU_FL = (FKDef.genmKngHsuFl)Int(r, "SIR_KNG_HSU_FL");
-            hd.TAX_HSU_FL = (FKDef.genmTaxHsuFl)Int(r, "SIR_TAX_HSU_FL"); hd.TAN_RM = Str(r, "TAN_RM"); hd.JIGYOU_RM = Str(r, "JIGYOU_RM");
+            Fill(r, ref hd);
+            hd.KNG_HSU_FL = (FKDef.genmKngHsuFl)Int(r, "SIR_KNG_HSU_FL"); hd.TAX_HSU_FL = (FKDef.genmTaxHsuFl)Int(r, "SIR_TAX_HSU_FL");
             return hd;
         }
 
@@ -246,14 +234,7 @@ namespace MiteRio
             {
                 gtypSirBd b = new gtypSirBd();
                 b.Initialize();
-                b.MEI_SEQ = Int(r, "MEI_SEQ"); b.LINE_NO = Int(r, "LINE_NO"); b.DENKU_CD = Str(r, "DENKU_CD"); b.DENKU_RM = Str(r, "DENKU_RM");
-                b.HIN_CD = Str(r, "HIN_CD"); b.HIN_NM1 = Str(r, "HIN_NM1"); b.KIKAKU = Str(r, "KIKAKU"); b.HIN_SYU_CD = Str(r, "HIN_SYU_CD");
-                b.LOT_NO = Str(r, "LOT_NO"); b.LOT_RENBAN = Int(r, "LOT_RENBAN"); b.SUR = Dec(r, "SUR"); b.JUR = Dec(r, "JUR");
-                b.TANKA = Dec(r, "TANKA"); b.KIN = Dec(r, "KIN"); b.ZEIOFF = Dec(r, "ZEIOFF"); b.KAZEI_CD = Str(r, "KAZEI_CD");
-                b.ZEIRIT = Int(r, "ZEIRIT"); b.ZEI = Dec(r, "ZEI"); b.IKKATUZEI = Dec(r, "IKKATUZEI"); b.KAIK_IKKATUZEI = Dec(r, "KAIK_IKKATUZEI");
-                b.MIHA_IKKATUZEI = Dec(r, "MIHA_IKKATUZEI"); b.HAIFU_KIN_KANZEI = Dec(r, "HAIFU_KIN_KANZEI");
-                b.HAIFU_KIN_SYOKEIHI = Dec(r, "HAIFU_KIN_SYOKEIHI"); b.HAIFU_TANKA = Dec(r, "HAIFU_TANKA"); b.INPMAN = Str(r, "INPMAN");
-                b.CNTER = Int(r, "CNTER");
+                Fill(r, ref b);
                 PO_Hd.Bd.Add(b);
             }
             return 0;

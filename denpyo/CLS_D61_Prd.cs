@@ -138,41 +138,7 @@ namespace MiteRio
                     return ret;
                 }
                 DataRow hd = ds.Tables[0].Rows[0];
-                PO_Hd.KAISYA_CD = Str(hd, "KAISYA_CD");
-                PO_Hd.DATA_NO = Int(hd, "DATA_NO");
-                PO_Hd.DEN_NO = Int(hd, "DEN_NO");
-                PO_Hd.DEN_YMD = Str(hd, "DEN_YMD");
-                PO_Hd.TAN_CD = Str(hd, "TAN_CD");
-                PO_Hd.TAN_RM = Str(hd, "TAN_RM");
-                PO_Hd.BUKA_CD = Str(hd, "BUKA_CD");
-                PO_Hd.JIGYOU_CD = Str(hd, "JIGYOU_CD");
-                PO_Hd.JIGYOU_RM = Str(hd, "JIGYOU_RM");
-                PO_Hd.KANSEIHIN_CD = Str(hd, "KANSEIHIN_CD");
-                PO_Hd.START_YMD = Str(hd, "START_YMD");
-                PO_Hd.END_YMD = Str(hd, "END_YMD");
-                PO_Hd.SOUKO_CD = Str(hd, "SOUKO_CD");
-                PO_Hd.SOUKO_RM = Str(hd, "SOUKO_RM");
-                PO_Hd.LOT_NO = Str(hd, "LOT_NO");
-                PO_Hd.LOT_RENBAN = Int(hd, "LOT_RENBAN");
-                PO_Hd.SELL_BY_YMD = Str(hd, "SELL_BY_YMD");
-                PO_Hd.KIKAKU = Str(hd, "KIKAKU");
-                PO_Hd.TANI_NM = Str(hd, "TANI_NM");
-                PO_Hd.JUR_TANI = Str(hd, "JUR_TANI");
-                PO_Hd.SUR = Dec(hd, "SUR");
-                PO_Hd.JUR = Dec(hd, "JUR");
-                PO_Hd.TANKA = Dec(hd, "TANKA");
-                PO_Hd.KIN = Dec(hd, "KIN");
-                PO_Hd.BIKOU = Str(hd, "BIKOU");
-                PO_Hd.MEMO = Str(hd, "MEMO");
-                PO_Hd.CNTER = Int(hd, "CNTER");
-                PO_Hd.JDATA_NO = Int(hd, "JDATA_NO");
-                PO_Hd.JMEI_SEQ = Int(hd, "JMEI_SEQ");
-                PO_Hd.JYU_NO = Str(hd, "JYU_NO");
-                PO_Hd.JLINE_NO = Int(hd, "JLINE_NO");
-                PO_Hd.JYU_NOUKI_YMD = Str(hd, "JYU_NOUKI_YMD");
-                PO_Hd.JYU_SUR = Dec(hd, "JYU_SUR");
-                PO_Hd.JYU_TANKA = Dec(hd, "JYU_TANKA");
-                PO_Hd.JYU_KIN = Dec(hd, "JYU_KIN");
+                Fill(hd, ref PO_Hd);
                 PO_Hd.LotUriCnt = Int(hd, "LOT_URI_CNT");
                 PO_Hd.LotNskCnt = Int(hd, "LOT_NSK_CNT");
                 PO_Hd.LotPrdCnt = Int(hd, "LOT_PRD_CNT");
@@ -192,27 +158,7 @@ namespace MiteRio
                 foreach (DataRow r in ds.Tables[0].Rows)
                 {
                     gtypPrdBd bd = new gtypPrdBd();
-                    bd.MEI_SEQ = Int(r, "MEI_SEQ");
-                    bd.LINE_NO = Int(r, "LINE_NO");
-                    bd.DENKU_CD = Str(r, "DENKU_CD");
-                    bd.DENKU_RM = Str(r, "DENKU_RM");
-                    bd.HIN_CD = Str(r, "HIN_CD");
-                    bd.HIN_NM1 = Str(r, "HIN_NM1");
-                    bd.KIKAKU = Str(r, "KIKAKU");
-                    bd.SOUKO_CD = Str(r, "SOUKO_CD");
-                    bd.SOUKO_RM = Str(r, "SOUKO_RM");
-                    bd.LOT_NO = Str(r, "LOT_NO");
-                    bd.LOT_RENBAN = Int(r, "LOT_RENBAN");
-                    bd.SELL_BY_YMD = Str(r, "SELL_BY_YMD");
-                    bd.KOUSEI_SUR = Dec(r, "KOUSEI_SUR");
-                    bd.SUR = Dec(r, "SUR");
-                    bd.TANI_NM = Str(r, "TANI_NM");
-                    bd.JUR = Dec(r, "JUR");
-                    bd.TANKA = Dec(r, "TANKA");
-                    bd.KIN = Dec(r, "KIN");
-                    bd.BIKOU = Str(r, "BIKOU");
-                    bd.BIKOU2 = Str(r, "BIKOU2");
-                    bd.CHECK_MK = Int(r, "CHECK_MK");
+                    Fill(r, ref bd);
                     PO_Hd.Bd.Add(bd);
                 }
 

@@ -4,6 +4,7 @@ using System.Data;
 using System.Data.SqlClient;
 using System.Diagnostics;
 using System.Globalization;
+using System.Reflection;
 
 namespace MiteRio
 {
@@ -31,6 +32,29 @@ namespace MiteRio
         internal static int Int(DataRow PI_Row, string PI_Col)
         {
             return (int)Dec(PI_Row, PI_Col);
+        }
+
+        /// <summary>
+        /// PO_Struct の公開フィールドのうち、行に同じ名前（大文字小文字は問わない）の列があるものに、フィールドの型
+        /// （文字・金額・整数・区分）で読んだその列の値を入れる。名前の違う列や別の読み方のフィールドは、この後で入れる。
+        /// </summary>
+        internal static void Fill<T>(DataRow PI_Row, ref T PO_Struct)
+        {
+            object o = PO_Struct;
+            foreach (FieldInfo f in typeof(T).GetFields(BindingFlags.Public | BindingFlags.Instance))
+            {
+                DataColumn c = PI_Row.Table.Columns[f.Name];
+                if (c == null)
+                {
+                    continue;
+                }
+                Type t = f.FieldType;
+                if (t == typeof(string)) f.SetValue(o, Str(PI_Row, c.ColumnName));
+                else if (t == typeof(decimal)) f.SetValue(o, Dec(PI_Row, c.ColumnName));
+                else if (t == typeof(int)) f.SetValue(o, Int(PI_Row, c.ColumnName));
+                else if (t.IsEnum) f.SetValue(o, Enum.ToObject(t, Int(PI_Row, c.ColumnName)));
+            }
+            PO_Struct = (T)o;
         }
 
         /// <summary>日時の列を yyyy/MM/dd HH:mm:ss の文字で（NULL は ""）</summary>
