@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
-using System.Diagnostics;
 using static MiteRio.DenRow;
 
 namespace MiteRio
@@ -123,11 +122,7 @@ namespace MiteRio
 
         public CLS_D06_Jyu(Com01 PI_Com01)
         {
-            if (PI_Com01 == null)
-            {
-                throw new ArgumentNullException("PI_Com01");
-            }
-            m_Com01 = PI_Com01;
+            m_Com01 = CheckCom01(PI_Com01);
         }
 
         /// <summary>
@@ -152,56 +147,18 @@ namespace MiteRio
                     " LEFT JOIN M29_TANTO AS TN ON TN.TAN_CD = D06.TAN_CD AND TN.KAISYA_CD = D06.KAISYA_CD " +
                     " LEFT JOIN M20_JIGYOUSYO AS JG ON JG.JIGYOU_CD = D06.JIGYOU_CD AND JG.KAISYA_CD = D06.KAISYA_CD " +
                     "WHERE D06.JYU_NO = @JYU_NO AND D06.KAISYA_CD = @KAISYA_CD";
-                DataSet ds = new DataSet();
-                Com01Def.Com01Err ret = m_Com01.ExecuteAdapter(sql, ref ds, "",
+                DataSet ds;
+                int ret = Read(m_Com01, sql, out ds, "受注伝票ヘッダ", ref PO_ErrMsg,
                     new SqlParameter("@JYU_NO", (PI_JyuNo ?? "").Trim()), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-                if (ret == Com01Def.Com01Err.Inv)
+                if (ret != 0)
                 {
-                    functionReturnValue = 15;
-                    return functionReturnValue;
-                }
-                if (ret != Com01Def.Com01Err.Ok)
-                {
-                    PO_ErrMsg = "受注伝票ヘッダの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
-                    return functionReturnValue;
+                    return ret;
                 }
                 DataRow hd = ds.Tables[0].Rows[0];
-                PO_JyuHd.KAISYA_CD = Str(hd, "KAISYA_CD");
-                PO_JyuHd.JDATA_NO = Int(hd, "JDATA_NO");
-                PO_JyuHd.JYU_NO = Str(hd, "JYU_NO");
-                PO_JyuHd.DEN_YMD = Str(hd, "DEN_YMD");
-                PO_JyuHd.TOKSK_CD = Str(hd, "TOKSK_CD");
-                PO_JyuHd.TOKSK_NM1 = Str(hd, "TOKSK_NM1");
-                PO_JyuHd.TOKSK_NM2 = Str(hd, "TOKSK_NM2");
-                PO_JyuHd.TOKSK_TNO = Str(hd, "TOKSK_TNO");
-                PO_JyuHd.GOTANTOU = Str(hd, "GOTANTOU");
-                PO_JyuHd.GENKAKE_FL = (FKDef.genmGenKakeFl)Int(hd, "GENKAKE_FL");
-                PO_JyuHd.TAX_PROC_FL = (FKDef.genmTaxProcFl)Int(hd, "TAX_PROC_FL");
-                PO_JyuHd.TAN_CD = Str(hd, "TAN_CD");
-                PO_JyuHd.BUKA_CD = Str(hd, "BUKA_CD");
-                PO_JyuHd.JIGYOU_CD = Str(hd, "JIGYOU_CD");
-                PO_JyuHd.KENMEI = Str(hd, "KENMEI");
-                PO_JyuHd.TIKU_CD = Str(hd, "TIKU_CD");
-                PO_JyuHd.NOUNYU_CD = Str(hd, "NOUNYU_CD");
-                PO_JyuHd.NOUNYU_NM1 = Str(hd, "NOUNYU_NM1");
-                PO_JyuHd.NOUNYU_NM2 = Str(hd, "NOUNYU_NM2");
-                PO_JyuHd.POST_NO = Str(hd, "POST_NO");
-                PO_JyuHd.ADR1 = Str(hd, "ADR1");
-                PO_JyuHd.ADR2 = Str(hd, "ADR2");
-                PO_JyuHd.TELNO = Str(hd, "TELNO");
-                PO_JyuHd.FAXNO = Str(hd, "FAXNO");
-                PO_JyuHd.TEKI_CD = Str(hd, "TEKI_CD");
-                PO_JyuHd.TEKI_NM1 = Str(hd, "TEKI_NM1");
-                PO_JyuHd.TEKI_NM2 = Str(hd, "TEKI_NM2");
-                PO_JyuHd.MEMO = Str(hd, "MEMO");
-                PO_JyuHd.CNTER = Int(hd, "CNTER");
+                Fill(hd, ref PO_JyuHd);
                 PO_JyuHd.KNG_HSU_FL = (FKDef.genmKngHsuFl)Int(hd, "TOK_KNG_HSU_FL");
                 PO_JyuHd.TAX_HSU_FL = (FKDef.genmTaxHsuFl)Int(hd, "TOK_TAX_HSU_FL");
                 PO_JyuHd.CNTER_Tok = Int(hd, "TOK_CNTER");
-                PO_JyuHd.TOKSK_RM = Str(hd, "TOKSK_RM");
-                PO_JyuHd.TIKU_NM = Str(hd, "TIKU_NM");
-                PO_JyuHd.TAN_RM = Str(hd, "TAN_RM");
-                PO_JyuHd.JIGYOU_RM = Str(hd, "JIGYOU_RM");
 
                 sql =
                     "SELECT D07.*, ISNULL(C06.DENKU_RM, '') AS DENKU_RM, ISNULL(SO.SOUKO_RM, '') AS SOUKO_RM, " +
@@ -223,59 +180,15 @@ namespace MiteRio
                     "  ON SY.JDATA_NO = D07.JDATA_NO AND SY.JMEI_SEQ = D07.JMEI_SEQ AND SY.KAISYA_CD = D07.KAISYA_CD " +
                     "WHERE D07.JDATA_NO = @JDATA_NO AND D07.KAISYA_CD = @KAISYA_CD " +
                     "ORDER BY D07.LINE_NO, D07.JMEI_SEQ";
-                ds = new DataSet();
-                ret = m_Com01.ExecuteAdapter(sql, ref ds, "",
-                    new SqlParameter("@JDATA_NO", PO_JyuHd.JDATA_NO), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-                if (ret != Com01Def.Com01Err.Ok && ret != Com01Def.Com01Err.Inv)
+                if (Read(m_Com01, sql, out ds, "受注伝票ボディ", ref PO_ErrMsg,
+                    new SqlParameter("@JDATA_NO", PO_JyuHd.JDATA_NO), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd)) == -255)
                 {
-                    PO_ErrMsg = "受注伝票ボディの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
                     return functionReturnValue;
                 }
                 foreach (DataRow r in ds.Tables[0].Rows)
                 {
                     gtypJyuBd bd = new gtypJyuBd();
-                    bd.JMEI_SEQ = Int(r, "JMEI_SEQ");
-                    bd.LINE_NO = Int(r, "LINE_NO");
-                    bd.DENKU_CD = Str(r, "DENKU_CD");
-                    bd.DENKU_RM = Str(r, "DENKU_RM");
-                    bd.SYUKKA_FL = (FKDef.genmSyukkaFl)Int(r, "SYUKKA_FL");
-                    bd.SOUKO_CD = Str(r, "SOUKO_CD");
-                    bd.SOUKO_RM = Str(r, "SOUKO_RM");
-                    bd.Sou_JIGYOU_CD = Str(r, "SOU_JIGYOU_CD");
-                    bd.HIN_CD = Str(r, "HIN_CD");
-                    bd.HIN_NM1 = Str(r, "HIN_NM1");
-                    bd.KIKAKU = Str(r, "KIKAKU");
-                    bd.LOT_NO = Str(r, "LOT_NO");
-                    bd.LOT_RENBAN = Int(r, "LOT_RENBAN");
-                    bd.SELL_BY_YMD = Str(r, "SELL_BY_YMD");
-                    bd.HIN_SYU_CD = Str(r, "HIN_SYU_CD");
-                    bd.HIN_SYU_RM = Str(r, "HIN_SYU_RM");
-                    bd.HIN_SYU_BNR = (FKDef.genmHinSyuBnr)Int(r, "HIN_SYU_BNR");
-                    bd.TANKA_FL = (FKDef.genmTankaFl)Int(r, "TANKA_FL");
-                    bd.IRI_SUR = Dec(r, "IRI_SUR");
-                    bd.CASE_SUR = Dec(r, "CASE_SUR");
-                    bd.CASE_TANI_NM = Str(r, "CASE_TANI_NM");
-                    bd.TANI_NM = Str(r, "TANI_NM");
-                    bd.SUR = Dec(r, "SUR");
-                    bd.JUR = Dec(r, "JUR");
-                    bd.GENTANKA = Dec(r, "GENTANKA");
-                    bd.GENKA = Dec(r, "GENKA");
-                    bd.TANKA = Dec(r, "TANKA");
-                    bd.KIN = Dec(r, "KIN");
-                    bd.KAZEI_CD = Str(r, "KAZEI_CD");
-                    bd.BIKOU = Str(r, "BIKOU");
-                    bd.BIKOU2 = Str(r, "BIKOU2");
-                    bd.CHECK_MK = Int(r, "CHECK_MK");
-                    bd.Hin_JIGYOU_CD = Str(r, "HIN_JIGYOU_CD");
-                    bd.Hin_LOT_FL = (FKDef.genmLotFl)Int(r, "HIN_LOT_FL");
-                    bd.Hin_JUR_HISSU_FL = (FKDef.genmJurHissuFl)Int(r, "HIN_JUR_HISSU_FL");
-                    bd.Hin_KAZEI_URICD = Str(r, "HIN_KAZEI_URICD");
-                    bd.Hin_HGEN_TNK_NUKI = Dec(r, "HIN_HGEN_TNK_NUKI");
-                    bd.Hin_TANI_JUR = Dec(r, "HIN_TANI_JUR");
-                    bd.Hin_JUR_TANI_NM = Str(r, "HIN_JUR_TANI_NM");
-                    bd.Hin_HIRI_SUR = Dec(r, "HIN_HIRI_SUR");
-                    bd.Hin_ZAIKO_YOUHI = (FKDef.genmZaikoYouhi)Int(r, "HIN_ZAIKO_YOUHI");
-                    bd.Hin_GENKA_HOU = (FKDef.genmGenkaHou)Int(r, "HIN_GENKA_HOU");
+                    Fill(r, ref bd);
                     bd.SyukkaCnt = Int(r, "SYUKKA_CNT");
                     bd.SyukkaSur = Dec(r, "SYUKKA_SUR");
                     bd.SyukkaJur = Dec(r, "SYUKKA_JUR");
@@ -287,8 +200,7 @@ namespace MiteRio
             }
             catch (Exception ex)
             {
-                StackFrame sf = new StackTrace().GetFrame(0);
-                PO_ErrMsg = ex.Message + "\r\n\r\n" + sf.GetMethod().ReflectedType.ToString() + "\r\n" + sf.GetMethod().Name;
+                PO_ErrMsg = ErrText(ex);
             }
             return functionReturnValue;
         }

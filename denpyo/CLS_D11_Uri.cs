@@ -2,8 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
-using System.Diagnostics;
-using System.Globalization;
 using static MiteRio.DenRow;
 
 namespace MiteRio
@@ -231,11 +229,7 @@ namespace MiteRio
 
         public CLS_D11_Uri(Com01 PI_Com01)
         {
-            if (PI_Com01 == null)
-            {
-                throw new ArgumentNullException("PI_Com01");
-            }
-            m_Com01 = PI_Com01;
+            m_Com01 = CheckCom01(PI_Com01);
             m_Joken.Initialize();
         }
 
@@ -301,28 +295,7 @@ namespace MiteRio
             PO_ErrMsg = "";
             try
             {
-                PI_Prms.Add(new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-                DataSet ds = new DataSet();
-                Com01Def.Com01Err ret = m_Com01.ExecuteAdapter(PI_Sql, ref ds, "", PI_Prms.ToArray());
-                if (ret == Com01Def.Com01Err.Inv)
-                {
-                    return 15;
-                }
-                if (ret != Com01Def.Com01Err.Ok)
-                {
-                    PO_ErrMsg = "売上データヘッダの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
-                    return -255;
-                }
-                foreach (DataRow r in ds.Tables[0].Rows)
-                {
-                    gtypUriHd hd = ToHd(r);
-                    if (!PI_HdOnly && ReadBd(ref hd, ref PO_ErrMsg) != 0)
-                    {
-                        return -255;
-                    }
-                    PO_List.Add(hd);
-                }
-                return 0;
+                return ReadList(m_Com01, PI_Sql, PI_Prms, "売上データヘッダ", ToHd, PI_HdOnly ? null : (ReadBody<gtypUriHd>)ReadBd, PO_List, ref PO_ErrMsg);
             }
             catch (Exception ex)
             {
@@ -335,23 +308,10 @@ namespace MiteRio
         {
             gtypUriHd hd = new gtypUriHd();
             hd.Initialize();
-            hd.KAISYA_CD = Str(r, "KAISYA_CD"); hd.DATA_NO = Int(r, "DATA_NO"); hd.DEN_NO = Int(r, "DEN_NO");
-            hd.DEN_YMD = Str(r, "DEN_YMD"); hd.HAIT_YMD = Str(r, "HAIT_YMD"); hd.SIME_YMD = Str(r, "SIME_YMD");
-            hd.TOKSK_CD = Str(r, "TOKSK_CD"); hd.TOKSK_NM1 = Str(r, "TOKSK_NM1"); hd.TOKSK_NM2 = Str(r, "TOKSK_NM2");
-            hd.SEQSK_CD = Str(r, "SEQSK_CD"); hd.TOKSK_TNO = Str(r, "TOKSK_TNO"); hd.GOTANTOU = Str(r, "GOTANTOU");
-            hd.GENKAKE_FL = (FKDef.genmGenKakeFl)Int(r, "GENKAKE_FL"); hd.TAX_PROC_FL = (FKDef.genmTaxProcFl)Int(r, "TAX_PROC_FL");
-            hd.KEIJO_FL = (FKDef.genmKeijoFl)Int(r, "KEIJO_FL"); hd.TENSO_FL = (FKDef.genmTensoFl)Int(r, "TENSO_FL");
-            hd.CHECK_FL = Int(r, "CHECK_FL"); hd.DEN_FL = Int(r, "DEN_FL"); hd.SEIQ_FL = Int(r, "SEIQ_FL");
-            hd.JDATA_NO = Int(r, "JDATA_NO"); hd.JYU_NO = Str(r, "JYU_NO"); hd.TAN_CD = Str(r, "TAN_CD");
-            hd.BUKA_CD = Str(r, "BUKA_CD"); hd.JIGYOU_CD = Str(r, "JIGYOU_CD"); hd.KENMEI = Str(r, "KENMEI");
-            hd.TIKU_CD = Str(r, "TIKU_CD"); hd.NOUNYU_CD = Str(r, "NOUNYU_CD"); hd.NOUNYU_NM1 = Str(r, "NOUNYU_NM1");
-            hd.NOUNYU_NM2 = Str(r, "NOUNYU_NM2"); hd.POST_NO = Str(r, "POST_NO"); hd.ADR1 = Str(r, "ADR1"); hd.ADR2 = Str(r, "ADR2");
-            hd.TELNO = Str(r, "TELNO"); hd.FAXNO = Str(r, "FAXNO"); hd.TEKI_CD = Str(r, "TEKI_CD"); hd.TEKI_NM1 = Str(r, "TEKI_NM1");
-            hd.TEKI_NM2 = Str(r, "TEKI_NM2"); hd.MEMO = Str(r, "MEMO"); hd.TRK_YMD = Ymd(r, "TRK_YMD"); hd.MNT_YMD = Ymd(r, "MNT_YMD");
-            hd.CHG_YMD = Ymd(r, "CHG_YMD"); hd.INPMAN = Str(r, "INPMAN"); hd.CNTER = Int(r, "CNTER");
+            Fill(r, ref hd);
+            hd.TRK_YMD = Ymd(r, "TRK_YMD"); hd.MNT_YMD = Ymd(r, "MNT_YMD"); hd.CHG_YMD = Ymd(r, "CHG_YMD");
             hd.CNTER_Jyu = Int(r, "JYU_CNTER"); hd.CNTER_Tok = Int(r, "TOK_CNTER");
             hd.KNG_HSU_FL = (FKDef.genmKngHsuFl)Int(r, "TOK_KNG_HSU_FL"); hd.TAX_HSU_FL = (FKDef.genmTaxHsuFl)Int(r, "TOK_TAX_HSU_FL");
-            hd.TIKU_NM = Str(r, "TIKU_NM"); hd.TOKSK_RM = Str(r, "TOKSK_RM"); hd.TAN_RM = Str(r, "TAN_RM"); hd.JIGYOU_RM = Str(r, "JIGYOU_RM");
             return hd;
         }
 
@@ -381,36 +341,17 @@ namespace MiteRio
                 "  ON SY.JDATA_NO = D12.JDATA_NO AND SY.JMEI_SEQ = D12.JMEI_SEQ AND SY.KAISYA_CD = D12.KAISYA_CD " +
                 "WHERE D12.DATA_NO = @DATA_NO AND D12.KAISYA_CD = @KAISYA_CD " +
                 "ORDER BY D12.LINE_NO, D12.MEI_SEQ";
-            DataSet ds = new DataSet();
-            Com01Def.Com01Err ret = m_Com01.ExecuteAdapter(sql, ref ds, "", new SqlParameter("@DATA_NO", PO_Hd.DATA_NO), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-            if (ret != Com01Def.Com01Err.Ok && ret != Com01Def.Com01Err.Inv)
+            DataSet ds;
+            if (Read(m_Com01, sql, out ds, "売上データボディ", ref PO_ErrMsg, Key(PO_Hd.DATA_NO).ToArray()) == -255)
             {
-                PO_ErrMsg = "売上データボディの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
                 return -255;
             }
             foreach (DataRow r in ds.Tables[0].Rows)
             {
                 gtypUriBd b = new gtypUriBd();
                 b.Initialize();
-                b.MEI_SEQ = Int(r, "MEI_SEQ"); b.LINE_NO = Int(r, "LINE_NO"); b.DENKU_CD = Str(r, "DENKU_CD"); b.DENKU_RM = Str(r, "DENKU_RM");
-                b.TANKA_UPD_FL = Int(r, "TANKA_UPD_FL"); b.JDATA_NO = Int(r, "JDATA_NO"); b.JYU_NO = Str(r, "JYU_NO");
-                b.JMEI_SEQ = Int(r, "JMEI_SEQ"); b.JLINE_NO = Int(r, "JLINE_NO"); b.CNTER_Jyu = Int(r, "JYU_CNTER");
-                b.SOUKO_CD = Str(r, "SOUKO_CD"); b.SOUKO_RM = Str(r, "SOUKO_RM"); b.Sou_JIGYOU_CD = Str(r, "SOU_JIGYOU_CD");
-                b.HIN_CD = Str(r, "HIN_CD"); b.HIN_NM1 = Str(r, "HIN_NM1"); b.KIKAKU = Str(r, "KIKAKU"); b.LOT_NO = Str(r, "LOT_NO");
-                b.LOT_RENBAN = Int(r, "LOT_RENBAN"); b.SELL_BY_YMD = Str(r, "SELL_BY_YMD"); b.HIN_SYU_CD = Str(r, "HIN_SYU_CD");
-                b.HIN_SYU_RM = Str(r, "HIN_SYU_RM"); b.HIN_SYU_BNR = (FKDef.genmHinSyuBnr)Int(r, "HIN_SYU_BNR");
-                b.TANKA_FL = (FKDef.genmTankaFl)Int(r, "TANKA_FL"); b.IRI_SUR = Dec(r, "IRI_SUR"); b.CASE_SUR = Dec(r, "CASE_SUR");
-                b.CASE_TANI_NM = Str(r, "CASE_TANI_NM"); b.SUR = Dec(r, "SUR"); b.JUR = Dec(r, "JUR"); b.TANI_NM = Str(r, "TANI_NM");
-                b.TANI_JUR = Dec(r, "HIN_TANI_JUR"); b.GENTANKA = Dec(r, "GENTANKA"); b.GEN_ZEIOFF = Dec(r, "GEN_ZEIOFF");
-                b.GENKA = b.GEN_ZEIOFF; b.GEN_ZEIOFF_MOTO = Dec(r, "GEN_ZEIOFF_MOTO"); b.TANKA = Dec(r, "TANKA"); b.KIN = Dec(r, "KIN");
-                b.IKKATUZEI = Dec(r, "IKKATUZEI"); b.KAZEI_CD = Str(r, "KAZEI_CD"); b.KAZEI_RM = Str(r, "KAZEI_RM");
-                b.ZEIRIT = (int)Dec(r, "ZEIRIT"); b.ZEIOFF = Dec(r, "ZEIOFF"); b.ZEI = Dec(r, "ZEI"); b.BIKOU = Str(r, "BIKOU");
-                b.BIKOU2 = Str(r, "BIKOU2"); b.CHECK_MK = Int(r, "CHECK_MK"); b.UGSF_FL = Int(r, "UGSF_FL"); b.CNTER = Int(r, "CNTER");
-                b.Hin_JIGYOU_CD = Str(r, "HIN_JIGYOU_CD"); b.Hin_LOT_FL = (FKDef.genmLotFl)Int(r, "HIN_LOT_FL");
-                b.Hin_JUR_HISSU_FL = (FKDef.genmJurHissuFl)Int(r, "HIN_JUR_HISSU_FL"); b.Hin_KAZEI_URICD = Str(r, "HIN_KAZEI_URICD");
-                b.Hin_HGEN_TNK_NUKI = Dec(r, "HIN_HGEN_TNK_NUKI"); b.Hin_TANI_JUR = Dec(r, "HIN_TANI_JUR"); b.Hin_JUR_TANI_NM = Str(r, "HIN_JUR_TANI_NM");
-                b.Hin_HIRI_SUR = Dec(r, "HIN_HIRI_SUR"); b.Hin_ZAIKO_YOUHI = (FKDef.genmZaikoYouhi)Int(r, "HIN_ZAIKO_YOUHI");
-                b.Hin_GENKA_HOU = (FKDef.genmGenkaHou)Int(r, "HIN_GENKA_HOU");
+                Fill(r, ref b);
+                b.CNTER_Jyu = Int(r, "JYU_CNTER"); b.TANI_JUR = Dec(r, "HIN_TANI_JUR"); b.GENKA = b.GEN_ZEIOFF;
                 b.SyukkaCnt_Other = Int(r, "SYUKKA_CNT"); b.SyukkaSur_Other = Dec(r, "SYUKKA_SUR"); b.SyukkaJur_Other = Dec(r, "SYUKKA_JUR");
                 b.SyukkaKin_Other = Dec(r, "SYUKKA_KIN"); b.JyuSur = Dec(r, "JYU_SUR"); b.JyuJur = Dec(r, "JYU_JUR"); b.JyuKin = Dec(r, "JYU_KIN");
                 PO_Hd.Bd.Add(b);
@@ -524,7 +465,7 @@ namespace MiteRio
                 PI_HdStruct.CHG_YMD = PI_MntYmd;
                 PI_HdStruct.INPMAN = FK01.gstrInpMan;
                 List<SqlParameter> hv = HdValues(PI_HdStruct);
-                if (Exec(UpdateSql("D11_URI_HD", hv, "DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD", "TRK_YMD"), ref PO_ErrMsg, hv) != 0) return Fail(inTrans);
+                if (Exec(UpdateSql("D11_URI_HD", hv, "DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD", "TRK_YMD", false), ref PO_ErrMsg, hv) != 0) return Fail(inTrans);
                 int maxSeq = 0;
                 foreach (gtypUriBd b in PI_HdStruct.Bd) maxSeq = Math.Max(maxSeq, b.MEI_SEQ);
                 for (int i = 0; i < PI_HdStruct.Bd.Count; i++)
@@ -540,7 +481,7 @@ namespace MiteRio
                             break;
                         case enmKouSiji.Upd:
                             List<SqlParameter> uv = BdValues(PI_HdStruct, b, PI_MntYmd);
-                            if (Exec(UpdateSql("D12_URI_BD", uv, "DATA_NO = @DATA_NO AND MEI_SEQ = @MEI_SEQ AND KAISYA_CD = @KAISYA_CD", ""), ref PO_ErrMsg, uv) != 0) return Fail(inTrans);
+                            if (Exec(UpdateSql("D12_URI_BD", uv, "DATA_NO = @DATA_NO AND MEI_SEQ = @MEI_SEQ AND KAISYA_CD = @KAISYA_CD", "", true), ref PO_ErrMsg, uv) != 0) return Fail(inTrans);
                             break;
                         case enmKouSiji.Del:
                             List<SqlParameter> dv = Key(PI_HdStruct.DATA_NO);
@@ -564,12 +505,7 @@ namespace MiteRio
         /// <summary>ヘッダを WITH (UPDLOCK) で読み、更新カウンタを確かめて 1 進める。0、-100、-150、-255。</summary>
         private int Lock_D11_URI_HD(int PI_DataNo, int PI_OldCnter, ref string PO_ErrMsg)
         {
-            DataSet ds = new DataSet();
-            Com01Def.Com01Err r = m_Com01.ExecuteAdapter("SELECT CNTER FROM D11_URI_HD WITH (UPDLOCK) WHERE DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD", ref ds, "", Key(PI_DataNo).ToArray());
-            if (r == Com01Def.Com01Err.Inv) { PO_ErrMsg = "売上データが他で削除されています。"; return -150; }
-            if (r != Com01Def.Com01Err.Ok) { PO_ErrMsg = "売上データの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg; return -255; }
-            if (Convert.ToInt32(ds.Tables[0].Rows[0]["CNTER"]) != PI_OldCnter) { PO_ErrMsg = "売上データが他で変更されています。"; return -100; }
-            return Exec("UPDATE D11_URI_HD SET CNTER = CNTER + 1 WHERE DATA_NO = @DATA_NO AND KAISYA_CD = @KAISYA_CD", ref PO_ErrMsg, Key(PI_DataNo));
+            return LockHd(m_Com01, "D11_URI_HD", PI_DataNo, PI_OldCnter, "売上データ", "", ref PO_ErrMsg);
         }
 
         /// <summary>履歴（運用設定で残すとき）：ヘッダとボディを履歴の表に写す</summary>
@@ -620,50 +556,9 @@ namespace MiteRio
             return Values(C_BD_COLS, v);
         }
 
-        private static List<SqlParameter> Values(string PI_Cols, object[] PI_Values)
-        {
-            string[] cols = PI_Cols.Split(',');
-            List<SqlParameter> lst = new List<SqlParameter>();
-            for (int i = 0; i < cols.Length; i++)
-            {
-                lst.Add(new SqlParameter("@" + cols[i].Trim(), PI_Values[i] ?? (object)DBNull.Value));
-            }
-            return lst;
-        }
-
-        private static string InsertSql(string PI_Table, List<SqlParameter> PI_Values)
-        {
-            List<string> cols = new List<string>();
-            foreach (SqlParameter p in PI_Values) cols.Add(p.ParameterName.Substring(1));
-            return "INSERT INTO " + PI_Table + " (" + string.Join(", ", cols) + ") VALUES (@" + string.Join(", @", cols) + ")";
-        }
-
-        /// <summary>キー（データNo・明細Seq・会社）、更新カウンタ、PI_Keep の列は変えない UPDATE</summary>
-        private static string UpdateSql(string PI_Table, List<SqlParameter> PI_Values, string PI_Where, string PI_Keep)
-        {
-            List<string> sets = new List<string>();
-            foreach (SqlParameter p in PI_Values)
-            {
-                string c = p.ParameterName.Substring(1);
-                if (c != "KAISYA_CD" && c != "DATA_NO" && c != "MEI_SEQ" && c != "CNTER" && c != PI_Keep) sets.Add(c + " = @" + c);
-            }
-            return "UPDATE " + PI_Table + " SET " + string.Join(", ", sets) + (PI_Table == "D12_URI_BD" ? ", CNTER = CNTER + 1" : "") + " WHERE " + PI_Where;
-        }
-
         private int Exec(string PI_Sql, ref string PO_ErrMsg, List<SqlParameter> PI_Params)
         {
-            int cnt = 0;
-            if (m_Com01.RunSql(PI_Sql, ref cnt, PI_Params.ToArray()) < 0)
-            {
-                PO_ErrMsg = "売上データの書き込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
-                return -255;
-            }
-            return 0;
-        }
-
-        private static List<SqlParameter> Key(int PI_DataNo)
-        {
-            return new List<SqlParameter> { new SqlParameter("@DATA_NO", PI_DataNo), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd) };
+            return DenRow.Exec(m_Com01, PI_Sql, "売上データ", ref PO_ErrMsg, PI_Params);
         }
 
         private int Fail(bool PI_InTrans)
@@ -673,19 +568,5 @@ namespace MiteRio
         }
 
         #endregion
-
-        private static string ErrText(Exception ex)
-        {
-            StackFrame sf = new StackTrace().GetFrame(1);
-            return ex.Message + "\r\n\r\n" + sf.GetMethod().ReflectedType.ToString() + "\r\n" + sf.GetMethod().Name;
-        }
-
-        private static string Ymd(DataRow r, string c) { object v = r[c]; return v is DBNull ? "" : Convert.ToDateTime(v).ToString("yyyy/MM/dd HH:mm:ss"); }
-
-        private static object ToDate(string s)
-        {
-            DateTime d;
-            return DateTime.TryParse(s ?? "", CultureInfo.InvariantCulture, DateTimeStyles.None, out d) ? (object)d : DBNull.Value;
-        }
     }
 }

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
-using System.Diagnostics;
 using static MiteRio.DenRow;
 
 namespace MiteRio
@@ -101,11 +100,7 @@ namespace MiteRio
 
         public CLS_D61_Prd(Com01 PI_Com01)
         {
-            if (PI_Com01 == null)
-            {
-                throw new ArgumentNullException("PI_Com01");
-            }
-            m_Com01 = PI_Com01;
+            m_Com01 = CheckCom01(PI_Com01);
         }
 
         /// <summary>
@@ -135,55 +130,15 @@ namespace MiteRio
                     " LEFT JOIN M52_HIN AS HN ON HN.HIN_CD = D61.KANSEIHIN_CD AND HN.KAISYA_CD = D61.KAISYA_CD " +
                     " LEFT JOIN D07_JYU_BD AS JB ON JB.JDATA_NO = D61.JDATA_NO AND JB.JMEI_SEQ = D61.JMEI_SEQ AND JB.KAISYA_CD = D61.KAISYA_CD " +
                     "WHERE D61.DEN_NO = @DEN_NO AND D61.KAISYA_CD = @KAISYA_CD";
-                DataSet ds = new DataSet();
-                Com01Def.Com01Err ret = m_Com01.ExecuteAdapter(sql, ref ds, "",
+                DataSet ds;
+                int ret = Read(m_Com01, sql, out ds, "商品振替データ", ref PO_ErrMsg,
                     new SqlParameter("@DEN_NO", PI_DenNo), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-                if (ret == Com01Def.Com01Err.Inv)
+                if (ret != 0)
                 {
-                    functionReturnValue = 15;
-                    return functionReturnValue;
-                }
-                if (ret != Com01Def.Com01Err.Ok)
-                {
-                    PO_ErrMsg = "商品振替データの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
-                    return functionReturnValue;
+                    return ret;
                 }
                 DataRow hd = ds.Tables[0].Rows[0];
-                PO_Hd.KAISYA_CD = Str(hd, "KAISYA_CD");
-                PO_Hd.DATA_NO = Int(hd, "DATA_NO");
-                PO_Hd.DEN_NO = Int(hd, "DEN_NO");
-                PO_Hd.DEN_YMD = Str(hd, "DEN_YMD");
-                PO_Hd.TAN_CD = Str(hd, "TAN_CD");
-                PO_Hd.TAN_RM = Str(hd, "TAN_RM");
-                PO_Hd.BUKA_CD = Str(hd, "BUKA_CD");
-                PO_Hd.JIGYOU_CD = Str(hd, "JIGYOU_CD");
-                PO_Hd.JIGYOU_RM = Str(hd, "JIGYOU_RM");
-                PO_Hd.KANSEIHIN_CD = Str(hd, "KANSEIHIN_CD");
-                PO_Hd.START_YMD = Str(hd, "START_YMD");
-                PO_Hd.END_YMD = Str(hd, "END_YMD");
-                PO_Hd.SOUKO_CD = Str(hd, "SOUKO_CD");
-                PO_Hd.SOUKO_RM = Str(hd, "SOUKO_RM");
-                PO_Hd.LOT_NO = Str(hd, "LOT_NO");
-                PO_Hd.LOT_RENBAN = Int(hd, "LOT_RENBAN");
-                PO_Hd.SELL_BY_YMD = Str(hd, "SELL_BY_YMD");
-                PO_Hd.KIKAKU = Str(hd, "KIKAKU");
-                PO_Hd.TANI_NM = Str(hd, "TANI_NM");
-                PO_Hd.JUR_TANI = Str(hd, "JUR_TANI");
-                PO_Hd.SUR = Dec(hd, "SUR");
-                PO_Hd.JUR = Dec(hd, "JUR");
-                PO_Hd.TANKA = Dec(hd, "TANKA");
-                PO_Hd.KIN = Dec(hd, "KIN");
-                PO_Hd.BIKOU = Str(hd, "BIKOU");
-                PO_Hd.MEMO = Str(hd, "MEMO");
-                PO_Hd.CNTER = Int(hd, "CNTER");
-                PO_Hd.JDATA_NO = Int(hd, "JDATA_NO");
-                PO_Hd.JMEI_SEQ = Int(hd, "JMEI_SEQ");
-                PO_Hd.JYU_NO = Str(hd, "JYU_NO");
-                PO_Hd.JLINE_NO = Int(hd, "JLINE_NO");
-                PO_Hd.JYU_NOUKI_YMD = Str(hd, "JYU_NOUKI_YMD");
-                PO_Hd.JYU_SUR = Dec(hd, "JYU_SUR");
-                PO_Hd.JYU_TANKA = Dec(hd, "JYU_TANKA");
-                PO_Hd.JYU_KIN = Dec(hd, "JYU_KIN");
+                Fill(hd, ref PO_Hd);
                 PO_Hd.LotUriCnt = Int(hd, "LOT_URI_CNT");
                 PO_Hd.LotNskCnt = Int(hd, "LOT_NSK_CNT");
                 PO_Hd.LotPrdCnt = Int(hd, "LOT_PRD_CNT");
@@ -195,38 +150,15 @@ namespace MiteRio
                     " LEFT JOIN M50_SOUKO AS SO ON SO.SOUKO_CD = D62.SOUKO_CD AND SO.KAISYA_CD = D62.KAISYA_CD " +
                     "WHERE D62.DATA_NO = @DATA_NO AND D62.KAISYA_CD = @KAISYA_CD " +
                     "ORDER BY D62.LINE_NO, D62.MEI_SEQ";
-                ds = new DataSet();
-                ret = m_Com01.ExecuteAdapter(sql, ref ds, "",
-                    new SqlParameter("@DATA_NO", PO_Hd.DATA_NO), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd));
-                if (ret != Com01Def.Com01Err.Ok && ret != Com01Def.Com01Err.Inv)
+                if (Read(m_Com01, sql, out ds, "商品振替明細データ", ref PO_ErrMsg,
+                    new SqlParameter("@DATA_NO", PO_Hd.DATA_NO), new SqlParameter("@KAISYA_CD", FK01.gstrKaiCd)) == -255)
                 {
-                    PO_ErrMsg = "商品振替明細データの読み込みに失敗しました。" + "\r\n" + m_Com01.ErrMsg;
                     return functionReturnValue;
                 }
                 foreach (DataRow r in ds.Tables[0].Rows)
                 {
                     gtypPrdBd bd = new gtypPrdBd();
-                    bd.MEI_SEQ = Int(r, "MEI_SEQ");
-                    bd.LINE_NO = Int(r, "LINE_NO");
-                    bd.DENKU_CD = Str(r, "DENKU_CD");
-                    bd.DENKU_RM = Str(r, "DENKU_RM");
-                    bd.HIN_CD = Str(r, "HIN_CD");
-                    bd.HIN_NM1 = Str(r, "HIN_NM1");
-                    bd.KIKAKU = Str(r, "KIKAKU");
-                    bd.SOUKO_CD = Str(r, "SOUKO_CD");
-                    bd.SOUKO_RM = Str(r, "SOUKO_RM");
-                    bd.LOT_NO = Str(r, "LOT_NO");
-                    bd.LOT_RENBAN = Int(r, "LOT_RENBAN");
-                    bd.SELL_BY_YMD = Str(r, "SELL_BY_YMD");
-                    bd.KOUSEI_SUR = Dec(r, "KOUSEI_SUR");
-                    bd.SUR = Dec(r, "SUR");
-                    bd.TANI_NM = Str(r, "TANI_NM");
-                    bd.JUR = Dec(r, "JUR");
-                    bd.TANKA = Dec(r, "TANKA");
-                    bd.KIN = Dec(r, "KIN");
-                    bd.BIKOU = Str(r, "BIKOU");
-                    bd.BIKOU2 = Str(r, "BIKOU2");
-                    bd.CHECK_MK = Int(r, "CHECK_MK");
+                    Fill(r, ref bd);
                     PO_Hd.Bd.Add(bd);
                 }
 
@@ -234,8 +166,7 @@ namespace MiteRio
             }
             catch (Exception ex)
             {
-                StackFrame sf = new StackTrace().GetFrame(0);
-                PO_ErrMsg = ex.Message + "\r\n\r\n" + sf.GetMethod().ReflectedType.ToString() + "\r\n" + sf.GetMethod().Name;
+                PO_ErrMsg = ErrText(ex);
             }
             return functionReturnValue;
         }
