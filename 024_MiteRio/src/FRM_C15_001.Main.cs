@@ -234,57 +234,10 @@ namespace MiteRio
     /// <summary>FkHb_C15 の起動</summary>
     public static class MDL_C15_Main
     {
-        private static Mutex m_mutex;
-
         [STAThread]
         public static void Main()
         {
-            string strErrMsg = "";
-            bool isMutex = false;
-            try
-            {
-                // 同じ exe の多重起動を防ぐ（名前の "\" は名前空間の区切りになるので除く）
-                string appName = (Path.GetDirectoryName(Application.ExecutablePath) + Path.GetFileName(Application.ExecutablePath)).Replace("\\", "");
-                m_mutex = new Mutex(false, appName);
-                if (!m_mutex.WaitOne(0, false))
-                {
-                    MessageBox.Show("このアプリケーションを複数起動することはできません", "運用設定", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-                    return;
-                }
-                isMutex = true;
-
-                Application.EnableVisualStyles();
-                Application.SetCompatibleTextRenderingDefault(false);
-                FK01.gstrPgID = "C15";
-                if (FK01.FK01_Initialize(true, ref strErrMsg) != 0)
-                {
-                    return;
-                }
-                using (FRM_C15_001 frm = new FRM_C15_001())
-                {
-                    if (frm.DialogResult != DialogResult.Abort)
-                    {
-                        Application.Run(frm);
-                    }
-                }
-                FK01.FK01_Finalize();
-            }
-            catch (Exception ex)
-            {
-                StackFrame sf = new StackTrace().GetFrame(0);
-                strErrMsg = ex.Message + "\r\n\r\n" + sf.GetMethod().ToString();
-            }
-            finally
-            {
-                if (strErrMsg != "")
-                {
-                    MessageBox.Show(strErrMsg, "運用設定", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-                }
-                if (isMutex)
-                {
-                    m_mutex.ReleaseMutex();
-                }
-            }
+            MDL_PgStart.PgStart("C15", "運用設定", () => new FRM_C15_001());
         }
     }
 }

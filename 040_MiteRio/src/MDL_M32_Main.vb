@@ -7,8 +7,6 @@ Module MDL_M32_Main
     Public Const C_MSGBOX_TITLE As String = "得意先登録"
     Public Const ProgramId As String = "M32"
 
-    Dim m_mutex As System.Threading.Mutex
-
     'データクラス
     Public m_clsToksk As CLS_M32_Toksk
     Public m_clsTokskBnr As CLS_M31_TokskBnr
@@ -45,46 +43,6 @@ Module MDL_M32_Main
     Public m_canUseSoufu As Boolean
 
     Sub Main()
-        Dim strErrMsg As String = ""
-        Dim isMutex As Boolean = False
-
-        Try
-            Dim appName As String
-            appName = Replace(My.Application.Info.DirectoryPath & My.Application.Info.AssemblyName & ".exe", "\", "")
-            m_mutex = New System.Threading.Mutex(False, appName)
-            If m_mutex.WaitOne(0, False) = False Then
-                MessageBox.Show("このアプリケーションを複数起動することはできません",
-                    C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                System.Windows.Forms.Application.Exit()
-            Else
-                isMutex = True
-
-                'VisualStylesを有効
-                Application.EnableVisualStyles()
-                Application.SetCompatibleTextRenderingDefault(False)
-
-                FK01.gstrPgID = ProgramId
-                If FK01.FK01_Initialize(True, strErrMsg) <> 0 Then
-                    Exit Sub
-                End If
-
-                Using frm As New CustomerEntryForm
-                    If Not (frm.DialogResult = DialogResult.Abort) Then
-                        System.Windows.Forms.Application.Run(frm)
-                    End If
-                End Using
-                Call FK01.FK01_Finalize()
-            End If
-        Catch ex As Exception
-            Dim stackFrame As System.Diagnostics.StackFrame = New System.Diagnostics.StackTrace().GetFrame(0)
-            strErrMsg = ex.Message & vbCrLf & vbCrLf & stackFrame.GetMethod().ToString()
-        Finally
-            If Not strErrMsg = "" Then
-                MessageBox.Show(strErrMsg, C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            End If
-            If isMutex Then
-                m_mutex.ReleaseMutex()
-            End If
-        End Try
+        PgStart(ProgramId, C_MSGBOX_TITLE, Function() New CustomerEntryForm)
     End Sub
 End Module
