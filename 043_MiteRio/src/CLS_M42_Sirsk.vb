@@ -8,14 +8,10 @@ Imports System.Text
 ''' False のときは呼び出し元のトランザクションの中で行う。変更の前後は MR42_SIRSK_LOG に残す。
 ''' </summary>
 Public Class CLS_M42_Sirsk
+    Inherits CLS_MstTorisk(Of CLS_M42_Sirsk.gtypSirsk)
 
-    Public m_Com01 As Com01
     ''' <summary>GetSirsk の検索条件（GetOneSirsk は自分のコードで書き換える）</summary>
     Public m_Joken As gtypSearch
-    ''' <summary>GetOneSirsk で読んだ仕入先</summary>
-    Public myData As gtypSirsk
-    ''' <summary>GetOneSirsk で読んだ仕入先の支払先（親）。自分が支払先のときは myData と同じ。</summary>
-    Public OyaData As gtypSirsk
 
     ''' <summary>INSERT・UPDATE で書く列（SIRSK_CD は UPDATE では書かない）</summary>
     Private Shared ReadOnly C_WRITE_COLS() As String = {
@@ -49,31 +45,14 @@ Public Class CLS_M42_Sirsk
         {"M64_SIHSK_ZAN", "SIHSK_CD", "支払先残高マスタ"}}
 
     Public Sub New(ByRef PI_Com01 As Com01)
-        If PI_Com01 Is Nothing Then
-            Throw New Exception("CLS_M42_Sirsk初期化エラー  PI_Com01がNothingです")
-        End If
-        m_Com01 = PI_Com01
+        MyBase.New(PI_Com01, "M42_SIRSK", "SIRSK", "SIHSK_CD", "仕入先", "支払先", C_WRITE_COLS, C_OTHER_COLS, C_USE_TBLS, C_OTHER_TBLS)
         m_Joken.Initialize()
-        myData.Initialize()
-        OyaData.Initialize()
     End Sub
 
 #Region "読込"
     ''' <summary>m_Joken に合う仕入先を PO_DataList に（コード順）</summary>
     Public Function GetSirsk(ByRef PO_DataList As List(Of gtypSirsk), ByRef PO_ErrMsg As String) As Integer
-        Dim FncVal As Integer = Com01Def.FNC_NG
-        Try
-            PO_ErrMsg = ""
-            If PO_DataList Is Nothing Then
-                PO_ErrMsg = "仕入先データを設定するリストがNothingです"
-                Exit Try
-            End If
-            FncVal = ReadStructs(m_Com01, Function(prms) FncMakeSqlRead(prms), AddressOf SetToStruct, "仕入先マスタ", PO_DataList, PO_ErrMsg)
-        Catch exp As Exception
-            FncVal = Com01Def.FNC_NG
-            PO_ErrMsg = ExpMsg(exp)
-        End Try
-        Return FncVal
+        Return GetList(PO_DataList, PO_ErrMsg)
     End Function
 
     ''' <summary>
@@ -82,39 +61,28 @@ Public Class CLS_M42_Sirsk
     ''' </summary>
     Public Function GetOneSirsk(ByVal PI_Cd As String, ByRef PO_ErrMsg As String,
                                 Optional ByRef PI_SiyoKbn As defFindSiyoKbn = defFindSiyoKbn.All) As Integer
-        Dim FncVal As Integer = Com01Def.FNC_NG
-        Try
-            PO_ErrMsg = ""
-            myData.Initialize()
-            OyaData.Initialize()
-            FncVal = ReadOne(PI_Cd, PI_SiyoKbn, myData, PO_ErrMsg)
-            If FncVal <> Com01Def.FNC_OK Then Exit Try
-
-            If myData.SIHSK_CD.Trim = "" OrElse myData.SIHSK_CD.Trim = myData.CD.Trim Then
-                OyaData = myData
-            ElseIf ReadOne(myData.SIHSK_CD, defFindSiyoKbn.All, OyaData, PO_ErrMsg) < 0 Then
-                FncVal = Com01Def.FNC_NG
-            End If
-        Catch exp As Exception
-            FncVal = Com01Def.FNC_NG
-            PO_ErrMsg = ExpMsg(exp)
-        End Try
-        Return FncVal
+        Return GetOne(PI_Cd, PO_ErrMsg, PI_SiyoKbn)
     End Function
 
-    Private Function ReadOne(ByVal PI_Cd As String, ByVal PI_SiyoKbn As defFindSiyoKbn, ByRef PO_Data As gtypSirsk, ByRef PO_ErrMsg As String) As Integer
+    Protected Overrides Sub SetJokenOne(ByVal PI_Cd As String, ByVal PI_SiyoKbn As defFindSiyoKbn)
         m_Joken.Initialize()
         m_Joken.Cd1 = PI_Cd
         m_Joken.Cd2 = PI_Cd
         m_Joken.SiyoKbn = PI_SiyoKbn
-        Dim lst As New List(Of gtypSirsk)
-        Dim FncVal As Integer = ReadStructs(m_Com01, Function(prms) FncMakeSqlRead(prms), AddressOf SetToStruct, "仕入先マスタ", lst, PO_ErrMsg)
-        If FncVal = Com01Def.FNC_OK Then PO_Data = lst(0)
-        Return FncVal
-    End Function
+    End Sub
+
+    Protected Overrides Sub InitStruct(ByRef PO_Struct As gtypSirsk)
+        PO_Struct.Initialize()
+    End Sub
+
+    Protected Overrides Sub GetKeys(ByRef PI_Struct As gtypSirsk, ByRef PO_Cd As String, ByRef PO_OyaCd As String, ByRef PO_Cnter As Integer)
+        PO_Cd = PI_Struct.CD
+        PO_OyaCd = PI_Struct.SIHSK_CD
+        PO_Cnter = PI_Struct.CNTER
+    End Sub
 
     ''' <summary>検索の SQL。条件の値は PO_Prms に入れる。</summary>
-    Private Function FncMakeSqlRead(ByRef PO_Prms As List(Of SqlParameter)) As String
+    Protected Overrides Function FncMakeSqlRead(ByRef PO_Prms As List(Of SqlParameter)) As String
         Dim sql As New StringBuilder
         sql.AppendLine("SELECT SK.*, ")
         sql.AppendLine(" ISNULL(JG.JIGYOU_RM, '') AS JIGYOU_RM, ISNULL(TN.TAN_RM, '') AS EIG_TNT_RM, ")
@@ -183,7 +151,7 @@ Public Class CLS_M42_Sirsk
         Return sql.ToString
     End Function
 
-    Private Sub SetToStruct(ByRef PI_Row As DataRow, ByRef PO_Struct As gtypSirsk)
+    Protected Overrides Sub SetToStruct(ByRef PI_Row As DataRow, ByRef PO_Struct As gtypSirsk)
         PO_Struct.Initialize()
         Dim r As DataRow = PI_Row
         With PO_Struct
@@ -234,7 +202,7 @@ Public Class CLS_M42_Sirsk
     End Sub
 
     ''' <summary>C_WRITE_COLS の値</summary>
-    Private Function WriteParams(ByRef PI_Struct As gtypSirsk) As List(Of SqlParameter)
+    Protected Overrides Function WriteParams(ByRef PI_Struct As gtypSirsk) As List(Of SqlParameter)
         Dim p As New List(Of SqlParameter)
         With PI_Struct
             For Each v As Object() In New Object()() {
@@ -322,96 +290,6 @@ Public Class CLS_M42_Sirsk
             add("", PO_ErrMsg)
         End Try
         Return lst
-    End Function
-
-    ''' <summary>大文字・小文字違いのコードの登録チェック。-100：大文字・小文字だけが違うコードが登録済み。</summary>
-    Public Function CheckCd_Lower(ByVal PI_Cd As String, ByRef PO_ErrMsg As String) As Integer
-        Return CheckOther("SELECT SIRSK_CD AS CD, SIRSK_RM AS RM FROM M42_SIRSK WHERE UPPER(SIRSK_CD) = UPPER(@CD) AND KAISYA_CD = @KAISYA_CD",
-                          PI_Cd, Nothing, PO_ErrMsg, True)
-    End Function
-
-    ''' <summary>支払先としての使用チェック。-100：他の仕入先の支払先（PO_Users にその仕入先）。</summary>
-    Public Function FncCheckOyaSiyo(ByVal PI_Cd As String, ByRef PO_Users As String, ByRef PO_ErrMsg As String) As Integer
-        Return CheckOther("SELECT SIRSK_CD AS CD, SIRSK_RM AS RM FROM M42_SIRSK WHERE SIHSK_CD = @CD AND SIRSK_CD <> @CD AND KAISYA_CD = @KAISYA_CD ORDER BY SIRSK_CD",
-                          PI_Cd, PO_Users, PO_ErrMsg)
-    End Function
-
-    ''' <summary>弥生補助の重複チェック。-100：他の仕入先（PO_Other）が使用中。</summary>
-    Public Function FncCheckYayoiHjo(ByVal PI_Cd As String, ByVal PI_Val As String, ByRef PO_Other As String, ByRef PO_ErrMsg As String) As Integer
-        Return CheckOther("SELECT SIRSK_CD AS CD, SIRSK_RM AS RM FROM M42_SIRSK WHERE YAYOI_HJO = @VAL AND SIRSK_CD <> @CD AND KAISYA_CD = @KAISYA_CD ORDER BY SIRSK_CD",
-                          PI_Cd, PO_Other, PO_ErrMsg, False, PI_Val)
-    End Function
-
-    ''' <summary>奉行取引先の重複チェック。-100：他の仕入先（PO_Other）が使用中。</summary>
-    Public Function FncCheckBugyoTorisk(ByVal PI_Cd As String, ByVal PI_Val As String, ByRef PO_Other As String, ByRef PO_ErrMsg As String) As Integer
-        Return CheckOther("SELECT SIRSK_CD AS CD, SIRSK_RM AS RM FROM M42_SIRSK WHERE BUGYO_TORISK = @VAL AND SIRSK_CD <> @CD AND KAISYA_CD = @KAISYA_CD ORDER BY SIRSK_CD",
-                          PI_Cd, PO_Other, PO_ErrMsg, False, PI_Val)
-    End Function
-
-    ''' <summary>大臣補助の重複チェック（前後の空白は比べない）。-100：他の仕入先（PO_Other）が使用中。</summary>
-    Public Function FncCheckDaijinHjo(ByVal PI_Cd As String, ByVal PI_Val As String, ByRef PO_Other As String, ByRef PO_ErrMsg As String) As Integer
-        Return CheckOther("SELECT SIRSK_CD AS CD, SIRSK_RM AS RM FROM M42_SIRSK WHERE LTRIM(RTRIM(DAIJIN_HJO)) = LTRIM(RTRIM(@VAL)) AND SIRSK_CD <> @CD AND KAISYA_CD = @KAISYA_CD ORDER BY SIRSK_CD",
-                          PI_Cd, PO_Other, PO_ErrMsg, False, PI_Val)
-    End Function
-
-    Private Function CheckOther(ByVal PI_Sql As String, ByVal PI_Cd As String, ByRef PO_Found As String, ByRef PO_ErrMsg As String,
-                                Optional ByVal PI_CaseOnly As Boolean = False, Optional ByVal PI_Val As String = "") As Integer
-        Return FindOther(m_Com01, PI_Sql, PI_Cd, PI_Val, PI_CaseOnly, "仕入先マスタ", PO_Found, PO_ErrMsg)
-    End Function
-#End Region
-
-#Region "追加・更新・削除"
-    ''' <summary>追加（CNTER 0）。履歴に追加を残す。</summary>
-    Public Function FncInsert(ByRef PI_Struct As gtypSirsk, ByRef PI_CanCommit As Boolean, ByRef PO_ErrMsg As String) As Integer
-        Return WriteRec(m_Com01, "M42_SIRSK", "SIRSK_CD", C_WRITE_COLS, WriteParams(PI_Struct), PI_Struct.CD, -1, True, PI_CanCommit,
-                        "仕入先マスタ　仕入先コード", AddressOf FncInsertRireki, AddressOf FncLockMyRec, PO_ErrMsg)
-    End Function
-
-    ''' <summary>
-    ''' 更新：行をロックして CNTER を比べ（違えば FNC_NG_PRCNT、ないときは FNC_NG_DELETE）、
-    ''' 更新前を履歴に、更新して CNTER + 1、更新後を履歴に。
-    ''' </summary>
-    Public Function FncUpdate(ByRef PI_Struct As gtypSirsk, ByRef PI_CanCommit As Boolean, ByRef PO_ErrMsg As String) As Integer
-        Return WriteRec(m_Com01, "M42_SIRSK", "SIRSK_CD", C_WRITE_COLS, WriteParams(PI_Struct), PI_Struct.CD, PI_Struct.CNTER, False, PI_CanCommit,
-                        "仕入先マスタ　仕入先コード", AddressOf FncInsertRireki, AddressOf FncLockMyRec, PO_ErrMsg)
-    End Function
-
-    ''' <summary>
-    ''' 削除：使用チェック（使用中は FNC_NG_USE）、ロック、削除前を履歴に、削除、関連マスタの削除。
-    ''' </summary>
-    Public Function FncDelete(ByVal PI_Cd As String, ByRef PI_CanCommit As Boolean, ByRef PO_ErrMsg As String) As Integer
-        Dim rtn As Integer = FncDeleteCheck(PI_Cd, PO_ErrMsg)
-        If rtn <> Com01Def.FNC_OK Then Return rtn
-        Return DeleteRec(m_Com01, "M42_SIRSK", "SIRSK_CD", C_OTHER_TBLS, PI_Cd, PI_CanCommit, "仕入先マスタ　仕入先コード",
-                         AddressOf FncInsertRireki, AddressOf FncLockMyRec, PO_ErrMsg)
-    End Function
-
-    ''' <summary>使用チェック：伝票・直送先、または他の仕入先の支払先に使われていれば FNC_NG_USE。</summary>
-    Public Function FncDeleteCheck(ByVal PI_Cd As String, ByRef PO_ErrMsg As String) As Integer
-        Dim rtn As Integer = UseCheck(m_Com01, C_USE_TBLS, PI_Cd, "この仕入先", "仕入先コード", PO_ErrMsg)
-        If rtn <> Com01Def.FNC_OK Then Return rtn
-        Dim users As String = ""
-        rtn = FncCheckOyaSiyo(PI_Cd, users, PO_ErrMsg)
-        If rtn = -100 Then
-            PO_ErrMsg = "この仕入先は他の仕入先の支払先に指定されているため削除できません(仕入先コード[" & PI_Cd & "])" & vbCrLf & users
-            Return Com01Def.FNC_NG_USE
-        End If
-        Return rtn
-    End Function
-
-    ''' <summary>
-    ''' 自レコードをロックする（呼び出し元のトランザクションの中で）。PI_OldCnter が -1 でなければ CNTER を比べる。
-    ''' 戻り値 FNC_OK、CNTER 違い FNC_NG_PRCNT、なし FNC_NG_DELETE、異常 FNC_NG。
-    ''' </summary>
-    Public Function FncLockMyRec(ByVal PI_Cd As String, ByRef PO_ErrMsg As String, Optional ByVal PI_OldCnter As Integer = -1) As Integer
-        Return LockRec(m_Com01, "M42_SIRSK", "SIRSK_CD", PI_Cd, PI_OldCnter, "仕入先マスタ　仕入先コード", PO_ErrMsg)
-    End Function
-
-    ''' <summary>履歴：M42_SIRSK の今の行を MR42_SIRSK_LOG に写す。</summary>
-    Private Function FncInsertRireki(ByVal PI_Cd As String, ByVal PI_LogKbn As defLogFl, ByVal PI_NewCnter As Integer, ByRef PO_ErrMsg As String) As Integer
-        Dim cols As New List(Of String)(C_WRITE_COLS)
-        cols.AddRange(C_OTHER_COLS)
-        Return InsertRireki(m_Com01, "M42_SIRSK", "MR42_SIRSK_LOG", "SIRSK_CD", cols, PI_Cd, PI_LogKbn, PI_NewCnter, "仕入先マスタ履歴　仕入先コード", PO_ErrMsg)
     End Function
 #End Region
 
