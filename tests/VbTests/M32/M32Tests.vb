@@ -2,6 +2,8 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports Xunit
 Imports MiteRio.Tests.DataClasses
+Imports MiteRio.Tests.Masters
+Imports M32Screen = MiteRio.Tests.Framework.MasterScreen(Of MiteRio.CustomerEntryForm)
 
 Namespace M32
 
@@ -15,15 +17,15 @@ Namespace M32
     ''' added by the tests start with T32.
     ''' </summary>
     Public Class M32Tests
-        Implements IDisposable
+        Inherits MasterTestsBase
 
-        Private ReadOnly m_Ini As String = Path.Combine(Path.GetTempPath(), "M32Tests_" & Guid.NewGuid().ToString("N") & ".ini")
-        Private ReadOnly m_IniOld As String = FK01.gstrMyPgIniFullPath
-        Private ReadOnly m_PgIdOld As String = FK01.gstrPgID
+        Private ReadOnly m_Cases As New PartnerMasterCases(Of CustomerEntryForm) With {
+            .Open = AddressOf Open, .Pfx = "T32", .Tbl = "M32_TOKSK", .Head = "TOKSK", .OyaCol = "SEQSK_CD", .Nm = "得意先", .OyaNm = "請求先",
+            .DetailPanel = "_detailPanel", .NewCdBox = "txtNewTokskCd",
+            .ColTanto = 18, .ColOyaFl = 23, .ColOyaCd = 24, .ColSime = 27, .ColSimeYmd1 = 30, .ColKaisyuCd1 = 31, .ColLast = 115}
 
         Public Sub New()
-            StartSession()
-            Cleanup()
+            MyBase.New("M32")
             Exec("INSERT INTO M20_JIGYOUSYO (KAISYA_CD, JIGYOU_CD, JIGYOU_RM) VALUES (@KAISYA_CD, 'T32', N'本社T')")
             Exec("INSERT INTO M29_TANTO (KAISYA_CD, TAN_CD, TAN_NM, TAN_RM, SIYO_KBN) VALUES (@KAISYA_CD, 'T3201', N'田中一郎', N'田中', 1)")
             Exec("INSERT INTO M23_KAISYU (KAISYA_CD, KAISYU_CD, GYO_NO, KAISYU_NM, KAISYU_SYU_FL_1) VALUES " &
@@ -35,14 +37,7 @@ Namespace M32
                  "(@KAISYA_CD, 'T32A', '20260120', '20260228', 'T3201', 125000)")
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-            FK01.gstrMyPgIniFullPath = m_IniOld
-            FK01.gstrPgID = m_PgIdOld
-            If File.Exists(m_Ini) Then File.Delete(m_Ini)
-            Cleanup()
-        End Sub
-
-        Private Sub Cleanup()
+        Protected Overrides Sub Cleanup()
             For Each tbl As String In New String() {"M32_TOKSK", "MR32_TOKSK_LOG"}
                 Exec("DELETE FROM " & tbl & " WHERE TOKSK_CD LIKE 'T32%' AND KAISYA_CD = @KAISYA_CD")
             Next
@@ -63,21 +58,13 @@ Namespace M32
         End Sub
 
         Private Function Toksk(ByVal PI_Cd As String, ByVal PI_Col As String) As Object
-            Dim tbl As DataTable = Rows("SELECT " & PI_Col & " FROM M32_TOKSK WHERE TOKSK_CD = @p0 AND KAISYA_CD = @KAISYA_CD", PI_Cd)
-            Return If(tbl.Rows.Count = 0, Nothing, tbl.Rows(0)(0))
+            Return m_Cases.Mst(PI_Cd, PI_Col)
         End Function
 
+        ''' <summary>The customer registration screen (CustomerEntryForm, ini section FRM_M32_001); codes in column 2.</summary>
         Private Function Open() As M32Screen
-            Return New M32Screen(m_Ini)
+            Return New M32Screen("M32", m_Ini, 2)
         End Function
-
-        ''' <summary>The list view searched for codes containing T32</summary>
-        Private Shared Sub SearchT32(ByVal PI_Scr As M32Screen)
-            If PI_Scr.Ctl(Of Panel)("_detailPanel").Visible Then PI_Scr.Press(Keys.F8)
-            PI_Scr.Ctl(Of RadioButton)("radSearchCd").Checked = True
-            PI_Scr.Ctl(Of Control)("txtJoken").Text = "T32"
-            PI_Scr.Press(Keys.F1)
-        End Sub
 
         <Fact>
         Public Sub StartsInTheDetailViewAndLoadsACustomerByItsCode()
@@ -105,14 +92,7 @@ Namespace M32
         <Fact>
         Public Sub F1SearchListsTheCustomersOfTheConditions()
             Using scr As M32Screen = Open()
-                scr.Ctl(Of CheckBox)("chkFindSimeSyu").Checked = False
-                SearchT32(scr)
-
-                Assert.True(scr.RowOf("T32A") >= 0)
-                Assert.True(scr.RowOf("T32B") >= 0)
-                Assert.Equal(-1, scr.RowOf("T32C"))
-                Dim rowA As Integer = scr.RowOf("T32A")
-                Assert.Equal("青山商事T", scr.Cell(rowA, 3))
+                Dim rowA As Integer = m_Cases.SearchWithoutWeekly(scr)
                 Assert.Equal("月締 締１=20日締め 回収方法:T3201", scr.Cell(rowA, 27))
                 Assert.Equal("使用する", scr.Cell(rowA, 23))
                 Assert.Equal("田中", scr.Cell(rowA, 19))
@@ -136,75 +116,18 @@ Namespace M32
 
         <Fact>
         Public Sub F5SavesTheListsAddedChangedAndDeletedRowsWithTheirHistory()
-            Using scr As M32Screen = Open()
-                SearchT32(scr)
-                scr.EditCell(scr.RowOf("T32A"), 3, "青山商事T2")
-                scr.Sheet.Cells(scr.RowOf("T32C"), 1).Value = True
-
-                ' A new customer on the blank last row billed to T32A takes T32A's closing.
-                Dim r As Integer = scr.Sheet.RowCount - 1
-                scr.EditCell(r, 2, "T32N")
-                scr.EditCell(r, 3, "新規得意先T")
-                scr.EditCell(r, 18, "T3201")
-                scr.EditCell(r, 23, "使用しない")
-                scr.EditCell(r, 24, "T32A")
-                Assert.Equal("田中", scr.Cell(r, 19))
-                Assert.Equal("新規得意先T", scr.Cell(r, 6))
-                Assert.Equal("20", scr.Cell(r, 30))
-                Assert.Equal("T3201", scr.Cell(r, 31))
-                Assert.Equal("月締 締１=20日締め 回収方法:T3201", scr.Cell(r, 27))
-                Assert.True(scr.Form.btnF5.Enabled)
-
-                scr.Press(Keys.F5)
-                Assert.Empty(scr.Messages)
-            End Using
-
-            Assert.Equal("青山商事T2", Toksk("T32A", "TOKSK_NM1"))
-            Assert.Equal(1, CInt(Toksk("T32A", "CNTER")))
-            Assert.Null(Toksk("T32C", "TOKSK_CD"))
-            Assert.Equal(0, CInt(Toksk("T32N", "OYA_FL")))
-            Assert.Equal("T32A", Toksk("T32N", "SEQSK_CD"))
-            Assert.Equal("T3201", Toksk("T32N", "KAISYU_CD1"))
-            Assert.Equal("新規得意先T", Toksk("T32N", "TOKSK_RM"))
-            Assert.Equal(2, Count("MR32_TOKSK_LOG", "TOKSK_CD = 'T32A'"))
-            Assert.Equal(1, Count("MR32_TOKSK_LOG", "TOKSK_CD = 'T32C'"))
-            Assert.Equal(1, Count("MR32_TOKSK_LOG", "TOKSK_CD = 'T32N'"))
+            m_Cases.ListSaveWritesTheRowsWithTheirHistory("月締 締１=20日締め 回収方法:T3201")
         End Sub
 
         <Fact>
         Public Sub F5WritesNothingWhenARowWasChangedByAnother()
-            Using scr As M32Screen = Open()
-                SearchT32(scr)
-                scr.EditCell(scr.RowOf("T32A"), 3, "変更A")
-                scr.EditCell(scr.RowOf("T32B"), 3, "変更B")
-                Exec("UPDATE M32_TOKSK SET CNTER = CNTER + 1 WHERE TOKSK_CD = 'T32B' AND KAISYA_CD = @KAISYA_CD")
-
-                scr.Press(Keys.F5)
-                Assert.Contains(scr.Messages, Function(m) m.Contains("他の端末または他の処理から更新処理が行われています") AndAlso m.Contains("T32B"))
-                ' The list stays as typed for another try.
-                Assert.Equal("変更A", scr.Cell(scr.RowOf("T32A"), 3))
-                Assert.True(scr.Form.btnF5.Enabled)
-            End Using
-
-            Assert.Equal("青山商事T", Toksk("T32A", "TOKSK_NM1"))
-            Assert.Equal("井上工業T", Toksk("T32B", "TOKSK_NM1"))
-            Assert.Equal(0, Count("MR32_TOKSK_LOG", "TOKSK_CD IN ('T32A', 'T32B')"))
+            m_Cases.ListSaveWritesNothingWhenARowWasChangedByAnother(True)
         End Sub
 
         <Fact>
         Public Sub F5ChecksTheListRowsBeforeWriting()
             Using scr As M32Screen = Open()
-                SearchT32(scr)
-                Dim r As Integer = scr.Sheet.RowCount - 1
-                scr.EditCell(r, 2, "T32N")
-                scr.Press(Keys.F5)
-                Assert.Equal("得意先名を入力して下さい。", scr.Messages.Last())
-
-                scr.EditCell(r, 2, "T32A")
-                scr.EditCell(r, 3, "重複T")
-                scr.EditCell(r, 18, "T3201")
-                scr.Press(Keys.F5)
-                Assert.StartsWith("指定されたｺｰﾄﾞは既に登録されています。", scr.Messages.Last())
+                Dim r As Integer = m_Cases.ListSaveChecksNameAndCode(scr)
 
                 ' A code differing only in letter case from a registered one is refused too.
                 scr.EditCell(r, 2, "t32a")
@@ -226,14 +149,7 @@ Namespace M32
         <Fact>
         Public Sub F5AddsTheCustomerEnteredInTheDetailViewAfterItsChecks()
             Using scr As M32Screen = Open()
-                scr.LoadDetail("T32D")
-                Assert.Equal("新規", scr.Ctl(Of Label)("lblMode").Text)
-                Assert.True(scr.Form.btnF5.Enabled)
-                scr.Ctl(Of Control)("txtNm1").Text = "江藤製作所T"
-                scr.Run("txtKobetuNm1_Validated", Nothing, EventArgs.Empty)
-                Dim tanto As Ctl_GcCdBox = scr.Ctl(Of Ctl_GcCdBox)("txtEigTntCd")
-                tanto.Text = "T3201"
-                tanto.CdCheck()
+                m_Cases.NewInTheDetail(scr)
                 FK04_GetComboSelectIndex(scr.Ctl(Of Ctl_GcColorCombo)("cboSimeYmd1"), "25", True, 0, 1)
 
                 scr.Press(Keys.F5)
@@ -268,64 +184,17 @@ Namespace M32
 
         <Fact>
         Public Sub F6DiscardsTheListOnlyWhenConfirmed()
-            Using scr As M32Screen = Open()
-                SearchT32(scr)
-                Dim a As Integer = scr.RowOf("T32A")
-                scr.EditCell(a, 3, "捨てる名前")
-
-                scr.Answer(DialogResult.No)
-                scr.Press(Keys.F6)
-                Assert.Equal("表示内容を破棄してよろしいですか？", scr.Messages.Last())
-                Assert.Equal("捨てる名前", scr.Cell(a, 3))
-
-                scr.Press(Keys.F6)
-                Assert.Equal(1, scr.Sheet.RowCount)
-                Assert.Equal("", scr.Cell(0, 2))
-                Assert.False(scr.Form.btnF5.Enabled)
-            End Using
-            Assert.Equal("青山商事T", Toksk("T32A", "TOKSK_NM1"))
+            m_Cases.DiscardsTheListOnlyWhenConfirmed()
         End Sub
 
         <Fact>
         Public Sub F8TogglesBetweenTheListAndTheCurrentRowsDetail()
-            Using scr As M32Screen = Open()
-                SearchT32(scr)
-                Assert.True(scr.Ctl(Of Panel)("pnl1").Visible)
-                Assert.Equal("個別表示", scr.Form.btnF8.Text)
-                scr.Run("ShowEditor", scr.RowOf("T32C"), 3)
-
-                scr.Press(Keys.F8)
-                Assert.True(scr.Ctl(Of Panel)("_detailPanel").Visible)
-                Assert.Equal("一覧表示", scr.Form.btnF8.Text)
-                Assert.Equal("上田物産T", scr.Ctl(Of Control)("txtNm1").Text)
-                Assert.True(scr.Ctl(Of RadioButton)("radSimeSyu").Checked)
-
-                scr.Press(Keys.F8)
-                Assert.True(scr.Ctl(Of Panel)("pnl1").Visible)
-            End Using
+            m_Cases.TogglesBetweenTheListAndTheCurrentRowsDetail()
         End Sub
 
         <Fact>
         Public Sub F9DeletesTheShownCustomerAfterConfirmation()
-            Using scr As M32Screen = Open()
-                scr.LoadDetail("T32C")
-                scr.Answer(DialogResult.No)
-                scr.Press(Keys.F9)
-                Assert.Equal("表示中の得意先を削除してもよろしいですか？", scr.Messages.Last())
-                Assert.NotNull(Toksk("T32C", "TOKSK_CD"))
-
-                scr.Press(Keys.F9)
-                Assert.Equal(2, scr.Messages.Count)
-                Assert.Equal("", scr.Ctl(Of Control)("txtCd").Text)
-
-                ' A billing customer that another customer is billed to stays.
-                scr.LoadDetail("T32A")
-                scr.Press(Keys.F9)
-                Assert.StartsWith("この得意先は他の得意先の請求先に指定されているため削除できません", scr.Messages.Last())
-            End Using
-            Assert.Null(Toksk("T32C", "TOKSK_CD"))
-            Assert.Equal(1, Count("MR32_TOKSK_LOG", "TOKSK_CD = 'T32C'"))
-            Assert.NotNull(Toksk("T32A", "TOKSK_CD"))
+            m_Cases.DeletesTheShownRowAfterConfirmation()
         End Sub
 
         <Fact>
@@ -368,46 +237,13 @@ Namespace M32
 
         <Fact>
         Public Sub F11CopiesTheListRowAndTheDetailToANewCode()
-            Using scr As M32Screen = Open()
-                SearchT32(scr)
-                Dim a As Integer = scr.RowOf("T32A")
-                Dim last As Integer = scr.Sheet.RowCount - 1
-                scr.Run("ShowEditor", a, 3)
-                scr.Press(Keys.F11)
-                Assert.Equal("T32A", scr.Cell(last, 2))
-                Assert.Equal("青山商事T", scr.Cell(last, 3))
-                Assert.Equal(scr.Cell(a, 27), scr.Cell(last, 27))
-                Assert.Equal("", scr.Cell(last, 115))
-                Assert.Equal(last + 2, scr.Sheet.RowCount)
-                Assert.True(scr.Form.btnF5.Enabled)
-                scr.Press(Keys.F6)
-                Assert.Equal(New String() {"表示内容を破棄してよろしいですか？"}, scr.Messages.ToArray())
-
-                scr.Press(Keys.F8)
-                scr.LoadDetail("T32A")
-                scr.OnDialog(Of Form)(
-                    Sub(dlg)
-                        Dim cd As Control = M32Screen.DlgCtl(Of Control)(dlg, "txtNewTokskCd")
-                        Assert.Equal("T32A", cd.Text)
-                        cd.Text = "T32E"
-                        M32Screen.DlgCtl(Of Button)(dlg, "btnOK").PerformClick()
-                    End Sub)
-                scr.Press(Keys.F11)
-                Assert.Equal("新規", scr.Ctl(Of Label)("lblMode").Text)
-                Assert.Equal("T32E", scr.Ctl(Of Control)("txtCd").Text)
-                Assert.Equal("0回", scr.Ctl(Of Label)("lblCnter").Text)
-                scr.Press(Keys.F5)
-                Assert.Equal(1, scr.Messages.Count)
-            End Using
-            Assert.Equal("青山商事T", Toksk("T32E", "TOKSK_NM1"))
-            Assert.Equal(20, CInt(Toksk("T32E", "SIME_YMD1")))
-            Assert.Equal("T32E", Toksk("T32E", "SEQSK_CD"))
+            m_Cases.CopiesTheListRowAndTheDetailToANewCode(True)
         End Sub
 
         <Fact>
         Public Sub ClosingTypeDialogOfColumn27WritesTheRowsClosingBack()
             Using scr As M32Screen = Open()
-                SearchT32(scr)
+                m_Cases.Search(scr)
                 Dim a As Integer = scr.RowOf("T32A")
                 scr.OnDialog(Of FRM_M32_003)(
                     Sub(dlg)

@@ -2,6 +2,8 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports Xunit
 Imports MiteRio.Tests.DataClasses
+Imports MiteRio.Tests.Masters
+Imports M42Screen = MiteRio.Tests.Framework.MasterScreen(Of MiteRio.FRM_M42_001)
 
 Namespace M42
 
@@ -14,15 +16,15 @@ Namespace M42
     ''' and customer T4201; suppliers added by the tests start with T42.
     ''' </summary>
     Public Class M42Tests
-        Implements IDisposable
+        Inherits MasterTestsBase
 
-        Private ReadOnly m_Ini As String = Path.Combine(Path.GetTempPath(), "M42Tests_" & Guid.NewGuid().ToString("N") & ".ini")
-        Private ReadOnly m_IniOld As String = FK01.gstrMyPgIniFullPath
-        Private ReadOnly m_PgIdOld As String = FK01.gstrPgID
+        Private ReadOnly m_Cases As New PartnerMasterCases(Of FRM_M42_001) With {
+            .Open = AddressOf Open, .Pfx = "T42", .Tbl = "M42_SIRSK", .Head = "SIRSK", .OyaCol = "SIHSK_CD", .Nm = "仕入先", .OyaNm = "支払先",
+            .DetailPanel = "pnlKobetu", .NewCdBox = "txtNewSirskCd",
+            .ColTanto = 35, .ColOyaFl = 42, .ColOyaCd = 43, .ColSime = 45, .ColSimeYmd1 = 48, .ColKaisyuCd1 = 49, .ColLast = 99}
 
         Public Sub New()
-            StartSession()
-            Cleanup()
+            MyBase.New("M42")
             Exec("INSERT INTO M29_TANTO (KAISYA_CD, TAN_CD, TAN_NM, TAN_RM, SIYO_KBN) VALUES (@KAISYA_CD, 'T4201', N'田中一郎', N'田中', 1)")
             Exec("INSERT INTO M41_SIRSK_BNR (KAISYA_CD, SIRSK_BNR_KBN, SIRSK_BNR_CD, SIRSK_BNR_NM) VALUES (@KAISYA_CD, '1', 'T4201', N'試験分類')")
             Exec("INSERT INTO M23_KAISYU (KAISYA_CD, KAISYU_CD, GYO_NO, KAISYU_NM) VALUES (@KAISYA_CD, 'T4201', 1, N'翌月末振込'), (@KAISYA_CD, 'T4202', 1, N'手形')")
@@ -32,14 +34,7 @@ Namespace M42
             PutSirsk("T42C", "上田物産T", 1, "T42C", FKDef.genmSimeType.Syu, 95, "T4202")
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-            FK01.gstrMyPgIniFullPath = m_IniOld
-            FK01.gstrPgID = m_PgIdOld
-            If File.Exists(m_Ini) Then File.Delete(m_Ini)
-            Cleanup()
-        End Sub
-
-        Private Sub Cleanup()
+        Protected Overrides Sub Cleanup()
             For Each tbl As String In New String() {"M42_SIRSK", "MR42_SIRSK_LOG"}
                 Exec("DELETE FROM " & tbl & " WHERE SIRSK_CD LIKE 'T42%' AND KAISYA_CD = @KAISYA_CD")
             Next
@@ -60,20 +55,20 @@ Namespace M42
         End Sub
 
         Private Function Sirsk(ByVal PI_Cd As String, ByVal PI_Col As String) As Object
-            Dim tbl As DataTable = Rows("SELECT " & PI_Col & " FROM M42_SIRSK WHERE SIRSK_CD = @p0 AND KAISYA_CD = @KAISYA_CD", PI_Cd)
-            Return If(tbl.Rows.Count = 0, Nothing, tbl.Rows(0)(0))
+            Return m_Cases.Mst(PI_Cd, PI_Col)
         End Function
 
+        ''' <summary>The supplier registration screen FRM_M42_001; codes in column 2.</summary>
         Private Function Open() As M42Screen
-            Return New M42Screen(m_Ini)
+            Return New M42Screen("M42", m_Ini, 2, AddressOf ClearLists)
         End Function
 
-        ''' <summary>The list view searched for codes starting with T42</summary>
-        Private Shared Sub SearchT42(ByVal PI_Scr As M42Screen)
-            If PI_Scr.Ctl(Of Panel)("pnlKobetu").Visible Then PI_Scr.Press(Keys.F8)
-            PI_Scr.Ctl(Of RadioButton)("radSearchCd").Checked = True
-            PI_Scr.Ctl(Of Control)("txtJoken").Text = "T42"
-            PI_Scr.Press(Keys.F1)
+        ''' <summary>The lists MakeSentakuList fills without clearing belong to the one screen of a run.</summary>
+        Private Shared Sub ClearLists()
+            Dim main As Type = GetType(MiteRio.FRM_M42_001).Assembly.GetType("MiteRio.MDL_M42_Main")
+            For Each nm As String In New String() {"m_listSirskSyubetu", "m_listTaxProcFl", "m_listTaxHsuFl", "m_listKngHsuFL", "m_listTkaSyurui", "m_listTesuuryoFl"}
+                CType(main.GetField(nm, Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(Nothing), IList).Clear()
+            Next
         End Sub
 
         <Fact>
@@ -98,14 +93,7 @@ Namespace M42
         <Fact>
         Public Sub F1SearchListsTheSuppliersOfTheConditions()
             Using scr As M42Screen = Open()
-                scr.Ctl(Of CheckBox)("chkFindSimeSyu").Checked = False
-                SearchT42(scr)
-
-                Assert.True(scr.RowOf("T42A") >= 0)
-                Assert.True(scr.RowOf("T42B") >= 0)
-                Assert.Equal(-1, scr.RowOf("T42C"))
-                Dim rowA As Integer = scr.RowOf("T42A")
-                Assert.Equal("青山商事T", scr.Cell(rowA, 3))
+                Dim rowA As Integer = m_Cases.SearchWithoutWeekly(scr)
                 Assert.Equal("月締 締１=20日締め 決済方法:T4201", scr.Cell(rowA, 45))
                 Assert.Equal("使用する", scr.Cell(rowA, 42))
                 Assert.Equal("", scr.Cell(scr.Sheet.RowCount - 1, 2))
@@ -115,74 +103,19 @@ Namespace M42
 
         <Fact>
         Public Sub F5SavesTheListsAddedChangedAndDeletedRowsWithTheirHistory()
-            Using scr As M42Screen = Open()
-                SearchT42(scr)
-                scr.EditCell(scr.RowOf("T42A"), 3, "青山商事T2")
-                scr.Sheet.Cells(scr.RowOf("T42C"), 1).Value = True
-
-                ' A new supplier on the blank last row that pays through T42A takes T42A's closing.
-                Dim r As Integer = scr.Sheet.RowCount - 1
-                scr.EditCell(r, 2, "T42N")
-                scr.EditCell(r, 3, "新規仕入先T")
-                scr.EditCell(r, 35, "T4201")
-                scr.EditCell(r, 42, "使用しない")
-                scr.EditCell(r, 43, "T42A")
-                Assert.Equal("田中", scr.Cell(r, 36))
-                Assert.Equal("新規仕入先T", scr.Cell(r, 6))
-                Assert.Equal("20", scr.Cell(r, 48))
-                Assert.Equal("T4201", scr.Cell(r, 49))
-                Assert.True(scr.Form.btnF5.Enabled)
-
-                scr.Press(Keys.F5)
-                Assert.Empty(scr.Messages)
-            End Using
-
-            Assert.Equal("青山商事T2", Sirsk("T42A", "SIRSK_NM1"))
-            Assert.Equal(1, CInt(Sirsk("T42A", "CNTER")))
-            Assert.Null(Sirsk("T42C", "SIRSK_CD"))
-            Assert.Equal(0, CInt(Sirsk("T42N", "OYA_FL")))
-            Assert.Equal("T42A", Sirsk("T42N", "SIHSK_CD"))
-            Assert.Equal("T4201", Sirsk("T42N", "KAISYU_CD1"))
-            Assert.Equal("新規仕入先T", Sirsk("T42N", "SIRSK_RM"))
-            Assert.Equal(2, Count("MR42_SIRSK_LOG", "SIRSK_CD = 'T42A'"))
-            Assert.Equal(1, Count("MR42_SIRSK_LOG", "SIRSK_CD = 'T42C'"))
-            Assert.Equal(1, Count("MR42_SIRSK_LOG", "SIRSK_CD = 'T42N'"))
+            m_Cases.ListSaveWritesTheRowsWithTheirHistory()
         End Sub
 
         <Fact>
         Public Sub F5WritesNothingWhenARowWasChangedByAnother()
-            Using scr As M42Screen = Open()
-                SearchT42(scr)
-                scr.EditCell(scr.RowOf("T42A"), 3, "変更A")
-                scr.EditCell(scr.RowOf("T42B"), 3, "変更B")
-                Exec("UPDATE M42_SIRSK SET CNTER = CNTER + 1 WHERE SIRSK_CD = 'T42B' AND KAISYA_CD = @KAISYA_CD")
-
-                scr.Press(Keys.F5)
-                Assert.Contains(scr.Messages, Function(m) m.Contains("他の端末または他の処理から更新処理が行われています") AndAlso m.Contains("T42B"))
-                ' The list stays as typed for another try.
-                Assert.Equal("変更A", scr.Cell(scr.RowOf("T42A"), 3))
-            End Using
-
-            Assert.Equal("青山商事T", Sirsk("T42A", "SIRSK_NM1"))
-            Assert.Equal("井上工業T", Sirsk("T42B", "SIRSK_NM1"))
-            Assert.Equal(0, Count("MR42_SIRSK_LOG", "SIRSK_CD IN ('T42A', 'T42B')"))
+            m_Cases.ListSaveWritesNothingWhenARowWasChangedByAnother()
         End Sub
 
         <Fact>
         Public Sub F5ChecksTheListRowsBeforeWriting()
             Exec("UPDATE M42_SIRSK SET FB_KOZA_SYU = 0 WHERE SIRSK_CD = 'T42A' AND KAISYA_CD = @KAISYA_CD")
             Using scr As M42Screen = Open()
-                SearchT42(scr)
-                Dim r As Integer = scr.Sheet.RowCount - 1
-                scr.EditCell(r, 2, "T42N")
-                scr.Press(Keys.F5)
-                Assert.Equal("仕入先名を入力して下さい。", scr.Messages.Last())
-
-                scr.EditCell(r, 2, "T42A")
-                scr.EditCell(r, 3, "重複T")
-                scr.EditCell(r, 35, "T4201")
-                scr.Press(Keys.F5)
-                Assert.StartsWith("指定されたｺｰﾄﾞは既に登録されています。", scr.Messages.Last())
+                Dim r As Integer = m_Cases.ListSaveChecksNameAndCode(scr)
 
                 scr.Sheet.Cells(r, 1).Value = True
                 Dim a As Integer = scr.RowOf("T42A")
@@ -210,14 +143,7 @@ Namespace M42
         <Fact>
         Public Sub F5AddsTheSupplierEnteredInTheDetailView()
             Using scr As M42Screen = Open()
-                scr.LoadDetail("T42D")
-                Assert.Equal("新規", scr.Ctl(Of Label)("lblMode").Text)
-                Assert.True(scr.Form.btnF5.Enabled)
-                scr.Ctl(Of Control)("txtNm1").Text = "江藤製作所T"
-                scr.Run("txtKobetuNm1_Validated", Nothing, EventArgs.Empty)
-                Dim tanto As Ctl_GcCdBox = scr.Ctl(Of Ctl_GcCdBox)("txtEigTntCd")
-                tanto.Text = "T4201"
-                tanto.CdCheck()
+                m_Cases.NewInTheDetail(scr)
                 scr.Ctl(Of Control)("txtKaisyuCd1").Text = "T4201"
                 FK04_GetComboSelectIndex(scr.Ctl(Of Ctl_GcColorCombo)("cboSimeYmd1"), "25", True, 0, 1)
 
@@ -237,64 +163,17 @@ Namespace M42
 
         <Fact>
         Public Sub F6DiscardsTheListOnlyWhenConfirmed()
-            Using scr As M42Screen = Open()
-                SearchT42(scr)
-                Dim a As Integer = scr.RowOf("T42A")
-                scr.EditCell(a, 3, "捨てる名前")
-
-                scr.Answer(DialogResult.No)
-                scr.Press(Keys.F6)
-                Assert.Equal("表示内容を破棄してよろしいですか？", scr.Messages.Last())
-                Assert.Equal("捨てる名前", scr.Cell(a, 3))
-
-                scr.Press(Keys.F6)
-                Assert.Equal(1, scr.Sheet.RowCount)
-                Assert.Equal("", scr.Cell(0, 2))
-                Assert.False(scr.Form.btnF5.Enabled)
-            End Using
-            Assert.Equal("青山商事T", Sirsk("T42A", "SIRSK_NM1"))
+            m_Cases.DiscardsTheListOnlyWhenConfirmed()
         End Sub
 
         <Fact>
         Public Sub F8TogglesBetweenTheListAndTheCurrentRowsDetail()
-            Using scr As M42Screen = Open()
-                SearchT42(scr)
-                Assert.True(scr.Ctl(Of Panel)("pnl1").Visible)
-                Assert.Equal("個別表示", scr.Form.btnF8.Text)
-                scr.Run("ShowEditor", scr.RowOf("T42C"), 3)
-
-                scr.Press(Keys.F8)
-                Assert.True(scr.Ctl(Of Panel)("pnlKobetu").Visible)
-                Assert.Equal("一覧表示", scr.Form.btnF8.Text)
-                Assert.Equal("上田物産T", scr.Ctl(Of Control)("txtNm1").Text)
-                Assert.True(scr.Ctl(Of RadioButton)("radSimeSyu").Checked)
-
-                scr.Press(Keys.F8)
-                Assert.True(scr.Ctl(Of Panel)("pnl1").Visible)
-            End Using
+            m_Cases.TogglesBetweenTheListAndTheCurrentRowsDetail()
         End Sub
 
         <Fact>
         Public Sub F9DeletesTheShownSupplierAfterConfirmation()
-            Using scr As M42Screen = Open()
-                scr.LoadDetail("T42C")
-                scr.Answer(DialogResult.No)
-                scr.Press(Keys.F9)
-                Assert.Equal("表示中の仕入先を削除してもよろしいですか？", scr.Messages.Last())
-                Assert.NotNull(Sirsk("T42C", "SIRSK_CD"))
-
-                scr.Press(Keys.F9)
-                Assert.Equal(2, scr.Messages.Count)
-                Assert.Equal("", scr.Ctl(Of Control)("txtCd").Text)
-
-                ' A payee that another supplier pays through stays.
-                scr.LoadDetail("T42A")
-                scr.Press(Keys.F9)
-                Assert.StartsWith("この仕入先は他の仕入先の支払先に指定されているため削除できません", scr.Messages.Last())
-            End Using
-            Assert.Null(Sirsk("T42C", "SIRSK_CD"))
-            Assert.Equal(1, Count("MR42_SIRSK_LOG", "SIRSK_CD = 'T42C'"))
-            Assert.NotNull(Sirsk("T42A", "SIRSK_CD"))
+            m_Cases.DeletesTheShownRowAfterConfirmation()
         End Sub
 
         <Fact>
@@ -329,45 +208,13 @@ Namespace M42
 
         <Fact>
         Public Sub F11CopiesTheListRowAndTheDetailToANewCode()
-            Using scr As M42Screen = Open()
-                SearchT42(scr)
-                Dim a As Integer = scr.RowOf("T42A")
-                Dim last As Integer = scr.Sheet.RowCount - 1
-                scr.Run("ShowEditor", a, 3)
-                scr.Press(Keys.F11)
-                Assert.Equal("T42A", scr.Cell(last, 2))
-                Assert.Equal("青山商事T", scr.Cell(last, 3))
-                Assert.Equal(scr.Cell(a, 45), scr.Cell(last, 45))
-                Assert.Equal("", scr.Cell(last, 99))
-                Assert.Equal(last + 2, scr.Sheet.RowCount)
-                Assert.True(scr.Form.btnF5.Enabled)
-                scr.Press(Keys.F6)
-
-                scr.Press(Keys.F8)
-                scr.LoadDetail("T42A")
-                scr.OnDialog(Of Form)(
-                    Sub(dlg)
-                        Dim cd As Control = M42Screen.DlgCtl(Of Control)(dlg, "txtNewSirskCd")
-                        Assert.Equal("T42A", cd.Text)
-                        cd.Text = "T42E"
-                        M42Screen.DlgCtl(Of Button)(dlg, "btnOK").PerformClick()
-                    End Sub)
-                scr.Press(Keys.F11)
-                Assert.Equal("新規", scr.Ctl(Of Label)("lblMode").Text)
-                Assert.Equal("T42E", scr.Ctl(Of Control)("txtCd").Text)
-                Assert.Equal("0回", scr.Ctl(Of Label)("lblCnter").Text)
-                scr.Press(Keys.F5)
-                Assert.Equal(1, scr.Messages.Count)
-            End Using
-            Assert.Equal("青山商事T", Sirsk("T42E", "SIRSK_NM1"))
-            Assert.Equal(20, CInt(Sirsk("T42E", "SIME_YMD1")))
-            Assert.Equal("T42E", Sirsk("T42E", "SIHSK_CD"))
+            m_Cases.CopiesTheListRowAndTheDetailToANewCode()
         End Sub
 
         <Fact>
         Public Sub Column45OpensTheClosingTypeDialogAndWritesItsChoice()
             Using scr As M42Screen = Open()
-                SearchT42(scr)
+                m_Cases.Search(scr)
                 Dim a As Integer = scr.RowOf("T42A")
                 scr.Run("ShowEditor", a, 45)
                 Dim cbo As Ctl_GcColorCombo = scr.Ctl(Of Ctl_GcColorCombo)("cboItiranCombo")
@@ -404,7 +251,7 @@ Namespace M42
         <Fact>
         Public Sub ColumnLookupsFillTheNameColumnNextToTheCode()
             Using scr As M42Screen = Open()
-                SearchT42(scr)
+                m_Cases.Search(scr)
                 Dim a As Integer = scr.RowOf("T42A")
 
                 ' The offset customer picked in the lookup: its name goes next to the code (73), not over it.

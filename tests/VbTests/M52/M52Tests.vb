@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports Xunit
 Imports MiteRio.Tests.DataClasses
+Imports MiteRio.Tests.Masters
 
 Namespace M52
 
@@ -13,15 +14,10 @@ Namespace M52
     ''' warehouses M52TS1/M52TS2; products added by the tests start with M52T.
     ''' </summary>
     Public Class M52Tests
-        Implements IDisposable
-
-        Private ReadOnly m_Ini As String = Path.Combine(Path.GetTempPath(), "M52Tests_" & Guid.NewGuid().ToString("N") & ".ini")
-        Private ReadOnly m_IniOld As String = FK01.gstrMyPgIniFullPath
-        Private ReadOnly m_PgIdOld As String = FK01.gstrPgID
+        Inherits MasterTestsBase
 
         Public Sub New()
-            StartSession()
-            Cleanup()
+            MyBase.New("M52")
             Exec("INSERT INTO M50_SOUKO (KAISYA_CD, SOUKO_CD, SOUKO_NM, SOUKO_RM, SIYO_KBN, TRK_YMD, MNT_YMD, CNTER) VALUES " &
                  "(@KAISYA_CD, 'M52TS1', N'試験倉庫一', N'試験一', 1, GETDATE(), GETDATE(), 0), (@KAISYA_CD, 'M52TS2', N'試験倉庫二', N'試験二', 1, GETDATE(), GETDATE(), 0)")
             PutHin("M52TA", "試験商品A", 0, 1, "M52TS1")
@@ -29,14 +25,7 @@ Namespace M52
             PutHin("M52TC", "試験商品C", 0, 0, "")
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-            FK01.gstrMyPgIniFullPath = m_IniOld
-            FK01.gstrPgID = m_PgIdOld
-            If File.Exists(m_Ini) Then File.Delete(m_Ini)
-            Cleanup()
-        End Sub
-
-        Private Sub Cleanup()
+        Protected Overrides Sub Cleanup()
             For Each tbl As String In New String() {"M52_HIN", "MR52_HIN_LOG", "M53_SOUKO_HIN", "D12_URI_BD"}
                 Exec("DELETE FROM " & tbl & " WHERE HIN_CD LIKE 'M52T%' AND KAISYA_CD = @KAISYA_CD")
             Next
@@ -53,8 +42,7 @@ Namespace M52
         End Sub
 
         Private Function Hin(ByVal PI_Cd As String, ByVal PI_Col As String) As Object
-            Dim tbl As DataTable = Rows("SELECT " & PI_Col & " FROM M52_HIN WHERE HIN_CD = @p0 AND KAISYA_CD = @KAISYA_CD", PI_Cd)
-            Return If(tbl.Rows.Count = 0, Nothing, tbl.Rows(0)(0))
+            Return MstCol("M52_HIN", "HIN_CD", PI_Cd, PI_Col)
         End Function
 
         ''' <summary>The history kinds (LOG_FL) written for a product, in order</summary>
