@@ -21,7 +21,7 @@ Namespace M32
 
         Private ReadOnly m_Cases As New PartnerMasterCases(Of CustomerEntryForm) With {
             .Open = AddressOf Open, .Pfx = "T32", .Tbl = "M32_TOKSK", .Head = "TOKSK", .OyaCol = "SEQSK_CD", .Nm = "得意先", .OyaNm = "請求先",
-            .DetailPanel = "_detailPanel", .NewCdBox = "txtNewTokskCd",
+            .DetailPanel = "_detailPanel", .NewCdBox = "txtNewTokskCd", .ListDialog = "FRM_M32_002",
             .ColTanto = 18, .ColOyaFl = 23, .ColOyaCd = 24, .ColSime = 27, .ColSimeYmd1 = 30, .ColKaisyuCd1 = 31, .ColLast = 115}
 
         Public Sub New()
@@ -80,12 +80,8 @@ Namespace M32
                 ' A customer billed to another takes its closing from it and cannot change it.
                 Assert.True(scr.Ctl(Of Ctl_GcColorCombo)("cboSimeYmd1").ReadOnly)
                 Assert.False(scr.Ctl(Of RadioButton)("radSimeTuki").Enabled)
-                Assert.Equal("20", scr.Ctl(Of Control)("cboSimeYmd1").Text)
                 Assert.Equal("本社T", scr.Ctl(Of Control)("_businessCombo").Text)
-                Assert.Equal("0回", scr.Ctl(Of Label)("lblCnter").Text)
-                Assert.True(scr.Form.btnF9.Enabled)
-                Assert.False(scr.Form.btnF5.Enabled)
-                Assert.Empty(scr.Messages)
+                PartnerMasterCases(Of CustomerEntryForm).ShowsTheStoredRow(scr)
             End Using
         End Sub
 
@@ -199,35 +195,19 @@ Namespace M32
 
         <Fact>
         Public Sub F10PrintsAndWritesTheCustomerListOfTheCodeRange()
-            Dim pages As DataTable = Nothing
             Dim csv As String = Path.Combine(Path.GetTempPath(), "M32Tests_" & Guid.NewGuid().ToString("N") & ".csv")
             Using scr As M32Screen = Open()
-                scr.OnDialog(Of Form)(
+                m_Cases.PrintsTheListOfTheCodeRange(scr,
                     Sub(dlg)
-                        Assert.Equal("FRM_M32_002", dlg.Name)
-                        M32Screen.DlgCtl(Of Control)(dlg, "txtCdFr").Text = "T32A"
-                        M32Screen.DlgCtl(Of Control)(dlg, "txtCdTo").Text = "T32B"
-                        scr.OnDialog(Of FRM_COM01_Preview)(
-                            Sub(prv)
-                                pages = CType(M32Screen.DlgCtl(Of DataGridView)(prv, "dgvPage").DataSource, DataTable).Copy()
-                                prv.Close()
-                            End Sub)
                         M32Screen.DlgCtl(Of Button)(dlg, "btnJikkou").PerformClick()
                         M32Screen.DlgCtl(Of RadioButton)(dlg, "radText").Checked = True
                         M32Screen.DlgCtl(Of Control)(dlg, "txtFilePath").Text = csv
                         M32Screen.DlgCtl(Of Button)(dlg, "btnJikkou").PerformClick()
-                        dlg.Close()
                     End Sub)
-                scr.Press(Keys.F10)
                 Assert.Equal(New String() {"出力しました：" & csv}, scr.Messages.ToArray())
                 Assert.True(scr.Form.btnF10.Enabled)
             End Using
 
-            Dim text As String = String.Join("|", pages.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
-            Assert.Contains("得意先一覧表", text)
-            Assert.Contains("T32A,青山商事T", text)
-            Assert.Contains("T32B,井上工業T", text)
-            Assert.DoesNotContain("T32C", text)
             Dim lines() As String = File.ReadAllLines(csv, System.Text.Encoding.GetEncoding("shift_jis"))
             File.Delete(csv)
             Assert.Equal(3, lines.Length)

@@ -20,7 +20,7 @@ Namespace M42
 
         Private ReadOnly m_Cases As New PartnerMasterCases(Of FRM_M42_001) With {
             .Open = AddressOf Open, .Pfx = "T42", .Tbl = "M42_SIRSK", .Head = "SIRSK", .OyaCol = "SIHSK_CD", .Nm = "仕入先", .OyaNm = "支払先",
-            .DetailPanel = "pnlKobetu", .NewCdBox = "txtNewSirskCd",
+            .DetailPanel = "pnlKobetu", .NewCdBox = "txtNewSirskCd", .ListDialog = "FRM_M42_002",
             .ColTanto = 35, .ColOyaFl = 42, .ColOyaCd = 43, .ColSime = 45, .ColSimeYmd1 = 48, .ColKaisyuCd1 = 49, .ColLast = 99}
 
         Public Sub New()
@@ -82,11 +82,7 @@ Namespace M42
                 Assert.Equal("井上工業T", scr.Ctl(Of Control)("txtNm1").Text)
                 Assert.False(scr.Ctl(Of CheckBox)("chkOyaFl").Checked)
                 Assert.Equal("T42A", scr.Ctl(Of Control)("txtSihskCd").Text)
-                Assert.Equal("20", scr.Ctl(Of Control)("cboSimeYmd1").Text)
-                Assert.Equal("0回", scr.Ctl(Of Label)("lblCnter").Text)
-                Assert.True(scr.Form.btnF9.Enabled)
-                Assert.False(scr.Form.btnF5.Enabled)
-                Assert.Empty(scr.Messages)
+                PartnerMasterCases(Of FRM_M42_001).ShowsTheStoredRow(scr)
             End Using
         End Sub
 
@@ -178,32 +174,12 @@ Namespace M42
 
         <Fact>
         Public Sub F10PrintsTheSupplierListOfTheCodeRange()
-            Dim pages As DataTable = Nothing
             Using scr As M42Screen = Open()
-                scr.OnDialog(Of Form)(
-                    Sub(dlg)
-                        Assert.Equal("FRM_M42_002", dlg.Name)
-                        M42Screen.DlgCtl(Of Control)(dlg, "txtCdFr").Text = "T42A"
-                        M42Screen.DlgCtl(Of Control)(dlg, "txtCdTo").Text = "T42B"
-                        scr.OnDialog(Of FRM_COM01_Preview)(
-                            Sub(prv)
-                                pages = CType(M42Screen.DlgCtl(Of DataGridView)(prv, "dgvPage").DataSource, DataTable).Copy()
-                                prv.Close()
-                            End Sub)
-                        M42Screen.DlgCtl(Of Button)(dlg, "btnOutput").PerformClick()
-                        dlg.Close()
-                    End Sub)
-                scr.Press(Keys.F10)
+                Dim text As String = m_Cases.PrintsTheListOfTheCodeRange(scr, Sub(dlg) M42Screen.DlgCtl(Of Button)(dlg, "btnOutput").PerformClick())
                 Assert.Empty(scr.Messages)
                 Assert.True(scr.Form.btnF10.Enabled)
+                Assert.Contains("月締 20日", text)
             End Using
-
-            Dim text As String = String.Join("|", pages.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
-            Assert.Contains("仕入先一覧表", text)
-            Assert.Contains("T42A,青山商事T", text)
-            Assert.Contains("T42B,井上工業T", text)
-            Assert.Contains("月締 20日", text)
-            Assert.DoesNotContain("T42C", text)
         End Sub
 
         <Fact>

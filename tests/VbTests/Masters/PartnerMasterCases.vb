@@ -29,6 +29,8 @@ Namespace Masters
         Public DetailPanel As String
         ''' <summary>The box of the new code in the copy dialog of F11</summary>
         Public NewCdBox As String
+        ''' <summary>The output dialog of F10 (FRM_M32_002)</summary>
+        Public ListDialog As String
         ''' <summary>Grid columns of the list: staff code (its name follows), parent flag, parent code, closing text, closing day 1, its method, the last column</summary>
         Public ColTanto As Integer
         Public ColOyaFl As Integer
@@ -54,6 +56,15 @@ Namespace Masters
             PI_Scr.Ctl(Of RadioButton)("radSearchCd").Checked = True
             PI_Scr.Ctl(Of Control)("txtJoken").Text = Pfx
             PI_Scr.Press(Keys.F1)
+        End Sub
+
+        ''' <summary>The detail view shows the stored row B, closing day 20, and waits for a change.</summary>
+        Public Shared Sub ShowsTheStoredRow(ByVal PI_Scr As MasterScreen(Of TForm))
+            Assert.Equal("20", PI_Scr.Ctl(Of Control)("cboSimeYmd1").Text)
+            Assert.Equal("0回", PI_Scr.Ctl(Of Label)("lblCnter").Text)
+            Assert.True(PI_Scr.Form.btnF9.Enabled)
+            Assert.False(PI_Scr.Form.btnF5.Enabled)
+            Assert.Empty(PI_Scr.Messages)
         End Sub
 
         ''' <summary>F1 without the weekly closings lists A and B, not C; gives A's row.</summary>
@@ -224,6 +235,35 @@ Namespace Masters
             Assert.Equal(1, LogCount(Head & "_CD = '" & Pfx & "C'"))
             Assert.NotNull(Mst(Pfx & "A", Head & "_CD"))
         End Sub
+
+        ''' <summary>
+        ''' F10 with the code range A to B: PI_Output presses the buttons of the output dialog, whose
+        ''' preview is kept and closed. The preview lists A and B, not C; gives its rows joined as text.
+        ''' </summary>
+        Public Function PrintsTheListOfTheCodeRange(ByVal PI_Scr As MasterScreen(Of TForm), ByVal PI_Output As Action(Of Form)) As String
+            Dim pages As DataTable = Nothing
+            PI_Scr.OnDialog(Of Form)(
+                Sub(dlg)
+                    Assert.Equal(ListDialog, dlg.Name)
+                    MasterScreen(Of TForm).DlgCtl(Of Control)(dlg, "txtCdFr").Text = Pfx & "A"
+                    MasterScreen(Of TForm).DlgCtl(Of Control)(dlg, "txtCdTo").Text = Pfx & "B"
+                    PI_Scr.OnDialog(Of FRM_COM01_Preview)(
+                        Sub(prv)
+                            pages = CType(MasterScreen(Of TForm).DlgCtl(Of DataGridView)(prv, "dgvPage").DataSource, DataTable).Copy()
+                            prv.Close()
+                        End Sub)
+                    PI_Output(dlg)
+                    dlg.Close()
+                End Sub)
+            PI_Scr.Press(Keys.F10)
+
+            Dim text As String = String.Join("|", pages.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+            Assert.Contains(Nm & "一覧表", text)
+            Assert.Contains(Pfx & "A,青山商事T", text)
+            Assert.Contains(Pfx & "B,井上工業T", text)
+            Assert.DoesNotContain(Pfx & "C", text)
+            Return text
+        End Function
 
         ''' <summary>
         ''' F11 copies A's list row onto the blank last row, and in the detail view A to the new code E
