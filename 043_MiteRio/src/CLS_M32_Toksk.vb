@@ -119,42 +119,11 @@ Public Class CLS_M32_Toksk
         sql.AppendLine("WHERE ")
 
         With m_Joken
-            If .Cd1 <> "" Then sql.AppendLine(" TK.TOKSK_CD >= @CD1 AND ") : PO_Prms.Add(Prm("@CD1", .Cd1))
-            If .Cd2 <> "" Then sql.AppendLine(" TK.TOKSK_CD <= @CD2 AND ") : PO_Prms.Add(Prm("@CD2", .Cd2))
-            If .Cd_Like <> "" Then sql.AppendLine(" TK.TOKSK_CD LIKE @CD_LIKE AND ") : PO_Prms.Add(Prm("@CD_LIKE", "%" & .Cd_Like & "%"))
-            If .Km_Like <> "" Then sql.AppendLine(" LOWER(TK.TOKSK_KM) LIKE LOWER(@KM_LIKE) AND ") : PO_Prms.Add(Prm("@KM_LIKE", "%" & .Km_Like & "%"))
-            If .Nm_Like <> "" Then
-                sql.AppendLine(" (LOWER(TK.TOKSK_NM1) LIKE LOWER(@NM_LIKE) OR LOWER(TK.TOKSK_NM2) LIKE LOWER(@NM_LIKE)) AND ")
-                PO_Prms.Add(Prm("@NM_LIKE", "%" & .Nm_Like & "%"))
-            End If
-            If .Adr_Like <> "" Then
-                sql.AppendLine(" (TK.ADR1 LIKE @ADR_LIKE OR TK.ADR2 LIKE @ADR_LIKE) AND ")
-                PO_Prms.Add(Prm("@ADR_LIKE", "%" & .Adr_Like & "%"))
-            End If
-            ' 得意先のない事業所の得意先はどの事業所でも出す
-            If .JigyouCd <> "" Then sql.AppendLine(" (TK.JIGYOU_CD = @JIGYOU_CD OR TK.JIGYOU_CD = '') AND ") : PO_Prms.Add(Prm("@JIGYOU_CD", .JigyouCd))
-            If .SeqskCd <> "" Then sql.AppendLine(" TK.SEQSK_CD = @SEQSK_CD AND ") : PO_Prms.Add(Prm("@SEQSK_CD", .SeqskCd))
-            If .TikuCd <> "" Then sql.AppendLine(" TK.TIKU_CD = @TIKU_CD AND ") : PO_Prms.Add(Prm("@TIKU_CD", .TikuCd))
-            Dim bnr() As String = {.TokskBnrCd1, .TokskBnrCd2, .TokskBnrCd3, .TokskBnrCd4, .TokskBnrCd5}
-            For ii As Integer = 0 To 4
-                If bnr(ii) <> "" Then
-                    sql.AppendLine(" TK.TOKSK_BNR_CD" & (ii + 1) & " = @BNR" & (ii + 1) & " AND ")
-                    PO_Prms.Add(Prm("@BNR" & (ii + 1), bnr(ii)))
-                End If
-            Next
-            ' 締切形式はビット和（1:月締め 2:週締め 4:都度）、0 は条件なし
-            sql.Append(BitCondition("TK.SIME_TYPE", .SimeType, {genmSimeType.Tuki, genmSimeType.Syu, genmSimeType.Tudo}))
-            ' 税処理区分はビット和（1:請求時外税 2:伝票毎外税 4:伝票毎内税 8:伝票明細毎外税 16:税計算なし）
-            sql.Append(BitCondition("TK.TAX_PROC_FL", .TaxProcKbn, {genmTaxProcFl.SeiqSoto, genmTaxProcFl.DenSoto, genmTaxProcFl.DenUti,
-                                                                     genmTaxProcFl.DenMeisaiSoto, genmTaxProcFl.Nasi}))
+            AppendJoken(sql, PO_Prms, "TK", .Cd1, .Cd2, .Cd_Like, .Km_Like, .Nm_Like, .Adr_Like, .JigyouCd, .SeqskCd, .TikuCd,
+                        {.TokskBnrCd1, .TokskBnrCd2, .TokskBnrCd3, .TokskBnrCd4, .TokskBnrCd5}, .SimeType, .TaxProcKbn, .SimeYmd_Any, .SiyoKbn)
             ' 国内は円、海外は円以外の通貨
             If .GaikokuFl = enmFindGaikokuFl.Uti Then sql.AppendLine(" TK.TUKA_CD = 'JPY' AND ")
             If .GaikokuFl = enmFindGaikokuFl.Soto Then sql.AppendLine(" TK.TUKA_CD <> 'JPY' AND ")
-            If .SimeYmd_Any.Trim <> "" AndAlso IsNumeric(.SimeYmd_Any) Then
-                sql.AppendLine(" (TK.SIME_YMD1 = @SIME_YMD OR TK.SIME_YMD2 = @SIME_YMD OR TK.SIME_YMD3 = @SIME_YMD) AND ")
-                PO_Prms.Add(Prm("@SIME_YMD", CInt(.SimeYmd_Any)))
-            End If
-            If .SiyoKbn <> defFindSiyoKbn.All Then sql.AppendLine(" TK.SIYO_KBN = @SIYO_KBN AND ") : PO_Prms.Add(Prm("@SIYO_KBN", .SiyoKbn))
         End With
         sql.AppendLine(" TK.KAISYA_CD = @KAISYA_CD ")
         sql.AppendLine("ORDER BY TK.TOKSK_CD ")

@@ -112,39 +112,8 @@ Public Class CLS_M42_Sirsk
         sql.AppendLine("WHERE ")
 
         With m_Joken
-            If .Cd1 <> "" Then sql.AppendLine(" SK.SIRSK_CD >= @CD1 AND ") : PO_Prms.Add(Prm("@CD1", .Cd1))
-            If .Cd2 <> "" Then sql.AppendLine(" SK.SIRSK_CD <= @CD2 AND ") : PO_Prms.Add(Prm("@CD2", .Cd2))
-            If .Cd_Like <> "" Then sql.AppendLine(" SK.SIRSK_CD LIKE @CD_LIKE AND ") : PO_Prms.Add(Prm("@CD_LIKE", "%" & .Cd_Like & "%"))
-            If .Km_Like <> "" Then sql.AppendLine(" LOWER(SK.SIRSK_KM) LIKE LOWER(@KM_LIKE) AND ") : PO_Prms.Add(Prm("@KM_LIKE", "%" & .Km_Like & "%"))
-            If .Nm_Like <> "" Then
-                sql.AppendLine(" (LOWER(SK.SIRSK_NM1) LIKE LOWER(@NM_LIKE) OR LOWER(SK.SIRSK_NM2) LIKE LOWER(@NM_LIKE)) AND ")
-                PO_Prms.Add(Prm("@NM_LIKE", "%" & .Nm_Like & "%"))
-            End If
-            If .Adr_Like <> "" Then
-                sql.AppendLine(" (SK.ADR1 LIKE @ADR_LIKE OR SK.ADR2 LIKE @ADR_LIKE) AND ")
-                PO_Prms.Add(Prm("@ADR_LIKE", "%" & .Adr_Like & "%"))
-            End If
-            ' 事業所のない仕入先はどの事業所でも出す
-            If .JigyouCd <> "" Then sql.AppendLine(" (SK.JIGYOU_CD = @JIGYOU_CD OR SK.JIGYOU_CD = '') AND ") : PO_Prms.Add(Prm("@JIGYOU_CD", .JigyouCd))
-            If .SihskCd <> "" Then sql.AppendLine(" SK.SIHSK_CD = @SIHSK_CD AND ") : PO_Prms.Add(Prm("@SIHSK_CD", .SihskCd))
-            If .TikuCd <> "" Then sql.AppendLine(" SK.TIKU_CD = @TIKU_CD AND ") : PO_Prms.Add(Prm("@TIKU_CD", .TikuCd))
-            Dim bnr() As String = {.SirskBnrCd1, .SirskBnrCd2, .SirskBnrCd3, .SirskBnrCd4, .SirskBnrCd5}
-            For ii As Integer = 0 To 4
-                If bnr(ii) <> "" Then
-                    sql.AppendLine(" SK.SIRSK_BNR_CD" & (ii + 1) & " = @BNR" & (ii + 1) & " AND ")
-                    PO_Prms.Add(Prm("@BNR" & (ii + 1), bnr(ii)))
-                End If
-            Next
-            ' 締切形式はビット和（1:月締め 2:週締め 4:都度）、0 は条件なし
-            sql.Append(BitCondition("SK.SIME_TYPE", .SimeType, {genmSimeType.Tuki, genmSimeType.Syu, genmSimeType.Tudo}))
-            ' 税処理区分はビット和（1:支払時外税 2:伝票毎外税 4:伝票毎内税 8:伝票明細毎外税 16:税計算なし）
-            sql.Append(BitCondition("SK.TAX_PROC_FL", .TaxProcKbn, {genmTaxProcFl.SeiqSoto, genmTaxProcFl.DenSoto, genmTaxProcFl.DenUti,
-                                                                     genmTaxProcFl.DenMeisaiSoto, genmTaxProcFl.Nasi}))
-            If .SimeYmd_Any.Trim <> "" AndAlso IsNumeric(.SimeYmd_Any) Then
-                sql.AppendLine(" (SK.SIME_YMD1 = @SIME_YMD OR SK.SIME_YMD2 = @SIME_YMD OR SK.SIME_YMD3 = @SIME_YMD) AND ")
-                PO_Prms.Add(Prm("@SIME_YMD", CInt(.SimeYmd_Any)))
-            End If
-            If .SiyoKbn <> defFindSiyoKbn.All Then sql.AppendLine(" SK.SIYO_KBN = @SIYO_KBN AND ") : PO_Prms.Add(Prm("@SIYO_KBN", .SiyoKbn))
+            AppendJoken(sql, PO_Prms, "SK", .Cd1, .Cd2, .Cd_Like, .Km_Like, .Nm_Like, .Adr_Like, .JigyouCd, .SihskCd, .TikuCd,
+                        {.SirskBnrCd1, .SirskBnrCd2, .SirskBnrCd3, .SirskBnrCd4, .SirskBnrCd5}, .SimeType, .TaxProcKbn, .SimeYmd_Any, .SiyoKbn)
         End With
         sql.AppendLine(" SK.KAISYA_CD = @KAISYA_CD ")
         sql.AppendLine("ORDER BY SK.SIRSK_CD ")

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Text
 
 ''' <summary>
 ''' 取引先マスタ（得意先 CLS_M32_Toksk、仕入先 CLS_M42_Sirsk）共通のデータアクセス：一覧と1件（親を含む）の読込、
@@ -113,6 +114,52 @@ Public MustInherit Class CLS_MstTorisk(Of TData As Structure)
         End Try
         Return FncVal
     End Function
+
+    ''' <summary>
+    ''' 検索条件のうち得意先・仕入先に共通のもの（PI_Als は表の別名、空文字列・All・0 はその条件なし）。
+    ''' 条件ごとに「… AND」の行を PO_Sql に足し、値は PO_Prms に入れる。
+    ''' </summary>
+    Protected Sub AppendJoken(ByVal PO_Sql As StringBuilder, ByVal PO_Prms As List(Of SqlParameter), ByVal PI_Als As String,
+                              ByVal PI_Cd1 As String, ByVal PI_Cd2 As String, ByVal PI_CdLike As String, ByVal PI_KmLike As String,
+                              ByVal PI_NmLike As String, ByVal PI_AdrLike As String, ByVal PI_JigyouCd As String, ByVal PI_OyaCd As String,
+                              ByVal PI_TikuCd As String, ByVal PI_Bnr() As String, ByVal PI_SimeType As Integer, ByVal PI_TaxProcKbn As Integer,
+                              ByVal PI_SimeYmdAny As String, ByVal PI_SiyoKbn As defFindSiyoKbn)
+        Dim cd As String = PI_Als & "." & m_ColHead
+        If PI_Cd1 <> "" Then PO_Sql.AppendLine(" " & cd & "_CD >= @CD1 AND ") : PO_Prms.Add(Prm("@CD1", PI_Cd1))
+        If PI_Cd2 <> "" Then PO_Sql.AppendLine(" " & cd & "_CD <= @CD2 AND ") : PO_Prms.Add(Prm("@CD2", PI_Cd2))
+        If PI_CdLike <> "" Then PO_Sql.AppendLine(" " & cd & "_CD LIKE @CD_LIKE AND ") : PO_Prms.Add(Prm("@CD_LIKE", "%" & PI_CdLike & "%"))
+        If PI_KmLike <> "" Then PO_Sql.AppendLine(" LOWER(" & cd & "_KM) LIKE LOWER(@KM_LIKE) AND ") : PO_Prms.Add(Prm("@KM_LIKE", "%" & PI_KmLike & "%"))
+        If PI_NmLike <> "" Then
+            PO_Sql.AppendLine(" (LOWER(" & cd & "_NM1) LIKE LOWER(@NM_LIKE) OR LOWER(" & cd & "_NM2) LIKE LOWER(@NM_LIKE)) AND ")
+            PO_Prms.Add(Prm("@NM_LIKE", "%" & PI_NmLike & "%"))
+        End If
+        If PI_AdrLike <> "" Then
+            PO_Sql.AppendLine(" (" & PI_Als & ".ADR1 LIKE @ADR_LIKE OR " & PI_Als & ".ADR2 LIKE @ADR_LIKE) AND ")
+            PO_Prms.Add(Prm("@ADR_LIKE", "%" & PI_AdrLike & "%"))
+        End If
+        ' 事業所のない取引先はどの事業所でも出す
+        If PI_JigyouCd <> "" Then
+            PO_Sql.AppendLine(" (" & PI_Als & ".JIGYOU_CD = @JIGYOU_CD OR " & PI_Als & ".JIGYOU_CD = '') AND ") : PO_Prms.Add(Prm("@JIGYOU_CD", PI_JigyouCd))
+        End If
+        If PI_OyaCd <> "" Then PO_Sql.AppendLine(" " & PI_Als & "." & m_OyaCol & " = @" & m_OyaCol & " AND ") : PO_Prms.Add(Prm("@" & m_OyaCol, PI_OyaCd))
+        If PI_TikuCd <> "" Then PO_Sql.AppendLine(" " & PI_Als & ".TIKU_CD = @TIKU_CD AND ") : PO_Prms.Add(Prm("@TIKU_CD", PI_TikuCd))
+        For ii As Integer = 0 To 4
+            If PI_Bnr(ii) <> "" Then
+                PO_Sql.AppendLine(" " & cd & "_BNR_CD" & (ii + 1) & " = @BNR" & (ii + 1) & " AND ")
+                PO_Prms.Add(Prm("@BNR" & (ii + 1), PI_Bnr(ii)))
+            End If
+        Next
+        ' 締切形式はビット和（1:月締め 2:週締め 4:都度）、0 は条件なし
+        PO_Sql.Append(BitCondition(PI_Als & ".SIME_TYPE", PI_SimeType, {genmSimeType.Tuki, genmSimeType.Syu, genmSimeType.Tudo}))
+        ' 税処理区分はビット和（1:請求時・支払時外税 2:伝票毎外税 4:伝票毎内税 8:伝票明細毎外税 16:税計算なし）
+        PO_Sql.Append(BitCondition(PI_Als & ".TAX_PROC_FL", PI_TaxProcKbn, {genmTaxProcFl.SeiqSoto, genmTaxProcFl.DenSoto, genmTaxProcFl.DenUti,
+                                                                         genmTaxProcFl.DenMeisaiSoto, genmTaxProcFl.Nasi}))
+        If PI_SimeYmdAny.Trim <> "" AndAlso IsNumeric(PI_SimeYmdAny) Then
+            PO_Sql.AppendLine(" (" & PI_Als & ".SIME_YMD1 = @SIME_YMD OR " & PI_Als & ".SIME_YMD2 = @SIME_YMD OR " & PI_Als & ".SIME_YMD3 = @SIME_YMD) AND ")
+            PO_Prms.Add(Prm("@SIME_YMD", CInt(PI_SimeYmdAny)))
+        End If
+        If PI_SiyoKbn <> defFindSiyoKbn.All Then PO_Sql.AppendLine(" " & PI_Als & ".SIYO_KBN = @SIYO_KBN AND ") : PO_Prms.Add(Prm("@SIYO_KBN", PI_SiyoKbn))
+    End Sub
 
     Private Function ReadOne(ByVal PI_Cd As String, ByVal PI_SiyoKbn As defFindSiyoKbn, ByRef PO_Data As TData, ByRef PO_ErrMsg As String) As Integer
         SetJokenOne(PI_Cd, PI_SiyoKbn)
