@@ -1,58 +1,21 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FRM_LZ12_001
-    Inherits MiteRio.FRM_COM01_001
+    Inherits MiteRio.FRM_COM_Daicho
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.pnlJoken = New System.Windows.Forms.Panel()
-        Me.lblKikan = New System.Windows.Forms.Label()
-        Me.txtKikanFr = New MiteRio.Ctl_GcColorDate(Me.components)
-        Me.lblKikanKara = New System.Windows.Forms.Label()
-        Me.txtKikanTo = New MiteRio.Ctl_GcColorDate(Me.components)
         Me.lblHinNarabi = New System.Windows.Forms.Label()
         Me.cboHinNarabi = New MiteRio.Ctl_GcColorCombo(Me.components)
-        Me.btnSearch = New System.Windows.Forms.Button()
-        Me.lblSouko = New System.Windows.Forms.Label()
-        Me.lblSoukoNm = New System.Windows.Forms.Label()
-        Me.txtSoukoCd = New MiteRio.Ctl_GcCdBox(Me.components)
-        Me.lblJigyou = New System.Windows.Forms.Label()
-        Me.cboJigyou = New MiteRio.Ctl_GcColorCombo(Me.components)
-        Me.lblHin = New System.Windows.Forms.Label()
         Me.lblHinNmFr = New System.Windows.Forms.Label()
         Me.txtHinCdFr = New MiteRio.Ctl_GcCdBox(Me.components)
         Me.lblHinKara = New System.Windows.Forms.Label()
         Me.lblHinNmTo = New System.Windows.Forms.Label()
         Me.txtHinCdTo = New MiteRio.Ctl_GcCdBox(Me.components)
-        Me.lblHinKbn1 = New System.Windows.Forms.Label()
-        Me.txtHinKbn1 = New MiteRio.Ctl_GcColorText(Me.components)
-        Me.lblHinKbn2 = New System.Windows.Forms.Label()
-        Me.txtHinKbn2 = New MiteRio.Ctl_GcColorText(Me.components)
-        Me.lblHinKbn3 = New System.Windows.Forms.Label()
-        Me.txtHinKbn3 = New MiteRio.Ctl_GcColorText(Me.components)
-        Me.lblHinKbn4 = New System.Windows.Forms.Label()
-        Me.txtHinKbn4 = New MiteRio.Ctl_GcColorText(Me.components)
-        Me.lblHinKbn5 = New System.Windows.Forms.Label()
-        Me.txtHinKbn5 = New MiteRio.Ctl_GcColorText(Me.components)
         Me.lblUriTanka = New System.Windows.Forms.Label()
         Me.cboUriTanka = New MiteRio.Ctl_GcColorCombo(Me.components)
         Me.chkNskData = New MiteRio.Ctl_ColorCheck()
-        Me.chkJogai_Hassei0 = New MiteRio.Ctl_ColorCheck()
-        Me.chkJogai_StartZan0 = New MiteRio.Ctl_ColorCheck()
-        Me.chkJogai_EndZan0 = New MiteRio.Ctl_ColorCheck()
-        Me.chkJogai_All0 = New MiteRio.Ctl_ColorCheck()
-        Me.spdMain = New FarPoint.Win.Spread.FpSpread()
-        Me.spdMain_Sheet1 = New FarPoint.Win.Spread.SheetView()
-        Me.pnl1.SuspendLayout()
         Me.pnlJoken.SuspendLayout()
-        CType(Me.spdMain, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.spdMain_Sheet1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
-        '
-        'pnl1
-        '
-        Me.pnl1.Controls.Add(Me.spdMain)
-        Me.pnl1.Controls.Add(Me.pnlJoken)
-        Me.pnl1.Size = New System.Drawing.Size(1076, 610)
         '
         'lblFrmTitle
         '
@@ -60,321 +23,47 @@ Partial Class FRM_LZ12_001
         '
         'pnlJoken
         '
-        Me.pnlJoken.Controls.Add(Me.lblKikan)
-        Me.pnlJoken.Controls.Add(Me.txtKikanFr)
-        Me.pnlJoken.Controls.Add(Me.lblKikanKara)
-        Me.pnlJoken.Controls.Add(Me.txtKikanTo)
         Me.pnlJoken.Controls.Add(Me.lblHinNarabi)
         Me.pnlJoken.Controls.Add(Me.cboHinNarabi)
-        Me.pnlJoken.Controls.Add(Me.btnSearch)
-        Me.pnlJoken.Controls.Add(Me.lblSouko)
-        Me.pnlJoken.Controls.Add(Me.lblSoukoNm)
-        Me.pnlJoken.Controls.Add(Me.txtSoukoCd)
-        Me.pnlJoken.Controls.Add(Me.lblJigyou)
-        Me.pnlJoken.Controls.Add(Me.cboJigyou)
-        Me.pnlJoken.Controls.Add(Me.lblHin)
         Me.pnlJoken.Controls.Add(Me.lblHinNmFr)
         Me.pnlJoken.Controls.Add(Me.txtHinCdFr)
         Me.pnlJoken.Controls.Add(Me.lblHinKara)
         Me.pnlJoken.Controls.Add(Me.lblHinNmTo)
         Me.pnlJoken.Controls.Add(Me.txtHinCdTo)
-        Me.pnlJoken.Controls.Add(Me.lblHinKbn1)
-        Me.pnlJoken.Controls.Add(Me.txtHinKbn1)
-        Me.pnlJoken.Controls.Add(Me.lblHinKbn2)
-        Me.pnlJoken.Controls.Add(Me.txtHinKbn2)
-        Me.pnlJoken.Controls.Add(Me.lblHinKbn3)
-        Me.pnlJoken.Controls.Add(Me.txtHinKbn3)
-        Me.pnlJoken.Controls.Add(Me.lblHinKbn4)
-        Me.pnlJoken.Controls.Add(Me.txtHinKbn4)
-        Me.pnlJoken.Controls.Add(Me.lblHinKbn5)
-        Me.pnlJoken.Controls.Add(Me.txtHinKbn5)
         Me.pnlJoken.Controls.Add(Me.lblUriTanka)
         Me.pnlJoken.Controls.Add(Me.cboUriTanka)
         Me.pnlJoken.Controls.Add(Me.chkNskData)
-        Me.pnlJoken.Controls.Add(Me.chkJogai_Hassei0)
-        Me.pnlJoken.Controls.Add(Me.chkJogai_StartZan0)
-        Me.pnlJoken.Controls.Add(Me.chkJogai_EndZan0)
-        Me.pnlJoken.Controls.Add(Me.chkJogai_All0)
-        Me.pnlJoken.Dock = System.Windows.Forms.DockStyle.Top
-        Me.pnlJoken.Name = "pnlJoken"
-        Me.pnlJoken.Size = New System.Drawing.Size(1076, 140)
-        Me.pnlJoken.TabIndex = 0
         '
-        'lblKikan
+        'lblHinNarabi, cboHinNarabi
         '
-        Me.lblKikan.Name = "lblKikan"
-        Me.lblKikan.AutoSize = True
-        Me.lblKikan.Location = New System.Drawing.Point(6, 9)
-        Me.lblKikan.Text = "期間"
-        '
-        'txtKikanFr
-        '
-        Me.txtKikanFr.Name = "txtKikanFr"
-        Me.txtKikanFr.Location = New System.Drawing.Point(80, 6)
-        Me.txtKikanFr.Size = New System.Drawing.Size(100, 19)
-        Me.txtKikanFr.TabIndex = 1
-        '
-        'lblKikanKara
-        '
-        Me.lblKikanKara.Name = "lblKikanKara"
-        Me.lblKikanKara.AutoSize = True
-        Me.lblKikanKara.Location = New System.Drawing.Point(186, 9)
-        Me.lblKikanKara.Text = "～"
-        '
-        'txtKikanTo
-        '
-        Me.txtKikanTo.Name = "txtKikanTo"
-        Me.txtKikanTo.Location = New System.Drawing.Point(206, 6)
-        Me.txtKikanTo.Size = New System.Drawing.Size(100, 19)
-        Me.txtKikanTo.TabIndex = 2
-        '
-        'lblHinNarabi
-        '
-        Me.lblHinNarabi.Name = "lblHinNarabi"
-        Me.lblHinNarabi.AutoSize = True
-        Me.lblHinNarabi.Location = New System.Drawing.Point(330, 9)
-        Me.lblHinNarabi.Text = "並び順"
-        '
-        'cboHinNarabi
-        '
-        Me.cboHinNarabi.Name = "cboHinNarabi"
-        Me.cboHinNarabi.Location = New System.Drawing.Point(400, 6)
-        Me.cboHinNarabi.Size = New System.Drawing.Size(130, 19)
-        Me.cboHinNarabi.TabIndex = 3
+        InitJokenLabel(Me.lblHinNarabi, "lblHinNarabi", "並び順", 330, 9)
+        InitJokenBox(Me.cboHinNarabi, "cboHinNarabi", 400, 6, 130, 3)
         Me.cboHinNarabi.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         '
-        'btnSearch
+        'lblHinNmFr, txtHinCdFr, lblHinKara, lblHinNmTo, txtHinCdTo
         '
-        Me.btnSearch.Name = "btnSearch"
-        Me.btnSearch.Location = New System.Drawing.Point(900, 4)
-        Me.btnSearch.Size = New System.Drawing.Size(110, 27)
-        Me.btnSearch.TabIndex = 4
-        Me.btnSearch.Text = "検索(F1)"
+        InitNameLabel(Me.lblHinNmFr, "lblHinNmFr", 186, 61, 220)
+        InitCdBox(Me.txtHinCdFr, "txtHinCdFr", 80, 58, 100, 7, MiteRio.Ctl_GcCdBox.CdBoxMstType.Hin, Me.lblHinNmFr)
+        InitJokenLabel(Me.lblHinKara, "lblHinKara", "～", 410, 61)
+        InitNameLabel(Me.lblHinNmTo, "lblHinNmTo", 536, 61, 220)
+        InitCdBox(Me.txtHinCdTo, "txtHinCdTo", 430, 58, 100, 8, MiteRio.Ctl_GcCdBox.CdBoxMstType.Hin, Me.lblHinNmTo)
         '
-        'lblSouko
+        'lblUriTanka, cboUriTanka
         '
-        Me.lblSouko.Name = "lblSouko"
-        Me.lblSouko.AutoSize = True
-        Me.lblSouko.Location = New System.Drawing.Point(6, 35)
-        Me.lblSouko.Text = "倉庫"
-        '
-        'lblSoukoNm
-        '
-        Me.lblSoukoNm.Name = "lblSoukoNm"
-        Me.lblSoukoNm.Location = New System.Drawing.Point(156, 35)
-        Me.lblSoukoNm.Text = ""
-        Me.lblSoukoNm.AutoSize = False
-        Me.lblSoukoNm.Size = New System.Drawing.Size(170, 19)
-        Me.lblSoukoNm.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        '
-        'txtSoukoCd
-        '
-        Me.txtSoukoCd.Name = "txtSoukoCd"
-        Me.txtSoukoCd.Location = New System.Drawing.Point(80, 32)
-        Me.txtSoukoCd.Size = New System.Drawing.Size(70, 19)
-        Me.txtSoukoCd.TabIndex = 5
-        Me.txtSoukoCd.orgTargetMaster = MiteRio.Ctl_GcCdBox.CdBoxMstType.Souko
-        Me.txtSoukoCd.orgLabelRm = Me.lblSoukoNm
-        Me.txtSoukoCd.orgSiyoFlg = MiteRio.FK02.FK02Siyokbn.SiyoAll
-        '
-        'lblJigyou
-        '
-        Me.lblJigyou.Name = "lblJigyou"
-        Me.lblJigyou.AutoSize = True
-        Me.lblJigyou.Location = New System.Drawing.Point(330, 35)
-        Me.lblJigyou.Text = "倉庫事業所"
-        '
-        'cboJigyou
-        '
-        Me.cboJigyou.Name = "cboJigyou"
-        Me.cboJigyou.Location = New System.Drawing.Point(430, 32)
-        Me.cboJigyou.Size = New System.Drawing.Size(160, 19)
-        Me.cboJigyou.TabIndex = 6
-        Me.cboJigyou.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        '
-        'lblHin
-        '
-        Me.lblHin.Name = "lblHin"
-        Me.lblHin.AutoSize = True
-        Me.lblHin.Location = New System.Drawing.Point(6, 61)
-        Me.lblHin.Text = "商品"
-        '
-        'lblHinNmFr
-        '
-        Me.lblHinNmFr.Name = "lblHinNmFr"
-        Me.lblHinNmFr.Location = New System.Drawing.Point(186, 61)
-        Me.lblHinNmFr.Text = ""
-        Me.lblHinNmFr.AutoSize = False
-        Me.lblHinNmFr.Size = New System.Drawing.Size(220, 19)
-        Me.lblHinNmFr.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        '
-        'txtHinCdFr
-        '
-        Me.txtHinCdFr.Name = "txtHinCdFr"
-        Me.txtHinCdFr.Location = New System.Drawing.Point(80, 58)
-        Me.txtHinCdFr.Size = New System.Drawing.Size(100, 19)
-        Me.txtHinCdFr.TabIndex = 7
-        Me.txtHinCdFr.orgTargetMaster = MiteRio.Ctl_GcCdBox.CdBoxMstType.Hin
-        Me.txtHinCdFr.orgLabelRm = Me.lblHinNmFr
-        Me.txtHinCdFr.orgSiyoFlg = MiteRio.FK02.FK02Siyokbn.SiyoAll
-        '
-        'lblHinKara
-        '
-        Me.lblHinKara.Name = "lblHinKara"
-        Me.lblHinKara.AutoSize = True
-        Me.lblHinKara.Location = New System.Drawing.Point(410, 61)
-        Me.lblHinKara.Text = "～"
-        '
-        'lblHinNmTo
-        '
-        Me.lblHinNmTo.Name = "lblHinNmTo"
-        Me.lblHinNmTo.Location = New System.Drawing.Point(536, 61)
-        Me.lblHinNmTo.Text = ""
-        Me.lblHinNmTo.AutoSize = False
-        Me.lblHinNmTo.Size = New System.Drawing.Size(220, 19)
-        Me.lblHinNmTo.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        '
-        'txtHinCdTo
-        '
-        Me.txtHinCdTo.Name = "txtHinCdTo"
-        Me.txtHinCdTo.Location = New System.Drawing.Point(430, 58)
-        Me.txtHinCdTo.Size = New System.Drawing.Size(100, 19)
-        Me.txtHinCdTo.TabIndex = 8
-        Me.txtHinCdTo.orgTargetMaster = MiteRio.Ctl_GcCdBox.CdBoxMstType.Hin
-        Me.txtHinCdTo.orgLabelRm = Me.lblHinNmTo
-        Me.txtHinCdTo.orgSiyoFlg = MiteRio.FK02.FK02Siyokbn.SiyoAll
-        '
-        'lblHinKbn1
-        '
-        Me.lblHinKbn1.Name = "lblHinKbn1"
-        Me.lblHinKbn1.AutoSize = True
-        Me.lblHinKbn1.Location = New System.Drawing.Point(6, 87)
-        Me.lblHinKbn1.Text = "品区分1"
-        '
-        'txtHinKbn1
-        '
-        Me.txtHinKbn1.Name = "txtHinKbn1"
-        Me.txtHinKbn1.Location = New System.Drawing.Point(86, 84)
-        Me.txtHinKbn1.Size = New System.Drawing.Size(70, 19)
-        Me.txtHinKbn1.TabIndex = 9
-        '
-        'lblHinKbn2
-        '
-        Me.lblHinKbn2.Name = "lblHinKbn2"
-        Me.lblHinKbn2.AutoSize = True
-        Me.lblHinKbn2.Location = New System.Drawing.Point(176, 87)
-        Me.lblHinKbn2.Text = "品区分2"
-        '
-        'txtHinKbn2
-        '
-        Me.txtHinKbn2.Name = "txtHinKbn2"
-        Me.txtHinKbn2.Location = New System.Drawing.Point(256, 84)
-        Me.txtHinKbn2.Size = New System.Drawing.Size(70, 19)
-        Me.txtHinKbn2.TabIndex = 10
-        '
-        'lblHinKbn3
-        '
-        Me.lblHinKbn3.Name = "lblHinKbn3"
-        Me.lblHinKbn3.AutoSize = True
-        Me.lblHinKbn3.Location = New System.Drawing.Point(346, 87)
-        Me.lblHinKbn3.Text = "品区分3"
-        '
-        'txtHinKbn3
-        '
-        Me.txtHinKbn3.Name = "txtHinKbn3"
-        Me.txtHinKbn3.Location = New System.Drawing.Point(426, 84)
-        Me.txtHinKbn3.Size = New System.Drawing.Size(70, 19)
-        Me.txtHinKbn3.TabIndex = 11
-        '
-        'lblHinKbn4
-        '
-        Me.lblHinKbn4.Name = "lblHinKbn4"
-        Me.lblHinKbn4.AutoSize = True
-        Me.lblHinKbn4.Location = New System.Drawing.Point(516, 87)
-        Me.lblHinKbn4.Text = "品区分4"
-        '
-        'txtHinKbn4
-        '
-        Me.txtHinKbn4.Name = "txtHinKbn4"
-        Me.txtHinKbn4.Location = New System.Drawing.Point(596, 84)
-        Me.txtHinKbn4.Size = New System.Drawing.Size(70, 19)
-        Me.txtHinKbn4.TabIndex = 12
-        '
-        'lblHinKbn5
-        '
-        Me.lblHinKbn5.Name = "lblHinKbn5"
-        Me.lblHinKbn5.AutoSize = True
-        Me.lblHinKbn5.Location = New System.Drawing.Point(686, 87)
-        Me.lblHinKbn5.Text = "品区分5"
-        '
-        'txtHinKbn5
-        '
-        Me.txtHinKbn5.Name = "txtHinKbn5"
-        Me.txtHinKbn5.Location = New System.Drawing.Point(766, 84)
-        Me.txtHinKbn5.Size = New System.Drawing.Size(70, 19)
-        Me.txtHinKbn5.TabIndex = 13
-        '
-        'lblUriTanka
-        '
-        Me.lblUriTanka.Name = "lblUriTanka"
-        Me.lblUriTanka.AutoSize = True
-        Me.lblUriTanka.Location = New System.Drawing.Point(6, 113)
-        Me.lblUriTanka.Text = "売上単価"
-        '
-        'cboUriTanka
-        '
-        Me.cboUriTanka.Name = "cboUriTanka"
-        Me.cboUriTanka.Location = New System.Drawing.Point(80, 110)
-        Me.cboUriTanka.Size = New System.Drawing.Size(110, 19)
-        Me.cboUriTanka.TabIndex = 14
+        InitJokenLabel(Me.lblUriTanka, "lblUriTanka", "売上単価", 6, 113)
+        InitJokenBox(Me.cboUriTanka, "cboUriTanka", 80, 110, 110, 14)
         Me.cboUriTanka.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         '
-        'chkNskData
+        'chkNskData（除外の指定はその右）
         '
-        Me.chkNskData.Name = "chkNskData"
-        Me.chkNskData.AutoSize = True
-        Me.chkNskData.Location = New System.Drawing.Point(210, 111)
-        Me.chkNskData.TabIndex = 15
-        Me.chkNskData.Text = "入出庫を含める"
-        '
-        'chkJogai_Hassei0
-        '
-        Me.chkJogai_Hassei0.Name = "chkJogai_Hassei0"
-        Me.chkJogai_Hassei0.AutoSize = True
+        InitJokenCheck(Me.chkNskData, "chkNskData", "入出庫を含める", 210, 111, 15)
         Me.chkJogai_Hassei0.Location = New System.Drawing.Point(340, 111)
-        Me.chkJogai_Hassei0.TabIndex = 16
-        Me.chkJogai_Hassei0.Text = "発生ゼロを除外"
-        '
-        'chkJogai_StartZan0
-        '
-        Me.chkJogai_StartZan0.Name = "chkJogai_StartZan0"
-        Me.chkJogai_StartZan0.AutoSize = True
         Me.chkJogai_StartZan0.Location = New System.Drawing.Point(490, 111)
-        Me.chkJogai_StartZan0.TabIndex = 17
-        Me.chkJogai_StartZan0.Text = "期首残ゼロを除外"
-        '
-        'chkJogai_EndZan0
-        '
-        Me.chkJogai_EndZan0.Name = "chkJogai_EndZan0"
-        Me.chkJogai_EndZan0.AutoSize = True
         Me.chkJogai_EndZan0.Location = New System.Drawing.Point(650, 111)
-        Me.chkJogai_EndZan0.TabIndex = 18
-        Me.chkJogai_EndZan0.Text = "期末残ゼロを除外"
-        '
-        'chkJogai_All0
-        '
-        Me.chkJogai_All0.Name = "chkJogai_All0"
-        Me.chkJogai_All0.AutoSize = True
         Me.chkJogai_All0.Location = New System.Drawing.Point(810, 111)
-        Me.chkJogai_All0.TabIndex = 19
-        Me.chkJogai_All0.Text = "すべてゼロを除外"
         '
         'spdMain
         '
-        Me.spdMain.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.spdMain.Name = "spdMain"
-        Me.spdMain.Sheets.AddRange(New FarPoint.Win.Spread.SheetView() {Me.spdMain_Sheet1})
-        Me.spdMain.TabIndex = 1
         Me.spdMain_Sheet1.SheetName = "商品台帳"
         '
         'FRM_LZ12_001
@@ -383,50 +72,19 @@ Partial Class FRM_LZ12_001
         Me.ClientSize = New System.Drawing.Size(1100, 698)
         Me.Name = "FRM_LZ12_001"
         Me.Text = "商品台帳"
-        Me.pnl1.ResumeLayout(False)
         Me.pnlJoken.ResumeLayout(False)
         Me.pnlJoken.PerformLayout()
-        CType(Me.spdMain, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.spdMain_Sheet1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
     End Sub
 
-    Friend pnlJoken As System.Windows.Forms.Panel
-    Friend lblKikan As System.Windows.Forms.Label
-    Friend WithEvents txtKikanFr As MiteRio.Ctl_GcColorDate
-    Friend lblKikanKara As System.Windows.Forms.Label
-    Friend WithEvents txtKikanTo As MiteRio.Ctl_GcColorDate
     Friend lblHinNarabi As System.Windows.Forms.Label
     Friend WithEvents cboHinNarabi As MiteRio.Ctl_GcColorCombo
-    Friend WithEvents btnSearch As System.Windows.Forms.Button
-    Friend lblSouko As System.Windows.Forms.Label
-    Friend lblSoukoNm As System.Windows.Forms.Label
-    Friend WithEvents txtSoukoCd As MiteRio.Ctl_GcCdBox
-    Friend lblJigyou As System.Windows.Forms.Label
-    Friend WithEvents cboJigyou As MiteRio.Ctl_GcColorCombo
-    Friend lblHin As System.Windows.Forms.Label
     Friend lblHinNmFr As System.Windows.Forms.Label
     Friend WithEvents txtHinCdFr As MiteRio.Ctl_GcCdBox
     Friend lblHinKara As System.Windows.Forms.Label
     Friend lblHinNmTo As System.Windows.Forms.Label
     Friend WithEvents txtHinCdTo As MiteRio.Ctl_GcCdBox
-    Friend lblHinKbn1 As System.Windows.Forms.Label
-    Friend WithEvents txtHinKbn1 As MiteRio.Ctl_GcColorText
-    Friend lblHinKbn2 As System.Windows.Forms.Label
-    Friend WithEvents txtHinKbn2 As MiteRio.Ctl_GcColorText
-    Friend lblHinKbn3 As System.Windows.Forms.Label
-    Friend WithEvents txtHinKbn3 As MiteRio.Ctl_GcColorText
-    Friend lblHinKbn4 As System.Windows.Forms.Label
-    Friend WithEvents txtHinKbn4 As MiteRio.Ctl_GcColorText
-    Friend lblHinKbn5 As System.Windows.Forms.Label
-    Friend WithEvents txtHinKbn5 As MiteRio.Ctl_GcColorText
     Friend lblUriTanka As System.Windows.Forms.Label
     Friend WithEvents cboUriTanka As MiteRio.Ctl_GcColorCombo
     Friend WithEvents chkNskData As MiteRio.Ctl_ColorCheck
-    Friend WithEvents chkJogai_Hassei0 As MiteRio.Ctl_ColorCheck
-    Friend WithEvents chkJogai_StartZan0 As MiteRio.Ctl_ColorCheck
-    Friend WithEvents chkJogai_EndZan0 As MiteRio.Ctl_ColorCheck
-    Friend WithEvents chkJogai_All0 As MiteRio.Ctl_ColorCheck
-    Friend WithEvents spdMain As FarPoint.Win.Spread.FpSpread
-    Friend WithEvents spdMain_Sheet1 As FarPoint.Win.Spread.SheetView
 End Class
