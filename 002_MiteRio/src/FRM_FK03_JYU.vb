@@ -4,25 +4,11 @@ Imports System.Data.SqlClient
 ''' 受注参照: searches the order slips (D06_JYU_HD, and the deleted ones kept in DR06_JYU_HD_LOG
 ''' when asked) and hands the picked ones back to FK03Jyu.ShowSansyo through
 ''' FK03Jyu.m_SansyoInfo. The conditions, keys and grid that all the slip lookups share are
-''' FK03Sansyo's; this form adds 受注No, 出荷状況 and the order's columns.
+''' FK03Sansyo's and FRM_COM_FK03's; this form adds 受注No, 出荷状況 and the order's columns.
 ''' </summary>
 Partial Public Class FRM_FK03_JYU
-    Implements IFK03Sansyo
 
     Private Const C_GAMEN_NAME As String = "受注参照"
-
-    ''' <summary>Grid columns, in the sheet's order; each shows the query column of its name.</summary>
-    Private Enum colIdx
-        LOG_FL_Dsp
-        JYU_NO
-        DEN_YMD_Dsp
-        TOKSK_CD
-        TOKSK_NM1
-        KENMEI
-        TAN_RM
-        INPMAN_RM
-        CHG_YMD
-    End Enum
 
     ''' <summary>The order headers that FK03Jyu.SetToStruct reads, and their lines.</summary>
     Private Shared ReadOnly C_SQL As New FK03Sansyo.HeaderSql With {
@@ -35,17 +21,14 @@ Partial Public Class FRM_FK03_JYU
     Private m_InitialCond As FK03Jyu.gtypFK03JyuInitialCond
 
     Public Sub New(ByVal PI_InitialCond As FK03Jyu.gtypFK03JyuInitialCond)
+        MyBase.New(C_GAMEN_NAME, C_SQL, "受注", "受注日", "受注No", "得意先")
         Call InitializeComponent()
         m_InitialCond = PI_InitialCond
         m_Sansyo.Start(Me, m_InitialCond.CanMultiSelect, m_InitialCond.Default_LogData <> FK03Jyu.genmFK03JyuInitialCond_LogData.OutOfUse,
                        m_InitialCond.Default_LogData = FK03Jyu.genmFK03JyuInitialCond_LogData.Include)
     End Sub
 
-    Private Function PrepareJoken(ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.PrepareJoken
-        Return 0
-    End Function
-
-    Private Sub InitJoken() Implements IFK03Sansyo.InitJoken
+    Protected Overrides Sub InitJoken()
         txtJyuNo.Text = ""
         Select Case m_InitialCond.Default_SyukkaFl
             Case FK03Jyu.genmFK03InitialCond_SyukkaFl.Mi : radSyukkaFl_Mi.Checked = True
@@ -54,17 +37,13 @@ Partial Public Class FRM_FK03_JYU
         End Select
     End Sub
 
-    Private Function ErrCheck_Joken(ByRef PO_FocusCtl As Control, ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.ErrCheck_Joken
+    Protected Overrides Function ErrCheck_Joken(ByRef PO_FocusCtl As Control, ByRef PO_ErrMsg As String) As Integer
         txtJyuNo.Text = txtJyuNo.Text.Trim()
         Return 0
     End Function
 
-    Private Function MakeSqlRead(ByRef PO_Sql As String, ByRef PO_Prms As List(Of SqlParameter), ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.MakeSqlRead
-        Return m_Sansyo.MakeSqlHeader(C_SQL, AddressOf Joken, PO_Sql, PO_Prms, PO_ErrMsg)
-    End Function
-
     ''' <summary>受注No, and 出荷状況: an order is not fully shipped while one of its lines is not (SYUKKA_FL below 完了).</summary>
-    Private Function Joken(ByVal PI_Log As Boolean, ByVal PI_Prms As List(Of SqlParameter)) As String
+    Protected Overrides Function Joken(ByVal PI_Log As Boolean, ByVal PI_Prms As List(Of SqlParameter)) As String
         Dim s As String = ""
         If FK03Sansyo.AddPrm(PI_Prms, "@JYU_NO", txtJyuNo.Text) Then s &= " AND LTRIM(RTRIM(JH.JYU_NO)) = @JYU_NO "
         Dim sMi As String = C_SQL.LineExists(PI_Log, "JB.SYUKKA_FL <> " & CInt(FKDef.genmSyukkaFl.All))
@@ -74,14 +53,14 @@ Partial Public Class FRM_FK03_JYU
     End Function
 
     ''' <summary>The picked rows (the selected ones, or the active row) go to FK03Jyu.m_SansyoInfo and the form closes.</summary>
-    Private Sub SelectData() Implements IFK03Sansyo.SelectData
+    Protected Overrides Sub SelectData()
         If m_Sansyo.PickRows(FK03Jyu.m_SansyoInfo.SelLst, AddressOf FK03Jyu.SetToStruct) Then
             FK03Jyu.m_SansyoInfo.IsSelected = True
             Me.Close()
         End If
     End Sub
 
-    Private ReadOnly Property LetFormClose As Boolean Implements IFK03Sansyo.LetFormClose
+    Protected Overrides ReadOnly Property LetFormClose As Boolean
         Get
             Return FK03Jyu.m_SansyoInfo.LetFormClose
         End Get

@@ -4,25 +4,11 @@ Imports System.Data.SqlClient
 ''' 発注検索: searches the purchase orders (D21_HTU_HD, and the deleted ones kept in DR21_HTU_HD_LOG
 ''' when asked) and hands the picked ones back to FK03Htu.ShowSansyo through
 ''' FK03Htu.m_SansyoInfo. The conditions, keys and grid that all the slip lookups share are
-''' FK03Sansyo's; this form adds 発注No, 入荷状況 and the purchase order's columns.
+''' FK03Sansyo's and FRM_COM_FK03's; this form adds 発注No, 入荷状況 and the purchase order's columns.
 ''' </summary>
 Partial Public Class FRM_FK03_HTU
-    Implements IFK03Sansyo
 
     Private Const C_GAMEN_NAME As String = "発注検索"
-
-    ''' <summary>Grid columns, in the sheet's order; each shows the query column of its name.</summary>
-    Private Enum colIdx
-        LOG_FL_Dsp
-        HTU_NO
-        DEN_YMD_Dsp
-        SIRSK_CD
-        SIRSK_NM1
-        KENMEI
-        TAN_RM
-        INPMAN_RM
-        CHG_YMD
-    End Enum
 
     ''' <summary>The purchase order headers that FK03Htu.SetToStruct reads, and their lines.</summary>
     Private Shared ReadOnly C_SQL As New FK03Sansyo.HeaderSql With {
@@ -35,17 +21,14 @@ Partial Public Class FRM_FK03_HTU
     Private m_InitialCond As FK03Htu.gtypFK03HtuInitialCond
 
     Public Sub New(ByVal PI_InitialCond As FK03Htu.gtypFK03HtuInitialCond)
+        MyBase.New(C_GAMEN_NAME, C_SQL, "発注", "発注日", "発注No", "仕入先")
         Call InitializeComponent()
         m_InitialCond = PI_InitialCond
         m_Sansyo.Start(Me, m_InitialCond.CanMultiSelect, m_InitialCond.Default_LogData <> FK03Htu.genmFK03HtuInitialCond_LogData.OutOfUse,
                        m_InitialCond.Default_LogData = FK03Htu.genmFK03HtuInitialCond_LogData.Include)
     End Sub
 
-    Private Function PrepareJoken(ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.PrepareJoken
-        Return 0
-    End Function
-
-    Private Sub InitJoken() Implements IFK03Sansyo.InitJoken
+    Protected Overrides Sub InitJoken()
         txtHtuNo.Text = ""
         Select Case m_InitialCond.Default_NyuukaFl
             Case FK03Htu.genmFK03InitialCond_NyuukaFl.Mi : radNyuukaFl_Mi.Checked = True
@@ -54,17 +37,13 @@ Partial Public Class FRM_FK03_HTU
         End Select
     End Sub
 
-    Private Function ErrCheck_Joken(ByRef PO_FocusCtl As Control, ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.ErrCheck_Joken
+    Protected Overrides Function ErrCheck_Joken(ByRef PO_FocusCtl As Control, ByRef PO_ErrMsg As String) As Integer
         txtHtuNo.Text = txtHtuNo.Text.Trim()
         Return 0
     End Function
 
-    Private Function MakeSqlRead(ByRef PO_Sql As String, ByRef PO_Prms As List(Of SqlParameter), ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.MakeSqlRead
-        Return m_Sansyo.MakeSqlHeader(C_SQL, AddressOf Joken, PO_Sql, PO_Prms, PO_ErrMsg)
-    End Function
-
     ''' <summary>発注No, and 入荷状況: a purchase order is not fully received while one of its lines is not (NYUUKA_FL 1 is 入荷済).</summary>
-    Private Function Joken(ByVal PI_Log As Boolean, ByVal PI_Prms As List(Of SqlParameter)) As String
+    Protected Overrides Function Joken(ByVal PI_Log As Boolean, ByVal PI_Prms As List(Of SqlParameter)) As String
         Dim s As String = ""
         If FK03Sansyo.AddPrm(PI_Prms, "@HTU_NO", txtHtuNo.Text) Then s &= " AND LTRIM(RTRIM(HH.HTU_NO)) = @HTU_NO "
         Dim sMi As String = C_SQL.LineExists(PI_Log, "HB.NYUUKA_FL <> 1")
@@ -74,14 +53,14 @@ Partial Public Class FRM_FK03_HTU
     End Function
 
     ''' <summary>The picked rows (the selected ones, or the active row) go to FK03Htu.m_SansyoInfo and the form closes.</summary>
-    Private Sub SelectData() Implements IFK03Sansyo.SelectData
+    Protected Overrides Sub SelectData()
         If m_Sansyo.PickRows(FK03Htu.m_SansyoInfo.SelLst, AddressOf FK03Htu.SetToStruct) Then
             FK03Htu.m_SansyoInfo.IsSelected = True
             Me.Close()
         End If
     End Sub
 
-    Private ReadOnly Property LetFormClose As Boolean Implements IFK03Sansyo.LetFormClose
+    Protected Overrides ReadOnly Property LetFormClose As Boolean
         Get
             Return FK03Htu.m_SansyoInfo.LetFormClose
         End Get

@@ -1,26 +1,9 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class FRM_FK03_URI
-    Inherits System.Windows.Forms.Form
-
-    <System.Diagnostics.DebuggerNonUserCode()>
-    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        If disposing AndAlso components IsNot Nothing Then
-            components.Dispose()
-        End If
-        MyBase.Dispose(disposing)
-    End Sub
-
-    Private components As System.ComponentModel.IContainer
-
-    ''' <summary>The controls that all the slip lookups show, and what they do</summary>
-    Private m_Sansyo As FK03Sansyo
+    Inherits FRM_COM_FK03
 
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
-        Me.components = New System.ComponentModel.Container
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FRM_FK03_URI))
-        Me.Name = "FRM_FK03_URI"
-        Me.m_Sansyo = New FK03Sansyo(Me, Me.components, C_GAMEN_NAME, "売上", "伝票日付", "伝票No")
         Me.pnlKeijoFl = New System.Windows.Forms.Panel
         Me.radKeijoFl_Mi = New Ctl_ColorRadio
         Me.radKeijoFl_Sumi = New Ctl_ColorRadio
@@ -36,19 +19,7 @@ Partial Class FRM_FK03_URI
         FK03Sansyo.Radio(Me.pnlKeijoFl, Me.radKeijoFl_Mi, "radKeijoFl_Mi", "未計上", 4, 0, 106, 0)
         FK03Sansyo.Radio(Me.pnlKeijoFl, Me.radKeijoFl_Sumi, "radKeijoFl_Sumi", "計上済", 114, 0, 86, 1)
         FK03Sansyo.Radio(Me.pnlKeijoFl, Me.radKeijoFl_Any, "radKeijoFl_Any", "すべて", 204, 0, 86, 2)
-        '
-        '詳細条件: 事業所・部課、担当者・入力者、件名・商品
-        '
-        Me.m_Sansyo.KenmeiHinLine(3)
-        '
-        '検索結果
-        '
-        Me.m_Sansyo.SetColumns([Enum].GetNames(GetType(colIdx)), "伝票No")
-        Me.m_Sansyo.SpdColumn(2, "伝票日付", 90, FarPoint.Win.Spread.CellHorizontalAlignment.Center)
-        Me.m_Sansyo.SpdColumn(3, "得意先ｺｰﾄﾞ", 90, FarPoint.Win.Spread.CellHorizontalAlignment.Left)
-        Me.m_Sansyo.SpdColumn(4, "得意先名", 180, FarPoint.Win.Spread.CellHorizontalAlignment.Left)
-        Me.m_Sansyo.SpdColumn(5, "件名", 160, FarPoint.Win.Spread.CellHorizontalAlignment.Left)
-        Me.m_Sansyo.EndInit(CType(resources.GetObject("$this.Icon"), System.Drawing.Icon))
+        Me.EndInitializeComponent()
     End Sub
 
     Friend WithEvents pnlKeijoFl As System.Windows.Forms.Panel

@@ -3,26 +3,12 @@ Imports System.Data.SqlClient
 ''' <summary>
 ''' 売上伝票検索: searches the sales slips (D11_URI_HD, and the deleted ones kept in DR11_URI_HD_LOG
 ''' when asked) and hands the picked ones back to FK03Uri.ShowSansyo through FK03Uri.m_SansyoInfo.
-''' The conditions, keys and grid that all the slip lookups share are FK03Sansyo's; this form adds
+''' The conditions, keys and grid that all the slip lookups share are FK03Sansyo's and FRM_COM_FK03's; this form adds
 ''' 計上状況 and the sales slip's columns.
 ''' </summary>
 Partial Public Class FRM_FK03_URI
-    Implements IFK03Sansyo
 
     Private Const C_GAMEN_NAME As String = "売上伝票検索"
-
-    ''' <summary>Grid columns, in the sheet's order; each shows the query column of its name.</summary>
-    Private Enum colIdx
-        LOG_FL_Dsp
-        DEN_NO
-        DEN_YMD_Dsp
-        TOKSK_CD
-        TOKSK_NM1
-        KENMEI
-        TAN_RM
-        INPMAN_RM
-        CHG_YMD
-    End Enum
 
     ''' <summary>The sales slip headers that FK03Uri.SetToStruct reads, and their lines.</summary>
     Private Shared ReadOnly C_SQL As New FK03Sansyo.HeaderSql With {
@@ -37,17 +23,14 @@ Partial Public Class FRM_FK03_URI
     Private m_InitialCond As FK03Uri.gtypFK03UriInitialCond
 
     Public Sub New(ByVal PI_InitialCond As FK03Uri.gtypFK03UriInitialCond)
+        MyBase.New(C_GAMEN_NAME, C_SQL, "売上", "伝票日付", "伝票No", "得意先")
         Call InitializeComponent()
         m_InitialCond = PI_InitialCond
         m_Sansyo.Start(Me, m_InitialCond.CanMultiSelect, m_InitialCond.Default_LogData <> FK03Uri.genmFK03UriInitialCond_LogData.OutOfUse,
                        m_InitialCond.Default_LogData = FK03Uri.genmFK03UriInitialCond_LogData.Include)
     End Sub
 
-    Private Function PrepareJoken(ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.PrepareJoken
-        Return 0
-    End Function
-
-    Private Sub InitJoken() Implements IFK03Sansyo.InitJoken
+    Protected Overrides Sub InitJoken()
         Select Case m_InitialCond.Default_KeijoFl
             Case FK03Uri.genmFK03InitialCond_KeijoFl.Mi : radKeijoFl_Mi.Checked = True
             Case FK03Uri.genmFK03InitialCond_KeijoFl.Sumi : radKeijoFl_Sumi.Checked = True
@@ -55,30 +38,26 @@ Partial Public Class FRM_FK03_URI
         End Select
     End Sub
 
-    Private Function ErrCheck_Joken(ByRef PO_FocusCtl As Control, ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.ErrCheck_Joken
+    Protected Overrides Function ErrCheck_Joken(ByRef PO_FocusCtl As Control, ByRef PO_ErrMsg As String) As Integer
         Return m_Sansyo.ErrCheck_DenNo(PO_FocusCtl, PO_ErrMsg)
     End Function
 
-    Private Function MakeSqlRead(ByRef PO_Sql As String, ByRef PO_Prms As List(Of SqlParameter), ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.MakeSqlRead
-        Return m_Sansyo.MakeSqlHeader(C_SQL, AddressOf Joken, PO_Sql, PO_Prms, PO_ErrMsg)
-    End Function
-
     ''' <summary>計上状況 of the slip.</summary>
-    Private Function Joken(ByVal PI_Log As Boolean, ByVal PI_Prms As List(Of SqlParameter)) As String
+    Protected Overrides Function Joken(ByVal PI_Log As Boolean, ByVal PI_Prms As List(Of SqlParameter)) As String
         If radKeijoFl_Mi.Checked Then Return " AND UH.KEIJO_FL = " & CInt(FKDef.genmKeijoFl.Mi) & " "
         If radKeijoFl_Sumi.Checked Then Return " AND UH.KEIJO_FL = " & CInt(FKDef.genmKeijoFl.Sumi) & " "
         Return ""
     End Function
 
     ''' <summary>The picked rows (the selected ones, or the active row) go to FK03Uri.m_SansyoInfo and the form closes.</summary>
-    Private Sub SelectData() Implements IFK03Sansyo.SelectData
+    Protected Overrides Sub SelectData()
         If m_Sansyo.PickRows(FK03Uri.m_SansyoInfo.SelLst, AddressOf FK03Uri.SetToStruct) Then
             FK03Uri.m_SansyoInfo.IsSelected = True
             Me.Close()
         End If
     End Sub
 
-    Private ReadOnly Property LetFormClose As Boolean Implements IFK03Sansyo.LetFormClose
+    Protected Overrides ReadOnly Property LetFormClose As Boolean
         Get
             Return FK03Uri.m_SansyoInfo.LetFormClose
         End Get

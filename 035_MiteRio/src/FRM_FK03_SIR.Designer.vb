@@ -1,26 +1,9 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class FRM_FK03_SIR
-    Inherits System.Windows.Forms.Form
-
-    <System.Diagnostics.DebuggerNonUserCode()>
-    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        If disposing AndAlso components IsNot Nothing Then
-            components.Dispose()
-        End If
-        MyBase.Dispose(disposing)
-    End Sub
-
-    Private components As System.ComponentModel.IContainer
-
-    ''' <summary>The controls that all the slip lookups show, and what they do</summary>
-    Private m_Sansyo As FK03Sansyo
+    Inherits FRM_COM_FK03
 
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
-        Me.components = New System.ComponentModel.Container
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FRM_FK03_SIR))
-        Me.Name = "FRM_FK03_SIR"
-        Me.m_Sansyo = New FK03Sansyo(Me, Me.components, C_GAMEN_NAME, "仕入", "伝票日付", "伝票No", PI_Joken1Height:=186)
         Me.pnlKeijoFl = New System.Windows.Forms.Panel
         Me.radKeijoFl_Mi = New Ctl_ColorRadio
         Me.radKeijoFl_Sumi = New Ctl_ColorRadio
@@ -50,19 +33,7 @@ Partial Class FRM_FK03_SIR
         Me.chkHaifuZumiJogai.TabIndex = 32
         Me.chkHaifuZumiJogai.Text = "配賦済を除く"
         pnl.Controls.Add(Me.chkHaifuZumiJogai)
-        '
-        '詳細条件: 事業所・部課、担当者・入力者、件名・商品
-        '
-        Me.m_Sansyo.KenmeiHinLine(3)
-        '
-        '検索結果
-        '
-        Me.m_Sansyo.SetColumns([Enum].GetNames(GetType(colIdx)), "伝票No")
-        Me.m_Sansyo.SpdColumn(2, "伝票日付", 90, FarPoint.Win.Spread.CellHorizontalAlignment.Center)
-        Me.m_Sansyo.SpdColumn(3, "仕入先ｺｰﾄﾞ", 90, FarPoint.Win.Spread.CellHorizontalAlignment.Left)
-        Me.m_Sansyo.SpdColumn(4, "仕入先名", 180, FarPoint.Win.Spread.CellHorizontalAlignment.Left)
-        Me.m_Sansyo.SpdColumn(5, "件名", 160, FarPoint.Win.Spread.CellHorizontalAlignment.Left)
-        Me.m_Sansyo.EndInit(CType(resources.GetObject("$this.Icon"), System.Drawing.Icon))
+        Me.EndInitializeComponent()
     End Sub
 
     Friend WithEvents pnlKeijoFl As System.Windows.Forms.Panel

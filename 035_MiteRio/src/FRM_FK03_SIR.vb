@@ -3,26 +3,12 @@ Imports System.Data.SqlClient
 ''' <summary>
 ''' 仕入伝票参照: searches the purchase slips (D31_SIR_HD, and the deleted ones kept in DR31_SIR_HD_LOG
 ''' when asked) and hands the picked ones back to FK03Sir.ShowSansyo through FK03Sir.m_SansyoInfo.
-''' The conditions, keys and grid that all the slip lookups share are FK03Sansyo's; this form adds
+''' The conditions, keys and grid that all the slip lookups share are FK03Sansyo's and FRM_COM_FK03's; this form adds
 ''' 計上状況, 伝票種類, 配賦済除外 and the purchase slip's columns.
 ''' </summary>
 Partial Public Class FRM_FK03_SIR
-    Implements IFK03Sansyo
 
     Private Const C_GAMEN_NAME As String = "仕入伝票参照"
-
-    ''' <summary>Grid columns, in the sheet's order; each shows the query column of its name.</summary>
-    Private Enum colIdx
-        LOG_FL_Dsp
-        DEN_NO
-        DEN_YMD_Dsp
-        SIRSK_CD
-        SIRSK_NM1
-        KENMEI
-        TAN_RM
-        INPMAN_RM
-        CHG_YMD
-    End Enum
 
     ''' <summary>The purchase slip headers that FK03Sir.SetToStruct reads, and their lines.</summary>
     Private Shared ReadOnly C_SQL As New FK03Sansyo.HeaderSql With {
@@ -36,6 +22,7 @@ Partial Public Class FRM_FK03_SIR
     Private m_InitialCond As FK03Sir.gtypFK03SirInitialCond
 
     Public Sub New(ByVal PI_InitialCond As FK03Sir.gtypFK03SirInitialCond)
+        MyBase.New(C_GAMEN_NAME, C_SQL, "仕入", "伝票日付", "伝票No", "仕入先", PI_Joken1Height:=186)
         Call InitializeComponent()
         m_InitialCond = PI_InitialCond
         m_Sansyo.Start(Me, m_InitialCond.CanMultiSelect, m_InitialCond.Default_LogData <> FK03Sir.genmFK03SirInitialCond_LogData.OutOfUse,
@@ -43,7 +30,7 @@ Partial Public Class FRM_FK03_SIR
     End Sub
 
     ''' <summary>伝票種類 and 配賦済除外 are locked (Lock) or hidden (Hide) as the caller's bits say.</summary>
-    Private Function PrepareJoken(ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.PrepareJoken
+    Protected Overrides Function PrepareJoken(ByRef PO_ErrMsg As String) As Integer
         Dim nType As Integer = m_InitialCond.Default_SirDenType
         chkSirDenType_Normal.Enabled = (nType And FK03Sir.genmFK03SirDenTypeBit.Lock) = 0
         chkSirDenType_ImportCost.Enabled = chkSirDenType_Normal.Enabled
@@ -54,7 +41,7 @@ Partial Public Class FRM_FK03_SIR
     End Function
 
     ''' <summary>伝票種類 and 配賦済除外 are checked as the caller's bits say.</summary>
-    Private Sub InitJoken() Implements IFK03Sansyo.InitJoken
+    Protected Overrides Sub InitJoken()
         chkSirDenType_Normal.Checked = (m_InitialCond.Default_SirDenType And FK03Sir.genmFK03SirDenTypeBit.Normal) <> 0
         chkSirDenType_ImportCost.Checked = (m_InitialCond.Default_SirDenType And FK03Sir.genmFK03SirDenTypeBit.ImportCost) <> 0
         chkHaifuZumiJogai.Checked = (m_InitialCond.Default_HaifuZumiJogai And FK03Sir.genmFK03HaifuZumiJogaiBit.Checked) <> 0
@@ -65,7 +52,7 @@ Partial Public Class FRM_FK03_SIR
         End Select
     End Sub
 
-    Private Function ErrCheck_Joken(ByRef PO_FocusCtl As Control, ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.ErrCheck_Joken
+    Protected Overrides Function ErrCheck_Joken(ByRef PO_FocusCtl As Control, ByRef PO_ErrMsg As String) As Integer
         If m_Sansyo.ErrCheck_DenNo(PO_FocusCtl, PO_ErrMsg) <> 0 Then Return -255
         If Not chkSirDenType_Normal.Checked AndAlso Not chkSirDenType_ImportCost.Checked Then
             PO_ErrMsg = "伝票種類を選択してください。"
@@ -75,12 +62,8 @@ Partial Public Class FRM_FK03_SIR
         Return 0
     End Function
 
-    Private Function MakeSqlRead(ByRef PO_Sql As String, ByRef PO_Prms As List(Of SqlParameter), ByRef PO_ErrMsg As String) As Integer Implements IFK03Sansyo.MakeSqlRead
-        Return m_Sansyo.MakeSqlHeader(C_SQL, AddressOf Joken, PO_Sql, PO_Prms, PO_ErrMsg)
-    End Function
-
     ''' <summary>伝票種類 (one of the two kinds, or both: no condition), 配賦済除外 when shown, 計上状況.</summary>
-    Private Function Joken(ByVal PI_Log As Boolean, ByVal PI_Prms As List(Of SqlParameter)) As String
+    Protected Overrides Function Joken(ByVal PI_Log As Boolean, ByVal PI_Prms As List(Of SqlParameter)) As String
         Dim s As String = ""
         If chkSirDenType_Normal.Checked <> chkSirDenType_ImportCost.Checked Then
             s &= " AND SH.SIR_DEN_TYPE_FL = " & CInt(If(chkSirDenType_Normal.Checked, FKDef.genmSirDenTypeFl.Normal, FKDef.genmSirDenTypeFl.ImportCost)) & " "
@@ -92,14 +75,14 @@ Partial Public Class FRM_FK03_SIR
     End Function
 
     ''' <summary>The picked rows (the selected ones, or the active row) go to FK03Sir.m_SansyoInfo and the form closes.</summary>
-    Private Sub SelectData() Implements IFK03Sansyo.SelectData
+    Protected Overrides Sub SelectData()
         If m_Sansyo.PickRows(FK03Sir.m_SansyoInfo.SelLst, AddressOf FK03Sir.SetToStruct) Then
             FK03Sir.m_SansyoInfo.IsSelected = True
             Me.Close()
         End If
     End Sub
 
-    Private ReadOnly Property LetFormClose As Boolean Implements IFK03Sansyo.LetFormClose
+    Protected Overrides ReadOnly Property LetFormClose As Boolean
         Get
             Return FK03Sir.m_SansyoInfo.LetFormClose
         End Get
