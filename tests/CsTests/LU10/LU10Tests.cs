@@ -252,14 +252,26 @@ namespace MiteRio.Tests.LU10
 			Assert.Equal(new[] { "L10A  0", "L10B  0", "L10C  0", "L10W  0" }, Toksk());
 		}
 
-		/// <summary>Cancels the run on its progress window once it shows the last step</summary>
+		/// <summary>Cancels the run on its progress window as soon as it shows the last step (watching its captions once it is open)</summary>
 		private static void CancelAtTheLastStep()
 		{
 			foreach (Form f in Application.OpenForms.Cast<Form>().ToArray())
 			{
-				if (f is FRM_COM09_001 && f.Visible && Labels(f).Any(l => l.Text.StartsWith("▶") && l.Text.Contains("得意先マスタ更新")))
+				if (f is FRM_COM09_001 && f.Visible && f.Tag == null)
 				{
-					typeof(FRM_COM09_001).GetField("m_CancelClicked", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(f, true);
+					f.Tag = "watched";
+					EventHandler check = (s, e) =>
+					{
+						if (Labels(f).Any(l => l.Text.StartsWith("▶") && l.Text.Contains("得意先マスタ更新")))
+						{
+							typeof(FRM_COM09_001).GetField("m_CancelClicked", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(f, true);
+						}
+					};
+					foreach (Label l in Labels(f))
+					{
+						l.TextChanged += check;
+					}
+					check(f, EventArgs.Empty);
 				}
 			}
 		}
