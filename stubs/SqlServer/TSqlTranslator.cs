@@ -4,8 +4,9 @@
 // string `+`, text compared with numbers, sysobjects/syscolumns); this file rewrites the syntax:
 // N'..', [names], dbo., ISNULL, CONVERT, type names, LIKE (case-insensitive as under a CI
 // collation), TOP n, table hints (UPDLOCK becomes FOR UPDATE), UPDATE/DELETE ... FROM, `+=`,
-// INSERT without INTO, the storage clauses of CREATE TABLE, marks the blank strings that T-SQL
-// converts to the type beside them (PgSession puts them back), and splits a batch into statements.
+// INSERT without INTO, the storage clauses of CREATE TABLE, the place of NULL in ORDER BY, marks
+// the blank strings that T-SQL converts to the type beside them (PgSession puts them back), and
+// splits a batch into statements.
 using System.Text;
 
 namespace SqlServerStandIn;
@@ -273,6 +274,7 @@ static class TSqlTranslator
         t = Names(t);
         if (verb is "CREATE" or "ALTER") t = Ddl(t);
         t = TopAndHints(t);
+        t = NullOrder(t);
         t = Blanks(t);
         if (verb == "UPDATE") t = Update(t);
         else if (verb == "DELETE") t = Delete(t);
@@ -473,6 +475,27 @@ static class TSqlTranslator
             tail.Add(O(")"));
             t.InsertRange(bEnd, tail);
             t.Insert(i, O("(", selTok.Pre));
+        }
+        return t;
+    }
+
+    /// <summary>SQL Server sorts NULL lowest (first ascending, last descending), PostgreSQL highest:
+    /// each ORDER BY item gets the NULLS FIRST / NULLS LAST of SQL Server.</summary>
+    static List<Tok> NullOrder(List<Tok> t)
+    {
+        for (int i = t.Count - 2; i >= 0; i--)
+        {
+            if (!(t[i].Is("ORDER") && t[i + 1].Is("BY"))) continue;
+            int end = ScopeEnd(t, i);
+            int stop = FindTop(t, i + 2, end, "LIMIT", "OFFSET", "FETCH", "FOR", "OPTION", "UNION", "EXCEPT", "INTERSECT");
+            var items = SplitTop(t, i + 2, stop >= 0 ? stop : end);
+            for (int n = items.Count - 1; n >= 0; n--)
+            {
+                var item = items[n];
+                if (item.Count == 0 || item.Any(x => x.Is("NULLS"))) continue;
+                var last = item[^1];
+                t.InsertRange(t.IndexOf(last) + 1, new[] { W("NULLS"), W(last.Is("DESC") ? "LAST" : "FIRST") });
+            }
         }
         return t;
     }
