@@ -255,10 +255,10 @@ Partial Public Class FRM_M52_001
 
                 '起動モードと存在ﾁｪｯｸ結果で画面モードを切り分ける
                 Select Case SyoriSts
-                    ' FNC_INV (15) is the result handled as "code not found", so the screen opens in add
+                    ' 15 is the result handled as "code not found", so the screen opens in add
                     ' mode. Every other non-negative result is treated as an existing product, and
                     ' row 0 of m_hinData is shown.
-                    Case Com01Def.FNC_INV
+                    Case 15
                         '新規追加モード
                         If m_kengenAdd = False Then
                             MessageBox.Show("追加権限がないので新しい商品は登録できません", "商品登録", _
