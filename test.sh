@@ -5,14 +5,17 @@ set -euo pipefail
 cd "$(dirname "$0")"
 [ -x db/start.sh ] && db/start.sh
 dotnet build MiteRio.sln -v q -nologo
-runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+# The console runner runs from bin/ in its own AppDomain-less process: the programs find their
+# settings next to the exes, and Mono can hang unloading a test AppDomain.
+runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net48"
+cp "$runner"/xunit.console.exe "$runner"/xunit.console.exe.config "$runner"/xunit.runner.*.dll bin/
 mkdir -p bin/testresults
 export MONO_IOMAP=all
 status=0
 for dll in bin/MiteRio.VbTests.dll bin/MiteRio.CsTests.dll; do
   [ -f "$dll" ] || continue
   name=$(basename "$dll" .dll)
-  timeout 3000 xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "bin/testresults/$name.xml" || status=1
+  (cd bin && timeout 1800 xvfb-run -a mono xunit.console.exe "$name.dll" -noshadow -parallel none -appdomains denied -xml "testresults/$name.xml") || status=1
 done
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET
