@@ -86,13 +86,14 @@ namespace MiteRio
 		/// <summary>
 		/// Looks for the shown screen of a program on this terminal, or of any program other than
 		/// this one when PI_PgId is blank. Returns 15 with its window handle when one is shown, 0
-		/// when none is, -255 with PO_ErrMsg.
+		/// when none is, -255 with PO_ErrMsg. The row of a screen whose window is gone (its program
+		/// ended without closing it) is taken out of the table.
 		/// </summary>
 		public static int FK01_FncCheckHyojiPG(string PI_PgId, ref IntPtr PO_Hwnd, ref string PO_ErrMsg)
 		{
 			PO_ErrMsg = "";
 			DataSet ds = new DataSet();
-			Com01Def.Com01Err ret = gcnnMain.ExecuteAdapter("SELECT HWND FROM C14_ACTIVE_PG WHERE HWND <> 0 AND " + (PI_PgId == "" ? "PG_ID <> @PG_ID" : "PG_ID = @PG_ID") +
+			Com01Def.Com01Err ret = gcnnMain.ExecuteAdapter("SELECT PG_ID, HWND FROM C14_ACTIVE_PG WHERE HWND <> 0 AND " + (PI_PgId == "" ? "PG_ID <> @PG_ID" : "PG_ID = @PG_ID") +
 				" AND TANID = @TANID AND KAISYA_CD = @KAISYA_CD", ref ds, "",
 				Prm("@PG_ID", PI_PgId == "" ? gstrPgID : PI_PgId), Prm("@TANID", gstrTanmatu), Prm("@KAISYA_CD", gstrKaiCd));
 			if (ret < 0)
@@ -104,8 +105,45 @@ namespace MiteRio
 			{
 				return 0;
 			}
-			PO_Hwnd = new IntPtr(Convert.ToInt64(ds.Tables[0].Rows[0]["HWND"]));
-			return 15;
+			foreach (DataRow row in ds.Tables[0].Rows)
+			{
+				IntPtr hwnd = new IntPtr(Convert.ToInt64(row["HWND"]));
+				if (WindowExists(hwnd))
+				{
+					PO_Hwnd = hwnd;
+					return 15;
+				}
+				if (FK01_FncClear_PGID(Convert.ToString(row["PG_ID"]).Trim(), ref PO_ErrMsg) < 0)
+				{
+					return -255;
+				}
+			}
+			return 0;
+		}
+
+		[DllImport("user32.dll")] private static extern bool IsWindow(IntPtr PI_Hwnd);
+
+		/// <summary>Whether a window still exists (on X11, the X window of the handle); true when it can't be told.</summary>
+		private static bool WindowExists(IntPtr PI_Hwnd)
+		{
+			if (Environment.OSVersion.Platform != PlatformID.Unix)
+			{
+				return IsWindow(PI_Hwnd);
+			}
+			return X11Call(dpy =>
+			{
+				IntPtr root, parent, children;
+				int cnt;
+				if (XQueryTree(dpy, PI_Hwnd, out root, out parent, out children, out cnt) == 0)
+				{
+					return false;
+				}
+				if (children != IntPtr.Zero)
+				{
+					XFree(children);
+				}
+				return true;
+			}, true);
 		}
 
 		/// <summary>
@@ -148,18 +186,8 @@ namespace MiteRio
 		/// <summary>Maps and raises the top-level window (the root's child) that holds PI_Win; a window that is gone is ignored.</summary>
 		private static void X11Raise(IntPtr PI_Win)
 		{
-			IntPtr dpy = IntPtr.Zero;
-			IntPtr oldHandler = IntPtr.Zero;
-			bool blnHandler = false;
-			try
+			X11Call(dpy =>
 			{
-				dpy = XOpenDisplay(IntPtr.Zero);
-				if (dpy == IntPtr.Zero)
-				{
-					return;
-				}
-				oldHandler = XSetErrorHandler(m_XIgnoreError);
-				blnHandler = true;
 				IntPtr win = PI_Win, root, parent, children;
 				int cnt;
 				while (XQueryTree(dpy, win, out root, out parent, out children, out cnt) != 0)
@@ -176,10 +204,34 @@ namespace MiteRio
 					win = parent;
 				}
 				XSync(dpy, false);
+				return true;
+			}, true);
+		}
+
+		/// <summary>
+		/// Runs PI_Call on a connection of its own to the X display, X errors (a window that is gone)
+		/// ignored meanwhile; PI_NoX when there is no display.
+		/// </summary>
+		private static T X11Call<T>(Func<IntPtr, T> PI_Call, T PI_NoX)
+		{
+			IntPtr dpy = IntPtr.Zero;
+			IntPtr oldHandler = IntPtr.Zero;
+			bool blnHandler = false;
+			try
+			{
+				dpy = XOpenDisplay(IntPtr.Zero);
+				if (dpy == IntPtr.Zero)
+				{
+					return PI_NoX;
+				}
+				oldHandler = XSetErrorHandler(m_XIgnoreError);
+				blnHandler = true;
+				return PI_Call(dpy);
 			}
 			catch (Exception)
 			{
-				// no X11 here: the window stays where it is
+				// no X11 here
+				return PI_NoX;
 			}
 			finally
 			{

@@ -140,6 +140,7 @@ namespace MiteRio.Tests.Framework
 			Exec("DELETE FROM C12_PROGRAM WHERE PG_ID IN ('ZT1', 'ZT2')");
 			Exec("DELETE FROM C14_ACTIVE_PG WHERE PG_ID IN ('ZT1', 'ZT2') AND KAISYA_CD = @KAISYA_CD");
 			Exec("INSERT INTO C12_PROGRAM (PG_ID, PG_NM, LOCK_KEY) VALUES ('ZT1', '締切甲', 'ZL'), ('ZT2', '締切乙', 'ZL')");
+			System.Windows.Forms.Form screen = new System.Windows.Forms.Form();
 			try
 			{
 				string lockKey = "", lockNm = "", msg = "";
@@ -147,9 +148,9 @@ namespace MiteRio.Tests.Framework
 				IntPtr hwnd = IntPtr.Zero;
 				Assert.Equal(0, FK01.FK01_FncEntry_PGID("ZT1", ref lockKey, ref lockNm, ref msg, ref same));
 				Assert.Equal(0, FK01.FK01_FncCheckHyojiPG("ZT1", ref hwnd, ref msg));
-				Assert.Equal(0, FK01.FK01_UpdateActivePG("ZT1", new IntPtr(4711), ref msg));
+				Assert.Equal(0, FK01.FK01_UpdateActivePG("ZT1", screen.Handle, ref msg));
 				Assert.Equal(15, FK01.FK01_FncCheckHyojiPG("ZT1", ref hwnd, ref msg));
-				Assert.Equal(4711, hwnd.ToInt64());
+				Assert.Equal(screen.Handle, hwnd);
 				Assert.Equal(1, FK01.FK01_FncEntry_PGID("ZT2", ref lockKey, ref lockNm, ref msg, ref same));
 				Assert.Equal("締切甲", lockNm);
 				Assert.True(same);
@@ -163,6 +164,7 @@ namespace MiteRio.Tests.Framework
 			}
 			finally
 			{
+				screen.Dispose();
 				FK01.gstrTanmatu = tanmatu;
 				Exec("DELETE FROM C14_ACTIVE_PG WHERE PG_ID IN ('ZT1', 'ZT2') AND KAISYA_CD = @KAISYA_CD");
 				Exec("DELETE FROM C12_PROGRAM WHERE PG_ID IN ('ZT1', 'ZT2')");

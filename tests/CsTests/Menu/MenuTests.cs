@@ -152,6 +152,8 @@ namespace MiteRio.Tests.MainMenu
         private readonly string m_PgID = FK01.gstrPgID, m_InpMan = FK01.gstrInpMan, m_Tanmatu = FK01.gstrTanmatu;
         private readonly string m_TanmatuName = FK01.gstrTanmatuName, m_ExeDir = FK01.gstrExeDirNm, m_Dir = FK01.gstrDirNm, m_PgIni = FK01.gstrMyPgIniFullPath;
         private readonly string m_Tmp = Path.Combine(Path.GetTempPath(), "miterio-menu-" + Guid.NewGuid().ToString("N"));
+        /// <summary>A window that stands for the shown screen of a program</summary>
+        private readonly Form m_Shown = new Form();
 
         public MenuTests(MenuData data)
         {
@@ -170,6 +172,7 @@ namespace MiteRio.Tests.MainMenu
             FK01.gstrExeDirNm = m_ExeDir;
             FK01.gstrDirNm = m_Dir;
             FK01.gstrMyPgIniFullPath = m_PgIni;
+            m_Shown.Dispose();
             MDL_Main.m_strKaiCdNext = "";
             Directory.Delete(m_Tmp, true);
         }
@@ -296,7 +299,7 @@ namespace MiteRio.Tests.MainMenu
             using (MenuScreen m = new MenuScreen())
             {
                 // 表示中：前に出すだけで起動しない
-                Exec("INSERT INTO C14_ACTIVE_PG (KAISYA_CD, TANID, PG_ID, HWND) VALUES (@KAISYA_CD, @p0, 'M32', 1)", MenuData.C_TANMATU);
+                Exec("INSERT INTO C14_ACTIVE_PG (KAISYA_CD, TANID, PG_ID, HWND) VALUES (@KAISYA_CD, @p0, 'M32', @p1)", MenuData.C_TANMATU, m_Shown.Handle.ToInt64());
                 m.Call("btnSyori_Click", m.Get<Button>("Button16"), EventArgs.Empty);
                 Assert.True(m.Form.Enabled);
                 Assert.Empty(m.Messages);
@@ -396,7 +399,7 @@ namespace MiteRio.Tests.MainMenu
             using (MenuScreen m = new MenuScreen())
             {
                 // 表示中の画面があるうちは選べず、閉じられないので開き直さない
-                Exec("INSERT INTO C14_ACTIVE_PG (KAISYA_CD, TANID, PG_ID, HWND) VALUES (@KAISYA_CD, @p0, 'D06', 1)", MenuData.C_TANMATU);
+                Exec("INSERT INTO C14_ACTIVE_PG (KAISYA_CD, TANID, PG_ID, HWND) VALUES (@KAISYA_CD, @p0, 'D06', @p1)", MenuData.C_TANMATU, m_Shown.Handle.ToInt64());
                 m.Get<ToolStripMenuItem>("処理会社CToolStripMenuItem").PerformClick();
                 Assert.False(m.Get<ToolStripMenuItem>("menuItemKaisya").Enabled);
                 m.Dialogs["処理会社の選択"] = f => ((ListBox)f.Controls.Find("lstKaisya", true)[0]).SelectedIndex = 1;
@@ -485,16 +488,24 @@ namespace MiteRio.Tests.MainMenu
         {
             using (MenuScreen m = new MenuScreen())
             {
-                Exec("INSERT INTO C14_ACTIVE_PG (KAISYA_CD, TANID, PG_ID, HWND) VALUES (@KAISYA_CD, @p0, 'D06', 1)", MenuData.C_TANMATU);
+                Exec("INSERT INTO C14_ACTIVE_PG (KAISYA_CD, TANID, PG_ID, HWND) VALUES (@KAISYA_CD, @p0, 'D06', @p1)", MenuData.C_TANMATU, m_Shown.Handle.ToInt64());
                 m.Get<Button>("btnEnd").PerformClick();
                 Assert.Equal("表示中の画面があります。\r\nメインメニュー終了の前に終了してください。", Assert.Single(m.Messages));
                 Assert.False(m.Form.IsDisposed);
                 Assert.True(m.Form.Enabled);
 
+                // the screen of a program that ended without closing it: its window is gone
                 MenuData.ClearActivePG();
+                long gone;
+                using (Form f = new Form())
+                {
+                    gone = f.Handle.ToInt64();
+                }
+                Exec("INSERT INTO C14_ACTIVE_PG (KAISYA_CD, TANID, PG_ID, HWND) VALUES (@KAISYA_CD, @p0, 'D06', @p1)", MenuData.C_TANMATU, gone);
                 m.Get<Button>("btnEnd").PerformClick();
                 Assert.True(m.Form.IsDisposed);
                 Assert.Single(m.Messages);
+                Assert.Equal(0, Rows("SELECT * FROM C14_ACTIVE_PG WHERE TANID = @p0 AND KAISYA_CD = @KAISYA_CD", MenuData.C_TANMATU).Rows.Count);
             }
         }
     }
