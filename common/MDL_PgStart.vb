@@ -22,8 +22,6 @@ Public Module MDL_PgStart
     <MethodImpl(MethodImplOptions.NoInlining)>
     Public Sub PgStart(ByVal PI_PgID As String, ByVal PI_MsgTitle As String, ByVal PI_NewForm As Func(Of Form),
                        Optional ByVal PI_Proc As PgStartProc = Nothing)
-        ' エラーの表示には、開始を呼んだメソッド（Sub Main）を添える
-        Dim caller As Reflection.MethodBase = New StackTrace().GetFrame(1).GetMethod()
         Dim strErrMsg As String = ""
         Dim isMutex As Boolean = False
         Try
@@ -51,7 +49,8 @@ Public Module MDL_PgStart
 
             FK01.FK01_Finalize()
         Catch ex As Exception
-            strErrMsg = ex.Message & vbCrLf & vbCrLf & caller.ToString()
+            ' エラーの表示には、開始を呼んだメソッド（Sub Main）を添える
+            strErrMsg = ex.Message & vbCrLf & vbCrLf & New StackTrace().GetFrame(1).GetMethod().ToString()
         Finally
             If strErrMsg <> "" Then
                 MessageBox.Show(strErrMsg, PI_MsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)

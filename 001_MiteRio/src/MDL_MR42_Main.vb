@@ -8,7 +8,6 @@ Module MDL_MR42_Main
     Public Const C_MSGBOX_TITLE As String = "仕入先履歴照会"
     Public Const C_PG_ID As String = "MR42"
 
-
     <STAThread()>
     Sub Main()
         PgStart(C_PG_ID, C_MSGBOX_TITLE, Function() New FRM_MR42_001)

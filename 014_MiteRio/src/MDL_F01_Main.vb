@@ -18,7 +18,6 @@ Module MDL_F01_Main
     ''' <summary>自レコードのロックでレコードがない（マスタクラスの FncLockMyRec の FNC_NG_DELETE）</summary>
     Public Const C_DLG_UNIQUEKEY_VIOLATION As Integer = Com01Def.FNC_NG_DELETE
 
-
     ''' <summary>取込中の処理中画面</summary>
     Public m_frmSyori As FRM_COM09_001 = Nothing
     ''' <summary>ファイルの列の順の取込項目（各取込モジュールの MyId の値）</summary>

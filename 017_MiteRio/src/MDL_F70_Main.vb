@@ -8,7 +8,6 @@ Module MDL_F70_Main
     Public Const C_MSGBOX_TITLE As String = "コード変更"
     Public Const C_PG_ID As String = "F70"
 
-
     ''' <summary>変更する旧コード・新コードの組（画面の一覧、またはファイルから）</summary>
     Public m_ChgList As New List(Of MDL_F70_001.ChgInfo)
     ''' <summary>処理日時（実行ごとに一つ、履歴の BIKOU_1 に入る）</summary>

@@ -40,7 +40,6 @@ namespace MiteRio
         /// <summary>複写ダイアログ（FRM_D11_002）が設定し、SubModeCopyAdd_2 が読む</summary>
         public static typCopySetting g_CopySetting;
 
-
         [STAThread]
         public static void Main()
         {
