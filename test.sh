@@ -15,7 +15,7 @@ status=0
 for dll in bin/MiteRio.VbTests.dll bin/MiteRio.CsTests.dll; do
   [ -f "$dll" ] || continue
   name=$(basename "$dll" .dll)
-  (cd bin && timeout 1800 xvfb-run -a mono xunit.console.exe "$name.dll" -noshadow -parallel none -appdomains denied -xml "testresults/$name.xml") || status=1
+  (cd bin && timeout 900 xvfb-run -a mono xunit.console.exe "$name.dll" -noshadow -parallel none -appdomains denied -xml "testresults/$name.xml") || status=1
 done
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET

@@ -145,6 +145,10 @@ Namespace F70
                                                              Next
                                                          End Sub
                         walk(dlg)
+                        ' A file picked in the folder list (filled in the background) would win over the typed name.
+                        For Each lv As ListView In all.OfType(Of ListView)()
+                            lv.SelectedItems.Clear()
+                        Next
                         all.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = m_File
                         all.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
                     End Sub)
