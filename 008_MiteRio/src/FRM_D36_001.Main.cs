@@ -26,6 +26,7 @@ namespace MiteRio
             {
                 btn.Text = "";
             }
+            this.Shown += (s, e) => { string msg = ""; if (FK01.FK01_UpdateActivePG(FK01.gstrPgID, this.Handle, ref msg) < 0) MessageBox.Show(msg, Text); };
         }
 
         private void InitializeComponent()

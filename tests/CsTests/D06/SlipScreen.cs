@@ -92,6 +92,32 @@ namespace MiteRio.Tests
             Application.DoEvents();
         }
 
+        /// <summary>
+        /// Opens the screen under the program id PI_PgId as its Sub Main sets it, checks that the shown screen is registered
+        /// as running on this terminal (so the menu brings it to the front instead of starting it again), runs PI_Then on it
+        /// and takes the registration out.
+        /// </summary>
+        public static void OpenRegistered(string PI_PgId, Action<SlipScreen<T>> PI_Then)
+        {
+            string pgId = FK01.gstrPgID, msg = "";
+            FK01.gstrPgID = PI_PgId;
+            try
+            {
+                using (SlipScreen<T> scr = new SlipScreen<T>())
+                {
+                    IntPtr hwnd = IntPtr.Zero;
+                    Assert.Equal(15, FK01.FK01_FncCheckHyojiPG(PI_PgId, ref hwnd, ref msg));
+                    Assert.Equal(scr.Form.Handle, hwnd);
+                    PI_Then(scr);
+                }
+            }
+            finally
+            {
+                FK01.gstrPgID = pgId;
+                FK01.FK01_FncClear_PGID(PI_PgId, ref msg);
+            }
+        }
+
         public void Dispose()
         {
             m_Timer.Stop();

@@ -5,14 +5,14 @@ using static MiteRio.Tests.Framework.FrameworkDb;
 
 namespace MiteRio.Tests.D36
 {
-	/// <summary>FkHb_D36：画面が開き、フォーカスのある項目の説明を出す（NrmCtl_GotFocus）。</summary>
+	/// <summary>FkHb_D36：画面が開いて起動中の画面として登録され、フォーカスのある項目の説明を出す（NrmCtl_GotFocus）。</summary>
 	public class D36Tests
 	{
 		[Fact]
 		public void TheScreenOpensAndTheFocusedItemShowsItsHelp()
 		{
 			StartSession();
-			using (SlipScreen<FRM_D36_001> scr = new SlipScreen<FRM_D36_001>())
+			SlipScreen<FRM_D36_001>.OpenRegistered("D36", scr =>
 			{
 				Label help = scr.Get<Label>("lblSetumei");
 				Assert.Equal("", help.Text);
@@ -30,7 +30,7 @@ namespace MiteRio.Tests.D36
 					scr.Call("NrmCtl_GotFocus", ymd, EventArgs.Empty);
 					Assert.Equal(new[] { 4, 2 }, new[] { ymd.SelectionStart, ymd.SelectionLength });
 				}
-			}
+			});
 		}
 	}
 }
