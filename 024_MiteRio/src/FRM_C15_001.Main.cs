@@ -72,6 +72,7 @@ namespace MiteRio
                 spdMain.CellDoubleClick += spdMain_CellDoubleClick;
                 spdMain.KeyDown += spdMain_KeyDown;
                 spdMain.EnterCell += spdMain_EnterCell;
+                this.Shown += (s, e) => { string msg = ""; if (FK01.FK01_UpdateActivePG(FK01.gstrPgID, this.Handle, ref msg) < 0) MessageBox.Show(msg, C_GAMEN_NAME); };
 
                 ReadUnyo(ref strErrMsg);
             }

@@ -82,6 +82,12 @@ namespace MiteRio.Tests.C15
 		}
 
 		[Fact]
+		public void TheShownScreenIsRegisteredAsRunning()
+		{
+			SlipScreen<FRM_C15_001>.OpenRegistered("C15", scr => { });
+		}
+
+		[Fact]
 		public void ADateSettingIsEditedWithTheDateEditor()
 		{
 			using (SlipScreen<FRM_C15_001> scr = new SlipScreen<FRM_C15_001>())
