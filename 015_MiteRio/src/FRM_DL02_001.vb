@@ -18,4 +18,11 @@ Public Class FRM_DL02_001
         Next
     End Sub
 
+    Private Sub FRM_DL02_001_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        Dim strErrMsg As String = ""
+        If FK01_UpdateActivePG(gstrPgID, Me.Handle, strErrMsg) < 0 Then
+            MessageBox.Show(strErrMsg, C_MSGBOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End If
+    End Sub
+
 End Class
