@@ -3,6 +3,7 @@
 -- common operation settings, slip types, numbering, tax classes and rates. No business data.
 
 INSERT INTO C01_KAISYA (KAISYA_CD, KAISYA_RYK) VALUES ('001', N'会社001');
+INSERT INTO M20_JIGYOUSYO (KAISYA_CD, JIGYOU_CD, JIGYOU_RM) VALUES ('001', '001', N'本社');
 INSERT INTO M29_TANTO (KAISYA_CD, TAN_CD, TAN_NM, TAN_RM, JIGYOU_CD, SIYO_KBN) VALUES ('001', '9999', N'管理者', N'管理者', '', 1);
 
 INSERT INTO C12_PROGRAM (PG_ID, PG_NM, LOCK_KEY, KYOKA_KBN) VALUES ('D01', N'見積入力', '', 31);

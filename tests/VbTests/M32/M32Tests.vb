@@ -166,6 +166,8 @@ Namespace M32
             End Using
 
             Assert.Equal("江藤製作所T", Toksk("T32D", "TOKSK_RM"))
+            ' The office combo starts at the first office, the one of the seed.
+            Assert.Equal("001", Toksk("T32D", "JIGYOU_CD"))
             Assert.Equal(1, CInt(Toksk("T32D", "OYA_FL")))
             Assert.Equal("T32D", Toksk("T32D", "SEQSK_CD"))
             Assert.Equal(25, CInt(Toksk("T32D", "SIME_YMD1")))
