@@ -195,6 +195,10 @@ INSERT INTO M01_KAZEI_BD (KAZEI, ZEIBUN, SEKOU, ZEIRIT) VALUES ('Q2', 2, '201910
 INSERT INTO M01_KAZEI_HD (KAZEI, ZEIBUN, KAZEI_RM, ZEIRIT_KBN) VALUES ('Q9', 2, N'非課税仕入', 0);
 INSERT INTO M01_KAZEI_BD (KAZEI, ZEIBUN, SEKOU, ZEIRIT) VALUES ('Q9', 2, '20000101', 0);
 
+-- The product kind (HIN_SYU_BNR 0) of the blank kind code, which the product registration (M52) gives
+-- every product: the slips look a product's kind up by its code.
+INSERT INTO M62_HIN_SYU (KAISYA_CD, HIN_SYU_CD, HIN_SYU_BNR, HIN_SYU_RM) VALUES ('001', '', 0, N'商品');
+
 -- The master import (F01) gives new products the sales tax class A2 and the purchase tax class Q2,
 -- and new customers and suppliers the first collection (payment) method registered.
 INSERT INTO M23_KAISYU (KAISYA_CD, KAISYU_CD, GYO_NO, KAISYU_NM, KAISYU_SYU_FL_1) VALUES ('001', '001', 1, N'振込', 0);

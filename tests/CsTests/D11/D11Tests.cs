@@ -35,6 +35,9 @@ namespace MiteRio.Tests.D11
                  "TANI_NM, JUR_TANI_NM, SOUKO_CD, JIGYOU_CD, HGEN_TNK_NUKI, HURI_TNK_NUKI, URI_TNK1_NUKI, TANI_JUR, KAKERITU_YOUHI, HGEN_JUR_TNK_NUKI, HURI_JUR_TNK_NUKI) VALUES " +
                  "(@KAISYA_CD, 'U11H1', N'試験商品一', N'規格一', 1, 0, 1, 0, 0, 'U1', 'U11Y', N'個', 'kg', 'U11S', 'U11J', 600, 1000, 980, 0.5, 1, 120, 200), " +
                  "(@KAISYA_CD, 'U11H2', N'試験ロット品', N'箱', 1, 1, 1, 21, 0, 'U1', 'U11Y', N'箱', 'kg', 'U11S', 'U11J', 1500, 2000, 1950, 0, 1, 0, 0)");
+            // 商品登録（M52）で作った商品：品種は空のコード、課税区分は初期値の A2、在庫管理なし
+            Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_NM, SIYO_KBN, ZAIKO_YOUHI, KAZEI_URICD, KAZEI_SIRCD, KAKERITU_YOUHI, HGEN_TNK_NUKI, HURI_TNK_NUKI) VALUES " +
+                 "(@KAISYA_CD, 'U11H3', N'登録商品', 1, 0, 'A2', 'Q2', 1, 600, 1000)");
             Exec("INSERT INTO M54_TOKSK_HIN_TNK (KAISYA_CD, TOKSK_CD, HIN_CD, TANKA_FL, KAKE_RATE, URI_TNK_NUKI, URI_TNK_KOMI) VALUES (@KAISYA_CD, 'U11C1', 'U11H1', 0, 0, 950, 1045)");
             Exec("INSERT INTO M56_T_N_HIN_SUR_TNK (KAISYA_CD, TOKSK_CD, NOUNYU_CD, HIN_CD, TANKA_FL, TO_SUR, URI_TNK_NUKI, URI_TNK_KOMI) VALUES " +
                  "(@KAISYA_CD, 'U11C1', '              ', 'U11H1', 0, 10, 920, 1012), (@KAISYA_CD, 'U11C1', '              ', 'U11H1', 0, 100, 900, 990)");
@@ -420,6 +423,25 @@ namespace MiteRio.Tests.D11
                 Call("txtNebiki_Validating", nebiki, null);
                 Assert.Equal(1100m, Get<Ctl_GcColorNum>("txtZeiSum").Value);
                 Assert.Equal(12100m, Gokei());
+            }
+            finally
+            {
+                m_Scr.Dispose();
+            }
+        }
+
+        [Fact]
+        public void Grid_AProductMadeInTheProductRegistrationTakesItsPricesAndAmounts()
+        {
+            NewSlip("U11C1");
+            try
+            {
+                Input(0, 4, "U11H3");
+                Assert.Equal("登録商品", Str(0, 5));
+                Input(0, 17, 3m);
+                Assert.Equal(new[] { 600m, 1800m, 1000m, 3000m }, new[] { Dec(0, 21), Dec(0, 22), Dec(0, 23), Dec(0, 24) });
+                Assert.Equal(3300m, Gokei());
+                Assert.Empty(m_Scr.Messages);
             }
             finally
             {
