@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.Windows.Forms;
 using FarPoint.Win.Spread;
@@ -8,36 +9,16 @@ using static MiteRio.Tests.Framework.FrameworkDb;
 namespace MiteRio.Tests.C15
 {
 	/// <summary>
-	/// 運用設定（FkHb_C15）：会社共通の運用設定の一覧で、設定ごとのエディタ（日付、文字、数値、パスワード、コンボ）が
-	/// 設定値のセルの上に開き、Enter で値をセルに入れ、変わった行に色を付ける。得意品納品単価区分の説明（値の一覧）と
-	/// メールのパスワードの行はテストが入れ、元に戻す。
+	/// 運用設定（FkHb_C15）：会社共通の運用設定の一覧に各設定の項目名が出て、設定ごとのエディタ（日付、文字、数値、パスワード、
+	/// コンボ）が設定値のセルの上に開き、Enter で値をセルに入れ、変わった行に色を付ける。行は初期データの運用設定のまま。
 	/// </summary>
-	public class C15Tests : IDisposable
+	public class C15Tests
 	{
-		private const string C_TANKA_SETUMEI = "0:標準 1:得意先品番 2:得意先品番単価";
-		private readonly DataTable m_Tanka;
-		private readonly bool m_HadPassword;
+		private const string C_TANKA_SETUMEI = "0:商品の単価 1:得意先商品単価 2:得意先数量別単価";
 
 		public C15Tests()
 		{
 			StartSession();
-			m_Tanka = Rows("SELECT KEY_NM, BIKOU_1 FROM C15_UNYO WHERE PG_ID = 'C15' AND TAN_CD = '' AND UNYO_KEY = 'TOKHIN_TANKA_KBN' AND KAISYA_CD = @KAISYA_CD");
-			Exec("UPDATE C15_UNYO SET KEY_NM = '得意品納品単価区分', BIKOU_1 = @p0 WHERE PG_ID = 'C15' AND TAN_CD = '' AND UNYO_KEY = 'TOKHIN_TANKA_KBN' AND KAISYA_CD = @KAISYA_CD", C_TANKA_SETUMEI);
-			m_HadPassword = Rows("SELECT UNYO_VAL FROM C15_UNYO WHERE PG_ID = 'C15' AND TAN_CD = '' AND UNYO_KEY = 'MAIL_PASSWORD' AND KAISYA_CD = @KAISYA_CD").Rows.Count > 0;
-			if (!m_HadPassword)
-			{
-				Exec("INSERT INTO C15_UNYO (KAISYA_CD, PG_ID, TAN_CD, UNYO_KEY, UNYO_VAL, HENKO_OK, HYOJI_OK) VALUES (@KAISYA_CD, 'C15', '', 'MAIL_PASSWORD', 'abc', 1, 1)");
-			}
-		}
-
-		public void Dispose()
-		{
-			Exec("UPDATE C15_UNYO SET KEY_NM = @p0, BIKOU_1 = @p1 WHERE PG_ID = 'C15' AND TAN_CD = '' AND UNYO_KEY = 'TOKHIN_TANKA_KBN' AND KAISYA_CD = @KAISYA_CD",
-				m_Tanka.Rows[0]["KEY_NM"], m_Tanka.Rows[0]["BIKOU_1"]);
-			if (!m_HadPassword)
-			{
-				Exec("DELETE FROM C15_UNYO WHERE PG_ID = 'C15' AND TAN_CD = '' AND UNYO_KEY = 'MAIL_PASSWORD' AND KAISYA_CD = @KAISYA_CD");
-			}
 		}
 
 		private static string DbValue(string PI_Key)
@@ -79,6 +60,26 @@ namespace MiteRio.Tests.C15
 			Assert.Equal(PI_Value, sht.Cells[PI_Row, 4].Text);
 			Assert.Equal(FK01.gcolorChangeRow, sht.RowHeader.Rows[PI_Row].BackColor);
 			Assert.Empty(PI_Scr.Messages);
+		}
+
+		[Fact]
+		public void EachShownSettingHasItsName_TheMailSettingsAreShown()
+		{
+			using (SlipScreen<FRM_C15_001> scr = new SlipScreen<FRM_C15_001>())
+			{
+				SheetView sht = scr.Get<FpSpread>("spdMain").ActiveSheet;
+				HashSet<string> shown = new HashSet<string>();
+				for (int r = 0; r < sht.RowCount; r++)
+				{
+					if (sht.Rows[r].Visible)
+					{
+						shown.Add(sht.Cells[r, 0].Text);
+						Assert.NotEqual("", sht.Cells[r, 1].Text);
+					}
+				}
+				Assert.Subset(shown, new HashSet<string> { "SMTP_SERVER", "PORT", "USERNM", "MAIL_PASSWORD", "MAILADD", "SUBJECT" });
+				Assert.Empty(scr.Messages);
+			}
 		}
 
 		[Fact]
