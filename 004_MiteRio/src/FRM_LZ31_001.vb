@@ -1359,9 +1359,7 @@ Public Class FRM_LZ31_001
                             'EXCELテンプレート備考は、数量の右に
                             xlsRep.Cell("**備考", 0, outRow).Value = rcvTbl.Rows(cntRow)("BIKOU")
 
-                            ' Here only "0" leaves the mark blank. Any other value, including an
-                            ' empty one, prints the mark.
-                            If rcvTbl.Rows(cntRow)("CHECK_MK").ToString = "0" Then
+                            If rcvTbl.Rows(cntRow)("CHECK_MK").ToString <> "1" Then
                                 xlsRep.Cell("**マーク", 0, outRow).Value = ""
                             Else
                                 xlsRep.Cell("**マーク", 0, outRow).Value = "○"

@@ -212,6 +212,8 @@ Namespace LZ31
                     Assert.Equal("棚卸第一倉庫", ws.Cell("D3").GetString())
                     Assert.Equal("TT31B", ws.Cell("B9").GetString())
                     Assert.Equal(16D, ws.Cell("D11").GetValue(Of Decimal)())
+                    ' The mark as the grid shows it: the checked row only, not the warehouse total.
+                    Assert.Equal(New String() {"○", "", "", ""}, {"H8", "H9", "H10", "H11"}.Select(Function(c) ws.Cell(c).GetString()).ToArray())
                 End Using
             End Using
         End Sub
