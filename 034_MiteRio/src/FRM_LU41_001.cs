@@ -21,14 +21,14 @@ namespace MiteRio
         #region 全社順位グラフ(MDL_LU41_Main.m_Joken.SubJokenJuni.Koumoku に基づくグラフ)
 
         /// <summary>
-        /// Rebuilds both charts from m_ds.Tables[0]. Rows whose GRP_RM is empty or "0件" are deleted
-        /// from that table first, so the Excel export that reads the same table later sees the
-        /// trimmed rows too. Returns 0 on success or -255 with the exception text in PO_ErrMsg.
+        /// Rebuilds both charts from a copy of m_ds.Tables[0]. Rows whose GRP_RM is empty or "0件"
+        /// are deleted from the copy first, so the Excel export that reads m_ds.Tables[0] later
+        /// still writes every row of the screen. Returns 0 on success or -255 with the exception text in PO_ErrMsg.
         /// </summary>
         private int SetChartJuni(ref String PO_ErrMsg)
         {
             int functionReturnValue = -255;
-            DataTable Tbl = m_ds.Tables[0];
+            DataTable Tbl = m_ds.Tables[0].Copy();
 
             try
             {

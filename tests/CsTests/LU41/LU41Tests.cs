@@ -275,9 +275,9 @@ namespace MiteRio.Tests.LU41
                 Assert.Equal(new[] { "TC41B", "分析支店" }, new[] { ws.Cell("B3").GetString(), ws.Cell("C3").GetString() });
                 Assert.Equal(new[] { 20000m, 10000m, 5000m }, new[] { "E3", "I3", "J3" }.Select(c => ws.Cell(c).GetValue<decimal>()).ToArray());
                 Assert.Equal("52.6%", ws.Cell("F3").GetString());
-                // the rows that the charts leave out (the total) are not written either
-                Assert.Equal("TC41C", ws.Cell("B5").GetString());
-                Assert.True(ws.Cell("B6").IsEmpty());
+                // the rows that the screen shows, the total that the charts leave out among them
+                Assert.Equal(new[] { "TC41B", "TC41A", "TC41C", "合計", "" }, Enumerable.Range(3, 5).Select(r => ws.Cell(r, 2).GetString()).ToArray());
+                Assert.Equal(38000m, ws.Cell("E6").GetValue<decimal>());
             }
         }
 
