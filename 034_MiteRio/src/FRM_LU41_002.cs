@@ -84,8 +84,12 @@ namespace MiteRio
             this.btnOk = new Button { Name = "btnOk", Text = "OK(F5)", Location = new Point(204, 200), Size = new Size(100, 27), TabIndex = 4, BackColor = button, ForeColor = Color.White, UseVisualStyleBackColor = false };
             this.btnCancel = new Button { Name = "btnCancel", Text = "ｷｬﾝｾﾙ(Esc)", Location = new Point(310, 200), Size = new Size(100, 27), TabIndex = 5, BackColor = button, ForeColor = Color.White, UseVisualStyleBackColor = false };
             this.GcShortcut1 = new GrapeCity.Win.Editors.GcShortcut(this.components);
+            this.SuspendLayout();
             this.btnOk.Click += new EventHandler(this.btnOk_Click);
             this.btnCancel.Click += new EventHandler(this.btnCancel_Click);
+            this.AutoScaleDimensions = new SizeF(6F, 12F);
+            this.AutoScaleMode = AutoScaleMode.Font;
+            this.ClientSize = new Size(430, 242);
             this.Controls.AddRange(new Control[] {
                 new Label { Name = "lblJuni", Text = "順位表", Location = new Point(20, 20), Size = new Size(390, 19), BackColor = title, TextAlign = ContentAlignment.MiddleLeft },
                 new Label { Name = "lblJigyou", Text = "伝票事業所", Location = new Point(30, 48), Size = new Size(90, 19), TextAlign = ContentAlignment.MiddleLeft },
@@ -96,9 +100,6 @@ namespace MiteRio
                 this.chkJogai_0,
                 new Label { Name = "lblSuii", Text = "推移表", Location = new Point(20, 136), Size = new Size(390, 19), BackColor = title, TextAlign = ContentAlignment.MiddleLeft },
                 this.chkJogai_All0, this.btnOk, this.btnCancel });
-            this.AutoScaleDimensions = new SizeF(6F, 12F);
-            this.AutoScaleMode = AutoScaleMode.Font;
-            this.ClientSize = new Size(430, 242);
             this.FormBorderStyle = FormBorderStyle.FixedSingle;
             this.KeyPreview = true;
             this.MaximizeBox = false;
@@ -107,6 +108,7 @@ namespace MiteRio
             this.StartPosition = FormStartPosition.CenterParent;
             this.Text = "売上分析表　詳細設定";
             this.KeyDown += new KeyEventHandler(this.FRM_LU41_002_KeyDown);
+            this.ResumeLayout(false);
         }
 
         private void FRM_LU41_002_KeyDown(object sender, KeyEventArgs e)
