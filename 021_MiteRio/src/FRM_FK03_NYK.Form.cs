@@ -81,7 +81,7 @@ namespace MiteRio
             {
                 c.Text = c.Text.Trim();
             }
-            return 0;
+            return m_Sansyo.ErrCheck_DenNo(ref PO_FocusCtl, ref PO_ErrMsg);
         }
 
         int IFK03Sansyo.MakeSqlRead(ref string PO_Sql, ref List<SqlParameter> PO_Prms, ref string PO_ErrMsg)

@@ -107,6 +107,24 @@ namespace MiteRio.Tests.Lookups
         }
 
         [Fact]
+        public void AReversedSlipNumberRangeIsRefusedWithoutASearch()
+        {
+            string[] listed = null;
+            int ret = Show(FK03Nyk.genmFK03NykInitialCond_LogData.OutOfUse, dlg =>
+            {
+                Ctl<Ctl_GcColorText>(dlg, "txtDenNo_Fr").Text = C_NO2.ToString();
+                Ctl<Ctl_GcColorText>(dlg, "txtDenNo_To").Text = C_NO1.ToString();
+                SearchCustomer(dlg);
+                listed = Column(dlg, 1);
+                Press(dlg, Keys.Escape);
+            });
+
+            Assert.Equal(new[] { "伝票Noの範囲指定が不正です。" }, m_Caller.Messages);
+            Assert.Empty(listed);
+            Assert.Equal(100, ret);
+        }
+
+        [Fact]
         public void DeletedReceiptsAreListedAndPickedWhenAsked()
         {
             string[] marks = null;
