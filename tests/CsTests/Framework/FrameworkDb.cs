@@ -65,12 +65,14 @@ namespace MiteRio.Tests.Framework
 			for (int i = 0; i < PI_KeyValues.Length; i += 2)
 			{
 				string key = PI_KeyValues[i];
-				DataTable old = Rows("SELECT UNYO_VAL FROM C15_UNYO WHERE PG_ID = 'C15' AND TAN_CD = '' AND UNYO_KEY = @p0 AND KAISYA_CD = @KAISYA_CD", key);
+				DataTable old = Rows("SELECT UNYO_VAL, BIKOU_1, BIKOU_2, BIKOU_3 FROM C15_UNYO WHERE PG_ID = 'C15' AND TAN_CD = '' AND UNYO_KEY = @p0 AND KAISYA_CD = @KAISYA_CD", key);
 				string oldVal = old.Rows.Count > 0 ? Convert.ToString(old.Rows[0][0]) : null;
+				// The setting's choices (BIKOU_1..3) stay as they are
+				string[] bikou = old.Rows.Count > 0 ? new[] { Convert.ToString(old.Rows[0][1]), Convert.ToString(old.Rows[0][2]), Convert.ToString(old.Rows[0][3]) } : new[] { "", "", "" };
 				string msg = "";
-				FK01.FK01_WriteUnyoInfo("C15", "", key, PI_KeyValues[i + 1], ref msg, true, true, "", "", "");
+				FK01.FK01_WriteUnyoInfo("C15", "", key, PI_KeyValues[i + 1], ref msg, true, true, bikou[0], bikou[1], bikou[2]);
 				undo.Add(oldVal != null
-					? (Action)(() => FK01.FK01_WriteUnyoInfo("C15", "", key, oldVal, ref msg, true, true, "", "", ""))
+					? (Action)(() => FK01.FK01_WriteUnyoInfo("C15", "", key, oldVal, ref msg, true, true, bikou[0], bikou[1], bikou[2]))
 					: () => Exec("DELETE FROM C15_UNYO WHERE PG_ID = 'C15' AND TAN_CD = '' AND UNYO_KEY = @p0 AND KAISYA_CD = @KAISYA_CD", key));
 			}
 			return () =>
