@@ -661,9 +661,9 @@ SetSpdDefine_Error:
             ' 12". Counts above 999 widen the text.
             lblCounter.Text = String.Format("{0,3}", m_rowIdx + 1) & "/" & String.Format("{0,3}", m_dtMain.Rows.Count)
 
-            ' For an update, the operator and timestamp are read from the matching Sub row, not
-            ' from the Main row.
-            If CType(w_dr("LOG_FL"), Integer) = defLogFl.UpdBefore Then
+            ' For an update with a matching Sub row, the operator and timestamp are read from
+            ' that Sub row, not from the Main row.
+            If CType(w_dr("LOG_FL"), Integer) = defLogFl.UpdBefore AndAlso w_drAftMain IsNot Nothing Then
                 lblInpman.Text = w_drAftMain("INP_NM").ToString
                 ' The invariant culture keeps the slash and colon separators fixed whatever the
                 ' user's regional settings, e.g. "2020/01/05 09:03:07".
