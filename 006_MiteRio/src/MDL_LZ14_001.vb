@@ -852,12 +852,12 @@ Module MDL_LZ14_001
                              " SO.KAISYA_CD = '" & Com06.Com06_ForSql(gstrKaiCd, False) & "' ")
 
             '倉庫マスタ
-            l_Sql.AppendLine(" INNER JOIN M50_SOUKO AS SO_SYU ON " &
+            l_Sql.AppendLine(" LEFT JOIN M50_SOUKO AS SO_SYU ON " &
                              " SO_SYU.SOUKO_CD = H.SYUSOUKO_CD AND" &
                              " SO_SYU.KAISYA_CD = '" & Com06.Com06_ForSql(gstrKaiCd, False) & "' ")
 
             '倉庫マスタ
-            l_Sql.AppendLine(" INNER JOIN M50_SOUKO AS SO_NYU ON " &
+            l_Sql.AppendLine(" LEFT JOIN M50_SOUKO AS SO_NYU ON " &
                              " SO_NYU.SOUKO_CD = H.NYUSOUKO_CD AND" &
                              " SO_NYU.KAISYA_CD = '" & Com06.Com06_ForSql(gstrKaiCd, False) & "' ")
 
@@ -871,9 +871,8 @@ Module MDL_LZ14_001
             l_Sql.AppendLine("WHERE")
             '伝票区分710:経由　711:入庫　712:出庫
             l_Sql.AppendLine(" B.LOT_RENBAN <> 0 AND ")
-            ' SO_SYU and SO_NYU are both inner joins in this read, so a row is returned only when
-            ' both the issuing and the receiving warehouse exist in the master. The issue
-            ' counterpart joins them with LEFT JOIN.
+            ' SO_SYU and SO_NYU are left joins in this read, as in the issue counterpart, so a
+            ' missing issuing or receiving warehouse only leaves its name blank in SAKI_NM.
             l_Sql.AppendLine(" B.DENKU_CD= '710' AND ")
             ' Transfers whose IN_YMD equals OUT_YMD are left out here. They appear only as the
             ' receipt and issue pair from ReadNsk_Nyuko and ReadNsk_Syukko, which both take 710.
