@@ -566,7 +566,7 @@ Partial Module BalanceUpdateQueries
                 strSQL.Length = 0
 
                 strSQL.AppendLine(" UPDATE WLZ21_SONEKI_2")
-                strSQL.AppendLine(" SET URI_SUR =WK.URI_SUR + ISNULL(URI_DATA.URI_SUR,WK.URI_SUR)")
+                strSQL.AppendLine(" SET URI_SUR =WK.URI_SUR + ISNULL(URI_DATA.URI_SUR,0)")
                 strSQL.AppendLine(" FROM")
                 strSQL.AppendLine(" WLZ21_SONEKI_2 AS WK")
                 strSQL.AppendLine("  INNER JOIN(")
