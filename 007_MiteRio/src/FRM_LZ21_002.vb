@@ -39,8 +39,10 @@ Public Class FRM_LZ21_002
 
             '初期処理
             If InitControl(strErrMsg) < 0 Then
-                ' strErrMsg was filled by InitControl, so the Finally below still runs and sets
-                ' DialogResult to Abort.
+                ' InitControl has already shown strErrMsg, so only DialogResult is set to Abort
+                ' here and the message is cleared before the Finally below runs.
+                Me.DialogResult = Windows.Forms.DialogResult.Abort
+                strErrMsg = ""
                 Exit Sub
             End If
 
