@@ -109,7 +109,7 @@ Partial Public Class ProductProfitListForm
             sDate = DateConverter.Com06_ToDate(DateConverter.Com06_99toDD(txtKikanFr.Text), DateConverter.DATESTR_TYPE.YMD)
             ' This is the day before the start date, so the first of a month yields the last day
             ' of the previous month.
-            sDate = DateAdd(DateInterval.Day, -1, DateConverter.Com06_ToDate(txtKikanFr.Text, DateConverter.DATESTR_TYPE.YMD))
+            sDate = DateAdd(DateInterval.Day, -1, sDate)
             ' Invariant format info keeps a Gregorian year and ASCII digits whatever the current
             ' culture is.
             sKikanFrZen = sDate.ToString("yyyyMMdd", System.Globalization.DateTimeFormatInfo.InvariantInfo)
