@@ -284,15 +284,14 @@ Partial Public Class ProductProfitListForm
             End If
 
             'プレビュー印刷
-            Dim FrmPrvw As New FRM_COM01_Preview("商品損益一覧表", gstrMyTmpDirNm & "\商品損益一覧表", PrinterNM)
-            FrmPrvw.SetDocument(XlsxReport1.GetDocument("商品損益一覧表"))
-            If chkPreview.Checked = True Then
-                FrmPrvw.ShowDialog(Me)
-            Else
-                FrmPrvw.PrintDirect()
-            End If
-            FrmPrvw.Dispose()       'フォーム廃棄(殺虫剤)  これしないとメモリがジャンジャンいなくなるので注意すること
-            FrmPrvw = Nothing
+            Using FrmPrvw As New FRM_COM01_Preview("商品損益一覧表", gstrMyTmpDirNm & "\商品損益一覧表", PrinterNM)
+                FrmPrvw.SetDocument(XlsxReport1.GetDocument("商品損益一覧表"))
+                If chkPreview.Checked = True Then
+                    FrmPrvw.ShowDialog(Me)
+                Else
+                    FrmPrvw.PrintDirect()
+                End If
+            End Using       'フォーム廃棄(殺虫剤)  これしないとメモリがジャンジャンいなくなるので注意すること
 
         Catch ex As Exception
             '2015.03.19 ﾒｯｾｰｼﾞ&StackTrace出力に変更
@@ -363,12 +362,12 @@ Partial Public Class ProductProfitListForm
             End If
 
             '保存ファイル名をエクセル出力
-            Dim FrmPrvw As New FRM_COM01_Preview("商品損益一覧表", saveFilNm, "")
-            FrmPrvw.SetDocument(XlsxReport1.GetDocument("商品損益一覧表"))
-            ' The file is written first without a printer; the macro below then edits that same
-            ' file.
-            FrmPrvw.ExcelOutDirect()
-            FrmPrvw.Dispose()       'フォーム廃棄(殺虫剤)  これしないとメモリがジャンジャンいなくなるので注意すること
+            Using FrmPrvw As New FRM_COM01_Preview("商品損益一覧表", saveFilNm, "")
+                FrmPrvw.SetDocument(XlsxReport1.GetDocument("商品損益一覧表"))
+                ' The file is written first without a printer; the macro below then edits that same
+                ' file.
+                FrmPrvw.ExcelOutDirect()
+            End Using       'フォーム廃棄(殺虫剤)  これしないとメモリがジャンジャンいなくなるので注意すること
 
             'エクセルマクロ（取り込み処理  複数ある場合はそれぞれに実行するようにする）
             Call FK01_FncToTopGamen(Me.Handle, "")
