@@ -894,9 +894,10 @@ Public Class FRM_MR52_001
              "/" & String.Format("{0,3}", m_dtMain.Rows.Count)
 
 
-      ' Who and when are read from the after-image when LOG_FL is 1. drSub is assigned above only
-      ' for the 変更 case with a matching Sub row. CDate on a DBNull MNT_YMD throws into the Catch.
-      If CInt(drMain.Item("LOG_FL")) = 1 Then
+      ' Who and when are read from the after-image when LOG_FL is 1 and a Sub row matched. drSub is
+      ' assigned above only for the 変更 case with a matching Sub row. CDate on a DBNull MNT_YMD
+      ' throws into the Catch.
+      If CInt(drMain.Item("LOG_FL")) = 1 AndAlso drSub IsNot Nothing Then
         Me.lblInpman.Text = drSub("INP_NM").ToString
         ' InvariantInfo keeps the "/" and ":" separators literal whatever the user's culture.
         Me.txtUpdTime.Text = CDate(drSub("MNT_YMD")).ToString("yyyy/MM/dd HH:mm:ss", System.Globalization.DateTimeFormatInfo.InvariantInfo)
