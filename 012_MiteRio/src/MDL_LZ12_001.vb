@@ -1224,13 +1224,13 @@ Module MDL_LZ12_001
                              " SO.SOUKO_CD = H.IDOSOUKO_CD AND " &
                              "SO.KAISYA_CD = '" & FK01.gstrKaiCd & "' ")
 
-            ' INNER JOIN: a transfer whose sending or receiving warehouse is missing from
-            ' M50_SOUKO produces no row here.
-            m_Sql.AppendLine(" INNER JOIN M50_SOUKO AS SO_SYU ON " &
+            ' LEFT JOIN: a transfer whose sending or receiving warehouse is missing from
+            ' M50_SOUKO still produces a row here, with that name blank.
+            m_Sql.AppendLine(" LEFT JOIN M50_SOUKO AS SO_SYU ON " &
                              " SO_SYU.SOUKO_CD = H.SYUSOUKO_CD AND " &
                              "SO_SYU.KAISYA_CD = '" & FK01.gstrKaiCd & "' ")
 
-            m_Sql.AppendLine(" INNER JOIN M50_SOUKO AS SO_NYU ON " &
+            m_Sql.AppendLine(" LEFT JOIN M50_SOUKO AS SO_NYU ON " &
                              " SO_NYU.SOUKO_CD = H.NYUSOUKO_CD AND " &
                              "SO_NYU.KAISYA_CD = '" & FK01.gstrKaiCd & "' ")
 
