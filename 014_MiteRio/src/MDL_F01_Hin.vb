@@ -972,7 +972,7 @@ Module MDL_F01_Hin
             flgRec = False
             For idxRec As Integer = 0 To m_lstKazei.Count - 1
               If m_lstKazei(idxRec).ZEIBUN = 1 And
-                   m_lstKazei(idxRec).KAZEI = dataStr Then
+                   m_lstKazei(idxRec).KAZEI.Trim = dataStr Then
                 flgRec = True
                 Exit For
               End If
@@ -995,7 +995,7 @@ Module MDL_F01_Hin
             For idxRec As Integer = 0 To m_lstKazei.Count - 1
               ' Only purchase-side codes (ZEIBUN = 2) are accepted here.
               If m_lstKazei(idxRec).ZEIBUN = 2 And
-                  m_lstKazei(idxRec).KAZEI = dataStr Then
+                  m_lstKazei(idxRec).KAZEI.Trim = dataStr Then
                 flgRec = True
                 Exit For
               End If
