@@ -469,7 +469,7 @@ Module MDL_F01_Sirsk
                     If vl.Substring(0, 1) = """" Then
                         vl = vl.Substring(1)
                     End If
-                    If vl.Substring(vl.Length - 1, 1) = """" Then
+                    If vl <> "" AndAlso vl.Substring(vl.Length - 1, 1) = """" Then
                         vl = vl.Substring(0, vl.Length - 1)
                     End If
                 End If
