@@ -398,7 +398,8 @@ Module MDL_F01_Toksk
             Dim bln001Find As Boolean = False
             m_defaultKaisyuCd = ""
             For ii As Integer = 0 To m_lstKaisyu.Count - 1
-                If m_lstKaisyu.Item(ii).KAISYU_CD.Trim = m_defaultKaisyuCd Then
+                If m_lstKaisyu.Item(ii).KAISYU_CD.Trim = "001" Then
+                    m_defaultKaisyuCd = "001"
                     bln001Find = True
                     Exit For
                 End If
