@@ -293,12 +293,13 @@ Module MDL_D14_001
                                     ndTanka = CDec(COM07_RoundDecimal(WW_uriBdData.R31_LOT_GENTANKA_JUR, gKetaTANKA_SYOSU_CALC, CType(WW_uriHdData.KNG_HSU_FL, Com07.Com07_RoundKbn), False))
                                     ' 金額算出
                                     ndGenshukoKin = CDec(COM07_RoundDecimal(WW_uriBdData.JUR * ndTanka, 0, CType(WW_uriHdData.KNG_HSU_FL, Com07.Com07_RoundKbn), False))
-                                    ' A line is rewritten when either the unit price or the amount
-                                    ' differs from the stored value. A line whose stored values
-                                    ' already match is skipped, so a second run over the same
-                                    ' range changes nothing.
-                                    If ndTanka <> WW_uriBdData.GENTANKA Or
-                                       ndGenshukoKin <> WW_uriBdData.GEN_ZEIOFF_MOTO Then
+                                    ' A line with a nonzero lot price is rewritten when either the
+                                    ' unit price or the amount differs from the stored value. A
+                                    ' line whose stored values already match is skipped, so a
+                                    ' second run over the same range changes nothing.
+                                    If ndTanka <> 0 AndAlso
+                                       (ndTanka <> WW_uriBdData.GENTANKA Or
+                                        ndGenshukoKin <> WW_uriBdData.GEN_ZEIOFF_MOTO) Then
                                         ' 単価、原税抜き（売上）を更新
                                         WW_uriBdData.GEN_ZEIOFF_MOTO = CDec(COM07_RoundDecimal(WW_uriBdData.JUR * ndTanka, 0, CType(WW_uriHdData.KNG_HSU_FL, Com07.Com07_RoundKbn), False))
                                         WW_uriBdData.GENTANKA = ndTanka
@@ -1197,13 +1198,21 @@ Module MDL_D14_001
                                    (WW_NskBdData.G_TANKA_FL = "P" AndAlso CDec(COM07_RoundDecimal(WW_NskBdData.SUR * WW_NskBdData.R31_LOT_GENTANKA, 0, CType(WW_NskBdData.M52_KNG_HSU_FL, Com07.Com07_RoundKbn), False)) <> WW_NskBdData.KIN) Then
                                     ' 単価を更新
                                     WW_NskBdData.TANKA = WW_NskBdData.R31_LOT_GENTANKA
-                                    ' KIN is rounded to 0 decimals with the mode of this line's
-                                    ' own item. Example: SUR 10 × 98.765 = 987.65, stored as 988
-                                    ' with half-up rounding.
-                                    WW_NskBdData.KIN = CDec(COM07_RoundDecimal(WW_NskBdData.SUR * WW_NskBdData.R31_LOT_GENTANKA, 0, CType(WW_NskBdData.M52_KNG_HSU_FL, Com07.Com07_RoundKbn), False))
-                                    ' ZEIOFF is set equal to KIN. Transfer amounts carry no tax
-                                    ' part here.
-                                    WW_NskBdData.ZEIOFF = WW_NskBdData.KIN
+                                    If WW_NskBdData.G_TANKA_FL = "K" Then
+                                        If WW_NskBdData.R31_LOT_GENTANKA_JUR <> 0 Then
+                                            WW_NskBdData.TANKA_JUR = WW_NskBdData.R31_LOT_GENTANKA_JUR
+                                            WW_NskBdData.KIN = CDec(COM07_RoundDecimal(WW_NskBdData.JUR * WW_NskBdData.R31_LOT_GENTANKA_JUR, 0, CType(WW_NskBdData.M52_KNG_HSU_FL, Com07.Com07_RoundKbn), False))
+                                            WW_NskBdData.ZEIOFF = WW_NskBdData.KIN
+                                        End If
+                                    Else
+                                        ' KIN is rounded to 0 decimals with the mode of this line's
+                                        ' own item. Example: SUR 10 × 98.765 = 987.65, stored as 988
+                                        ' with half-up rounding.
+                                        WW_NskBdData.KIN = CDec(COM07_RoundDecimal(WW_NskBdData.SUR * WW_NskBdData.R31_LOT_GENTANKA, 0, CType(WW_NskBdData.M52_KNG_HSU_FL, Com07.Com07_RoundKbn), False))
+                                        ' ZEIOFF is set equal to KIN. Transfer amounts carry no tax
+                                        ' part here.
+                                        WW_NskBdData.ZEIOFF = WW_NskBdData.KIN
+                                    End If
                                     ' workテーブルを更新
                                     Call WW_NskHdData.Bd.Add(WW_NskBdData)
                                     ' After a quantity update the weight check is skipped, so a
