@@ -141,6 +141,7 @@ Public Class CLS_M33_Nounyu
             Nm_Like = ""
             Km_Like = ""
             Rm_Like = ""
+            TokskCd = ""
             PostNo = ""
             Adr_Like = ""
             TelNo = ""
@@ -1078,6 +1079,7 @@ Public Class CLS_M33_Nounyu
                 ' no rows, so the next table is checked.
                 If rtn = Com01Def.Com01Err.Ok Then
                     PO_ErrMsg = "この納入先は使用されているため削除できません(" & strDispNm & "　納入先コード[" & PI_DelCd & "])"
+                    FncDeleteCheck = 15
                     Exit Function
 
                 ElseIf rtn <> Com01Def.Com01Err.Inv Then

@@ -162,7 +162,7 @@ Namespace DataClasses
             Exec("INSERT INTO D06_JYU_HD (KAISYA_CD, JDATA_NO, NOUNYU_CD) VALUES (@KAISYA_CD, @p0, @p1)", 999991, C_NOUNYU)
             Dim msg As String = ""
 
-            Assert.Equal(-255, m_Nounyu.FncDelete(C_NOUNYU, True, msg))
+            Assert.Equal(-105, m_Nounyu.FncDelete(C_NOUNYU, True, msg))
             Assert.Contains("使用されているため削除できません", msg)
             Assert.Contains("受注データ", msg)
             ReadNounyu(C_NOUNYU)
