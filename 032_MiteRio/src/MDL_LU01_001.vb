@@ -3588,8 +3588,9 @@ Exit_Function:
             Next
 
             ' Substring test on the combined column text: any chosen column that mentions
-            ' MIKESI_KIN triggers the work table build and the KESI join.
-            If ColNmStr.IndexOf("MIKESI_KIN") >= 0 Then
+            ' MIKESI_KIN, or a clearing-state filter, triggers the work table build and the
+            ' KESI join.
+            If ColNmStr.IndexOf("MIKESI_KIN") >= 0 OrElse m_Joken.KesiAll = False OrElse m_Joken.KesiZan = False Then
                 If MakeWkTbl_Kesi(PO_ErrMsg) < 0 Then
                     GoTo Exit_Function
                 End If
@@ -3654,7 +3655,7 @@ Exit_Function:
             SQLSTR.AppendLine("LEFT JOIN D06_JYU_HD AS JH ON " &
                               " JH.JDATA_NO = H.JDATA_NO AND JH.KAISYA_CD = '" & gstrKaiCd & "' ")
 
-            If ColNmStr.IndexOf("MIKESI_KIN") >= 0 Then
+            If ColNmStr.IndexOf("MIKESI_KIN") >= 0 OrElse m_Joken.KesiAll = False OrElse m_Joken.KesiZan = False Then
                 SQLSTR.AppendLine("LEFT JOIN WLU01_URI_MIKESI AS KESI ON " &
                                   " KESI.DATA_NO = B.DATA_NO AND KESI.MEI_SEQ = B.MEI_SEQ AND " &
                                   " KESI.TANID = '" & gstrTanmatu & "' AND KESI.KAISYA_CD = '" & gstrKaiCd & "' ")
