@@ -261,7 +261,7 @@ Partial Public Class FRM_LU42_001
 
         Try
             '文字列項目のtrim
-            txtJokenNm.Text = txtJokenNm.Text
+            txtJokenNm.Text = txtJokenNm.Text.Trim
             ' Trimmed because it becomes the dialog's initial folder. An empty value falls back to
             ' the desktop.
             txtDirNm.Text = txtDirNm.Text.Trim
