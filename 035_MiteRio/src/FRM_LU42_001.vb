@@ -353,7 +353,7 @@ Partial Public Class FRM_LU42_001
                         End If
 
                     Case "cboZeiSyutuHou"
-                        If cboOyakoSyuyaku.Enabled Then
+                        If cboOyakoSyuyaku.ReadOnly = False Then
                             e.Handled = True
                             Me.ActiveControl = cboOyakoSyuyaku
                         Else
@@ -399,7 +399,7 @@ Partial Public Class FRM_LU42_001
                         If cboSortItem4.Items(0).Visible Then cboSortItem4.SelectedIndex = 0
                 End Select
 
-                If Me.ActiveControl Is cboSyukei1 Then
+                If Me.ActiveControl Is cboSyukei1 AndAlso cboSyukei1.Items(0).Visible Then
                     cboSyukei1.SelectedIndex = 0
                 End If
         End Select
