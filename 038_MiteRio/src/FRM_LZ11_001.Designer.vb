@@ -629,7 +629,7 @@ Partial Class FRM_LZ11_001
         Me.spdMain_Sheet1.ColumnFooterSheetCornerStyle.Parent = "HeaderDefault"
         Me.spdMain_Sheet1.ColumnFooterSheetCornerStyle.VisualStyles = FarPoint.Win.VisualStyles.Auto
         Me.spdMain_Sheet1.ColumnHeader.Cells.Get(0, 3).Value = "グループコード"
-        Me.spdMain_Sheet1.ColumnHeader.Cells.Get(0, 5).RowSpan = 3
+        Me.spdMain_Sheet1.ColumnHeader.Cells.Get(0, 5).RowSpan = 2
         Me.spdMain_Sheet1.ColumnHeader.Cells.Get(0, 5).Value = "商品コード"
         Me.spdMain_Sheet1.ColumnHeader.Cells.Get(0, 6).RowSpan = 2
         Me.spdMain_Sheet1.ColumnHeader.Cells.Get(0, 6).Value = "商品名"
