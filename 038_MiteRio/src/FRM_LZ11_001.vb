@@ -1973,19 +1973,20 @@ Public Class FRM_LZ11_001
             ' The preview holds the document XlsxReport1 built in PrintCommon. With preview off,
             ' it prints straight to usePrinter.
             Dim frmPreview As New FRM_COM01_Preview(C_XLS_SHEET_NM, gstrMyTmpDirNm & "\" & "商品在庫一覧表", usePrinter)
+            Try
+                frmPreview.SetDocument(XlsxReport1.GetDocument(C_XLS_SHEET_NM))
 
-            frmPreview.SetDocument(XlsxReport1.GetDocument(C_XLS_SHEET_NM))
-
-            If chkPreview.Checked = True Then
-                'プレビュー画面から「印刷ボタン」によるダイレクト印刷はオプションで制御中。
-                frmPreview.ShowDialog(Me)
-            Else
-                'ダイレクト印刷ありの場合
-                frmPreview.PrintDirect()
-            End If
-
-            frmPreview.Dispose()
-            frmPreview = Nothing
+                If chkPreview.Checked = True Then
+                    'プレビュー画面から「印刷ボタン」によるダイレクト印刷はオプションで制御中。
+                    frmPreview.ShowDialog(Me)
+                Else
+                    'ダイレクト印刷ありの場合
+                    frmPreview.PrintDirect()
+                End If
+            Finally
+                frmPreview.Dispose()
+                frmPreview = Nothing
+            End Try
 
         Catch ex As Exception
             Dim CurrentMethod As System.Reflection.MethodBase = (New StackTrace).GetFrame(0).GetMethod
