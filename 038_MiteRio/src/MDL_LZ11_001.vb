@@ -3579,9 +3579,9 @@ Module MDL_LZ11_001
             strSql.AppendLine("HIN_KM = HN.HIN_KM, ")
             strSql.AppendLine("KNG_HSU_FL = HN.KNG_HSU_FL, ")
             For id As Integer = 1 To 6
-                strSql.AppendLine("HIN_BNR_CD" & id & " = HN.HIN_BNR_CD" & id & ", ")
+                strSql.AppendLine("HIN_BNR_CD" & id & " = IsNull(HN.HIN_BNR_CD" & id & ", ' '), ")
                 ' Missing classification names become '' here, while FncMakeWk1_All uses ' '.
-                ' Codes are copied without IsNull.
+                ' Missing codes become ' ', as in FncMakeWk1_All.
                 strSql.AppendLine("HIN_BNR_NM" & id & " = IsNull(HNB" & id & ".HIN_BNR_NM, ''), ")
             Next
             strSql.AppendLine("HIN_SIYO_KBN = HN.SIYO_KBN ")
