@@ -548,10 +548,14 @@ Module TransferReport
                     KeyGrpNm = "IsNull(TN.TAN_RM, ' ')"
 
                 Case "振替元"
-                    KeyGrpCd = "B.HIN_CD"
-                    KeyGrpNm = "IsNull(HN.HIN_RM, ' ')"
+                    If m_Joken.GokeiType <> enmGokeiType.Kansei Then
+                        KeyGrpCd = "B.HIN_CD"
+                        KeyGrpNm = "IsNull(HN.HIN_RM, ' ')"
+                    End If
                 Case "振替元LotNo"
-                    KeyGrpCd = "B.LOT_NO"
+                    If m_Joken.GokeiType <> enmGokeiType.Kansei Then
+                        KeyGrpCd = "B.LOT_NO"
+                    End If
                     KeyGrpNm = ""
                 Case Else
                     KeyGrpCd = ""
