@@ -67,7 +67,7 @@ Partial Public Class CustomerEntryForm
                     cboItiranCombo.Items.RemoveAt(0)
                     Dim s1 As String = CreateSimeTypeString(m_curRow)
                     cboItiranCombo.Items.Insert(0, New ListItem(New SubItem(s1, "", ContentAlignment.MiddleLeft, False, True)))
-                    cboItiranCombo.Items(cboItiranCombo.Items.Count - 1).Tag = "0"
+                    cboItiranCombo.Items(0).Tag = "0"
                     cboItiranCombo.SelectedIndex = 0
                     ' Column 27 gets the combo's display text, so it must run after SelectedIndex
                     ' = 0 has selected the rebuilt summary.
