@@ -688,7 +688,7 @@ Partial Public Class CustomerEntryForm
 
                     .Cells(PI_Row, 2, PI_Row, .ColumnCount - 1).BackColor = SpdComm.spdDeathRowBackColor
 
-                    .RowHeader.Rows(m_curRow).BackColor = ColorConstants.gcolorChangeRow
+                    .RowHeader.Rows(PI_Row).BackColor = ColorConstants.gcolorChangeRow
 
                 Else
                     ' Rows not marked deleted get their normal per-column locks reapplied.
