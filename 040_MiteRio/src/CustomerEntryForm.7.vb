@@ -580,9 +580,9 @@ Partial Public Class CustomerEntryForm
                             Me.ActiveControl = wCtl
                             Exit Function
                         End If
-                        ' An empty result passes this test, and wKaisyu(0) then throws, which ends
-                        ' in the Catch with the exception text.
-                        If wKaisyu.Count > 1 Then
+                        ' An empty result fails this test as well, so wKaisyu(0) is read only
+                        ' when exactly one line exists.
+                        If wKaisyu.Count <> 1 Then
                             wMsg = "振替依頼する得意先の場合、回収方法コードには回収方法が１行のみのコードを指定してください"
                             Me.ActiveControl = wCtl
                             Exit Function
