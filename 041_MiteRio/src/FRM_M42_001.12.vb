@@ -637,9 +637,8 @@ Partial Public Class FRM_M42_001
     Private Sub bgWorkerKousin_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) _
     Handles bgWorkerKousin.DoWork
 
-        ' e.Result starts at -255 and the Catch is empty, so if KousinSirsk throws, the result
-        ' stays -255. Because nothing escapes, e.Error stays Nothing and RunWorkerCompleted can
-        ' read e.Result without an exception.
+        ' e.Result starts at -255. If KousinSirsk throws, the exception is passed on, so e.Error
+        ' is set and RunWorkerCompleted reports it instead of reading e.Result.
         Try
             '非同期処理結果の初期値を設定
             e.Result = -255
@@ -652,7 +651,7 @@ Partial Public Class FRM_M42_001
             e.Result = nRet
 
         Catch ex As System.Exception
-
+            Throw
         End Try
 
     End Sub
@@ -675,9 +674,12 @@ Partial Public Class FRM_M42_001
         Dim msg As String = ""
 
         Try
-            ' Only -255 counts as failure here. Any other value, negative ones included,
-            ' redisplays the list or detail panel.
-            If CInt(e.Result) = -255 Then
+            ' An exception from the update or a result of -255 counts as failure here. Any other
+            ' value, negative ones included, redisplays the list or detail panel.
+            If e.Error IsNot Nothing Then
+                FK01.FK01_FncToTopGamenEx(Me.Handle, msg)
+                msg = e.Error.Message
+            ElseIf CInt(e.Result) = -255 Then
                 FK01.FK01_FncToTopGamenEx(Me.Handle, msg)
             Else
                 If m_curTaisyo = enmTaisyo.Itiran Then
