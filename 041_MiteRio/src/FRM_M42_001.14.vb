@@ -123,7 +123,7 @@ Partial Public Class FRM_M42_001
                                  New GrapeCity.Win.Editors.SubItem(CreateSimeTypeString(m_curRow), "", System.Drawing.ContentAlignment.MiddleLeft, False, True) _
                                                                               ) _
                                                   )
-                    Me.cboItiranCombo.Items(Me.cboItiranCombo.Items.Count - 1).Tag = "0"
+                    Me.cboItiranCombo.Items(0).Tag = "0"
 
                     Me.cboItiranCombo.SelectedIndex = 0
                     .Cells(m_curRow, 45).Text = cboItiranCombo.Text
