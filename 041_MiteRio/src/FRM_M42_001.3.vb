@@ -423,8 +423,8 @@ Partial Public Class FRM_M42_001
             ' (registration date-time) text alone, so the whole range from PI_FirstRow to
             ' PI_LastRow is treated alike; pass rows that are all new or all existing. Adding
             ' needs m_kengenAdd on a new row and editing needs m_kengenEdt on an existing one.
-            ' Otherwise columns 1 to the last are all made uneditable, and column 0 is left as it
-            ' was.
+            ' Otherwise columns 2 to the last are all made uneditable, and columns 0 and 1 keep
+            ' their states.
             If ((m_kengenAdd = True) And spdMaster.ActiveSheet.Cells(PI_FirstRow, 99).Text = "") Or _
                 ((m_kengenEdt = True) And (spdMaster.ActiveSheet.Cells(PI_FirstRow, 99).Text <> "")) Then
                 ' The whole row from column 2 onward is opened first, and the exceptions below are
@@ -473,7 +473,7 @@ Partial Public Class FRM_M42_001
                 If SetSpdCellLock_ByLine_FBTesu(PI_FirstRow, PI_LastRow, PO_ErrMsg) < 0 Then Exit Function
             Else
                 '権限がない場合はすべてロック
-                Call SpdComm.SetCellState(Me.spdMaster.ActiveSheet, PI_FirstRow, 1, PI_LastRow, Me.spdMaster.ActiveSheet.ColumnCount - 1, SpdComm.genmCellState.UnEditable_Skip)
+                Call SpdComm.SetCellState(Me.spdMaster.ActiveSheet, PI_FirstRow, 2, PI_LastRow, Me.spdMaster.ActiveSheet.ColumnCount - 1, SpdComm.genmCellState.UnEditable_Skip)
             End If
 
             SetSpdCellLock = 0
