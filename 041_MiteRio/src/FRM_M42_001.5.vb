@@ -566,7 +566,7 @@ Partial Public Class FRM_M42_001
                 SpdComm.SetCellState(Me.spdMaster.ActiveSheet, PI_Row, 2, PI_Row, spd.ColumnCount - 1, SpdComm.genmCellState.UnEditable_Skip)
                 spd.Cells(PI_Row, 2, PI_Row, spd.ColumnCount - 1).BackColor = SpdComm.spdDeathRowBackColor
 
-                spd.RowHeader.Rows(m_curRow).BackColor = gcolorChangeRow
+                spd.RowHeader.Rows(PI_Row).BackColor = gcolorChangeRow
 
             Else
                 '郵便振込の協定開始日欄
