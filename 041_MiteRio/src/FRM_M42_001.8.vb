@@ -227,8 +227,8 @@ Partial Public Class FRM_M42_001
         Try
             'コントロールを使用不可にする
             HideEditor(True)
-            Me.Enabled = True
-            Me.Cursor = Cursors.Default
+            Me.Enabled = False
+            Me.Cursor = Cursors.WaitCursor
             Ani_ProgressRev1.EndDsp()
 
             ' A failed check exits before the worker starts, and the Finally then re-enables the
