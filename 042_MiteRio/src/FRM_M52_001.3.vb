@@ -719,7 +719,9 @@ Partial Public Class FRM_M52_001
 
                 '追加）スプレッドのロック設定（ByVal）
                 '       　(画面ロックとは？） No.516
-                SetSpdCellLock_ByVal(PI_FirstRow, PI_LastRow, PO_ErrMsg)
+                If SetSpdCellLock_ByVal(PI_FirstRow, PI_LastRow, PO_ErrMsg) <> 0 Then
+                    Exit Function
+                End If
 
 
             Else
@@ -728,8 +730,8 @@ Partial Public Class FRM_M52_001
 
             End If
 
-            ' This is reached whether or not SetSpdCellLock_ByVal succeeded, because its return
-            ' value is not used.
+            ' This is reached only when SetSpdCellLock_ByVal succeeded or was not called. On its
+            ' failure the method leaves above and keeps the -255 result.
             SetSpdCellLock = 0
 
         Catch ex As Exception
