@@ -405,7 +405,10 @@ Partial Public Class FRM_M52_001
             ' are rebuilt for that single row. The row is then marked as changed in the header
             ' colour and the change column.
             Case 31, 35 '金額増減/仮換算数量
-                SetSpdCellLock_ByVal(e.Row, e.Row, strErrMsg)
+                If SetSpdCellLock_ByVal(e.Row, e.Row, strErrMsg) < 0 Then
+                    MessageBox.Show(strErrMsg, "商品登録", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Exit Sub
+                End If
                 spdMaster.ActiveSheet.RowHeader.Rows(e.Row).BackColor = FK01.gcolorChangeRow
                 spdMaster.ActiveSheet.Cells(e.Row, m_chgCol).Value = "1"
                 SubChangeMode(MyMode.ItiranChanged)
