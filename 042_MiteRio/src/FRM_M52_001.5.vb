@@ -525,7 +525,7 @@ Partial Public Class FRM_M52_001
                     .Cells(PI_Row, 3, PI_Row, .ColumnCount - 1).BackColor = SpdComm.spdDeathRowBackColor
 
                     '行ロックをかけた為、値の変更をシート上へ反映
-                    .RowHeader.Rows(m_curRow).BackColor = FK01.gcolorChangeRow
+                    .RowHeader.Rows(PI_Row).BackColor = FK01.gcolorChangeRow
 
                 Else
                     If SetSpdCellLock(PI_Row, PI_Row, strErrMsg) < 0 Then Exit Try
