@@ -101,6 +101,8 @@ Partial Public Class FRM_M52_001
                 ShowSetumei(0, 36)
             Case "txtYayoiKariHjo"
                 ShowSetumei(0, 37)
+            Case "txtDaijinKariHjo"
+                ShowSetumei(0, 38)
             Case "cboKazeiUricd"
                 ShowSetumei(0, 40)
             Case "cboKazeiSircd"
