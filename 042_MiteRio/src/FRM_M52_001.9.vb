@@ -60,8 +60,8 @@ Partial Public Class FRM_M52_001
                     .Cells(0, 36, .RowCount - 1, 36).StyleName = C_STYLENAME_TEXT_RIGHT             '部門補助科目
                     .Cells(0, 38, .RowCount - 1, 38).StyleName = C_STYLENAME_TEXT_RIGHT             '代理部門仮補助科目
 
-                    ' One range covers the price columns 66 through 92, which is 27 columns.
-                    .Cells(0, 66, .RowCount - 1, 92).StyleName = C_STYLENAME_TANKA                  '単価
+                    ' One range covers the price columns 66 through 93, which is 28 columns.
+                    .Cells(0, 66, .RowCount - 1, 93).StyleName = C_STYLENAME_TANKA                  '単価
                     .Cells(0, 103, .RowCount - 1, 103).StyleName = C_STYLENAME_INTEGER              '回数
 
                     'データ設定
