@@ -2043,14 +2043,14 @@ Public Class FRM_LZ11_001
                 Exit Sub
             End If
 
-            Dim frmPreview As New FRM_COM01_Preview(C_XLS_SHEET_NM, wkPath, "")
+            Using frmPreview As New FRM_COM01_Preview(C_XLS_SHEET_NM, wkPath, "")
 
-            frmPreview.SetDocument(XlsxReport1.GetDocument(C_XLS_SHEET_NM))
+                frmPreview.SetDocument(XlsxReport1.GetDocument(C_XLS_SHEET_NM))
 
-            ' Writes the report to the chosen path before the conversion macro runs on that file.
-            frmPreview.ExcelOutDirect()
+                ' Writes the report to the chosen path before the conversion macro runs on that file.
+                frmPreview.ExcelOutDirect()
 
-            frmPreview.Dispose()
+            End Using
 
             FK01_FncToTopGamen(Me.Handle, "")
 
