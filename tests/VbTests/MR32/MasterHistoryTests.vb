@@ -212,6 +212,21 @@ Namespace MR32
         End Sub
 
         <Fact>
+        Public Sub AChangeWhoseAfterImageIsMissingShowsWhoAndWhenOfItsOwnEntry()
+            For Each p As Program In {MR32, MR52}
+                Exec("DELETE FROM " & p.LogTbl & " WHERE " & p.CdCol & " = @p0 AND LOG_FL = @p1 AND KAISYA_CD = @KAISYA_CD", p.A, CInt(MstDef.defLogFl.UpdAfter))
+                Using scr As ReportScreen = Open(p)
+                    EnterCode(scr, p.A)
+                    Click(scr, "btnPrev")
+                    Assert.Empty(scr.Messages)
+                    Assert.Equal({"変更", "  2/  3", "管理者", "2024/01/10 09:00:00"},
+                                 {Txt(scr, "lblLogFl"), Txt(scr, "lblCounter"), Txt(scr, "lblInpman"), Txt(scr, "txtUpdTime")})
+                    Assert.True(scr.Ctl(Of Button)("btnPrev").Enabled And scr.Ctl(Of Button)("btnAfter").Enabled)
+                End Using
+            Next
+        End Sub
+
+        <Fact>
         Public Sub TheWindowAndTheThreeColumnWidthsComeBackWhereTheyWereClosed()
             For Each p As Program In All
                 Using scr As ReportScreen = Open(p)
