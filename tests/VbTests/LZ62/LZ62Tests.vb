@@ -110,6 +110,17 @@ Namespace LZ62
         End Sub
 
         <Fact>
+        Public Sub F1TotalsByDestinationTakeASourceKeyWithoutFailing()
+            Using scr As ReportScreen = Open("振替先合計表")
+                ListProgram.SortKey(scr, 2, "振替元")
+                scr.Press(Keys.F1)
+                Assert.Empty(scr.Messages)
+                Assert.Equal({"TZ62A|振替Ａ|||14|2,100", "TZ62A|計|||14|2,100", "TZ62D|振替Ｄ|||2|300", "TZ62D|計|||2|300",
+                              "＊" & FK01.gstrKaiRyk & "計＊||||16|2,400"}, ListProgram.GridRows(scr))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub ANamedConditionIsSavedLoadedAndDeleted()
             Using scr As ReportScreen = Open("振替先別振替明細表(１行形式)")
                 ListProgram.Condition(scr, "振替元コード", "TZ62C")
