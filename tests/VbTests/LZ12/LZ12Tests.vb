@@ -107,6 +107,14 @@ Namespace LZ12
             End Using
         End Sub
 
+        <Fact>
+        Public Sub TheTransitWarehouseBalancesAMoveToAWarehouseMissingFromTheMaster()
+            Exec("DELETE FROM M50_SOUKO WHERE SOUKO_CD = 'LZW2' AND KAISYA_CD = @KAISYA_CD")
+            Using scr As ReportScreen = Open("TLZ12", "TERM01", "0", "LZWT", "LZT01", "20250301", "20250331", "0", "Blank")
+                Assert.Equal(New Object() {"LZWT", "LZT01", "", "当残", 0D, 0D, 2D, 2D, 0D}, Mv(scr, 3))
+            End Using
+        End Sub
+
         <Theory>
         <InlineData("chkJogai_Hassei0", "LZW1/LZT01,LZW1/LZT02,LZW2/LZT01,LZWT/LZT01")>
         <InlineData("chkJogai_StartZan0", "LZW1/LZT01,LZW1/LZT02,LZW2/LZT02")>
