@@ -102,6 +102,14 @@ Namespace LZ14
             End Using
         End Sub
 
+        <Fact>
+        Public Sub TheTransitWarehouseBalancesAMoveToAWarehouseMissingFromTheMaster()
+            Exec("DELETE FROM M50_SOUKO WHERE SOUKO_CD = 'LZW2' AND KAISYA_CD = @KAISYA_CD")
+            Using scr As ReportScreen = Open("TLZ14", "TERM01", "0", "LZWT", "LZT03", "Blank", "20250301", "20250331", "0", "Blank")
+                Assert.Equal(New Object() {"LZWT", "L-A", "", "当残", 1D, 1D, 0D}, Mv(scr, 3))
+            End Using
+        End Sub
+
         <Theory>
         <InlineData("chkJogai_Hassei0", "LZW1/L-A,LZW1/L-B,LZW2/L-A,LZW2/L-B,LZWT/L-A")>
         <InlineData("chkJogai_StartZan0", "LZW1/L-A,LZW2/L-C")>
