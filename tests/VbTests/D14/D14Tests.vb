@@ -172,6 +172,24 @@ Namespace D14
         End Sub
 
         <Fact>
+        Public Sub F5PricesWeightPricedLotLinesByTheLotWeightPrice()
+            ' lot D14L1 has no weight price; lot D14L2 costs 123.45 a piece and 50 by weight
+            Exec("INSERT INTO R31_SOUKO_HIN (KAISYA_CD, SOUKO_CD, HIN_CD, LOT_RENBAN, DEN_BNR_CD, DATA_NO, DENKU_CD, DEN_YMD, INOUT_YMD, LOT_NO, SUR, JUR, ZEIOFF, LOT_GENTANKA, LOT_GENTANKA_JUR) " &
+                 "VALUES (@KAISYA_CD, 'D14W', 'D14LOT', 971402, '1', 9714002, '110', '20250601', '20250601', 'D14L2', 20, 30, 2469, 123.45, 50)")
+            Exec("INSERT INTO D12_URI_BD (KAISYA_CD, DATA_NO, MEI_SEQ, LINE_NO, DENKU_CD, SOUKO_CD, HIN_CD, LOT_NO, LOT_RENBAN, G_TANKA_FL, SUR, JUR, TANKA, KIN, " &
+                 "GENTANKA, GEN_ZEIOFF_MOTO, HAIFU_KIN, GEN_ZEIOFF) VALUES (@KAISYA_CD, 9714101, 3, 3, '510', 'D14W', 'D14LOT', 'D14L1', 971401, 'K', 2, 5, 200, 1000, 100, 500, 0, 500)")
+            Exec("INSERT INTO D42_NYUSYU_BD (KAISYA_CD, DATA_NO, MEI_SEQ, LINE_NO, DENKU_CD, HIN_CD, LOT_NO, LOT_RENBAN, G_TANKA_FL, SUR, JUR, TANKA, TANKA_JUR, KIN, ZEIOFF, TRK_YMD, MNT_YMD, CHG_YMD) " &
+                 "VALUES (@KAISYA_CD, 9714201, 3, 3, '712', 'D14LOT', 'D14L2', 971402, 'K', 2, 3, 100, 40, 120, 120, GETDATE(), GETDATE(), GETDATE())")
+            Using scr As ReportScreen = Open()
+                Conditions(scr)
+                scr.Press(Keys.F5)
+            End Using
+            Assert.Equal(New Decimal() {100D, 500D, 500D}, UriLines(9714101)(2))
+            ' 3 × 50 by weight
+            Assert.Equal(New Decimal() {123.45D, 150D, 150D}, NskLines()(2))
+        End Sub
+
+        <Fact>
         Public Sub F5WithTheRangeTheWrongWayRoundChangesNothing()
             Using scr As ReportScreen = Open()
                 Conditions(scr, "20250531")
