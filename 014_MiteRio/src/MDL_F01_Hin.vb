@@ -474,7 +474,7 @@ Module MDL_F01_Hin
           ' One enclosing double quote is removed from each end, so a quoted ABC becomes ABC;
           ' inner quotes are kept.
           If dataStr.Substring(0, 1) = """" Then dataStr = dataStr.Substring(1)
-          If dataStr.Substring(dataStr.Length - 1, 1) = """" Then dataStr = dataStr.Substring(0, dataStr.Length - 1)
+          If dataStr <> "" AndAlso dataStr.Substring(dataStr.Length - 1, 1) = """" Then dataStr = dataStr.Substring(0, dataStr.Length - 1)
         End If
 
         Select Case m_arrID(idx)
