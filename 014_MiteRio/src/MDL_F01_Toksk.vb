@@ -591,7 +591,7 @@ Module MDL_F01_Toksk
                     If wrkVal.Substring(0, 1) = """" Then
                         wrkVal = wrkVal.Substring(1)
                     End If
-                    If wrkVal.Substring(wrkVal.Length - 1, 1) = """" Then
+                    If wrkVal <> "" AndAlso wrkVal.Substring(wrkVal.Length - 1, 1) = """" Then
                         wrkVal = wrkVal.Substring(0, wrkVal.Length - 1)
                     End If
                 End If
