@@ -320,10 +320,10 @@ Module MDL_F01_Sirsk
             Dim kaisyuFound = False
             m_defaultKaisyuCd = ""
             For ii = 0 To m_lstKaisyu.Count - 1
-                ' The search looks for an entry whose code equals the value just cleared. When
-                ' none matches, the first entry in the list becomes the default for the three
-                ' payment method columns.
-                If m_lstKaisyu(ii).KAISYU_CD.Trim = m_defaultKaisyuCd Then
+                ' The search looks for the entry 001. When none matches, the first entry in the
+                ' list becomes the default for the three payment method columns.
+                If m_lstKaisyu(ii).KAISYU_CD.Trim = "001" Then
+                    m_defaultKaisyuCd = "001"
                     kaisyuFound = True
                     Exit For
                 End If
