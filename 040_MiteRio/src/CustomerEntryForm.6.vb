@@ -631,7 +631,7 @@ Partial Public Class CustomerEntryForm
                                     End If
                                     ' For account transfer each collection code must resolve to
                                     ' exactly one line whose first type is Koufuri.
-                                    If WW_Kaisyu.Count > 1 Then
+                                    If WW_Kaisyu.Count <> 1 Then
                                         WW_MsgText = "口座振替をする得意先の場合、回収方法コードには回収方法が１行のみのコードを指定してください"
                                         WW_ErrRow = WW_cnt
                                         WW_ErrColNo = 27
