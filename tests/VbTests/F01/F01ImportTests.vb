@@ -35,6 +35,7 @@ Namespace F01
                 Exec("DELETE FROM " & t(0) & " WHERE " & t(2) & " LIKE @p0 AND KAISYA_CD = @KAISYA_CD", t(3))
                 Exec("DELETE FROM " & t(1) & " WHERE " & t(2) & " LIKE @p0 AND KAISYA_CD = @KAISYA_CD", t(3))
             Next
+            Exec("DELETE FROM M23_KAISYU WHERE KAISYU_CD = '000F01' AND KAISYA_CD = @KAISYA_CD")
         End Sub
 
         ''' <summary>Writes the lines as a Shift_JIS file, columns separated by tabs.</summary>
@@ -152,6 +153,16 @@ Namespace F01
             Assert.Equal("A2", Value("M52_HIN", "KAZEI_URICD", "HIN_CD", "F01H2"))
             Assert.Equal("Q2", Value("M52_HIN", "KAZEI_SIRCD", "HIN_CD", "F01H2"))
             Assert.Equal(1, Count("MR52_HIN_LOG", "HIN_CD = @p0", "F01H2"))
+        End Sub
+
+        <Fact>
+        Public Sub NewCodes_TakeCollectionMethod001AlsoWhenItIsNotListedFirst()
+            Exec("INSERT INTO M23_KAISYU (KAISYA_CD, KAISYU_CD, GYO_NO, KAISYU_NM) VALUES (@KAISYA_CD, '000F01', 1, N'現金')")
+            RunImport("radToksk", WriteFile("k001.txt", "コード" & vbTab & "名前", "F01K8" & vbTab & "新規の商店"), {"得意先名１"}, DialogResult.Yes, DialogResult.OK)
+            RunImport("radSirsk", WriteFile("s001.txt", "コード" & vbTab & "名前", "F01S3" & vbTab & "新規の物産"), {"仕入先名１"}, DialogResult.Yes, DialogResult.OK)
+
+            Assert.Equal("001", Value("M32_TOKSK", "KAISYU_CD1", "TOKSK_CD", "F01K8"))
+            Assert.Equal("001", Value("M42_SIRSK", "KAISYU_CD1", "SIRSK_CD", "F01S3"))
         End Sub
 
         <Fact>
