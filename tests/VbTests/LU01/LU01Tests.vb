@@ -133,6 +133,17 @@ Namespace LU01
         End Sub
 
         <Fact>
+        Public Sub F9WithOnlyUnsettledLinesWritesTheLinesWithABalance()
+            Dim out As String = Path.Combine(Path.GetTempPath(), "LU01Tests.csv")
+            Using scr As ReportScreen = Open("得意先別売上明細表(２行形式)")
+                ListProgram.Condition(scr, "消込　全額消込済", False)
+                Dim lines() As String = ListProgram.Export(scr, {"伝票No", "商品ｺｰﾄﾞ", "粗利"}, "粗利", False, out)
+                Assert.Equal({"伝票No,商品ｺｰﾄﾞ,粗利", "9802001,TU01B,200", "9802001,TU01A,800", "9802002,TU01A,1200"}, lines)
+            End Using
+            File.Delete(out)
+        End Sub
+
+        <Fact>
         Public Sub F10PrintsTheTotalsWithTheTaxAndTheBoldTotalRows()
             Using scr As ReportScreen = Open("売上合計表(消費税集計)")
                 scr.Press(Keys.F1)
