@@ -43,6 +43,7 @@ Namespace M42
             Exec("DELETE FROM M41_SIRSK_BNR WHERE SIRSK_BNR_CD = 'T4201' AND KAISYA_CD = @KAISYA_CD")
             Exec("DELETE FROM M23_KAISYU WHERE KAISYU_CD LIKE 'T42%' AND KAISYA_CD = @KAISYA_CD")
             Exec("DELETE FROM M32_TOKSK WHERE TOKSK_CD = 'T4201' AND KAISYA_CD = @KAISYA_CD")
+            Exec("DELETE FROM M30_KENGEN WHERE TAN_CD = 'T42X' AND KAISYA_CD = @KAISYA_CD")
         End Sub
 
         ''' <summary>A supplier of the tests (staff T4201, classification T4201, taxes per slip, fee on their side)</summary>
@@ -134,6 +135,35 @@ Namespace M42
             Assert.Equal(1, CInt(Sirsk("T42A", "FB_KOZA_SYU")))
             Assert.Equal("ｱｵﾔﾏｼﾖｳｼﾞ", Sirsk("T42A", "FB_KOZA_KN"))
             Assert.Null(Sirsk("T42N", "SIRSK_CD"))
+        End Sub
+
+        <Fact>
+        Public Sub F5KeepsTheScreenDisabledWhileTheSaveRuns()
+            Using scr As M42Screen = Open()
+                m_Cases.Search(scr)
+                scr.EditCell(scr.RowOf("T42A"), 3, "青山商事T2")
+                scr.Form.btnF5.PerformClick()
+                Dim enabledWhileSaving As Boolean = scr.Form.Enabled
+                scr.Pump()
+                Assert.False(enabledWhileSaving)
+                Assert.Empty(scr.Messages)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub AUserWhoMayDeleteButNotEditCanTickAListedSupplier()
+            Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@KAISYA_CD, 'T42X', 'M42', 9)")
+            Dim inpMan As String = FK01.gstrInpMan
+            FK01.gstrInpMan = "T42X"
+            Try
+                Using scr As M42Screen = Open()
+                    m_Cases.Search(scr)
+                    Assert.False(scr.Sheet.Cells(scr.RowOf("T42C"), 1).Locked)
+                    Assert.True(scr.Sheet.Cells(scr.RowOf("T42C"), 3).Locked)
+                End Using
+            Finally
+                FK01.gstrInpMan = inpMan
+            End Try
         End Sub
 
         <Fact>
