@@ -29,9 +29,9 @@ Partial Public Class FRM_M42_001
                 Case enmTaisyo.Itiran
                     With spdMaster.ActiveSheet
 
-                        ' The loop stops one short of RowCount, so the last sheet row is never
-                        ' saved.
-                        For row As Integer = 0 To .RowCount - 2
+                        ' With the add right the last sheet row is the blank entry row, so the
+                        ' loop stops one short of it; without that right there is no such row.
+                        For row As Integer = 0 To .RowCount - If(m_kengenAdd, 2, 1)
 
                             sirsk.Initialize()
 
