@@ -39,8 +39,9 @@ Partial Public Class FRM_M42_001
 
             With spdMaster.ActiveSheet
 
-                ' The loop ends at RowCount - 2, so the last sheet row is never validated.
-                For intRow = 0 To .RowCount - 2
+                ' With the add right the last sheet row is the blank entry row, so the loop
+                ' stops one short of it; without that right there is no such row.
+                For intRow = 0 To .RowCount - If(m_kengenAdd, 2, 1)
 
                     Dim bolNewAdd As Boolean = False    '新規追加のフラグ
                     Dim BolChange As Boolean = False    '変更されたデータのフラグ
