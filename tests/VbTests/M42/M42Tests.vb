@@ -151,19 +151,27 @@ Namespace M42
         End Sub
 
         <Fact>
-        Public Sub AUserWhoMayDeleteButNotEditCanTickAListedSupplier()
+        Public Sub AUserWhoMayDeleteButNotEditOrAddDeletesTheLastListedSupplier()
             Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@KAISYA_CD, 'T42X', 'M42', 9)")
             Dim inpMan As String = FK01.gstrInpMan
             FK01.gstrInpMan = "T42X"
             Try
                 Using scr As M42Screen = Open()
                     m_Cases.Search(scr)
-                    Assert.False(scr.Sheet.Cells(scr.RowOf("T42C"), 1).Locked)
-                    Assert.True(scr.Sheet.Cells(scr.RowOf("T42C"), 3).Locked)
+                    Dim c As Integer = scr.RowOf("T42C")
+                    Assert.Equal(c, scr.Sheet.RowCount - 1)
+                    Assert.True(scr.Sheet.Cells(c, 3).Locked)
+                    ' Space on the tick of the last listed row, as the user presses it
+                    scr.Sheet.SetActiveCell(c, 1)
+                    GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(
+                        scr.Ctl(Of FarPoint.Win.Spread.FpSpread)("spdMaster"), New Object() {New KeyEventArgs(Keys.Space)})
+                    scr.Press(Keys.F5)
+                    Assert.Empty(scr.Messages)
                 End Using
             Finally
                 FK01.gstrInpMan = inpMan
             End Try
+            Assert.Null(Sirsk("T42C", "SIRSK_CD"))
         End Sub
 
         <Fact>
