@@ -716,9 +716,9 @@ Public Class FRM_MR42_001
             ' 5/ 12", the same width as the designer's "999/999". Counts above 999 widen the text.
             Me.lblCounter.Text = String.Format("{0,3}", m_rowIdx + 1) & "/" & String.Format("{0,3}", m_dtMain.Rows.Count)
 
-            ' For a change, the operator and time come from the after-change row, because that row
-            ' records who made the change and when.
-            If CInt(drMain.Item("LOG_FL")) = MstDef.defLogFl.UpdBefore Then
+            ' For a change with a matching after-change row, the operator and time come from that
+            ' row, because it records who made the change and when.
+            If CInt(drMain.Item("LOG_FL")) = MstDef.defLogFl.UpdBefore AndAlso drSubAft IsNot Nothing Then
                 ''変更のときは変更後の情報
                 Me.lblInpman.Text = drSubAft.Item("INP_NM").ToString
                 ' Invariant culture keeps the separators "/" and ":" whatever the machine's locale
