@@ -213,7 +213,7 @@ Namespace MR32
 
         <Fact>
         Public Sub AChangeWhoseAfterImageIsMissingShowsWhoAndWhenOfItsOwnEntry()
-            For Each p As Program In {MR32, MR52}
+            For Each p As Program In All
                 Exec("DELETE FROM " & p.LogTbl & " WHERE " & p.CdCol & " = @p0 AND LOG_FL = @p1 AND KAISYA_CD = @KAISYA_CD", p.A, CInt(MstDef.defLogFl.UpdAfter))
                 Using scr As ReportScreen = Open(p)
                     EnterCode(scr, p.A)
