@@ -24,8 +24,9 @@ Partial Public Class CustomerEntryForm
                 '一覧時は、一覧での編集内容を元に更新準備
                 Case enmTaisyo.Itiran
                     With spdMaster.ActiveSheet
-                        ' The last grid row is never read: with 5 rows, rows 0 to 3 are processed.
-                        For wrkTaisyoRow = 0 To .RowCount - 2
+                        ' With the add right the last sheet row is the blank entry row, so the
+                        ' loop stops one short of it; without that right there is no such row.
+                        For wrkTaisyoRow = 0 To .RowCount - If(m_kengenAdd, 2, 1)
                             ' Reset for each row so a KousinSiji or field set for an earlier row
                             ' does not carry into this one. The check below skips rows where no
                             ' branch assigned a KousinSiji.
