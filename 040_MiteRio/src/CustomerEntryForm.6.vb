@@ -280,7 +280,7 @@ Partial Public Class CustomerEntryForm
             With spdMaster.ActiveSheet
 
                 '行ＮＯ 
-                For WW_cnt As Integer = 0 To .RowCount - 2
+                For WW_cnt As Integer = 0 To .RowCount - If(m_kengenAdd, 2, 1)
 
                     Dim WW_Change As Boolean = False '修正対象
                     Dim WW_OldSyainCg As Boolean = False '修正前担当者変更
