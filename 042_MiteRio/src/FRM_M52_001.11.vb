@@ -25,8 +25,9 @@ Partial Public Class FRM_M52_001
             Select Case m_curTaisyo
                 Case enmTaisyo.Itiran
                     With spdMaster.ActiveSheet
-                        ' The loop stops at RowCount - 2, so the last grid row is never read.
-                        For intRow As Integer = 0 To .RowCount - 2
+                        ' With the add right the last sheet row is the blank entry row, so the
+                        ' loop stops one short of it; without that right there is no such row.
+                        For intRow As Integer = 0 To .RowCount - If(m_kengenAdd, 2, 1)
 
                             wHin.Initialize()
                             ' An empty value in the m_trkCol column marks a row not yet stored,
