@@ -26,7 +26,7 @@ Partial Public Class FRM_M52_001
             With spdMaster.ActiveSheet
 
                 'スプレッドの最終データ行まで繰り返す
-                For rNO = 0 To .RowCount - 2
+                For rNO = 0 To .RowCount - If(m_kengenAdd, 2, 1)
 
                     type = False
                     flUpd = False
