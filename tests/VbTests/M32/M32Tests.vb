@@ -45,6 +45,7 @@ Namespace M32
             Exec("DELETE FROM M20_JIGYOUSYO WHERE JIGYOU_CD = 'T32' AND KAISYA_CD = @KAISYA_CD")
             Exec("DELETE FROM M29_TANTO WHERE TAN_CD = 'T3201' AND KAISYA_CD = @KAISYA_CD")
             Exec("DELETE FROM M23_KAISYU WHERE KAISYU_CD LIKE 'T32%' AND KAISYA_CD = @KAISYA_CD")
+            Exec("DELETE FROM M30_KENGEN WHERE TAN_CD = 'T32X' AND KAISYA_CD = @KAISYA_CD")
         End Sub
 
         ''' <summary>A customer of the tests (office T32, staff T3201, collection T3201, taxes per slip)</summary>
@@ -140,6 +141,29 @@ Namespace M32
             End Using
             Assert.Equal(1, CInt(Toksk("T32A", "OYA_FL")))
             Assert.Null(Toksk("t32a", "TOKSK_CD"))
+        End Sub
+
+        <Fact>
+        Public Sub AUserWhoMayEditAndDeleteButNotAddDeletesTheLastListedCustomer()
+            Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@KAISYA_CD, 'T32X', 'M32', 13)")
+            Dim inpMan As String = FK01.gstrInpMan
+            FK01.gstrInpMan = "T32X"
+            Try
+                Using scr As M32Screen = Open()
+                    m_Cases.Search(scr)
+                    Dim c As Integer = scr.RowOf("T32C")
+                    Assert.Equal(c, scr.Sheet.RowCount - 1)
+                    ' Space on the tick of the last listed row, as the user presses it
+                    scr.Sheet.SetActiveCell(c, 1)
+                    GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(
+                        scr.Ctl(Of FarPoint.Win.Spread.FpSpread)("spdMaster"), New Object() {New KeyEventArgs(Keys.Space)})
+                    scr.Press(Keys.F5)
+                    Assert.Empty(scr.Messages)
+                End Using
+            Finally
+                FK01.gstrInpMan = inpMan
+            End Try
+            Assert.Null(Toksk("T32C", "TOKSK_CD"))
         End Sub
 
         <Fact>
