@@ -30,6 +30,7 @@ Namespace M52
                 Exec("DELETE FROM " & tbl & " WHERE HIN_CD LIKE 'M52T%' AND KAISYA_CD = @KAISYA_CD")
             Next
             Exec("DELETE FROM M50_SOUKO WHERE SOUKO_CD LIKE 'M52T%' AND KAISYA_CD = @KAISYA_CD")
+            Exec("DELETE FROM M30_KENGEN WHERE TAN_CD = 'M52TX' AND KAISYA_CD = @KAISYA_CD")
         End Sub
 
         ''' <summary>A product of the tests: in use or not, stock kept in the warehouse when one is given</summary>
@@ -166,6 +167,26 @@ Namespace M52
                 Assert.Equal("試験商品B", Hin("M52TB", "HIN_NM"))
                 Assert.Equal("", LogFl("M52TA"))
             End Using
+        End Sub
+
+        <Fact>
+        Public Sub F5_ByAUserWhoMayDeleteButNotEditOrAddDeletesTheLastListedProduct()
+            Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@KAISYA_CD, 'M52TX', 'M52', 9)")
+            Dim inpMan As String = FK01.gstrInpMan
+            FK01.gstrInpMan = "M52TX"
+            Try
+                Using scr As M52Screen = Open()
+                    SearchM52T(scr)
+                    Dim c As Integer = scr.RowOf("M52TC")
+                    Assert.Equal(c, scr.Sheet.RowCount - 1)
+                    scr.ClickCheck(c, 2)
+                    scr.Press(Keys.F5)
+                    Assert.Empty(scr.Messages)
+                End Using
+            Finally
+                FK01.gstrInpMan = inpMan
+            End Try
+            Assert.Null(Hin("M52TC", "HIN_NM"))
         End Sub
 
         <Fact>
