@@ -237,8 +237,8 @@ Partial Public Class CustomerEntryForm
 
                     If SetSpdCellLock_ByLine(PI_FirstRow, PI_LastRow, PO_ErrMsg) < 0 Then Exit Function
                 Else
-                    '権限がない場合はすべてロック
-                    Call SpdComm.SetCellState(Me.spdMaster.ActiveSheet, PI_FirstRow, m_delCol, PI_LastRow, .ColumnCount - 1, SpdComm.genmCellState.UnEditable_Skip)
+                    '権限がない場合は削除チェックの後ろをすべてロック
+                    Call SpdComm.SetCellState(Me.spdMaster.ActiveSheet, PI_FirstRow, m_cdCol, PI_LastRow, .ColumnCount - 1, SpdComm.genmCellState.UnEditable_Skip)
                 End If
                 '削除の色を戻す
                 .Cells(PI_FirstRow, m_cdCol, PI_LastRow, .ColumnCount - 1).BackColor = Color.Empty
