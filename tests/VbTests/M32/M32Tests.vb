@@ -144,8 +144,8 @@ Namespace M32
         End Sub
 
         <Fact>
-        Public Sub AUserWhoMayEditAndDeleteButNotAddDeletesTheLastListedCustomer()
-            Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@KAISYA_CD, 'T32X', 'M32', 13)")
+        Public Sub AUserWhoMayDeleteButNotEditOrAddDeletesTheLastListedCustomer()
+            Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@KAISYA_CD, 'T32X', 'M32', 9)")
             Dim inpMan As String = FK01.gstrInpMan
             FK01.gstrInpMan = "T32X"
             Try
