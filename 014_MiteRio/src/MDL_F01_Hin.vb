@@ -474,7 +474,7 @@ Module MDL_F01_Hin
           ' One enclosing double quote is removed from each end, so a quoted ABC becomes ABC;
           ' inner quotes are kept.
           If dataStr.Substring(0, 1) = """" Then dataStr = dataStr.Substring(1)
-          If dataStr.Substring(dataStr.Length - 1, 1) = """" Then dataStr = dataStr.Substring(0, dataStr.Length - 1)
+          If dataStr <> "" AndAlso dataStr.Substring(dataStr.Length - 1, 1) = """" Then dataStr = dataStr.Substring(0, dataStr.Length - 1)
         End If
 
         Select Case m_arrID(idx)
@@ -972,7 +972,7 @@ Module MDL_F01_Hin
             flgRec = False
             For idxRec As Integer = 0 To m_lstKazei.Count - 1
               If m_lstKazei(idxRec).ZEIBUN = 1 And
-                   m_lstKazei(idxRec).KAZEI = dataStr Then
+                   m_lstKazei(idxRec).KAZEI.Trim = dataStr Then
                 flgRec = True
                 Exit For
               End If
@@ -995,7 +995,7 @@ Module MDL_F01_Hin
             For idxRec As Integer = 0 To m_lstKazei.Count - 1
               ' Only purchase-side codes (ZEIBUN = 2) are accepted here.
               If m_lstKazei(idxRec).ZEIBUN = 2 And
-                  m_lstKazei(idxRec).KAZEI = dataStr Then
+                  m_lstKazei(idxRec).KAZEI.Trim = dataStr Then
                 flgRec = True
                 Exit For
               End If

@@ -398,7 +398,8 @@ Module MDL_F01_Toksk
             Dim bln001Find As Boolean = False
             m_defaultKaisyuCd = ""
             For ii As Integer = 0 To m_lstKaisyu.Count - 1
-                If m_lstKaisyu.Item(ii).KAISYU_CD.Trim = m_defaultKaisyuCd Then
+                If m_lstKaisyu.Item(ii).KAISYU_CD.Trim = "001" Then
+                    m_defaultKaisyuCd = "001"
                     bln001Find = True
                     Exit For
                 End If
@@ -590,7 +591,7 @@ Module MDL_F01_Toksk
                     If wrkVal.Substring(0, 1) = """" Then
                         wrkVal = wrkVal.Substring(1)
                     End If
-                    If wrkVal.Substring(wrkVal.Length - 1, 1) = """" Then
+                    If wrkVal <> "" AndAlso wrkVal.Substring(wrkVal.Length - 1, 1) = """" Then
                         wrkVal = wrkVal.Substring(0, wrkVal.Length - 1)
                     End If
                 End If
