@@ -44,9 +44,9 @@ Partial Module BalanceUpdateQueries
                 sSQLcmn.AppendLine(" SELECT DISTINCT")
                 ' Rows are tagged with the session's terminal, company and user, which keeps each
                 ' terminal's work rows apart.
-                sSQLcmn.AppendLine(" '" & SessionState.gstrTanmatu & "' AS TANID,")
-                sSQLcmn.AppendLine(" '" & SessionState.gstrKaiCd & "' AS KAISYA_CD,")
-                sSQLcmn.AppendLine(" '" & SessionState.gstrKaiRyk & "' AS KAISYA_RYK,")
+                sSQLcmn.AppendLine(" '" & FK01.gstrTanmatu & "' AS TANID,")
+                sSQLcmn.AppendLine(" '" & FK01.gstrKaiCd & "' AS KAISYA_CD,")
+                sSQLcmn.AppendLine(" '" & FK01.gstrKaiRyk & "' AS KAISYA_RYK,")
                 ' All rows from this and the next two functions get ZAICHOKU_FL '2'. DATA_FL marks
                 ' the source: '1' for purchases, '5' for sales, 'A' for production.
                 sSQLcmn.AppendLine(" '2' AS ZAICHOKU_FL,")
@@ -58,9 +58,9 @@ Partial Module BalanceUpdateQueries
                     sSQLcmn.AppendLine(" IsNull(HNB.HIN_BNR_CD, ' '),")
                     sSQLcmn.AppendLine(" IsNull(HNB.HIN_BNR_NM, ' '),")
                 End If
-                sSQLcmn.AppendLine("'" & SessionState.gcnnMain.GetSvrTime(False) & "',")
-                sSQLcmn.AppendLine("'" & SessionState.gcnnMain.GetSvrTime(False) & "',")
-                sSQLcmn.AppendLine(" '" & SessionState.gstrInpMan & "' AS INPMAN ")
+                sSQLcmn.AppendLine("'" & FK01.gcnnMain.GetSvrTime(False) & "',")
+                sSQLcmn.AppendLine("'" & FK01.gcnnMain.GetSvrTime(False) & "',")
+                sSQLcmn.AppendLine(" '" & FK01.gstrInpMan & "' AS INPMAN ")
                 sSQLcmn.AppendLine(" FROM D32_SIR_BD AS D32")
                 sSQLcmn.AppendLine(" LEFT JOIN D31_SIR_HD AS D31 ON")
                 sSQLcmn.AppendLine(" D32.KAISYA_CD=D31.KAISYA_CD AND")
@@ -122,11 +122,11 @@ Partial Module BalanceUpdateQueries
                 ' Both period bounds are inclusive.
                 sSQLcmn.AppendLine(" D31.DEN_YMD >= '" & Replace(m_Joken.KikanFr, "'", "''") & "'AND D31.DEN_YMD <= '" & Replace(m_Joken.KikanTo, "'", "''") & "' AND")
                 sSQLcmn.AppendLine(" D32.DENKU_CD <> '190'  AND")
-                sSQLcmn.AppendLine(" D32.KAISYA_CD = '" & SessionState.gstrKaiCd & "'")
+                sSQLcmn.AppendLine(" D32.KAISYA_CD = '" & FK01.gstrKaiCd & "'")
 
                 ' A True result from RunSql is treated as failure. The function then leaves -255
                 ' as its result.
-                If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
+                If FK01.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
                     PO_ErrMsg = "商品損益ワーク仕入データの追加に失敗しました。"
                     GoTo SUB_EXIT
                 End If
@@ -182,9 +182,9 @@ SUB_EXIT:
                 sSQLcmn.AppendLine(" INPMAN")
                 sSQLcmn.AppendLine(" )")
                 sSQLcmn.AppendLine(" SELECT DISTINCT")
-                sSQLcmn.AppendLine(" '" & SessionState.gstrTanmatu & "' AS TANID,")
-                sSQLcmn.AppendLine(" '" & SessionState.gstrKaiCd & "' AS KAISYA_CD,")
-                sSQLcmn.AppendLine(" '" & SessionState.gstrKaiRyk & "' AS KAISYA_RYK,")
+                sSQLcmn.AppendLine(" '" & FK01.gstrTanmatu & "' AS TANID,")
+                sSQLcmn.AppendLine(" '" & FK01.gstrKaiCd & "' AS KAISYA_CD,")
+                sSQLcmn.AppendLine(" '" & FK01.gstrKaiRyk & "' AS KAISYA_RYK,")
                 sSQLcmn.AppendLine(" '2' AS ZAICHOKU_FL,")
                 sSQLcmn.AppendLine(" '5' AS DATA_FL,")
                 sSQLcmn.AppendLine(" D12.HIN_CD,")
@@ -193,9 +193,9 @@ SUB_EXIT:
                     sSQLcmn.AppendLine(" IsNull(HNB.HIN_BNR_CD, ' '),")
                     sSQLcmn.AppendLine(" IsNull(HNB.HIN_BNR_NM, ' '),")
                 End If
-                sSQLcmn.AppendLine("'" & SessionState.gcnnMain.GetSvrTime(False) & "',")
-                sSQLcmn.AppendLine("'" & SessionState.gcnnMain.GetSvrTime(False) & "',")
-                sSQLcmn.AppendLine(" '" & SessionState.gstrInpMan & "' AS INPMAN ")
+                sSQLcmn.AppendLine("'" & FK01.gcnnMain.GetSvrTime(False) & "',")
+                sSQLcmn.AppendLine("'" & FK01.gcnnMain.GetSvrTime(False) & "',")
+                sSQLcmn.AppendLine(" '" & FK01.gstrInpMan & "' AS INPMAN ")
                 sSQLcmn.AppendLine(" FROM D12_URI_BD AS D12")
                 sSQLcmn.AppendLine(" LEFT OUTER JOIN D11_URI_HD AS D11 ON")
                 sSQLcmn.AppendLine(" D12.KAISYA_CD=D11.KAISYA_CD AND")
@@ -242,9 +242,9 @@ SUB_EXIT:
                 End If
                 sSQLcmn.AppendLine(" D11.DEN_YMD >= '" & Replace(m_Joken.KikanFr, "'", "''") & "'AND D11.DEN_YMD <= '" & Replace(m_Joken.KikanTo, "'", "''") & "' AND")
                 sSQLcmn.AppendLine(" D12.DENKU_CD <> '590'  AND")
-                sSQLcmn.AppendLine(" D12.KAISYA_CD = '" & SessionState.gstrKaiCd & "'")
+                sSQLcmn.AppendLine(" D12.KAISYA_CD = '" & FK01.gstrKaiCd & "'")
 
-                If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
+                If FK01.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
                     PO_ErrMsg = "商品損益ワーク売上データの追加に失敗しました。"
                     GoTo SUB_EXIT
                 End If
@@ -302,9 +302,9 @@ SUB_EXIT:
                     ' DISTINCT works per statement only. A product that appears both as a
                     ' component and as a finished product gets two rows with DATA_FL 'A'.
                     sSQLcmn.AppendLine(" SELECT DISTINCT")
-                    sSQLcmn.AppendLine(" '" & SessionState.gstrTanmatu & "' AS TANID,")
-                    sSQLcmn.AppendLine(" '" & SessionState.gstrKaiCd & "' AS KAISYA_CD,")
-                    sSQLcmn.AppendLine(" '" & SessionState.gstrKaiRyk & "' AS KAISYA_RYK,")
+                    sSQLcmn.AppendLine(" '" & FK01.gstrTanmatu & "' AS TANID,")
+                    sSQLcmn.AppendLine(" '" & FK01.gstrKaiCd & "' AS KAISYA_CD,")
+                    sSQLcmn.AppendLine(" '" & FK01.gstrKaiRyk & "' AS KAISYA_RYK,")
                     sSQLcmn.AppendLine(" '2' AS ZAICHOKU_FL,")
                     sSQLcmn.AppendLine(" 'A' AS DATA_FL,")
                     ' The selected code, the FROM table, the M52 join, the non-empty test and the
@@ -319,9 +319,9 @@ SUB_EXIT:
                         sSQLcmn.AppendLine(" IsNull(HNB.HIN_BNR_CD, ' '),")
                         sSQLcmn.AppendLine(" IsNull(HNB.HIN_BNR_NM, ' '),")
                     End If
-                    sSQLcmn.AppendLine("'" & SessionState.gcnnMain.GetSvrTime(False) & "',")
-                    sSQLcmn.AppendLine("'" & SessionState.gcnnMain.GetSvrTime(False) & "',")
-                    sSQLcmn.AppendLine(" '" & SessionState.gstrInpMan & "' AS INPMAN ")
+                    sSQLcmn.AppendLine("'" & FK01.gcnnMain.GetSvrTime(False) & "',")
+                    sSQLcmn.AppendLine("'" & FK01.gcnnMain.GetSvrTime(False) & "',")
+                    sSQLcmn.AppendLine(" '" & FK01.gstrInpMan & "' AS INPMAN ")
                     If i = 0 Then
                         sSQLcmn.AppendLine(" FROM D62_PRD_BD AS PRD")
                     Else
@@ -397,12 +397,12 @@ SUB_EXIT:
                         ' The components half filters on the header's start date and the finished
                         ' half on its end date, each inclusive at both ends.
                         sSQLcmn.AppendLine(" D61.START_YMD >= '" & Replace(m_Joken.KikanFr, "'", "''") & "'AND D61.START_YMD <= '" & Replace(m_Joken.KikanTo, "'", "''") & "' AND")
-                        sSQLcmn.AppendLine(" PRD.KAISYA_CD = '" & SessionState.gstrKaiCd & "'")
+                        sSQLcmn.AppendLine(" PRD.KAISYA_CD = '" & FK01.gstrKaiCd & "'")
                     Else
                         sSQLcmn.AppendLine(" PRD.END_YMD >= '" & Replace(m_Joken.KikanFr, "'", "''") & "'AND PRD.END_YMD <= '" & Replace(m_Joken.KikanTo, "'", "''") & "' AND")
-                        sSQLcmn.AppendLine(" PRD.KAISYA_CD = '" & SessionState.gstrKaiCd & "'")
+                        sSQLcmn.AppendLine(" PRD.KAISYA_CD = '" & FK01.gstrKaiCd & "'")
                     End If
-                    If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
+                    If FK01.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
                         ' The message names the half that failed. Statements that already ran in
                         ' earlier passes are not undone here.
                         If i = 0 Then
@@ -453,8 +453,8 @@ SUB_EXIT:
             sSQLcmn.AppendLine(" WHERE")
             ' Only this terminal's rows are touched. Rows written by other terminals keep their
             ' names.
-            sSQLcmn.AppendLine(" WLZ21.TANID = '" & SessionState.gstrTanmatu & "'")
-            If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
+            sSQLcmn.AppendLine(" WLZ21.TANID = '" & FK01.gstrTanmatu & "'")
+            If FK01.gcnnMain.RunSql(sSQLcmn.ToString, 0) Then
                 PO_ErrMsg = "商品損益ワーク商品分類名の更新に失敗しました。"
                 GoTo SUB_EXIT
             End If
@@ -497,13 +497,13 @@ SUB_EXIT:
             sSQLcmn.AppendLine(" FROM")
             sSQLcmn.AppendLine(" R31_SOUKO_HIN AS R31")
             sSQLcmn.AppendLine(" WHERE")
-            sSQLcmn.AppendLine(" WLZ21_SONEKI.TANID = '" & SessionState.gstrTanmatu & "' AND")
-            sSQLcmn.AppendLine(" R31.KAISYA_CD ='" & SessionState.gstrKaiCd & "' AND")
+            sSQLcmn.AppendLine(" WLZ21_SONEKI.TANID = '" & FK01.gstrTanmatu & "' AND")
+            sSQLcmn.AppendLine(" R31.KAISYA_CD ='" & FK01.gstrKaiCd & "' AND")
             sSQLcmn.AppendLine(" R31.KAISYA_CD = WLZ21_SONEKI.KAISYA_CD AND")
             sSQLcmn.AppendLine(" R31.HIN_CD = WLZ21_SONEKI.HIN_CD AND")
             sSQLcmn.AppendLine(" R31.SOUKO_CD = WLZ21_SONEKI.SOUKO_CD AND ")
             '「T_システム情報.残高計算方法」在庫計上日で処理した場合
-            If SessionState.gunyZAIKO_KJN = Definitions.genmZaikoKjn.HaitYmd Then
+            If FK01.gunyZAIKO_KJN = Definitions.genmZaikoKjn.HaitYmd Then
                 ' The lower bound is exclusive and taken from each row, and the upper bound is
                 ' inclusive. A movement dated exactly ST_KAZN_YMD is left out, and one dated
                 ' exactly KikanFrZen is counted.
@@ -518,7 +518,7 @@ SUB_EXIT:
             ' for the row's warehouse.
             sSQLcmn.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),0)")
             sSQLcmn.AppendLine(" WHERE WLZ21_SONEKI.TANID = @TANID AND WLZ21_SONEKI.KAISYA_CD = @KAISYA_CD")
-            If SessionState.gcnnMain.RunSql(sSQLcmn.ToString, 0, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) Then
+            If FK01.gcnnMain.RunSql(sSQLcmn.ToString, 0, New System.Data.SqlClient.SqlParameter("@TANID", gstrTanmatu), New System.Data.SqlClient.SqlParameter("@KAISYA_CD", gstrKaiCd)) Then
                 PO_ErrMsg = "商品損益ワーク残高数量(計算用)の更新に失敗しました。"
                 GoTo SUB_EXIT
             End If

@@ -59,7 +59,7 @@ Partial Module BalanceUpdateQueries
                 Else
                     strSQL.AppendLine("  M52.ZAIKO_YOUHI = '" & 0 & "' ")
                 End If
-                strSQL.AppendLine("  AND D12.KAISYA_CD ='" & Replace(SessionState.gstrKaiCd, "'", "''") & "' ")
+                strSQL.AppendLine("  AND D12.KAISYA_CD ='" & Replace(FK01.gstrKaiCd, "'", "''") & "' ")
                 ' Grouping by product gives one sum per HIN_CD, so each work row joins at most one
                 ' sum.
                 strSQL.AppendLine("  GROUP BY D12.HIN_CD) AS URI_DATA ON")
@@ -72,14 +72,14 @@ Partial Module BalanceUpdateQueries
                 Else
                     strSQL.AppendLine(" WK.DATA_FL='5' AND ZAICHOKU_FL= '" & 2 & "' AND")
                 End If
-                strSQL.AppendLine(" WK.TANID = '" & Replace(SessionState.gstrTanmatu, "'", "''") & "' AND")
-                strSQL.AppendLine(" WK.KAISYA_CD = '" & Replace(SessionState.gstrKaiCd, "'", "''") & "'")
+                strSQL.AppendLine(" WK.TANID = '" & Replace(FK01.gstrTanmatu, "'", "''") & "' AND")
+                strSQL.AppendLine(" WK.KAISYA_CD = '" & Replace(FK01.gstrKaiCd, "'", "''") & "'")
                 strSQL.AppendLine("  AND WK.HIN_CD=URI_DATA.HIN_CD")
 
                 Dim intRowCnt As Integer = 0
                 ' A nonzero result from RunSql ends the function at once, and later passes do not
                 ' run.
-                If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
+                If FK01.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                     PO_ErrMsg = "商品損益ワーク売上金額の更新に失敗しました。"
                     Exit Function
                 End If
@@ -151,7 +151,7 @@ Partial Module BalanceUpdateQueries
                 Else
                     strSQL.AppendLine("  M52.ZAIKO_YOUHI = '" & 0 & "' ")
                 End If
-                strSQL.AppendLine("  AND D32.KAISYA_CD ='" & Replace(SessionState.gstrKaiCd, "'", "''") & "' ")
+                strSQL.AppendLine("  AND D32.KAISYA_CD ='" & Replace(FK01.gstrKaiCd, "'", "''") & "' ")
                 strSQL.AppendLine("  GROUP BY D32.HIN_CD) AS SIR_DATA ON")
                 strSQL.AppendLine("  WK.HIN_CD=SIR_DATA.HIN_CD ")
                 strSQL.AppendLine("  WHERE")
@@ -160,12 +160,12 @@ Partial Module BalanceUpdateQueries
                 Else
                     strSQL.AppendLine(" WK.DATA_FL='1' AND ZAICHOKU_FL= '" & 2 & "' AND")
                 End If
-                strSQL.AppendLine(" WK.TANID = '" & Replace(SessionState.gstrTanmatu, "'", "''") & "' AND")
-                strSQL.AppendLine(" WK.KAISYA_CD = '" & Replace(SessionState.gstrKaiCd, "'", "''") & "'")
+                strSQL.AppendLine(" WK.TANID = '" & Replace(FK01.gstrTanmatu, "'", "''") & "' AND")
+                strSQL.AppendLine(" WK.KAISYA_CD = '" & Replace(FK01.gstrKaiCd, "'", "''") & "'")
                 strSQL.AppendLine("  AND WK.HIN_CD=SIR_DATA.HIN_CD")
 
                 Dim intRowCnt As Integer = 0
-                If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
+                If FK01.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                     PO_ErrMsg = "商品損益ワーク仕入数量の更新に失敗しました。"
                     Exit Function
                 End If
@@ -235,7 +235,7 @@ Partial Module BalanceUpdateQueries
                 Else
                     strSQL.AppendLine("  M52.ZAIKO_YOUHI = '" & 0 & "' ")
                 End If
-                strSQL.AppendLine("  AND D32.KAISYA_CD ='" & Replace(SessionState.gstrKaiCd, "'", "''") & "' ")
+                strSQL.AppendLine("  AND D32.KAISYA_CD ='" & Replace(FK01.gstrKaiCd, "'", "''") & "' ")
                 strSQL.AppendLine("  GROUP BY D32.HIN_CD) AS SIR_DATA ON")
                 strSQL.AppendLine("  WK.HIN_CD=SIR_DATA.HIN_CD ")
                 strSQL.AppendLine("  WHERE")
@@ -244,12 +244,12 @@ Partial Module BalanceUpdateQueries
                 Else
                     strSQL.AppendLine(" WK.DATA_FL='1' AND ZAICHOKU_FL= '" & 2 & "' AND")
                 End If
-                strSQL.AppendLine(" WK.TANID = '" & Replace(SessionState.gstrTanmatu, "'", "''") & "' AND")
-                strSQL.AppendLine(" WK.KAISYA_CD = '" & Replace(SessionState.gstrKaiCd, "'", "''") & "'")
+                strSQL.AppendLine(" WK.TANID = '" & Replace(FK01.gstrTanmatu, "'", "''") & "' AND")
+                strSQL.AppendLine(" WK.KAISYA_CD = '" & Replace(FK01.gstrKaiCd, "'", "''") & "'")
                 strSQL.AppendLine("  AND WK.HIN_CD=SIR_DATA.HIN_CD")
 
                 Dim intRowCnt As Integer = 0
-                If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
+                If FK01.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                     PO_ErrMsg = "商品損益ワーク仕入金額の更新に失敗しました。"
                     Exit Function
                 End If
@@ -298,7 +298,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" WHERE")
             ' The setting decides which date the period applies to: INOUT_YMD when the basis is
             ' HaitYmd, otherwise DEN_YMD.
-            If SessionState.gunyZAIKO_KJN = Definitions.genmZaikoKjn.HaitYmd Then
+            If FK01.gunyZAIKO_KJN = Definitions.genmZaikoKjn.HaitYmd Then
                 strSQL.AppendLine(" R31.INOUT_YMD >= '" & Replace(m_Joken.KikanFr, "'", "''") & "' AND ")
                 strSQL.AppendLine(" R31.INOUT_YMD <= '" & Replace(m_Joken.KikanTo, "'", "''") & "' AND ")
             Else
@@ -311,14 +311,14 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" R31.HIN_CD = WLZ21_SONEKI_2.HIN_CD AND")
             strSQL.AppendLine(" WLZ21_SONEKI_2.ZAICHOKU_FL = '" & 1 & "' AND")
             strSQL.AppendLine(" WLZ21_SONEKI_2.DATA_FL = '0' AND")
-            strSQL.AppendLine(" WLZ21_SONEKI_2.TANID = '" & Replace(SessionState.gstrTanmatu, "'", "''") & "' AND")
-            strSQL.AppendLine(" WLZ21_SONEKI_2.KAISYA_CD = '" & Replace(SessionState.gstrKaiCd, "'", "''") & "'")
+            strSQL.AppendLine(" WLZ21_SONEKI_2.TANID = '" & Replace(FK01.gstrTanmatu, "'", "''") & "' AND")
+            strSQL.AppendLine(" WLZ21_SONEKI_2.KAISYA_CD = '" & Replace(FK01.gstrKaiCd, "'", "''") & "'")
             ' The subquery is tied to one company and one product, so the GROUP BY yields at most
             ' one sum.
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),NYUSYU_SUR)")
 
             Dim intRowCnt As Integer = 0
-            If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
+            If FK01.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク入出庫生産数量の更新に失敗しました。"
                 Exit Function
             End If
@@ -362,7 +362,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" WHERE")
             ' This must use the same date basis as the quantity step so that quantity and amount
             ' cover the same records.
-            If SessionState.gunyZAIKO_KJN = Definitions.genmZaikoKjn.HaitYmd Then
+            If FK01.gunyZAIKO_KJN = Definitions.genmZaikoKjn.HaitYmd Then
                 strSQL.AppendLine(" R31.INOUT_YMD >= '" & Replace(m_Joken.KikanFr, "'", "''") & "' AND ")
                 strSQL.AppendLine(" R31.INOUT_YMD <= '" & Replace(m_Joken.KikanTo, "'", "''") & "' AND ")
             Else
@@ -375,12 +375,12 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" R31.HIN_CD = WLZ21_SONEKI_2.HIN_CD AND")
             strSQL.AppendLine(" WLZ21_SONEKI_2.ZAICHOKU_FL = '" & 1 & "' AND")
             strSQL.AppendLine(" WLZ21_SONEKI_2.DATA_FL = '0' AND")
-            strSQL.AppendLine(" WLZ21_SONEKI_2.TANID = '" & Replace(SessionState.gstrTanmatu, "'", "''") & "' AND")
-            strSQL.AppendLine(" WLZ21_SONEKI_2.KAISYA_CD = '" & Replace(SessionState.gstrKaiCd, "'", "''") & "'")
+            strSQL.AppendLine(" WLZ21_SONEKI_2.TANID = '" & Replace(FK01.gstrTanmatu, "'", "''") & "' AND")
+            strSQL.AppendLine(" WLZ21_SONEKI_2.KAISYA_CD = '" & Replace(FK01.gstrKaiCd, "'", "''") & "'")
             strSQL.AppendLine(" GROUP BY R31.KAISYA_CD,R31.HIN_CD),NYUSYU_KIN)")
 
             Dim intRowCnt As Integer = 0
-            If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
+            If FK01.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                 PO_ErrMsg = "商品損益ワーク入出庫生産金額の更新に失敗しました。"
                 Exit Function
             End If
@@ -462,7 +462,7 @@ Partial Module BalanceUpdateQueries
                     Else
                         strSQL.AppendLine("  M52.ZAIKO_YOUHI = '" & 0 & "' ")
                     End If
-                    strSQL.AppendLine("  AND D62.KAISYA_CD ='" & Replace(SessionState.gstrKaiCd, "'", "''") & "' ")
+                    strSQL.AppendLine("  AND D62.KAISYA_CD ='" & Replace(FK01.gstrKaiCd, "'", "''") & "' ")
                     strSQL.AppendLine("  GROUP BY D62.HIN_CD) AS PRD_DATA ON")
                     strSQL.AppendLine("  WK.HIN_CD=PRD_DATA.HIN_CD ")
                     strSQL.AppendLine("  WHERE")
@@ -471,14 +471,14 @@ Partial Module BalanceUpdateQueries
                     Else
                         strSQL.AppendLine(" WK.DATA_FL='A' AND ZAICHOKU_FL= '" & 2 & "' AND")
                     End If
-                    strSQL.AppendLine(" WK.TANID = '" & Replace(SessionState.gstrTanmatu, "'", "''") & "' AND")
-                    strSQL.AppendLine(" WK.KAISYA_CD = '" & Replace(SessionState.gstrKaiCd, "'", "''") & "'")
+                    strSQL.AppendLine(" WK.TANID = '" & Replace(FK01.gstrTanmatu, "'", "''") & "' AND")
+                    strSQL.AppendLine(" WK.KAISYA_CD = '" & Replace(FK01.gstrKaiCd, "'", "''") & "'")
                     strSQL.AppendLine("  AND WK.HIN_CD=PRD_DATA.HIN_CD")
 
                     Dim intRowCnt As Integer = 0
                     ' The error message names quantity or amount from the outer pass. The stock
                     ' pass is not named.
-                    If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
+                    If FK01.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                         If intCnt = 0 Then
                             PO_ErrMsg = "商品損益ワーク生産数量（部材）の更新に失敗しました。"
                         Else
@@ -563,7 +563,7 @@ Partial Module BalanceUpdateQueries
                     Else
                         strSQL.AppendLine("  M52.ZAIKO_YOUHI = '" & 0 & "' ")
                     End If
-                    strSQL.AppendLine("  AND D61.KAISYA_CD ='" & Replace(SessionState.gstrKaiCd, "'", "''") & "' ")
+                    strSQL.AppendLine("  AND D61.KAISYA_CD ='" & Replace(FK01.gstrKaiCd, "'", "''") & "' ")
                     strSQL.AppendLine("  GROUP BY D61.KANSEIHIN_CD) AS PRD_DATA ON")
                     ' The work row is matched on the finished-goods code, not on a body HIN_CD.
                     strSQL.AppendLine("  WK.HIN_CD=PRD_DATA.KANSEIHIN_CD ")
@@ -573,12 +573,12 @@ Partial Module BalanceUpdateQueries
                     Else
                         strSQL.AppendLine(" WK.DATA_FL='A' AND ZAICHOKU_FL= '" & 2 & "' AND")
                     End If
-                    strSQL.AppendLine(" WK.TANID = '" & Replace(SessionState.gstrTanmatu, "'", "''") & "' AND")
-                    strSQL.AppendLine(" WK.KAISYA_CD = '" & Replace(SessionState.gstrKaiCd, "'", "''") & "'")
+                    strSQL.AppendLine(" WK.TANID = '" & Replace(FK01.gstrTanmatu, "'", "''") & "' AND")
+                    strSQL.AppendLine(" WK.KAISYA_CD = '" & Replace(FK01.gstrKaiCd, "'", "''") & "'")
                     strSQL.AppendLine("  AND WK.HIN_CD=PRD_DATA.KANSEIHIN_CD")
 
                     Dim intRowCnt As Integer = 0
-                    If SessionState.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
+                    If FK01.gcnnMain.RunSql(strSQL.ToString, intRowCnt) <> 0 Then
                         If intCnt = 0 Then
                             PO_ErrMsg = "商品損益ワーク生産数量（完成品）の更新に失敗しました。"
                         Else

@@ -129,7 +129,7 @@ Partial Module BalanceUpdateQueries
             strSQL1.AppendLine(" WK.TANA_HOU_NM = '最終仕入' AND")
             strSQL1.AppendLine(" RTRIM(WK.LSR_DATA_NO_TO) <> 0 AND")
             strSQL1.AppendLine(" WK.LSR_DATA_NO_TO = SB.DATA_NO AND")
-            strSQL1.AppendLine(" WK.TANID = '" & SessionState.gstrTanmatu & "' AND ")
+            strSQL1.AppendLine(" WK.TANID = '" & FK01.gstrTanmatu & "' AND ")
             strSQL1.AppendLine(" WK.HIN_CD = SB.HIN_CD AND WK.KAISYA_CD = SB.KAISYA_CD ")
             strSQL1.AppendLine("WHERE")
             strSQL1.AppendLine(" SH.KAISYA_CD = SB.KAISYA_CD ")
@@ -142,11 +142,11 @@ Partial Module BalanceUpdateQueries
             strSQL1.AppendLine("  ) AS S1 ON ")
             strSQL1.AppendLine(" S1.HIN_CD = WK1.HIN_CD ")
             strSQL1.AppendLine("WHERE ")
-            strSQL1.AppendLine(" WK1.TANID = '" & SessionState.gstrTanmatu & "' AND WK1.KAISYA_CD = '" & SessionState.gstrKaiCd & "' ")
+            strSQL1.AppendLine(" WK1.TANID = '" & FK01.gstrTanmatu & "' AND WK1.KAISYA_CD = '" & FK01.gstrKaiCd & "' ")
 
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
+            If FK01.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワークの最終仕入行No更新に失敗しました。（TO）"
                 Exit Try
@@ -192,11 +192,11 @@ Partial Module BalanceUpdateQueries
             strSQL1.AppendLine("  SH.KAISYA_CD = SB.KAISYA_CD ")
             strSQL1.AppendLine("WHERE")
             strSQL1.AppendLine(" WK1.TANA_HOU_NM = '最終仕入' AND")
-            strSQL1.AppendLine(" WK1.TANID = '" & SessionState.gstrTanmatu & "' AND WK1.KAISYA_CD = '" & SessionState.gstrKaiCd & "' ")
+            strSQL1.AppendLine(" WK1.TANID = '" & FK01.gstrTanmatu & "' AND WK1.KAISYA_CD = '" & FK01.gstrKaiCd & "' ")
 
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
+            If FK01.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワークの最終仕入単価更新に失敗しました。（TO）"
                 Exit Try
@@ -240,13 +240,13 @@ Partial Module BalanceUpdateQueries
             strSQL1.AppendLine(" WHERE")
             strSQL1.AppendLine(" M52.KAISYA_CD = WLZ21_SONEKI.KAISYA_CD AND")
             strSQL1.AppendLine(" M52.HIN_CD = WLZ21_SONEKI.HIN_CD AND")
-            strSQL1.AppendLine(" WLZ21_SONEKI.KAISYA_CD = '" & SessionState.gstrKaiCd & "')")
+            strSQL1.AppendLine(" WLZ21_SONEKI.KAISYA_CD = '" & FK01.gstrKaiCd & "')")
             strSQL1.AppendLine(" WHERE")
-            strSQL1.AppendLine(" WLZ21_SONEKI.TANID = '" & SessionState.gstrTanmatu & "' AND WLZ21_SONEKI.KAISYA_CD ='" & SessionState.gstrKaiCd & "' ")
+            strSQL1.AppendLine(" WLZ21_SONEKI.TANID = '" & FK01.gstrTanmatu & "' AND WLZ21_SONEKI.KAISYA_CD ='" & FK01.gstrKaiCd & "' ")
 
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
+            If FK01.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワーク標準原価単価の更新に失敗しました。"
                 Exit Try
@@ -287,14 +287,14 @@ Partial Module BalanceUpdateQueries
             strSQL1.AppendLine(" WHERE")
             strSQL1.AppendLine(" M52.KAISYA_CD = WLZ21_SONEKI.KAISYA_CD AND")
             strSQL1.AppendLine(" M52.HIN_CD = WLZ21_SONEKI.HIN_CD AND")
-            strSQL1.AppendLine(" WLZ21_SONEKI.KAISYA_CD = '" & SessionState.gstrKaiCd & "')")
+            strSQL1.AppendLine(" WLZ21_SONEKI.KAISYA_CD = '" & FK01.gstrKaiCd & "')")
             strSQL1.AppendLine(" WHERE")
-            strSQL1.AppendLine(" WLZ21_SONEKI.TANID = '" & SessionState.gstrTanmatu & "' AND WLZ21_SONEKI.KAISYA_CD ='" & SessionState.gstrKaiCd & "'  ")
+            strSQL1.AppendLine(" WLZ21_SONEKI.TANID = '" & FK01.gstrTanmatu & "' AND WLZ21_SONEKI.KAISYA_CD ='" & FK01.gstrKaiCd & "'  ")
 
 
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
+            If FK01.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワーク在庫単価の更新に失敗しました。"
                 Exit Try
@@ -355,11 +355,11 @@ Partial Module BalanceUpdateQueries
             strSQL1.AppendLine(" END")
             strSQL1.AppendLine(" FROM M52_HIN AS M52")
             strSQL1.AppendLine(" WHERE")
-            strSQL1.AppendLine(" WLZ21_SONEKI.TANID = '" & SessionState.gstrTanmatu & "' AND")
-            strSQL1.AppendLine(" WLZ21_SONEKI.KAISYA_CD = '" & SessionState.gstrKaiCd & "'")
+            strSQL1.AppendLine(" WLZ21_SONEKI.TANID = '" & FK01.gstrTanmatu & "' AND")
+            strSQL1.AppendLine(" WLZ21_SONEKI.KAISYA_CD = '" & FK01.gstrKaiCd & "'")
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
+            If FK01.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワーク計算用金額（FROM）の更新に失敗しました。"
                 Exit Try
@@ -414,12 +414,12 @@ Partial Module BalanceUpdateQueries
             strSQL1.AppendLine(" END")
             strSQL1.AppendLine(" FROM M52_HIN AS M52")
             strSQL1.AppendLine(" WHERE")
-            strSQL1.AppendLine(" WLZ21_SONEKI.TANID = '" & SessionState.gstrTanmatu & "' AND")
-            strSQL1.AppendLine(" WLZ21_SONEKI.KAISYA_CD = '" & SessionState.gstrKaiCd & "'")
+            strSQL1.AppendLine(" WLZ21_SONEKI.TANID = '" & FK01.gstrTanmatu & "' AND")
+            strSQL1.AppendLine(" WLZ21_SONEKI.KAISYA_CD = '" & FK01.gstrKaiCd & "'")
 
             '追加・修正（2009/02/12）ここから
             ''DBに接続します
-            If SessionState.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
+            If FK01.gcnnMain.RunSql(strSQL1.ToString, intRecordCount) <> 0 Then
                 'NOT OK処理
                 PO_ErrMsg = "商品損益ワーク計算用金額（TO）の更新に失敗しました。"
                 Exit Try

@@ -45,8 +45,8 @@ Module MDL_LZ21_Main
 
                 Application.EnableVisualStyles()
                 Application.SetCompatibleTextRenderingDefault(False)
-                SessionState.gstrPgID = C_PG_ID
-                If SessionState.FK01_Initialize(True, strErrMsg) <> 0 Then
+                FK01.gstrPgID = C_PG_ID
+                If FK01.FK01_Initialize(True, strErrMsg) <> 0 Then
                     ' Leaving here still runs Finally, which shows any startup error and releases
                     ' the mutex. FK01_Finalize is not called on this path.
                     Exit Sub
@@ -60,7 +60,7 @@ Module MDL_LZ21_Main
                 End Using
 
                 '終了処理
-                SessionState.FK01_Finalize()
+                FK01.FK01_Finalize()
             End If
         Catch ex As Exception
             Dim objStackFrame As System.Diagnostics.StackFrame = New System.Diagnostics.StackTrace().GetFrame(0)

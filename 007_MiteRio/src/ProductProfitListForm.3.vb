@@ -558,7 +558,7 @@ Partial Public Class ProductProfitListForm
 
             spdMain.Visible = True
 
-            SessionState.FK01_FncToTopGamen(Me.Handle, sMsg)
+            FK01.FK01_FncToTopGamen(Me.Handle, sMsg)
             m_frmSyori.Close()
             ' Cleared so the Finally block does not close the window again.
             m_frmSyori = Nothing
@@ -578,7 +578,7 @@ Partial Public Class ProductProfitListForm
                 If m_frmSyori IsNot Nothing Then
                     ' Reached with the window still open only on an early exit; the inner Try
                     ' swallows errors so the form is still re-enabled.
-                    SessionState.FK01_FncToTopGamen(Me.Handle, "")
+                    FK01.FK01_FncToTopGamen(Me.Handle, "")
                     m_frmSyori.Close()
                     m_frmSyori = Nothing
                 End If

@@ -276,7 +276,7 @@ Partial Public Class ProductProfitListForm
 
             ' The chosen printer becomes the default for this run. Finally restores the session
             ' default, including after errors and early exits.
-            SessionState.FK01_SetDefaultPrinter(PrinterNM)
+            FK01.FK01_SetDefaultPrinter(PrinterNM)
 
             ' On failure PrintCommon has already filled Errmsg; Finally displays it.
             If PrintCommon(False, Errmsg) < 0 Then
@@ -299,7 +299,7 @@ Partial Public Class ProductProfitListForm
             Errmsg = ex.Message & vbNewLine & vbNewLine & st.GetMethod.ReflectedType.ToString & vbNewLine & st.GetMethod.Name
 
         Finally
-            SessionState.FK01_SetDefaultPrinter(SessionState.gstrDefaultPrinterNm)
+            FK01.FK01_SetDefaultPrinter(FK01.gstrDefaultPrinterNm)
 
             ' PrintCommon leaves the progress form open when it fails, so it is closed here.
             ' Errors while closing are ignored so the form is always re-enabled and the message
@@ -307,7 +307,7 @@ Partial Public Class ProductProfitListForm
             Try
                 '進捗バーフォームの破棄
                 If m_frmSyori IsNot Nothing Then
-                    Call SessionState.FK01_FncToTopGamen(Me.Handle, "")
+                    Call FK01.FK01_FncToTopGamen(Me.Handle, "")
                     m_frmSyori.Close()
                     m_frmSyori = Nothing
                 End If
