@@ -101,24 +101,24 @@ Partial Module BalanceUpdateQueries
             l_sql.AppendLine(" M52.KAISYA_CD = WLZ21.KAISYA_CD")
             l_sql.AppendLine(" WHERE")
             If m_Joken.HinKbn1 <> "" Then
-                l_sql.AppendLine(" M52.HIN_KBN1 = '" & DateConverter.Com06_ForSql(m_Joken.HinKbn1, False) & "' AND")
+                l_sql.AppendLine(" M52.HIN_KBN1 = '" & Com06.Com06_ForSql(m_Joken.HinKbn1, False) & "' AND")
             End If
             If m_Joken.HinKbn2 <> "" Then
-                l_sql.AppendLine(" M52.HIN_KBN2 = '" & DateConverter.Com06_ForSql(m_Joken.HinKbn2, False) & "' AND")
+                l_sql.AppendLine(" M52.HIN_KBN2 = '" & Com06.Com06_ForSql(m_Joken.HinKbn2, False) & "' AND")
             End If
             If m_Joken.HinKbn3 <> "" Then
-                l_sql.AppendLine(" M52.HIN_KBN3 = '" & DateConverter.Com06_ForSql(m_Joken.HinKbn3, False) & "' AND")
+                l_sql.AppendLine(" M52.HIN_KBN3 = '" & Com06.Com06_ForSql(m_Joken.HinKbn3, False) & "' AND")
             End If
             If m_Joken.HinKbn4 <> "" Then
-                l_sql.AppendLine(" M52.HIN_KBN4 = '" & DateConverter.Com06_ForSql(m_Joken.HinKbn4, False) & "' AND")
+                l_sql.AppendLine(" M52.HIN_KBN4 = '" & Com06.Com06_ForSql(m_Joken.HinKbn4, False) & "' AND")
             End If
             If m_Joken.HinKbn5 <> "" Then
-                l_sql.AppendLine(" M52.HIN_KBN5 = '" & DateConverter.Com06_ForSql(m_Joken.HinKbn5, False) & "' AND")
+                l_sql.AppendLine(" M52.HIN_KBN5 = '" & Com06.Com06_ForSql(m_Joken.HinKbn5, False) & "' AND")
             End If
             ' Work rows are limited to the current gstrTanmatu and company. Rows stored under
             ' other values are never summed.
-            l_sql.AppendLine(" WLZ21.TANID = '" & DateConverter.Com06_ForSql(gstrTanmatu, False) & "' AND")
-            l_sql.AppendLine(" WLZ21.KAISYA_CD ='" & DateConverter.Com06_ForSql(gstrKaiCd, False) & "'")
+            l_sql.AppendLine(" WLZ21.TANID = '" & Com06.Com06_ForSql(gstrTanmatu, False) & "' AND")
+            l_sql.AppendLine(" WLZ21.KAISYA_CD ='" & Com06.Com06_ForSql(gstrKaiCd, False) & "'")
             ' TANA_HOU_NM is part of the grouping, so a product with more than one value there
             ' appears as more than one row.
             l_sql.AppendLine(" GROUP BY ")
@@ -161,7 +161,7 @@ Partial Module BalanceUpdateQueries
                     End If
                 End If
             End If
-            l_sql.AppendLine(" KAISYA_CD ='" & DateConverter.Com06_ForSql(gstrKaiCd, False) & "'")
+            l_sql.AppendLine(" KAISYA_CD ='" & Com06.Com06_ForSql(gstrKaiCd, False) & "'")
             ' SONEKI and RITU are select aliases, which ORDER BY can use. Any Sort value other
             ' than ByCode or SonekiKin sorts by margin rate.
             l_sql.AppendLine(" ORDER BY ")
@@ -277,22 +277,22 @@ ErrExit:
                 l_sql.AppendLine(" ) AND")
             End If
             If m_Joken.HinKbn1 <> "" Then
-                l_sql.AppendLine(" M52.HIN_KBN1 = '" & DateConverter.Com06_ForSql(m_Joken.HinKbn1, False) & "' AND")
+                l_sql.AppendLine(" M52.HIN_KBN1 = '" & Com06.Com06_ForSql(m_Joken.HinKbn1, False) & "' AND")
             End If
             If m_Joken.HinKbn2 <> "" Then
-                l_sql.AppendLine(" M52.HIN_KBN2 = '" & DateConverter.Com06_ForSql(m_Joken.HinKbn2, False) & "' AND")
+                l_sql.AppendLine(" M52.HIN_KBN2 = '" & Com06.Com06_ForSql(m_Joken.HinKbn2, False) & "' AND")
             End If
             If m_Joken.HinKbn3 <> "" Then
-                l_sql.AppendLine(" M52.HIN_KBN3 = '" & DateConverter.Com06_ForSql(m_Joken.HinKbn3, False) & "' AND")
+                l_sql.AppendLine(" M52.HIN_KBN3 = '" & Com06.Com06_ForSql(m_Joken.HinKbn3, False) & "' AND")
             End If
             If m_Joken.HinKbn4 <> "" Then
-                l_sql.AppendLine(" M52.HIN_KBN4 = '" & DateConverter.Com06_ForSql(m_Joken.HinKbn4, False) & "' AND")
+                l_sql.AppendLine(" M52.HIN_KBN4 = '" & Com06.Com06_ForSql(m_Joken.HinKbn4, False) & "' AND")
             End If
             If m_Joken.HinKbn5 <> "" Then
-                l_sql.AppendLine(" M52.HIN_KBN5 = '" & DateConverter.Com06_ForSql(m_Joken.HinKbn5, False) & "' AND")
+                l_sql.AppendLine(" M52.HIN_KBN5 = '" & Com06.Com06_ForSql(m_Joken.HinKbn5, False) & "' AND")
             End If
-            l_sql.AppendLine(" WLZ21.TANID = '" & DateConverter.Com06_ForSql(gstrTanmatu, False) & "' AND")
-            l_sql.AppendLine(" WLZ21.KAISYA_CD ='" & DateConverter.Com06_ForSql(gstrKaiCd, False) & "'")
+            l_sql.AppendLine(" WLZ21.TANID = '" & Com06.Com06_ForSql(gstrTanmatu, False) & "' AND")
+            l_sql.AppendLine(" WLZ21.KAISYA_CD ='" & Com06.Com06_ForSql(gstrKaiCd, False) & "'")
             l_sql.AppendLine(" GROUP BY")
             l_sql.AppendLine(" WLZ21.KAISYA_CD,")
             l_sql.AppendLine(" WLZ21.KAISYA_RYK,")

@@ -106,7 +106,7 @@ Partial Public Class ProductProfitListForm
             Dim sKikanFrZen As String
             Dim sDate As Date
 
-            sDate = DateConverter.Com06_ToDate(DateConverter.Com06_99toDD(txtKikanFr.Text), DateConverter.DATESTR_TYPE.YMD)
+            sDate = Com06.Com06_ToDate(Com06.Com06_99toDD(txtKikanFr.Text), Com06.DATESTR_TYPE.YMD)
             ' This is the day before the start date, so the first of a month yields the last day
             ' of the previous month.
             sDate = DateAdd(DateInterval.Day, -1, sDate)
