@@ -56,7 +56,7 @@ Public Class FRM_LZ21_002
 
             ' Settings are read from and written to the section named after FRM_LZ21_001, not this
             ' form, so this dialog shares its saved keys with that screen.
-            If IniFileHelper.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "ZenkaiPrinterName", strPrinter) = 0 And strPrinter <> "" Then
+            If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "ZenkaiPrinterName", strPrinter) = 0 And strPrinter <> "" Then
                 strWkPrinter = Trim(strPrinter)
             End If
 
@@ -199,43 +199,43 @@ Public Class FRM_LZ21_002
             '印刷先機種をiniへ
             '   10/07/16 Add s
             If MDL_LZ21_Main.m_Joken.NyuSyu = True Then
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "NyuSyu", "1")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "NyuSyu", "1")
             Else
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "NyuSyu", "0")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "NyuSyu", "0")
             End If
             If MDL_LZ21_Main.m_Joken.JogaiZero = True Then
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "JogaiZero", "1")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "JogaiZero", "1")
             Else
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "JogaiZero", "0")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "JogaiZero", "0")
             End If
             If MDL_LZ21_Main.m_Joken.Ritubasui = True Then
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "chkRitu", "1")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "chkRitu", "1")
                 ' When the filter is off the rate is saved as empty, and RituSwitch keeps whatever
                 ' was saved before.
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "txtRitu", m_Joken.Ritu)
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "RituSwitch", m_Joken.RituSwitch)
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "txtRitu", m_Joken.Ritu)
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "RituSwitch", m_Joken.RituSwitch)
             Else
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "chkRitu", "0")
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "txtRitu", "")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "chkRitu", "0")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "txtRitu", "")
             End If
             ' Sort is saved as the cboSort index (0 code, 1 profit amount, 2 profit rate), and
             ' InitControl puts it straight back into SelectedIndex.
             If MDL_LZ21_Main.m_Joken.Sort = Sort.SonekiRitu Then
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Sort", "2")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Sort", "2")
             ElseIf MDL_LZ21_Main.m_Joken.Sort = Sort.SonekiKin Then
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Sort", "1")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Sort", "1")
             Else
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Sort", "0")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Sort", "0")
             End If
             ' InitControl sets the layout from m_Joken.Reyout, not from this key.
             If m_Joken.Reyout = Reyout.Keiri Then
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Layout", "0")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Layout", "0")
             Else
-                Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Layout", "1")
+                Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Layout", "1")
             End If
 
             '   10/07/16 Add e
-            Call IniFileHelper.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "ZenkaiPrinterName", Me.cboPrinter.SelectedItem.Text)
+            Call Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "ZenkaiPrinterName", Me.cboPrinter.SelectedItem.Text)
 
             ' DialogResult is set before Close so the caller can read it once the dialog ends.
             Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -280,25 +280,25 @@ Public Class FRM_LZ21_002
 
 
                 '入出庫金額
-                If IniFileHelper.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "NyuSyu", strValue) = 0 And strValue = "1" Then
+                If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "NyuSyu", strValue) = 0 And strValue = "1" Then
                     Me.chkNyuSyu.Checked = True
                 Else
                     Me.chkNyuSyu.Checked = False
                 End If
 
                 '全て0除外
-                If IniFileHelper.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "JogaiZero", strValue) = 0 And strValue = "1" Then
+                If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "JogaiZero", strValue) = 0 And strValue = "1" Then
                     Me.chkJogaiZero.Checked = True
                 Else
                     Me.chkJogaiZero.Checked = False
                 End If
 
                 '利益率で抜粋
-                If IniFileHelper.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "chkRitu", strValue) = 0 And strValue = "1" Then
+                If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "chkRitu", strValue) = 0 And strValue = "1" Then
                     Me.chkRitu.Checked = True
                     Me.txtRitu.ReadOnly = False
                     Me.cboRituSwitch.ReadOnly = False
-                    If IniFileHelper.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "txtRitu", strValue) = 0 And strValue <> "" Then
+                    If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "txtRitu", strValue) = 0 And strValue <> "" Then
                         ' The stored text comes from m_Joken.Ritu; a non-numeric value throws and
                         ' is reported by the Catch.
                         Me.txtRitu.Value = CInt(strValue)
@@ -307,7 +307,7 @@ Public Class FRM_LZ21_002
                     End If
 
                     ' "1" selects 以下 (index 1); anything else falls back to 以上.
-                    If IniFileHelper.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "RituSwitch", strValue) = 0 And strValue = "1" Then
+                    If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "RituSwitch", strValue) = 0 And strValue = "1" Then
                         Me.cboRituSwitch.SelectedIndex = 1
                     Else
                         Me.cboRituSwitch.SelectedIndex = 0
@@ -321,7 +321,7 @@ Public Class FRM_LZ21_002
                 End If
 
                 'ソート
-                If IniFileHelper.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Sort", strValue) = 0 And strValue = "2" Then
+                If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Replace(Me.Name, "002", "001"), "Sort", strValue) = 0 And strValue = "2" Then
                     Me.cboSort.SelectedIndex = 2
                 ElseIf strValue = "1" Then
                     Me.cboSort.SelectedIndex = 1
