@@ -61,7 +61,7 @@ Public Class FRM_LZ21_002
             End If
 
             ' An empty result here makes the code below select the default printer instead.
-            strPrinterName = ReportHelper.Com02_CheckWanPrinter(strWkPrinter, "", False)
+            strPrinterName = Com02.Com02_CheckWanPrinter(strWkPrinter, "", False)
 
             '***** プリンタの列挙 *****
             Dim strPrinters() As String

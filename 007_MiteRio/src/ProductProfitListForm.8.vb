@@ -51,7 +51,7 @@ Partial Public Class ProductProfitListForm
         Return RtnCode
     End Function
     Private Sub XlsxReport1_Error(sender As Object, e As AdvanceSoftware.VBReport8.ReportErrorEventArgs) Handles XlsxReport1.Error
-        ReportHelper.Com02_JudgeVBReportError(Me.XlsxReport1, e)
+        Com02.Com02_JudgeVBReportError(Me.XlsxReport1, e)
     End Sub
 
     Private Sub txtTokskCdFr_Validated(sender As Object, e As System.EventArgs) Handles txtHinCdFr.Validated
