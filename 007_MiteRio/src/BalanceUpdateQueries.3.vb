@@ -503,7 +503,7 @@ SUB_EXIT:
             sSQLcmn.AppendLine(" R31.HIN_CD = WLZ21_SONEKI.HIN_CD AND")
             sSQLcmn.AppendLine(" R31.SOUKO_CD = WLZ21_SONEKI.SOUKO_CD AND ")
             '「T_システム情報.残高計算方法」在庫計上日で処理した場合
-            If FK01.gunyZAIKO_KJN = Definitions.genmZaikoKjn.HaitYmd Then
+            If FK01.gunyZAIKO_KJN = FKDef.genmZaikoKjn.HaitYmd Then
                 ' The lower bound is exclusive and taken from each row, and the upper bound is
                 ' inclusive. A movement dated exactly ST_KAZN_YMD is left out, and one dated
                 ' exactly KikanFrZen is counted.

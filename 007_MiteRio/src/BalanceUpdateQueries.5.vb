@@ -298,7 +298,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" WHERE")
             ' The setting decides which date the period applies to: INOUT_YMD when the basis is
             ' HaitYmd, otherwise DEN_YMD.
-            If FK01.gunyZAIKO_KJN = Definitions.genmZaikoKjn.HaitYmd Then
+            If FK01.gunyZAIKO_KJN = FKDef.genmZaikoKjn.HaitYmd Then
                 strSQL.AppendLine(" R31.INOUT_YMD >= '" & Replace(m_Joken.KikanFr, "'", "''") & "' AND ")
                 strSQL.AppendLine(" R31.INOUT_YMD <= '" & Replace(m_Joken.KikanTo, "'", "''") & "' AND ")
             Else
@@ -362,7 +362,7 @@ Partial Module BalanceUpdateQueries
             strSQL.AppendLine(" WHERE")
             ' This must use the same date basis as the quantity step so that quantity and amount
             ' cover the same records.
-            If FK01.gunyZAIKO_KJN = Definitions.genmZaikoKjn.HaitYmd Then
+            If FK01.gunyZAIKO_KJN = FKDef.genmZaikoKjn.HaitYmd Then
                 strSQL.AppendLine(" R31.INOUT_YMD >= '" & Replace(m_Joken.KikanFr, "'", "''") & "' AND ")
                 strSQL.AppendLine(" R31.INOUT_YMD <= '" & Replace(m_Joken.KikanTo, "'", "''") & "' AND ")
             Else
