@@ -3,7 +3,7 @@ Imports AdvanceSoftware.VBReport8
 Imports GrapeCity.Win.Editors
 
 Partial Public Class ProductProfitListForm
-    Inherits CommonFormBase
+    Inherits FRM_COM01_001
 
     Private m_prtJoken As New System.Text.StringBuilder()
 

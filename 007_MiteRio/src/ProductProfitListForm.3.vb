@@ -6,7 +6,7 @@ Imports FarPoint.Win.Spread.CellType
 Imports FarPoint.Win
 
 Partial Public Class ProductProfitListForm
-    Inherits CommonFormBase
+    Inherits FRM_COM01_001
 
     Private Const C_STYLENAME_TEXT As String = "styText"
     Private Const C_STYLENAME_TEXT_RIGHT As String = "styTextRight"

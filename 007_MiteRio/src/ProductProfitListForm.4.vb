@@ -1,5 +1,5 @@
 Partial Public Class ProductProfitListForm
-	Inherits CommonFormBase
+	Inherits FRM_COM01_001
 
 	''' <summary>
 	''' データを設定する(商品別)

@@ -5,7 +5,7 @@ Imports MiteRio.BalanceUpdateQueries
 
 
 Partial Public Class ProductProfitListForm
-    Inherits CommonFormBase
+    Inherits FRM_COM01_001
 
 #Region "定数定義"
 

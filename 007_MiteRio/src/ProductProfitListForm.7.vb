@@ -9,7 +9,7 @@ Imports System.Text
 ''' 商品損益一覧表
 ''' </summary>
 Partial Public Class ProductProfitListForm
-    Inherits CommonFormBase
+    Inherits FRM_COM01_001
 
 #Region "メンバー変数宣言"
     'DataSet

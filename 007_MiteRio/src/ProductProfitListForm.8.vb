@@ -2,7 +2,7 @@ Imports AdvanceSoftware.VBReport8
 Imports GrapeCity.Win.Editors
 
 Partial Public Class ProductProfitListForm
-    Inherits CommonFormBase
+    Inherits FRM_COM01_001
 
     ''' <summary>
     ''' [ワークシート] 明細一覧 罫線を引く
