@@ -12,7 +12,7 @@ Module MDL_LZ21_Main
     Private HinKbn5 As String
     Private m_mutex As System.Threading.Mutex
     Public m_Joken As BalanceUpdateQueries.Joken = Nothing
-    Public m_frmSyori As ProcessingForm = Nothing
+    Public m_frmSyori As FRM_COM09_001 = Nothing
 #End Region
 
 

@@ -499,7 +499,7 @@ Partial Public Class ProductProfitListForm
             Next i
 
             'フォームクラスのインスタンス
-            m_frmSyori = New ProcessingForm(Me, True, New String() {"データ取得中", "データ表示中"})
+            m_frmSyori = New FRM_COM09_001(Me, True, New String() {"データ取得中", "データ表示中"})
             m_frmSyori.SetBarValue(1, 0, 0)
 
             iRtn = GetSonekiItiranData()

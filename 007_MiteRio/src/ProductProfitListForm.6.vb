@@ -371,7 +371,7 @@ Partial Public Class ProductProfitListForm
 
             'エクセルマクロ（取り込み処理  複数ある場合はそれぞれに実行するようにする）
             Call FK01_FncToTopGamen(Me.Handle, "")
-            m_frmSyori = New ProcessingForm(Me, True, "エクセル編集中")
+            m_frmSyori = New FRM_COM09_001(Me, True, "エクセル編集中")
             m_frmSyori.SetBarValue(1, 0, 0)
 
             '2009/09/13 リネンのマクロはダイレクト登録へ変更
@@ -452,7 +452,7 @@ Partial Public Class ProductProfitListForm
             m_prtJoken.Append("商品: " & txtHinCdFr.Text & " " & ItemNameFrom.Text & "～" & txtHinCdTo.Text & " " & ItemNameTo.Text)
 
             '進捗バーフォームの生成および表示 
-            m_frmSyori = New ProcessingForm(Me, True, "データ出力中")
+            m_frmSyori = New FRM_COM09_001(Me, True, "データ出力中")
             m_frmSyori.SetBarValue(1, 0, 0)
 
             '開始行
