@@ -19,7 +19,7 @@ Partial Public Class CustomerEntryForm
 			' restores the cursor, even after Exit Try or an exception.
 			Me.Enabled = False
 			Me.Cursor = Cursors.WaitCursor
-            Dim l_ClsToksk As New CLS_M32_Toksk(ColorConstants.gcnnMain)
+            Dim l_ClsToksk As New CLS_M32_Toksk(FK01.gcnnMain)
             '得意先マスタの情報を取得
             If l_ClsToksk.GetOneToksk(PI_OyaCd, PO_ErrMsg, MstDef.defFindSiyoKbn.All) <> 0 Then
                 ' PO_ErrMsg has already been filled by GetOneToksk. Leaving the Try still runs

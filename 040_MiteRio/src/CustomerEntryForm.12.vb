@@ -75,7 +75,7 @@ Partial Public Class CustomerEntryForm
                     '変更フラグ
                     .Cells(m_curRow, m_chgCol).Value = "1"
                     '変更行情報
-                    .RowHeader.Rows(m_curRow).BackColor = ColorConstants.gcolorChangeRow
+                    .RowHeader.Rows(m_curRow).BackColor = FK01.gcolorChangeRow
                     SubChangeMode(MyMode.ItiranChanged)
                 End With
             Else

@@ -65,11 +65,11 @@ Partial Public Class CustomerEntryForm
             ' At most one accounting flag becomes true, and an unknown package setting leaves all
             ' three false. These flags decide the visibility of the matching detail fields further
             ' down.
-            If ColorConstants.gunyKAIKEI_SOFT = FKDef.genmKaikeiSoft.Yayoi Then
+            If FK01.gunyKAIKEI_SOFT = FKDef.genmKaikeiSoft.Yayoi Then
                 m_canUseYayoi = True
-            ElseIf ColorConstants.gunyKAIKEI_SOFT = FKDef.genmKaikeiSoft.Bugyo_i Then
+            ElseIf FK01.gunyKAIKEI_SOFT = FKDef.genmKaikeiSoft.Bugyo_i Then
                 m_canUseBugyo_i = True
-            ElseIf ColorConstants.gunyKAIKEI_SOFT = FKDef.genmKaikeiSoft.Daijin Then
+            ElseIf FK01.gunyKAIKEI_SOFT = FKDef.genmKaikeiSoft.Daijin Then
                 m_canUseDaijin = True
             End If
 
@@ -93,9 +93,9 @@ Partial Public Class CustomerEntryForm
             If SetSpdDefine() <> 0 Then Exit Try
 
             ' ***クラス使用準備***
-            MDL_M32_Main.m_clsToksk = New CLS_M32_Toksk(ColorConstants.gcnnMain)
-            MDL_M32_Main.m_clsTokskBnr = New CLS_M31_TokskBnr(ColorConstants.gcnnMain)
-            MDL_M32_Main.m_clsKaisyu = New CLS_M23_Kaisyu(ColorConstants.gcnnMain)
+            MDL_M32_Main.m_clsToksk = New CLS_M32_Toksk(FK01.gcnnMain)
+            MDL_M32_Main.m_clsTokskBnr = New CLS_M31_TokskBnr(FK01.gcnnMain)
+            MDL_M32_Main.m_clsKaisyu = New CLS_M23_Kaisyu(FK01.gcnnMain)
 
             '*****************************************************************************************
             '* 一覧表示関連（一覧表示に必要なレコードセットを保持する変数など）
@@ -218,11 +218,11 @@ Partial Public Class CustomerEntryForm
 
 
             'ガイダンスセット
-            lblTokskKbn1.Text = ColorConstants.gstrTOKSK_KBN1
-            lblTokskKbn2.Text = ColorConstants.gstrTOKSK_KBN2
-            lblTokskKbn3.Text = ColorConstants.gstrTOKSK_KBN3
-            lblTokskKbn4.Text = ColorConstants.gstrTOKSK_KBN4
-            lblTokskKbn5.Text = ColorConstants.gstrTOKSK_KBN5
+            lblTokskKbn1.Text = FK01.gstrTOKSK_KBN1
+            lblTokskKbn2.Text = FK01.gstrTOKSK_KBN2
+            lblTokskKbn3.Text = FK01.gstrTOKSK_KBN3
+            lblTokskKbn4.Text = FK01.gstrTOKSK_KBN4
+            lblTokskKbn5.Text = FK01.gstrTOKSK_KBN5
             ' Trim makes a name of only spaces count as blank, so that label shows the placeholder
             ' too.
             If Trim(lblTokskKbn1.Text) = "" Then lblTokskKbn1.Text = "名称未設定"
@@ -261,10 +261,10 @@ Partial Public Class CustomerEntryForm
                 m_canUseSoufu = True
             End If
             '------------------------------------------------------------
-            If ColorConstants.gunyKNSK_INIT_JIGYOU = FKDef.genmKnskInitJigyou.LoginJigyou Then
+            If FK01.gunyKNSK_INIT_JIGYOU = FKDef.genmKnskInitJigyou.LoginJigyou Then
                 ' The parentheses make this a ByVal argument, so the callee gets the same combo
                 ' object but cannot replace the form's reference to it.
-                FK04_GetComboSelectIndex((cboItiranJigyou), ColorConstants.gstrInpJigyou, True, 0, 0)
+                FK04_GetComboSelectIndex((cboItiranJigyou), FK01.gstrInpJigyou, True, 0, 0)
             End If
             '相殺先選択から呼ばれるときは、問合先を加える
             txtSousaiSirskCd.m_SeqSansyoGamen = True
@@ -311,40 +311,40 @@ Partial Public Class CustomerEntryForm
 
         Try
             'アクティブプログラムを更新
-            If FK01_UpdateActivePG(ColorConstants.gstrPgID, Me.Handle, strErrMsg) < 0 Then Exit Try
+            If FK01_UpdateActivePG(FK01.gstrPgID, Me.Handle, strErrMsg) < 0 Then Exit Try
 
             'ショートカットを設定
             CtlDef.SetShortcuts(Me, GcShortcut1, New String() {txtItiranDaijinHjo.Name, txtItiranBugyoTorisk.Name, txtItiranCd.Name, txtItiranDate.Name, txtItiranKm.Name, txtItiranKm.Name, txtItiranMstCd.Name, txtItiranNum.Name, txtItiranStr.Name, txtItiranYayoiHjo.Name, cboItiranCombo.Name, cboItiranNyukinGrpKbn.Name, cboItiranKeisyoNm.Name, txtCd.Name, txtEigTntCd.Name, BillingCustomerCodeBox.Name, PerInvoiceCollectionCodeBox.Name, txtKaisyuCd1.Name, txtKaisyuCd2.Name, txtKaisyuCd3.Name, txtChuketKaisyuCd.Name, txtHonketKaisyuCd.Name, txtTikuCd.Name}, True)
 
             '前回の画面状態を復元
-            If Com05.Com05_IniGet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "WindowState", strIniVal) = 0 And strIniVal <> "" Then
+            If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Me.Name, "WindowState", strIniVal) = 0 And strIniVal <> "" Then
                 ' Enum values are stored as their number text, so Maximized is saved and compared
                 ' as "2". A saved Minimized state restores neither size nor position, and the form
                 ' opens at its designer size.
                 If strIniVal = CStr(FormWindowState.Maximized) Then
                     WindowState = FormWindowState.Maximized
                 ElseIf strIniVal <> CStr(FormWindowState.Minimized) Then
-                    If Com05.Com05_IniGet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "GamenWidth", strIniVal) = 0 And strIniVal <> "" Then
+                    If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Me.Name, "GamenWidth", strIniVal) = 0 And strIniVal <> "" Then
                         ' CInt throws on text that is not numeric. The Catch then shows the
                         ' message and skips the initial-view selection below.
                         Me.Width = CInt(strIniVal)
                     End If
-                    If Com05.Com05_IniGet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "GamenHeight", strIniVal) = 0 And strIniVal <> "" Then
+                    If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Me.Name, "GamenHeight", strIniVal) = 0 And strIniVal <> "" Then
                         Me.Height = CInt(strIniVal)
                     End If
-                    If Com05.Com05_IniGet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "GamenTop", strIniVal) = 0 And strIniVal <> "" Then
+                    If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Me.Name, "GamenTop", strIniVal) = 0 And strIniVal <> "" Then
                         Me.Top = CInt(strIniVal)
                     End If
-                    If Com05.Com05_IniGet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "GamenLeft", strIniVal) = 0 And strIniVal <> "" Then
+                    If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Me.Name, "GamenLeft", strIniVal) = 0 And strIniVal <> "" Then
                         Me.Left = CInt(strIniVal)
                     End If
                 End If
             End If
 
             '初期画面を表示
-            If ColorConstants.gstrAddParam.Length > 2 Then
-                If ShowKobetuPanel(ColorConstants.gstrAddParam(2)) < 0 Then Exit Try
-            ElseIf Com05.Com05_IniGet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "SyokiGamen", strIniVal) = 0 And strIniVal <> "" AndAlso strIniVal = CStr(0) Then
+            If FK01.gstrAddParam.Length > 2 Then
+                If ShowKobetuPanel(FK01.gstrAddParam(2)) < 0 Then Exit Try
+            ElseIf Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Me.Name, "SyokiGamen", strIniVal) = 0 And strIniVal <> "" AndAlso strIniVal = CStr(0) Then
                 If ShowItiranPanel() < 0 Then Exit Try
             Else
                 ShowKobetuPanel("")
@@ -386,14 +386,14 @@ Partial Public Class CustomerEntryForm
         End If
 
         '画面状態を保存
-        Com05.Com05_IniSet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "SyokiGamen", CStr(m_curTaisyo))
-        Com05.Com05_IniSet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "WindowState", CStr(WindowState))
+        Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Me.Name, "SyokiGamen", CStr(m_curTaisyo))
+        Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Me.Name, "WindowState", CStr(WindowState))
         ' Size and position are saved even when the form is maximized or minimized. Load ignores
         ' them in both of those states.
-        Com05.Com05_IniSet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "GamenWidth", CStr(Me.Width))
-        Com05.Com05_IniSet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "GamenHeight", CStr(Me.Height))
-        Com05.Com05_IniSet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "GamenTop", CStr(Me.Top))
-        Com05.Com05_IniSet(ColorConstants.gstrMyPgIniFullPath, Me.Name, "GamenLeft", CStr(Me.Left))
+        Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Me.Name, "GamenWidth", CStr(Me.Width))
+        Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Me.Name, "GamenHeight", CStr(Me.Height))
+        Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Me.Name, "GamenTop", CStr(Me.Top))
+        Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Me.Name, "GamenLeft", CStr(Me.Left))
     End Sub
 
     Private Sub FRM_M32_001_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

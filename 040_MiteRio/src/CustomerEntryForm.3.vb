@@ -292,7 +292,7 @@ Partial Public Class CustomerEntryForm
             ' Buttons in other columns only recolour the line.
             If .ActiveColumnIndex = 61 Then
                 .Cells(spdMaster.ActiveSheet.ActiveRowIndex, m_chgCol).Value = "1"
-                .RowHeader.Rows(m_curRow).BackColor = ColorConstants.gcolorChangeRow
+                .RowHeader.Rows(m_curRow).BackColor = FK01.gcolorChangeRow
             Else
                 SetLineBackColor(e.Row)
             End If

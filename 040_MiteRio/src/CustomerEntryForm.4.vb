@@ -569,7 +569,7 @@ Partial Public Class CustomerEntryForm
                     .Cells(m_curRow, m_chgCol).Value = "1"
 
                     '行の背景色を設定する()
-                    .RowHeader.Rows(m_curRow).BackColor = ColorConstants.gcolorChangeRow
+                    .RowHeader.Rows(m_curRow).BackColor = FK01.gcolorChangeRow
                     If m_curCol = 2 Then
                         ' While the row's column 22 is 1, billing code 24 follows the customer
                         ' code.
@@ -688,7 +688,7 @@ Partial Public Class CustomerEntryForm
 
                     .Cells(PI_Row, 2, PI_Row, .ColumnCount - 1).BackColor = SpdComm.spdDeathRowBackColor
 
-                    .RowHeader.Rows(PI_Row).BackColor = ColorConstants.gcolorChangeRow
+                    .RowHeader.Rows(PI_Row).BackColor = FK01.gcolorChangeRow
 
                 Else
                     ' Rows not marked deleted get their normal per-column locks reapplied.

@@ -196,7 +196,7 @@ Partial Public Class CustomerEntryForm
             ' without building the list.
             If (CType(e.Result, Integer) < 0) Then
                 Call SubChangeMode(MyMode.InitErr)
-                Call ColorConstants.FK01_FncToTopGamenEx(Me.Handle, strErr)
+                Call FK01.FK01_FncToTopGamenEx(Me.Handle, strErr)
                 Exit Sub
             End If
 

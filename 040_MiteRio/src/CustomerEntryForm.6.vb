@@ -180,7 +180,7 @@ Partial Public Class CustomerEntryForm
                         End If
 
                         '背景色を設定
-                        .RowHeader.Rows(WW_coRow).BackColor = ColorConstants.gcolorChangeRow
+                        .RowHeader.Rows(WW_coRow).BackColor = FK01.gcolorChangeRow
 
                         'コピー元の得意先名にｾｯﾄ(Row,Col,v,h)
                         spdMaster.ActiveSheet.SetActiveCell(WW_coRow, 6)
@@ -218,7 +218,7 @@ Partial Public Class CustomerEntryForm
                     ' Only the code, maintenance info and counter are reset; the other fields stay
                     ' as copied from the displayed customer.
                     lblMode.Text = "新規"
-                    lblMode.BackColor = ColorConstants.gcolorModeNew
+                    lblMode.BackColor = FK01.gcolorModeNew
                     txtCd.Text = frmF11.txtNewTokskCd.Text
                     lblMntYmd.Text = ""
                     lblInpman.Text = ""
@@ -273,7 +273,7 @@ Partial Public Class CustomerEntryForm
         Dim WW_ErrColNo As Integer = -1
 
         Dim WW_ToksCd As New List(Of String)
-        Dim WW_clsToksk As New CLS_M32_Toksk(ColorConstants.gcnnMain)
+        Dim WW_clsToksk As New CLS_M32_Toksk(FK01.gcnnMain)
         Dim WW_HjoList As New List(Of hjoCheck)
         Try
 

@@ -232,7 +232,7 @@ Partial Public Class CustomerEntryForm
         Dim wCdMsg As String = ""
 
         Dim wRtn As Integer
-        Dim wMstData As New CLS_M32_Toksk(ColorConstants.gcnnMain)
+        Dim wMstData As New CLS_M32_Toksk(FK01.gcnnMain)
 
         FncErrCheckKobetu = -255
 

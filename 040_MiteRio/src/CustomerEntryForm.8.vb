@@ -149,7 +149,7 @@ Partial Public Class CustomerEntryForm
                                     wrkM08_ToksDeta.YAYOI_HJO = .Cells(wrkTaisyoRow, 107).Text     '弥生：補助科目ID
                                     wrkM08_ToksDeta.BUGYO_TORISK = .Cells(wrkTaisyoRow, 108).Text  '部門：取引先コード
                                     wrkM08_ToksDeta.DAIJIN_HJO = .Cells(wrkTaisyoRow, 109).Text    '台帳：補助科目ID
-                                    wrkM08_ToksDeta.INPMAN = ColorConstants.gstrInpMan              '更新者CD
+                                    wrkM08_ToksDeta.INPMAN = FK01.gstrInpMan              '更新者CD
                                     wrkM08_ToksDeta.CNTER = CInt(.Cells(wrkTaisyoRow, 118).Value) 'カウンター
 
                                 End If
@@ -271,7 +271,7 @@ Partial Public Class CustomerEntryForm
                     ' The ID is right-aligned to 4 characters with spaces, so "12" becomes "  12".
                     ' Longer text is kept as is. The grid path does not pad.
                     wrkM08_ToksDeta.DAIJIN_HJO = TreasurySubsidiaryText.Text.PadLeft(4)   '台帳：補助科目ID
-                    wrkM08_ToksDeta.INPMAN = ColorConstants.gstrInpMan          'INPMAN
+                    wrkM08_ToksDeta.INPMAN = FK01.gstrInpMan          'INPMAN
                     ' The counter label reads like "3回", so the suffix is removed before
                     ' conversion: "3回" gives 3. It must keep that form, as set to "0回" at
                     ' initialization, or CInt throws.
@@ -454,7 +454,7 @@ Partial Public Class CustomerEntryForm
         Dim PO_ErrMsg As String = ""        'エラーメッセージ
         Try
             lblMode.Text = "新規" 'モード（初期値：新規）
-            lblMode.BackColor = ColorConstants.gcolorModeNew
+            lblMode.BackColor = FK01.gcolorModeNew
 
             ' The mode label and body panel are left hidden. This routine does not show them.
             lblMode.Visible = False
@@ -468,8 +468,8 @@ Partial Public Class CustomerEntryForm
                 MstDef.GetValListIdx(MDL_M32_Main.m_listSiyoKbn, 1)    '利用区分（初期値：利用）
             ' The office combo is set to the login office only under this setting. Otherwise it
             ' keeps whatever InitContainer left.
-            If ColorConstants.gunyKNSK_INIT_JIGYOU = FKDef.genmKnskInitJigyou.LoginJigyou Then
-                ComboSelectHelper.FK04_GetComboSelectIndex(_businessCombo, ColorConstants.gstrInpJigyou, True, 0, 0)
+            If FK01.gunyKNSK_INIT_JIGYOU = FKDef.genmKnskInitJigyou.LoginJigyou Then
+                ComboSelectHelper.FK04_GetComboSelectIndex(_businessCombo, FK01.gstrInpJigyou, True, 0, 0)
             End If
             lblTokskBnrNm1.Text = ""                                          '得意先分類1
             lblTokskBnrNm2.Text = ""                                          '得意先分類2  
@@ -503,7 +503,7 @@ Partial Public Class CustomerEntryForm
             radSimeTuki_CheckedChanged(radSimeTuki, Nothing)
             ' The tax calculation default follows the system-wide tax setting. An unknown setting
             ' selects VB_Null.
-            Select Case ColorConstants.gunyZEI_KEISAN
+            Select Case FK01.gunyZEI_KEISAN
                 Case FKDef.genmZeiKeisan.DenpyoUti
                     cboTaxProcFl.SelectedIndex = _
                         MstDef.GetValListIdx(MDL_M32_Main.m_listTaxProcFl, FKDef.genmTaxProcFl.DenUti)            '税計算区分(初期値：単価明細)
@@ -541,7 +541,7 @@ Partial Public Class CustomerEntryForm
 
             ' With this option at 0, the transfer requester fields and the transfer panel are
             ' hidden. Nothing here shows them again.
-            If ColorConstants.gunyFB_HIKI_NYUKIN_OPTION = 0 Then
+            If FK01.gunyFB_HIKI_NYUKIN_OPTION = 0 Then
                 lblTitle_IraininNm.Visible = False      '振込依頼主表示
                 txtIraininNm.Visible = False            '振込依頼主テキストボックス
                 pnlFurikae.Visible = False              '振込指定パネル

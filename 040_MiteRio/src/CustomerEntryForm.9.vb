@@ -286,7 +286,7 @@ Partial Public Class CustomerEntryForm
 
                     pnlKobetuBody.Visible = True    '軽く見せる(都度の表示はここ)
                     lblMode.Text = "修正"
-                    lblMode.BackColor = ColorConstants.gcolorModeEdt
+                    lblMode.BackColor = FK01.gcolorModeEdt
                     lblMode.Visible = True
 
 

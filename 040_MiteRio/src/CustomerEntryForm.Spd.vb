@@ -115,7 +115,7 @@ Partial Public Class CustomerEntryForm
                     SetSpdColumn(enmCol.JidoKozaSyuNm, "引落口座種別", 90)
                     SetSpdColumn(enmCol.JidoKozaNo, "引落口座番号", 100)
                     SetSpdColumn(enmCol.JidoMeigi, "引落口座名義", 200)
-                    If ColorConstants.gunyFB_HIKI_NYUKIN_OPTION = 0 Then
+                    If FK01.gunyFB_HIKI_NYUKIN_OPTION = 0 Then
                         For intCol As Integer = enmCol.IraininNm To enmCol.JidoMeigi
                             .Columns(intCol).Visible = False
                         Next

@@ -65,7 +65,7 @@ Partial Public Class CustomerEntryForm
                 Dim strZeiKeisan As String
                 ' Maps the global tax setting to the stored code: DenpyoUti gives 2, DenpyoSoto 1,
                 ' DenMeisaiSoto 3, Nasi 9, and any other value 0.
-                Select Case ColorConstants.gunyZEI_KEISAN
+                Select Case FK01.gunyZEI_KEISAN
                     Case FKDef.genmZeiKeisan.DenpyoUti
                         strZeiKeisan = 2
                     Case FKDef.genmZeiKeisan.DenpyoSoto
