@@ -30,7 +30,7 @@ Partial Public Class CustomerEntryForm
             If PI_SpdRowNo = -1 Then
                 With l_ClsToksk.OyaData
 					'単一レコード（子）のコントロールに設定する
-					ComboSelectHelper.FK04_GetComboSelectIndex(Me.cboNyukinGrpKbn, .NYUKIN_GRP_KBN, True, 0, 1)
+					FK04.FK04_GetComboSelectIndex(Me.cboNyukinGrpKbn, .NYUKIN_GRP_KBN, True, 0, 1)
 
 					'締め区分,請求締日1,2,3,回収予定日1,2,3,集金予定日
 					If .SIME_TYPE = FKDef.genmSimeType.Tuki Then
@@ -42,23 +42,23 @@ Partial Public Class CustomerEntryForm
 						PerInvoiceCollectionCodeBox.Text = .KAISYU_CD_TUDO
 						PerInvoiceCollectionCodeBox.m_Rm = .KAISYU_NM_TUDO
 					End If
-                    ComboSelectHelper.FK04_GetComboSelectIndex(Me.cboSimeYmd1, CStr(.SIME_YMD1), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(Me.cboSimeYmd1, CStr(.SIME_YMD1), True, 0, 1)
                     txtKaisyuCd1.Text = .KAISYU_CD1
                     txtKaisyuCd1.m_Rm = .KAISYU_NM1
-                    ComboSelectHelper.FK04_GetComboSelectIndex(Me.cboSimeYmd2, CStr(.SIME_YMD2), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(Me.cboSimeYmd2, CStr(.SIME_YMD2), True, 0, 1)
                     txtKaisyuCd2.Text = .KAISYU_CD2
                     txtKaisyuCd2.m_Rm = .KAISYU_NM2
-                    ComboSelectHelper.FK04_GetComboSelectIndex(Me.cboSimeYmd3, CStr(.SIME_YMD3), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(Me.cboSimeYmd3, CStr(.SIME_YMD3), True, 0, 1)
                     txtKaisyuCd3.Text = .KAISYU_CD3
                     txtKaisyuCd3.m_Rm = .KAISYU_NM3
 					'請求起算日
-                    ComboSelectHelper.FK04_GetComboSelectIndex(Me.cboChuketM, Strings.Left(.CHUKET_MD, 2), True, 0, 1)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(Me.cboChuketD, Strings.Right(.CHUKET_MD, 2), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(Me.cboChuketM, Strings.Left(.CHUKET_MD, 2), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(Me.cboChuketD, Strings.Right(.CHUKET_MD, 2), True, 0, 1)
                     txtChuketKaisyuCd.Text = .CHUKET_KAISYU_CD
                     txtChuketKaisyuCd.m_Rm = .CHUKET_KAISYU_NM
 					'本来請求起算日
-                    ComboSelectHelper.FK04_GetComboSelectIndex(Me.cboHonketM, Strings.Left(.HONKET_MD, 2), True, 0, 1)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(Me.cboHonketD, Strings.Right(.HONKET_MD, 2), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(Me.cboHonketM, Strings.Left(.HONKET_MD, 2), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(Me.cboHonketD, Strings.Right(.HONKET_MD, 2), True, 0, 1)
                     txtHonketKaisyuCd.Text = .HONKET_KAISYU_CD
                     txtHonketKaisyuCd.m_Rm = .HONKET_KAISYU_NM
 

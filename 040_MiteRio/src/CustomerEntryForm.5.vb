@@ -358,7 +358,7 @@ Partial Public Class CustomerEntryForm
             ' The list is cleared first so that repeated searches do not add the entries
             ' again.
             cboItiranNyukinGrpKbn.Items.Clear()
-            Call ComboSelectHelper.FK04_SetCombo_NyukinGrp(True, strErr, cboItiranNyukinGrpKbn)
+            Call FK04.FK04_SetCombo_NyukinGrp(True, strErr, cboItiranNyukinGrpKbn)
 
             '終端に新規行追加
             If (SpdAddRow() < 0) Then

@@ -469,7 +469,7 @@ Partial Public Class CustomerEntryForm
             ' The office combo is set to the login office only under this setting. Otherwise it
             ' keeps whatever InitContainer left.
             If FK01.gunyKNSK_INIT_JIGYOU = FKDef.genmKnskInitJigyou.LoginJigyou Then
-                ComboSelectHelper.FK04_GetComboSelectIndex(_businessCombo, FK01.gstrInpJigyou, True, 0, 0)
+                FK04.FK04_GetComboSelectIndex(_businessCombo, FK01.gstrInpJigyou, True, 0, 0)
             End If
             lblTokskBnrNm1.Text = ""                                          '得意先分類1
             lblTokskBnrNm2.Text = ""                                          '得意先分類2  
@@ -491,7 +491,7 @@ Partial Public Class CustomerEntryForm
             cboNyukinGrpKbn.Items.Clear()
             ' The group list is reloaded each time, then the selection is cleared so a new
             ' customer starts with no payment group.
-            ComboSelectHelper.FK04_SetCombo_NyukinGrp(True, PO_ErrMsg, cboNyukinGrpKbn)
+            FK04.FK04_SetCombo_NyukinGrp(True, PO_ErrMsg, cboNyukinGrpKbn)
 
             cboNyukinGrpKbn.Text = ""
             cboNyukinGrpKbn.SelectedIndex = -1

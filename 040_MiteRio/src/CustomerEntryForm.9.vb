@@ -312,7 +312,7 @@ Partial Public Class CustomerEntryForm
                     txtBikou2.Text = Trim(tData.BIKOU2)
                     txtBikou3.Text = Trim(tData.BIKOU3)
 
-                    ComboSelectHelper.FK04_GetComboSelectIndex(_usageTypeCombo, CStr(tData.SIYO_KBN), True, 0, 0)
+                    FK04.FK04_GetComboSelectIndex(_usageTypeCombo, CStr(tData.SIYO_KBN), True, 0, 0)
 
                     txtTokskKbn1.Text = Trim(tData.TOKSK_KBN1)
                     txtTokskKbn2.Text = Trim(tData.TOKSK_KBN2)
@@ -321,7 +321,7 @@ Partial Public Class CustomerEntryForm
                     txtTokskKbn5.Text = Trim(tData.TOKSK_KBN5)
 
 
-                    ComboSelectHelper.FK04_GetComboSelectIndex(_businessCombo, tData.JIGYOU_CD, True, 0, 0)
+                    FK04.FK04_GetComboSelectIndex(_businessCombo, tData.JIGYOU_CD, True, 0, 0)
 
                     txtTokskBnrCd1.Text = Trim(tData.TOKSK_BNR_CD1)
                     lblTokskBnrNm1.Text = Trim(tData.TOKSK_BNR_NM1)
@@ -367,27 +367,27 @@ Partial Public Class CustomerEntryForm
                     PerInvoiceCollectionCodeBox.Text = tData.KAISYU_CD_TUDO
                     PerInvoiceCollectionCodeBox.m_Rm = tData.KAISYU_NM_TUDO
 
-                    ComboSelectHelper.FK04_GetComboSelectIndex(cboSimeYmd1, CStr(tData.SIME_YMD1), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(cboSimeYmd1, CStr(tData.SIME_YMD1), True, 0, 1)
                     txtKaisyuCd1.Text = tData.KAISYU_CD1
                     txtKaisyuCd1.m_Rm = tData.KAISYU_NM1
 
-                    ComboSelectHelper.FK04_GetComboSelectIndex(cboSimeYmd2, CStr(tData.SIME_YMD2), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(cboSimeYmd2, CStr(tData.SIME_YMD2), True, 0, 1)
                     txtKaisyuCd2.Text = tData.KAISYU_CD2
                     txtKaisyuCd2.m_Rm = tData.KAISYU_NM2
-                    ComboSelectHelper.FK04_GetComboSelectIndex(cboSimeYmd3, CStr(tData.SIME_YMD3), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(cboSimeYmd3, CStr(tData.SIME_YMD3), True, 0, 1)
                     txtKaisyuCd3.Text = tData.KAISYU_CD3
                     txtKaisyuCd3.m_Rm = tData.KAISYU_NM3
 
                     ' CHUKET_MD is split into its first two and last two characters. For example,
                     ' "0315" sets cboChuketM to "03" and cboChuketD to "15". HONKET_MD below is
                     ' split the same way.
-                    ComboSelectHelper.FK04_GetComboSelectIndex(cboChuketM, Strings.Left(tData.CHUKET_MD, 2), True, 0, 1)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(cboChuketD, Strings.Right(tData.CHUKET_MD, 2), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(cboChuketM, Strings.Left(tData.CHUKET_MD, 2), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(cboChuketD, Strings.Right(tData.CHUKET_MD, 2), True, 0, 1)
                     txtChuketKaisyuCd.Text = tData.CHUKET_KAISYU_CD
                     txtChuketKaisyuCd.m_Rm = tData.CHUKET_KAISYU_NM
 
-                    ComboSelectHelper.FK04_GetComboSelectIndex(cboHonketM, Strings.Left(tData.HONKET_MD, 2), True, 0, 1)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(cboHonketD, Strings.Right(tData.HONKET_MD, 2), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(cboHonketM, Strings.Left(tData.HONKET_MD, 2), True, 0, 1)
+                    FK04.FK04_GetComboSelectIndex(cboHonketD, Strings.Right(tData.HONKET_MD, 2), True, 0, 1)
                     txtHonketKaisyuCd.Text = tData.HONKET_KAISYU_CD
                     txtHonketKaisyuCd.m_Rm = tData.HONKET_KAISYU_NM
 
@@ -399,20 +399,20 @@ Partial Public Class CustomerEntryForm
 
                     lblSeiqSim.Text = CreateSeiqSimString(tData.SEIQ_SIM_YMD, tData.SEIQ_FL)
                     lblSeiqKakutei.Text = CreateSeiqKakuteiString(tData.SEIQ_KAKUTEI_YMD)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(cboTaxProcFl, CStr(tData.TAX_PROC_FL), True, 0, 0)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(_taxRoundingCombo, CStr(tData.TAX_HSU_FL), True, 0, 0)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(_amountRoundingCombo, CStr(tData.KNG_HSU_FL), True, 0, 0)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(cboTkaSyurui, CStr(tData.TKA_SYURUI), True, 0, 0)
+                    FK04.FK04_GetComboSelectIndex(cboTaxProcFl, CStr(tData.TAX_PROC_FL), True, 0, 0)
+                    FK04.FK04_GetComboSelectIndex(_taxRoundingCombo, CStr(tData.TAX_HSU_FL), True, 0, 0)
+                    FK04.FK04_GetComboSelectIndex(_amountRoundingCombo, CStr(tData.KNG_HSU_FL), True, 0, 0)
+                    FK04.FK04_GetComboSelectIndex(cboTkaSyurui, CStr(tData.TKA_SYURUI), True, 0, 0)
                     txtTkaKakeRate.Value = CDec(tData.TKA_KAKE_RATE)
                     txtGotantou.Text = Trim(tData.GOTANTOU)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(_invoicePrintCombo, CStr(tData.NHN_PRN_FL), True, 0, 0)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(cboSokudenFl, CStr(tData.SOKUDEN_FL), True, 0, 0)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(_sealPrintCombo, CStr(tData.SEK_PRN_FL), True, 0, 0)
+                    FK04.FK04_GetComboSelectIndex(_invoicePrintCombo, CStr(tData.NHN_PRN_FL), True, 0, 0)
+                    FK04.FK04_GetComboSelectIndex(cboSokudenFl, CStr(tData.SOKUDEN_FL), True, 0, 0)
+                    FK04.FK04_GetComboSelectIndex(_sealPrintCombo, CStr(tData.SEK_PRN_FL), True, 0, 0)
                     txtUnsouCd.Text = Trim(tData.UNSOU_CD)
                     lblUnsouRm.Text = Trim(tData.UNSOU_NM)
                     txtSoufuCd.Text = Trim(tData.SOUFU_CD)
                     lblSoufuRm.Text = Trim(tData.SOUFU_RM)
-                    ComboSelectHelper.FK04_GetComboSelectIndex(cboTesuuryoFl, CStr(tData.TESUURYO_FL), True, 0, 0)
+                    FK04.FK04_GetComboSelectIndex(cboTesuuryoFl, CStr(tData.TESUURYO_FL), True, 0, 0)
                     txtTegataSite.Value = CDec(tData.TEGATA_SITE)
                     BankAccountCodeBox.Text = Trim(tData.KOZA_CD)
                     lblKozaNm.Text = Trim(tData.KOZA_NM)
