@@ -3,7 +3,7 @@ Option Explicit On
 Imports COM.FM.LornefenFk
 
 Partial Public Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
 #Region " 変数宣言 "
 

@@ -1,7 +1,7 @@
 Option Explicit On
 
 Partial Public Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
 	''' <summary>親得意先に依存する項目を読み込み設定する</summary>
 	''' <param name="PI_OyaCd">親得意先コード</param>

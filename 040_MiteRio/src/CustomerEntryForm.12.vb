@@ -3,7 +3,7 @@ Imports FarPoint.Win.Spread
 Imports FarPoint.Win.Spread.CellType
 
 Partial Public Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
 #Region "メンバー"
 #End Region

@@ -1,5 +1,5 @@
 Partial Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
     ''' <summary>
     ''' Pairs an account code with a row index; call Initialize before use so an unset entry is

@@ -6,7 +6,7 @@ Imports FarPoint.Win.Spread
 Imports System.Data.SqlClient
 
 Partial Public Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
     'グリッドアクティブセル行列番号
 

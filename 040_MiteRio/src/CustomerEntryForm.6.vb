@@ -7,7 +7,7 @@ Imports FarPoint.Win
 '　得意先登録　主項目入力チェック Partial Class
 '****************************************************
 Partial Public Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
 #Region " 内部処理 "
 
@@ -140,12 +140,12 @@ Partial Public Class CustomerEntryForm
         Dim frmF10 As New FRM_M32_002
 
         ' The button is marked in use only while the modal search dialog is open.
-        SyoriBtnChg(CommonBaseForm.SyoriBtnIdxCom.F10, CommonBaseForm.SyoriBtnState.InUse)
+        SyoriBtnChg(FRM_COM01_001.SyoriBtnIdxCom.F10, FRM_COM01_001.SyoriBtnState.InUse)
         frmF10.ShowDialog(Me)
         frmF10.Dispose()
         frmF10 = Nothing
 
-        SyoriBtnChg(CommonBaseForm.SyoriBtnIdxCom.F10, CommonBaseForm.SyoriBtnState.CanUse)
+        SyoriBtnChg(FRM_COM01_001.SyoriBtnIdxCom.F10, FRM_COM01_001.SyoriBtnState.CanUse)
 
     End Sub
 
@@ -205,13 +205,13 @@ Partial Public Class CustomerEntryForm
                     ' same text box.
                     frmF11.txtNewTokskCd.Text = txtCd.Text
 
-                    SyoriBtnChg(CommonBaseForm.SyoriBtnIdxCom.F11, CommonBaseForm.SyoriBtnState.InUse)
+                    SyoriBtnChg(FRM_COM01_001.SyoriBtnIdxCom.F11, FRM_COM01_001.SyoriBtnState.InUse)
 
                     ' Any result other than OK leaves the displayed customer and mode unchanged.
                     If frmF11.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then
                         frmF11.Dispose()
                         frmF11 = Nothing
-                        SyoriBtnChg(CommonBaseForm.SyoriBtnIdxCom.F11, CommonBaseForm.SyoriBtnState.CanUse)
+                        SyoriBtnChg(FRM_COM01_001.SyoriBtnIdxCom.F11, FRM_COM01_001.SyoriBtnState.CanUse)
                         Exit Sub
                     End If
 
@@ -229,7 +229,7 @@ Partial Public Class CustomerEntryForm
                     frmF11.Dispose()
                     frmF11 = Nothing
 
-                    SyoriBtnChg(CommonBaseForm.SyoriBtnIdxCom.F11, CommonBaseForm.SyoriBtnState.CanUse)
+                    SyoriBtnChg(FRM_COM01_001.SyoriBtnIdxCom.F11, FRM_COM01_001.SyoriBtnState.CanUse)
 
                     Me.ActiveControl = txtNm1
                     '変更(追加)モード

@@ -1,5 +1,5 @@
 Partial Public Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
     '------------------------------------
     'グリッドの得意先コード列

@@ -4,7 +4,7 @@ Imports FarPoint.Win.Spread
 Imports GrapeCity.Win.Editors
 
 Partial Public Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
 #Region "メソッド"
     ''' <summary>

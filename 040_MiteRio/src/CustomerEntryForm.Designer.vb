@@ -1,5 +1,5 @@
 Partial Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
     Friend WithEvents pnlItiran As Panel
     Friend WithEvents _detailPanel As Panel

@@ -5,7 +5,7 @@ Imports GrapeCity.Win.Editors
 ''' 個別（_detailPanel：コードと、基本・区分分類・請求・取引条件・振込振替の各欄）、説明の行（pnlSetumei）。
 ''' </summary>
 Partial Public Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
     ''' <summary>入力欄の行の間隔</summary>
     Private Const C_ROW As Integer = 25

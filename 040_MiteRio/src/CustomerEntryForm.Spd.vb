@@ -4,7 +4,7 @@ Imports FarPoint.Win.Spread.Model
 Imports FarPoint.Win.Spread.CellType
 
 Partial Public Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
     '''=========================================================================
     '''<summary>スプレッド定義（列は enmCol の並び）</summary>

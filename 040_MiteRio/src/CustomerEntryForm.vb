@@ -7,7 +7,7 @@ Imports System.ComponentModel
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
     ''' <summary>
     ''' These are named-style keys. Any place that registers or looks up these styles must use

@@ -8,7 +8,7 @@ Imports FarPoint.Win.Spread.Model
 Imports GrapeCity.Win.Editors
 
 Partial Public Class CustomerEntryForm
-    Inherits CommonBaseForm
+    Inherits FRM_COM01_001
 
 #Region "フォーカス取得時"
     ''' <summary>
