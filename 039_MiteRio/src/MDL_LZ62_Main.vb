@@ -105,7 +105,7 @@ Module MDL_LZ62_Main
             BIKOU_3 = PI_Bikou3
         End Sub
 
-        Public Sub CopyItem(ByRef PI_Unyo As AppGlobals.gtypUnyoInfo)
+        Public Sub CopyItem(ByRef PI_Unyo As FK01.gtypUnyoInfo)
             TAN_CD = PI_Unyo.TAN_CD
             PGID = PI_Unyo.PGID
             KEY_NM = PI_Unyo.KEY_NM
@@ -156,9 +156,9 @@ Module MDL_LZ62_Main
                 System.Windows.Forms.Application.EnableVisualStyles()
                 System.Windows.Forms.Application.SetCompatibleTextRenderingDefault(False)
 
-                AppGlobals.gstrPgID = C_PG_ID
+                FK01.gstrPgID = C_PG_ID
                 '   初期処理
-                If (AppGlobals.FK01_Initialize(True, buf) <> 0) Then
+                If (FK01.FK01_Initialize(True, buf) <> 0) Then
                     ' Exit Try skips the form and FK01_Finalize, and goes straight to Finally,
                     ' which shows buf if it is not empty.
                     Exit Try
@@ -171,7 +171,7 @@ Module MDL_LZ62_Main
                     End If
                 End Using
 
-                AppGlobals.FK01_Finalize()
+                FK01.FK01_Finalize()
             End If
         Catch ex As Exception
             ' Frame 0 of a new StackTrace is Main itself, not the method that threw, so the
