@@ -1724,7 +1724,7 @@ Module TransferReport
                         .Key(2) = "入庫日"
                         .Key(3) = ""
                         .LineCount = 2
-                        If gunyKNSK_INIT_JIGYOU = AppDefinitions.genmKnskInitJigyou.LoginJigyou Then
+                        If gunyKNSK_INIT_JIGYOU = FKDef.genmKnskInitJigyou.LoginJigyou Then
                             .JigyouCd = gstrInpJigyou
                         End If
                         .AddHyoji(1, MakeCellDef("伝票No"))
@@ -1761,7 +1761,7 @@ Module TransferReport
                         .Key(2) = "出庫日"
                         .Key(3) = ""
                         .LineCount = 2
-                        If gunyKNSK_INIT_JIGYOU = AppDefinitions.genmKnskInitJigyou.LoginJigyou Then
+                        If gunyKNSK_INIT_JIGYOU = FKDef.genmKnskInitJigyou.LoginJigyou Then
                             .JigyouCd = gstrInpJigyou
                         End If
                         .AddHyoji(1, MakeCellDef("伝票No"))
@@ -1798,7 +1798,7 @@ Module TransferReport
                         .Key(2) = "入庫日"
                         .Key(3) = ""
                         .LineCount = 1
-                        If gunyKNSK_INIT_JIGYOU = AppDefinitions.genmKnskInitJigyou.LoginJigyou Then
+                        If gunyKNSK_INIT_JIGYOU = FKDef.genmKnskInitJigyou.LoginJigyou Then
                             .JigyouCd = gstrInpJigyou
                         End If
                         .AddHyoji(1, MakeCellDef("伝票No"))
@@ -1823,7 +1823,7 @@ Module TransferReport
                         .Key(2) = "出庫日"
                         .Key(3) = ""
                         .LineCount = 1
-                        If gunyKNSK_INIT_JIGYOU = AppDefinitions.genmKnskInitJigyou.LoginJigyou Then
+                        If gunyKNSK_INIT_JIGYOU = FKDef.genmKnskInitJigyou.LoginJigyou Then
                             .JigyouCd = gstrInpJigyou
                         End If
                         .AddHyoji(1, MakeCellDef("伝票No"))
@@ -1847,7 +1847,7 @@ Module TransferReport
                         .Key(1) = "振替先"
                         .Key(2) = ""
                         .Key(3) = ""
-                        If gunyKNSK_INIT_JIGYOU = AppDefinitions.genmKnskInitJigyou.LoginJigyou Then
+                        If gunyKNSK_INIT_JIGYOU = FKDef.genmKnskInitJigyou.LoginJigyou Then
                             .JigyouCd = gstrInpJigyou
                         End If
                         .SyukeiGokei = True
@@ -1861,7 +1861,7 @@ Module TransferReport
                         .Key(1) = "振替元"
                         .Key(2) = ""
                         .Key(3) = ""
-                        If gunyKNSK_INIT_JIGYOU = AppDefinitions.genmKnskInitJigyou.LoginJigyou Then
+                        If gunyKNSK_INIT_JIGYOU = FKDef.genmKnskInitJigyou.LoginJigyou Then
                             .JigyouCd = gstrInpJigyou
                         End If
                         .SyukeiGokei = True
