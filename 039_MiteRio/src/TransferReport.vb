@@ -706,7 +706,7 @@ Module TransferReport
 
         Dim intError As Integer
         Dim sqlstr As New StringBuilder
-        Dim ErrRtn As DatabaseDefinitions.Com01Err
+        Dim ErrRtn As Com01Def.Com01Err
         Dim rsUpdt As DataSet = Nothing
         Dim key_list As New List(Of String)
         Dim keynm_list As New List(Of String)
@@ -1034,7 +1034,7 @@ Module TransferReport
                 sqlstr.AppendLine(" KAISYA_CD = '" & gstrKaiCd & "' ")
                 ErrRtn = gcnnMain.RunSql(sqlstr.ToString(), intError)
 
-                If ErrRtn = DatabaseDefinitions.Com01Err.Ok And intError <> 1 Then
+                If ErrRtn = Com01Def.Com01Err.Ok And intError <> 1 Then
 
                     '運用設定テーブル追加
                     sqlstr.Length = 0
