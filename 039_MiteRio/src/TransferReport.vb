@@ -1944,11 +1944,11 @@ Module TransferReport
 
             '出力項目
             strCols = ""
-            For i As Integer = 0 To UBound(ExportSettings.gusrFK12_ColSelect)
+            For i As Integer = 0 To UBound(FK12.gusrFK12_ColSelect)
                 If strCols <> "" Then
                     strCols &= ", "
                 End If
-                strCols &= ExportSettings.gusrFK12_ColSelect(i).SqlColNm
+                strCols &= FK12.gusrFK12_ColSelect(i).SqlColNm
             Next
 
             strSQL.AppendLine("SELECT DISTINCT ")
@@ -1976,14 +1976,14 @@ Module TransferReport
             strSQL.AppendLine("H.KAISYA_CD = '" & gstrKaiCd & "' ")
             strSQL.AppendLine("ORDER BY ")
             For i As Integer = 0 To 2
-                If ExportSettings.gintFK12_SortCol(i) <> "" Then
-                    strSQL.AppendLine(ExportSettings.gintFK12_SortCol(i) & " " & ExportSettings.gstrFK12_SortType(i) & ", ")
+                If FK12.gintFK12_SortCol(i) <> "" Then
+                    strSQL.AppendLine(FK12.gintFK12_SortCol(i) & " " & FK12.gstrFK12_SortType(i) & ", ")
                 End If
             Next
             strSQL.AppendLine(" B.DATA_NO ASC ")
-            If Trim(ExportSettings.gintFK12_SortCol(0)) <> "B.LINE_NO" _
-                And Trim(ExportSettings.gintFK12_SortCol(1)) <> "B.LINE_NO" _
-                And Trim(ExportSettings.gintFK12_SortCol(2)) <> "B.LINE_NO" Then
+            If Trim(FK12.gintFK12_SortCol(0)) <> "B.LINE_NO" _
+                And Trim(FK12.gintFK12_SortCol(1)) <> "B.LINE_NO" _
+                And Trim(FK12.gintFK12_SortCol(2)) <> "B.LINE_NO" Then
                 strSQL.AppendLine(" , B.LINE_NO ASC")
             End If
 
