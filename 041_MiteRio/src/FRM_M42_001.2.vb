@@ -289,7 +289,7 @@ Partial Public Class FRM_M42_001
                                Me.txtKaisyuCd3.Name,
                                Me.txtTikuCd.Name}, True)
 
-            intRtn = FCom.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "WindowState", strBuf)
+            intRtn = Com05.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "WindowState", strBuf)
             If intRtn = 0 And strBuf <> "" Then
                 '前回と同じ大きさに戻す
                 Select Case strBuf
@@ -303,21 +303,21 @@ Partial Public Class FRM_M42_001
                     Case Me.WindowState.Minimized
                     Case Else
                         '基のサイズに戻す
-                        intRtn = FCom.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "GamenWidth", strBuf)
+                        intRtn = Com05.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "GamenWidth", strBuf)
                         If intRtn = 0 And strBuf <> "" Then
                             ' The saved text is converted to an integer implicitly; a non-numeric
                             ' value throws and is reported by the Catch below.
                             Me.Width = strBuf
                         End If
-                        intRtn = FCom.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "GamenHeight", strBuf)
+                        intRtn = Com05.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "GamenHeight", strBuf)
                         If intRtn = 0 And strBuf <> "" Then
                             Me.Height = strBuf
                         End If
-                        intRtn = FCom.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "GamenTop", strBuf)
+                        intRtn = Com05.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "GamenTop", strBuf)
                         If intRtn = 0 And strBuf <> "" Then
                             Me.Top = strBuf
                         End If
-                        intRtn = FCom.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "GamenLeft", strBuf)
+                        intRtn = Com05.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "GamenLeft", strBuf)
                         If intRtn = 0 And strBuf <> "" Then
                             Me.Left = strBuf
                         End If
@@ -333,7 +333,7 @@ Partial Public Class FRM_M42_001
                 If intRtn < 0 Then Exit Try
 
             Else
-                intRtn = FCom.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "SyokiGamen", strBuf)
+                intRtn = Com05.Com05_IniGet(gstrMyPgIniFullPath, Me.Name, "SyokiGamen", strBuf)
                 If intRtn = 0 And strBuf <> "" Then
                     '前回と同じ画面を開く
                     Select Case strBuf
@@ -390,13 +390,13 @@ Partial Public Class FRM_M42_001
         Else
             ' Settings are saved only when the close goes ahead. The bounds are saved even when
             ' maximized, but Load ignores them unless the saved state is normal.
-            Call FCom.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "SyokiGamen", CInt(m_curTaisyo))
+            Call Com05.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "SyokiGamen", CInt(m_curTaisyo))
             '現在の画面の位置とサイズを保持
-            Call FCom.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "WindowState", CInt(Me.WindowState))
-            Call FCom.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "GamenWidth", Me.Width)
-            Call FCom.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "GamenHeight", Me.Height)
-            Call FCom.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "GamenTop", Me.Top)
-            Call FCom.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "GamenLeft", Me.Left)
+            Call Com05.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "WindowState", CInt(Me.WindowState))
+            Call Com05.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "GamenWidth", Me.Width)
+            Call Com05.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "GamenHeight", Me.Height)
+            Call Com05.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "GamenTop", Me.Top)
+            Call Com05.Com05_IniSet(gstrMyPgIniFullPath, Me.Name, "GamenLeft", Me.Left)
         End If
 
     End Sub
