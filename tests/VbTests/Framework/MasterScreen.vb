@@ -127,6 +127,13 @@ Namespace Framework
             Return -1
         End Function
 
+        ''' <summary>Presses Space on the delete tick (column 1) of a row, as the user does.</summary>
+        Public Sub TickDelete(ByVal PI_Row As Integer)
+            Sheet.SetActiveCell(PI_Row, 1)
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(
+                Ctl(Of FarPoint.Win.Spread.FpSpread)("spdMaster"), New Object() {New KeyEventArgs(Keys.Space)})
+        End Sub
+
         ''' <summary>Opens the editor on a cell as entering the cell does, and gives it back.</summary>
         Public Function OpenEditor(ByVal PI_Row As Integer, ByVal PI_Col As Integer) As Control
             Run("ShowEditor", PI_Row, PI_Col)

@@ -153,10 +153,7 @@ Namespace M32
                     m_Cases.Search(scr)
                     Dim c As Integer = scr.RowOf("T32C")
                     Assert.Equal(c, scr.Sheet.RowCount - 1)
-                    ' Space on the tick of the last listed row, as the user presses it
-                    scr.Sheet.SetActiveCell(c, 1)
-                    GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(
-                        scr.Ctl(Of FarPoint.Win.Spread.FpSpread)("spdMaster"), New Object() {New KeyEventArgs(Keys.Space)})
+                    scr.TickDelete(c)
                     scr.Press(Keys.F5)
                     Assert.Empty(scr.Messages)
                 End Using
