@@ -31,7 +31,7 @@ Partial Module BalanceUpdateQueries
                 strSQL.AppendLine(" UPDATE WLZ21_SONEKI_2")
                 ' The work value is added to, not replaced. Running this again on the same rows
                 ' adds the sales a second time.
-                strSQL.AppendLine(" SET URI_KIN =WK.URI_KIN + ISNULL(URI_DATA.URI_KIN,WK.URI_KIN)")
+                strSQL.AppendLine(" SET URI_KIN =WK.URI_KIN + ISNULL(URI_DATA.URI_KIN,0)")
                 strSQL.AppendLine(" FROM")
                 strSQL.AppendLine(" WLZ21_SONEKI_2 AS WK")
                 strSQL.AppendLine("  INNER JOIN(")
