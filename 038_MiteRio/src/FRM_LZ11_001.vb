@@ -1972,8 +1972,7 @@ Public Class FRM_LZ11_001
 
             ' The preview holds the document XlsxReport1 built in PrintCommon. With preview off,
             ' it prints straight to usePrinter.
-            Dim frmPreview As New FRM_COM01_Preview(C_XLS_SHEET_NM, gstrMyTmpDirNm & "\" & "商品在庫一覧表", usePrinter)
-            Try
+            Using frmPreview As New FRM_COM01_Preview(C_XLS_SHEET_NM, gstrMyTmpDirNm & "\" & "商品在庫一覧表", usePrinter)
                 frmPreview.SetDocument(XlsxReport1.GetDocument(C_XLS_SHEET_NM))
 
                 If chkPreview.Checked = True Then
@@ -1983,10 +1982,7 @@ Public Class FRM_LZ11_001
                     'ダイレクト印刷ありの場合
                     frmPreview.PrintDirect()
                 End If
-            Finally
-                frmPreview.Dispose()
-                frmPreview = Nothing
-            End Try
+            End Using
 
         Catch ex As Exception
             Dim CurrentMethod As System.Reflection.MethodBase = (New StackTrace).GetFrame(0).GetMethod
