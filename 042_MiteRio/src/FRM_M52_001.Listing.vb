@@ -554,7 +554,7 @@ Partial Public Class FRM_M52_001
                 ' The keyword is trimmed and written back to the box. Only one of the code, Km or
                 ' name patterns is set, chosen by the radio buttons, and name is the default.
                 Dim strJoken As String = Trim(txtJoken.Text)
-                Me.Invoke(New Action(Of String)(AddressOf SetJokenText), strJoken)
+                Me.Invoke(New MethodInvoker(Sub() txtJoken.Text = strJoken))
                 If txtJoken.Text <> "" Then
                     If radSearchCd.Checked Then
                         .Cd_Like = txtJoken.Text
@@ -598,10 +598,6 @@ Partial Public Class FRM_M52_001
     ''' </summary>
     Private Sub bgWorkerHyoji_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bgWorkerHyoji.ProgressChanged
 
-    End Sub
-
-    Private Sub SetJokenText(ByVal PI_Text As String)
-        txtJoken.Text = PI_Text
     End Sub
 
 
