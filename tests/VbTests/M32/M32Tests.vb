@@ -145,21 +145,17 @@ Namespace M32
 
         <Fact>
         Public Sub AUserWhoMayDeleteButNotEditOrAddDeletesTheLastListedCustomer()
-            Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@KAISYA_CD, 'T32X', 'M32', 9)")
-            Dim inpMan As String = FK01.gstrInpMan
-            FK01.gstrInpMan = "T32X"
-            Try
-                Using scr As M32Screen = Open()
-                    m_Cases.Search(scr)
-                    Dim c As Integer = scr.RowOf("T32C")
-                    Assert.Equal(c, scr.Sheet.RowCount - 1)
-                    scr.TickDelete(c)
-                    scr.Press(Keys.F5)
-                    Assert.Empty(scr.Messages)
-                End Using
-            Finally
-                FK01.gstrInpMan = inpMan
-            End Try
+            AsUser("T32X", "M32", 9,
+                Sub()
+                    Using scr As M32Screen = Open()
+                        m_Cases.Search(scr)
+                        Dim c As Integer = scr.RowOf("T32C")
+                        Assert.Equal(c, scr.Sheet.RowCount - 1)
+                        scr.TickDelete(c)
+                        scr.Press(Keys.F5)
+                        Assert.Empty(scr.Messages)
+                    End Using
+                End Sub)
             Assert.Null(Toksk("T32C", "TOKSK_CD"))
         End Sub
 

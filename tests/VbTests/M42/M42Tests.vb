@@ -152,22 +152,18 @@ Namespace M42
 
         <Fact>
         Public Sub AUserWhoMayDeleteButNotEditOrAddDeletesTheLastListedSupplier()
-            Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@KAISYA_CD, 'T42X', 'M42', 9)")
-            Dim inpMan As String = FK01.gstrInpMan
-            FK01.gstrInpMan = "T42X"
-            Try
-                Using scr As M42Screen = Open()
-                    m_Cases.Search(scr)
-                    Dim c As Integer = scr.RowOf("T42C")
-                    Assert.Equal(c, scr.Sheet.RowCount - 1)
-                    Assert.True(scr.Sheet.Cells(c, 3).Locked)
-                    scr.TickDelete(c)
-                    scr.Press(Keys.F5)
-                    Assert.Empty(scr.Messages)
-                End Using
-            Finally
-                FK01.gstrInpMan = inpMan
-            End Try
+            AsUser("T42X", "M42", 9,
+                Sub()
+                    Using scr As M42Screen = Open()
+                        m_Cases.Search(scr)
+                        Dim c As Integer = scr.RowOf("T42C")
+                        Assert.Equal(c, scr.Sheet.RowCount - 1)
+                        Assert.True(scr.Sheet.Cells(c, 3).Locked)
+                        scr.TickDelete(c)
+                        scr.Press(Keys.F5)
+                        Assert.Empty(scr.Messages)
+                    End Using
+                End Sub)
             Assert.Null(Sirsk("T42C", "SIRSK_CD"))
         End Sub
 

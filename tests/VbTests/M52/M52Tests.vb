@@ -171,21 +171,17 @@ Namespace M52
 
         <Fact>
         Public Sub F5_ByAUserWhoMayDeleteButNotEditOrAddDeletesTheLastListedProduct()
-            Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@KAISYA_CD, 'M52TX', 'M52', 9)")
-            Dim inpMan As String = FK01.gstrInpMan
-            FK01.gstrInpMan = "M52TX"
-            Try
-                Using scr As M52Screen = Open()
-                    SearchM52T(scr)
-                    Dim c As Integer = scr.RowOf("M52TC")
-                    Assert.Equal(c, scr.Sheet.RowCount - 1)
-                    scr.ClickCheck(c, 2)
-                    scr.Press(Keys.F5)
-                    Assert.Empty(scr.Messages)
-                End Using
-            Finally
-                FK01.gstrInpMan = inpMan
-            End Try
+            AsUser("M52TX", "M52", 9,
+                Sub()
+                    Using scr As M52Screen = Open()
+                        SearchM52T(scr)
+                        Dim c As Integer = scr.RowOf("M52TC")
+                        Assert.Equal(c, scr.Sheet.RowCount - 1)
+                        scr.ClickCheck(c, 2)
+                        scr.Press(Keys.F5)
+                        Assert.Empty(scr.Messages)
+                    End Using
+                End Sub)
             Assert.Null(Hin("M52TC", "HIN_NM"))
         End Sub
 
