@@ -639,20 +639,15 @@ Partial Public Class FRM_M42_001
 
         ' e.Result starts at -255. If KousinSirsk throws, the exception is passed on, so e.Error
         ' is set and RunWorkerCompleted reports it instead of reading e.Result.
-        Try
-            '非同期処理結果の初期値を設定
-            e.Result = -255
-            Dim nRet As Integer = -255
+        '非同期処理結果の初期値を設定
+        e.Result = -255
+        Dim nRet As Integer = -255
 
-            '更新処理
-            nRet = KousinSirsk()
+        '更新処理
+        nRet = KousinSirsk()
 
-            '更新処理成否を結果として保存
-            e.Result = nRet
-
-        Catch ex As System.Exception
-            Throw
-        End Try
+        '更新処理成否を結果として保存
+        e.Result = nRet
 
     End Sub
     ''' <summary>
