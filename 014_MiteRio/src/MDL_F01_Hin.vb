@@ -1206,6 +1206,7 @@ Module MDL_F01_Hin
                   & "     値 = " & dataStr
               Exit Try
             End If
+            PO_Struct.TANKA_FL = CInt(dataStr)
             '得意先コード
           Case MyId.TOKSK_CD
             If dataStr <> "" Then

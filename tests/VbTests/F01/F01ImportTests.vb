@@ -140,10 +140,10 @@ Namespace F01
             hin.CD = "F01H1" : hin.NM1 = "元の品" : hin.RM = "元" : hin.ZAIKO_YOUHI = FKDef.genmZaikoYouhi.NotNeed
             Dim msg As String = ""
             Assert.True(New CLS_M52_Hin(FK01.gcnnMain).FncInsert(hin, True, msg) = 0, msg)
-            Dim file As String = WriteFile("hin.txt", "コード" & vbTab & "品名" & vbTab & "備考2",
-                                           "F01H1" & vbTab & "更新後の品" & vbTab & "備考の二",
-                                           "F01H2" & vbTab & "新規の品" & vbTab & "")
-            Dim texts = RunImport("radHin", file, {"品名", "備考2"}, DialogResult.Yes, DialogResult.OK)
+            Dim file As String = WriteFile("hin.txt", "コード" & vbTab & "品名" & vbTab & "備考2" & vbTab & "単価区分",
+                                           "F01H1" & vbTab & "更新後の品" & vbTab & "備考の二" & vbTab & "0",
+                                           "F01H2" & vbTab & "新規の品" & vbTab & "" & vbTab & "2")
+            Dim texts = RunImport("radHin", file, {"品名", "備考2", "単価区分"}, DialogResult.Yes, DialogResult.OK)
 
             Assert.Contains("追加　1 件", texts.Last())
             Assert.Contains("更新　1 件", texts.Last())
@@ -152,6 +152,8 @@ Namespace F01
             ' New products take the default tax classes A2 / Q2.
             Assert.Equal("A2", Value("M52_HIN", "KAZEI_URICD", "HIN_CD", "F01H2"))
             Assert.Equal("Q2", Value("M52_HIN", "KAZEI_SIRCD", "HIN_CD", "F01H2"))
+            ' The price-type column is stored as given (2: by weight).
+            Assert.Equal(2, CInt(Value("M52_HIN", "TANKA_FL", "HIN_CD", "F01H2")))
             Assert.Equal(1, Count("MR52_HIN_LOG", "HIN_CD = @p0", "F01H2"))
         End Sub
 
