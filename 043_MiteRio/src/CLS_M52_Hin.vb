@@ -1597,8 +1597,8 @@ Public Class CLS_M52_Hin
 
             For i = 0 To ds.Tables(0).Rows.Count - 1
                 ' Rows arrive sorted by HIN_CD, so all warehouse rows of one product sit next
-                ' to each other. A new HIN_CD starts a new entry, and any other row belongs to
-                ' the entry added last. Without that ORDER BY, one product would be split
+                ' to each other. A new HIN_CD starts a new entry, and every row's warehouse
+                ' goes to the entry added last. Without that ORDER BY, one product would be split
                 ' across several list entries.
                 If i = 0 Or (i <> 0 And (strOut.CD <> CType(ds.Tables(0).Rows(i).Item("HIN_CD"), String))) Then
                     ' SetToStruct calls Initialize first, which gives strOut new lists. This
@@ -1607,17 +1607,16 @@ Public Class CLS_M52_Hin
                     SetToStruct(ds.Tables(0).Rows(i), strOut)
                     ' gtypHin is a Structure, so Add stores a copy of strOut. The copy's
                     ' TrkSoukoCd and TrkSoukoRm still point to the same List objects as
-                    ' strOut. Appending to strOut's lists in the Else branch therefore also
-                    ' fills the entry already stored in PO_DataList.
+                    ' strOut. Appending to strOut's lists below therefore also fills the
+                    ' entry already stored in PO_DataList.
                     PO_DataList.Add(strOut)
-                Else
-                    With ds.Tables(0)
-                        ' The SOHN_ columns exist only because FncMakeSqlRead was called with
-                        ' True.
-                        strOut.TrkSoukoCd.Add(CType(.Rows(i).Item("SOHN_SOUKO_CD"), String))
-                        strOut.TrkSoukoRm.Add(CType(.Rows(i).Item("SOHN_SOUKO_RM"), String))
-                    End With
                 End If
+                With ds.Tables(0)
+                    ' The SOHN_ columns exist only because FncMakeSqlRead was called with
+                    ' True.
+                    strOut.TrkSoukoCd.Add(CType(.Rows(i).Item("SOHN_SOUKO_CD"), String))
+                    strOut.TrkSoukoRm.Add(CType(.Rows(i).Item("SOHN_SOUKO_RM"), String))
+                End With
             Next
 
             ds.Dispose()

@@ -7,8 +7,8 @@ Namespace MstCls
     ''' The master classes of MiteRio.MstCls (043) on the stand-in database: a customer read with its
     ''' names and billing parent, insert with its history row, update against a row changed by
     ''' another (-100), delete of a customer in use, a supplier's fields through insert, read and
-    ''' update, the pre-registration check, and the product class's case-only duplicate and remarks.
-    ''' Codes MCT*, MCS*, MCH*, category MCB1, collection method MCK.
+    ''' update, the pre-registration check, and the product class's case-only duplicate, remarks and
+    ''' read with warehouses. Codes MCT*, MCS*, MCH*, category MCB1, collection method MCK, warehouses MCW*.
     ''' </summary>
     Public Class MasterClassTests
         Implements IDisposable
@@ -32,7 +32,8 @@ Namespace MstCls
                                        New String() {"M54_TOKSK_HIN_TNK", "TOKSK_CD", "MCT%"}, New String() {"D11_URI_HD", "TOKSK_CD", "MCT%"},
                                        New String() {"M42_SIRSK", "SIRSK_CD", "MCS%"}, New String() {"MR42_SIRSK_LOG", "SIRSK_CD", "MCS%"},
                                        New String() {"M52_HIN", "HIN_CD", "MCH%"}, New String() {"MR52_HIN_LOG", "HIN_CD", "MCH%"},
-                                       New String() {"M31_TOKSK_BNR", "TOKSK_BNR_CD", "MCB%"}, New String() {"M23_KAISYU", "KAISYU_CD", "MCK%"}}
+                                       New String() {"M31_TOKSK_BNR", "TOKSK_BNR_CD", "MCB%"}, New String() {"M23_KAISYU", "KAISYU_CD", "MCK%"},
+                                       New String() {"M53_SOUKO_HIN", "HIN_CD", "MCH%"}, New String() {"M50_SOUKO", "SOUKO_CD", "MCW%"}}
                 Exec("DELETE FROM " & t(0) & " WHERE " & t(1) & " LIKE @p0 AND KAISYA_CD = @KAISYA_CD", t(2))
             Next
         End Sub
@@ -208,6 +209,28 @@ Namespace MstCls
             Dim log As DataTable = Rows("SELECT BIKOU3, JUR_HISSU_FL FROM MR52_HIN_LOG WHERE HIN_CD = 'MCHa' AND KAISYA_CD = @KAISYA_CD ORDER BY LOG_FL")
             Assert.Equal({"三", "三", "三の改"}, log.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("BIKOU3"))).ToArray())
             Assert.Equal(1, CInt(log.Rows(2)("JUR_HISSU_FL")))
+        End Sub
+
+        <Fact>
+        Public Sub Product_WithWarehousesListsEveryStockRowOfEachProduct()
+            Dim cls As New CLS_M52_Hin(FK01.gcnnMain)
+            Dim msg As String = ""
+            For Each cd As String In {"MCHw", "MCHx"}
+                Dim hin As CLS_M52_Hin.gtypHin = Nothing
+                hin.Initialize()
+                hin.CD = cd : hin.NM1 = "品" : hin.RM = "品" : hin.ZAIKO_YOUHI = FKDef.genmZaikoYouhi.NotNeed
+                Assert.True(cls.FncInsert(hin, True, msg) = 0, msg)
+            Next
+            Exec("INSERT INTO M50_SOUKO (KAISYA_CD, SOUKO_CD, SOUKO_RM, SIYO_KBN) VALUES (@KAISYA_CD, 'MCW1', N'第一', 1), (@KAISYA_CD, 'MCW2', N'第二', 1)")
+            Exec("INSERT INTO M53_SOUKO_HIN (KAISYA_CD, SOUKO_CD, HIN_CD) VALUES (@KAISYA_CD, 'MCW1', 'MCHw'), (@KAISYA_CD, 'MCW2', 'MCHw'), (@KAISYA_CD, 'MCW2', 'MCHx')")
+
+            cls.m_Joken.Cd1 = "MCHw" : cls.m_Joken.Cd2 = "MCHx"
+            Dim lst As New List(Of CLS_M52_Hin.gtypHin)
+            Assert.True(cls.GetHinWithSouko(lst, msg) = 0, msg)
+            Assert.Equal({"MCHw", "MCHx"}, lst.Select(Function(h) h.CD).ToArray())
+            Assert.Equal({"MCW1", "MCW2"}, lst(0).TrkSoukoCd.ToArray())
+            Assert.Equal({"第一", "第二"}, lst(0).TrkSoukoRm.ToArray())
+            Assert.Equal({"MCW2"}, lst(1).TrkSoukoCd.ToArray())
         End Sub
 
     End Class
