@@ -836,7 +836,7 @@ Public Class FRM_LZ31_001
                                 '実地棚卸数
                                 .Cells(iRow, enmCol.Z_Sur).Value = m_ds.Tables(i).Rows(cntRow)("Z_SUR")
                                 '差異数
-                                .Cells(iRow, enmCol.Sai_Sur).Value = CInt(m_ds.Tables(i).Rows(cntRow)("SAI_SUR")) * -1
+                                .Cells(iRow, enmCol.Sai_Sur).Value = CDec(m_ds.Tables(i).Rows(cntRow)("SAI_SUR")) * -1
                                 '備考
                                 .Cells(iRow, enmCol.Bikou).Value = m_ds.Tables(i).Rows(cntRow)("BIKOU")
                                 'マーク
@@ -1355,7 +1355,7 @@ Public Class FRM_LZ31_001
                             xlsRep.Cell("**実地棚卸数量", 0, outRow).Value = rcvTbl.Rows(cntRow)("Z_SUR")
                             ' Same sign flip as the grid, so a stored SAI_SUR of 3 prints as -3
                             ' and screen and print agree.
-                            xlsRep.Cell("**差異数量", 0, outRow).Value = CInt(rcvTbl.Rows(cntRow)("SAI_SUR")) * -1
+                            xlsRep.Cell("**差異数量", 0, outRow).Value = CDec(rcvTbl.Rows(cntRow)("SAI_SUR")) * -1
                             'EXCELテンプレート備考は、数量の右に
                             xlsRep.Cell("**備考", 0, outRow).Value = rcvTbl.Rows(cntRow)("BIKOU")
 

@@ -24,7 +24,7 @@ Namespace LZ31
 
         Public Sub New()
             StartSession()
-            m_Restore = KeepGlobals("gstrPgID", "gstrPgNm", "gstrMyPgIniFullPath", "gstrTanmatu")
+            m_Restore = KeepGlobals("gstrPgID", "gstrPgNm", "gstrMyPgIniFullPath", "gstrTanmatu", "gKetaSUR_SYOSU_DISP", "gstrFmtSurSyosuDisp")
             FK01.gstrPgID = "LZ31"
             FK01.gstrPgNm = "棚卸リスト"
             FK01.gstrMyPgIniFullPath = m_Ini
@@ -214,6 +214,22 @@ Namespace LZ31
                     Assert.Equal(16D, ws.Cell("D11").GetValue(Of Decimal)())
                     ' The mark as the grid shows it: the checked row only, not the warehouse total.
                     Assert.Equal(New String() {"○", "", "", ""}, {"H8", "H9", "H10", "H11"}.Select(Function(c) ws.Cell(c).GetString()).ToArray())
+                End Using
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub AFractionalDifferenceKeepsItsDecimalsOnScreenAndInPrint()
+            ' Quantities shown with one decimal; the count slip holds 2.5.
+            FK01.gKetaSUR_SYOSU_DISP = 1
+            FK01.gstrFmtSurSyosuDisp = "#,##0.0"
+            Exec("UPDATE D42_NYUSYU_BD SET SUR = 2.5 WHERE DATA_NO = 9731001 AND KAISYA_CD = @KAISYA_CD")
+            Using scr As ReportScreen = Open()
+                Conditions(scr, 1, "TX31")
+                scr.Press(Keys.F1)
+                Assert.Equal("-2.5", scr.Sheet.Cells(0, 3).Text)
+                Using wb As New XLWorkbook(scr.PrintF10("棚卸リスト"))
+                    Assert.Equal("-2.5", wb.Worksheet(1).Cell("E8").GetFormattedString())
                 End Using
             End Using
         End Sub
