@@ -136,7 +136,8 @@ Partial Public Class CustomerEntryForm
 
                 ' The trimmed text is written back to the box, so a condition of only spaces
                 ' counts as empty and sets no Like field.
-                Me.txtJoken.Text = Trim(Me.txtJoken.Text)
+                Dim strJoken As String = Trim(Me.txtJoken.Text)
+                Me.Invoke(New MethodInvoker(Sub() Me.txtJoken.Text = strJoken))
                 If (Me.txtJoken.Text <> "") Then
                     ' Only one Like field is set. The name search applies whenever neither the
                     ' code nor the Km option is chosen.

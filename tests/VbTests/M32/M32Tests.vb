@@ -112,6 +112,11 @@ Namespace M32
         End Sub
 
         <Fact>
+        Public Sub F1SearchWritesTheTrimmedConditionBackOnTheScreensThread()
+            m_Cases.SearchWritesTheTrimmedKeywordBackOnTheScreensThread()
+        End Sub
+
+        <Fact>
         Public Sub F5SavesTheListsAddedChangedAndDeletedRowsWithTheirHistory()
             m_Cases.ListSaveWritesTheRowsWithTheirHistory("月締 締１=20日締め 回収方法:T3201")
         End Sub

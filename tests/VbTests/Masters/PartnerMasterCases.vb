@@ -81,6 +81,28 @@ Namespace Masters
         End Function
 
         ''' <summary>
+        ''' F1 with the keyword between spaces while the controls refuse a call from another thread, as
+        ''' under a debugger: the search runs and the box shows the trimmed keyword.
+        ''' </summary>
+        Public Sub SearchWritesTheTrimmedKeywordBackOnTheScreensThread()
+            Dim check As Boolean = Control.CheckForIllegalCrossThreadCalls
+            Control.CheckForIllegalCrossThreadCalls = True
+            Try
+                Using scr As MasterScreen(Of TForm) = Open()
+                    If scr.Ctl(Of Panel)(DetailPanel).Visible Then scr.Press(Keys.F8)
+                    scr.Ctl(Of RadioButton)("radSearchCd").Checked = True
+                    scr.Ctl(Of Control)("txtJoken").Text = "  " & Pfx & " "
+                    scr.Press(Keys.F1)
+                    Assert.Empty(scr.Messages)
+                    Assert.Equal(Pfx, scr.Ctl(Of Control)("txtJoken").Text)
+                    Assert.True(scr.RowOf(Pfx & "B") >= 0)
+                End Using
+            Finally
+                Control.CheckForIllegalCrossThreadCalls = check
+            End Try
+        End Sub
+
+        ''' <summary>
         ''' F5 of the list writes A's new name, deletes C and adds N with A as its parent, each with its
         ''' history. PI_SimeText, when given, is the closing text N takes from A.
         ''' </summary>
