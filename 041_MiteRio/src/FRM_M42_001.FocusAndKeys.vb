@@ -524,7 +524,8 @@ Partial Public Class FRM_M42_001
                 End If
                 ' The trimmed text is written back so the box shows exactly what was searched.
                 ' Blank text applies no text filter at all.
-                Me.txtJoken.Text = Trim(Me.txtJoken.Text)
+                Dim strJoken As String = Trim(Me.txtJoken.Text)
+                Me.Invoke(New MethodInvoker(Sub() Me.txtJoken.Text = strJoken))
                 If Me.txtJoken.Text <> "" Then
                     ' Only one of code, kana or name is used. When neither the code nor the kana
                     ' radio is checked, the text is searched as a name.

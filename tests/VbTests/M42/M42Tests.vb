@@ -99,6 +99,11 @@ Namespace M42
         End Sub
 
         <Fact>
+        Public Sub F1SearchWritesTheTrimmedConditionBackOnTheScreensThread()
+            m_Cases.SearchWritesTheTrimmedKeywordBackOnTheScreensThread()
+        End Sub
+
+        <Fact>
         Public Sub F5SavesTheListsAddedChangedAndDeletedRowsWithTheirHistory()
             m_Cases.ListSaveWritesTheRowsWithTheirHistory()
         End Sub
