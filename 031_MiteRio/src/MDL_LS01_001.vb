@@ -172,13 +172,14 @@ Module MDL_LS01_001
             ' they are kept.
             If m_Joken.Hyoji_1.Count > 0 Then
                 i = m_Joken.Hyoji_1.Count - 1
-                Do
+                Do While i >= 0
                     If m_Joken.LineCount = 1 Then
                         If m_Joken.Hyoji_1(i).JpnNm = "" Then
                             m_Joken.Hyoji_1.RemoveAt(i)
                             ' With one-line output the second row is not used, so it is emptied
                             ' here.
                             m_Joken.Hyoji_2.Clear()
+                            i -= 1
                             Continue Do
                         End If
                     Else
@@ -187,6 +188,7 @@ Module MDL_LS01_001
                         If m_Joken.Hyoji_1(i).JpnNm = "" And m_Joken.Hyoji_2(i).JpnNm = "" Then
                             m_Joken.Hyoji_1.RemoveAt(i)
                             m_Joken.Hyoji_2.RemoveAt(i)
+                            i -= 1
                             Continue Do
                         End If
                     End If

@@ -139,6 +139,29 @@ Namespace LS01
             End Using
         End Sub
 
+        ''' <summary>Trailing columns whose heading (a product class left unnamed in the settings) is blank are dropped</summary>
+        <Fact>
+        Public Sub ASavedLayoutDropsTheTrailingColumnsWithABlankHeading()
+            Exec("INSERT INTO C15_UNYO (KAISYA_CD, PG_ID, TAN_CD, UNYO_KEY, KEY_NM, UNYO_VAL) VALUES " &
+                 "(@KAISYA_CD, 'LS01', '', 'Joken9801_JokenNm', '条件名', 'TS01列'), (@KAISYA_CD, 'LS01', '', 'Joken9801_Key1', '並べ替え順1', '発注No'), " &
+                 "(@KAISYA_CD, 'LS01', '', 'Joken9801_LineCount', '出力形式', '1'), (@KAISYA_CD, 'LS01', '', 'Joken9801_Hyoji_1', '表示項目１行目', '発注No,行No,商品分類１,商品分類２')")
+            Dim bnr() As String = {FK01.gstrHIN_BNR1, FK01.gstrHIN_BNR2}
+            FK01.gstrHIN_BNR1 = ""
+            FK01.gstrHIN_BNR2 = ""
+            Try
+                Using scr As ReportScreen = New ReportScreen(Function() New FRM_LS01_001())
+                    ListProgram.Layout(scr, "TS01列", "20250301", "20250331")
+                    ListProgram.Condition(scr, "生産No", "9801801", "9801801")
+                    scr.Press(Keys.F1)
+                    Assert.Empty(scr.Messages)
+                    Assert.Equal({"9801001|1"}, ListProgram.GridRows(scr))
+                End Using
+            Finally
+                FK01.gstrHIN_BNR1 = bnr(0)
+                FK01.gstrHIN_BNR2 = bnr(1)
+            End Try
+        End Sub
+
         <Fact>
         Public Sub F9WritesTheChosenColumnsSortedByWhatIsStillToCome()
             Dim out As String = Path.Combine(Path.GetTempPath(), "LS01Tests.csv")
