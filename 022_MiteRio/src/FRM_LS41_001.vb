@@ -740,11 +740,11 @@ Public Class FRM_LS41_001
             m_Joken.SubJokenSuii.monSimYmd.Clear()
             m_Joken.SubJokenSuii.setlYmd.Clear()
             Dim dtWork As DateTime = Com06_ToDate(m_Joken.KikanFr, DATESTR_TYPE.YMD)
-            ' Walks month by month from KikanFr, for at most 24 months. For each month it records
-            ' the monthly closing date and the settlement date. Example: 202404 to 202406 gives
-            ' three entries (Apr, May, Jun), and siteiTukisu becomes 2 when June reaches KikanTo.
-            ' If KikanTo is not reached within 24 months, siteiTukisu keeps its previous value.
-            For i = 1 To 24
+            ' Walks month by month from KikanFr, for at most 25 months (the period check allows
+            ' KikanTo two years on from KikanFr). For each month it records the monthly closing
+            ' date and the settlement date. Example: 202404 to 202406 gives three entries (Apr,
+            ' May, Jun), and siteiTukisu becomes 2 when June reaches KikanTo.
+            For i = 1 To 25
                 If FK01_CalcMonSimYmd(dtWork.ToString("yyyyMMdd", System.Globalization.DateTimeFormatInfo.InvariantInfo), strSimYmd) < 0 Then
                     strMSGTITLE = "月次締切日の算出に失敗しました"
                     Exit Try

@@ -180,6 +180,18 @@ Namespace LS41
             End Using
         End Sub
 
+        ''' <summary>The longest trend the period check lets through, two years on from the first month, shows all its 25 months</summary>
+        <Fact>
+        Public Sub TrendOfTwoYearsShowsTheLastMonthToo()
+            Using scr As ReportScreen = Open()
+                Conditions(scr, 1, 0, "201804", "202004", "TB41")
+                scr.Press(Keys.F1)
+                Assert.Empty(scr.Messages)
+                Assert.Equal(New String() {"2018年04月度", "2020年04月度", "合計"},
+                             New Integer() {6, 30, 31}.Select(Function(c) scr.Sheet.ColumnHeader.Cells(0, c).Text).ToArray())
+            End Using
+        End Sub
+
         <Fact>
         Public Sub TrendByProductClassGivesASheetForEachClass()
             Using scr As ReportScreen = Open()
