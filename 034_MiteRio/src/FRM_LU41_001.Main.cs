@@ -457,7 +457,7 @@ namespace MiteRio
         }
 
         /// <summary>
-        /// 推移表の条件：月度ごとの月次締日・決算年月日・前年の締日・期首からの月数（最大 24 か月）を求め、データを読む。
+        /// 推移表の条件：月度ごとの月次締日・決算年月日・前年の締日・期首からの月数（最大 25 か月）を求め、データを読む。
         /// </summary>
         private int GetSuiiData()
         {
@@ -476,7 +476,7 @@ namespace MiteRio
                 jk.SubJokenSuii.zenSimYmd.Clear();
                 jk.SubJokenSuii.keikaTukisu.Clear();
                 DateTime dtWork = DateTime.ParseExact(jk.KikanFr, "yyyyMMdd", CultureInfo.InvariantCulture);
-                for (int i = 1; i <= 24; i++)
+                for (int i = 1; i <= 25; i++)
                 {
                     string ymd = dtWork.ToString("yyyyMMdd", CultureInfo.InvariantCulture), sim = "", setl = "";
                     if (FK01.FK01_CalcMonSimYmd(ymd, ref sim) < 0)

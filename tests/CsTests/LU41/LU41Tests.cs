@@ -210,6 +210,19 @@ namespace MiteRio.Tests.LU41
             }
         }
 
+        /// <summary>The longest trend the period check lets through, two years on from the first month, shows all its 25 months</summary>
+        [Fact]
+        public void TrendOfTwoYearsShowsTheLastMonthToo()
+        {
+            using (SlipScreen<FRM_LU41_001> scr = Open(1, 0, "201606", "201806"))
+            {
+                Search(scr);
+                Assert.Empty(scr.Messages);
+                // code, name, sales, item, 25 months, total, average
+                Assert.Equal(4 + 25 + 2, Rows(scr.Get<FpSpread>("spdMain").ActiveSheet).First(r => r.StartsWith("TC41A|")).Split('|').Length);
+            }
+        }
+
         [Fact]
         public void F1ChecksTheTrendsItemsAndSaysWhenNothingWasSold()
         {
