@@ -145,7 +145,7 @@ Namespace LS01
             Exec("INSERT INTO C15_UNYO (KAISYA_CD, PG_ID, TAN_CD, UNYO_KEY, KEY_NM, UNYO_VAL) VALUES " &
                  "(@KAISYA_CD, 'LS01', '', 'Joken9801_JokenNm', '条件名', 'TS01列'), (@KAISYA_CD, 'LS01', '', 'Joken9801_Key1', '並べ替え順1', '発注No'), " &
                  "(@KAISYA_CD, 'LS01', '', 'Joken9801_LineCount', '出力形式', '1'), (@KAISYA_CD, 'LS01', '', 'Joken9801_Hyoji_1', '表示項目１行目', '発注No,行No,商品分類１,商品分類２')")
-            Dim bnr() As String = {FK01.gstrHIN_BNR1, FK01.gstrHIN_BNR2}
+            Dim restore As Action = KeepGlobals("gstrHIN_BNR1", "gstrHIN_BNR2")
             FK01.gstrHIN_BNR1 = ""
             FK01.gstrHIN_BNR2 = ""
             Try
@@ -157,8 +157,7 @@ Namespace LS01
                     Assert.Equal({"9801001|1"}, ListProgram.GridRows(scr))
                 End Using
             Finally
-                FK01.gstrHIN_BNR1 = bnr(0)
-                FK01.gstrHIN_BNR2 = bnr(1)
+                restore()
             End Try
         End Sub
 

@@ -50,11 +50,11 @@ Namespace Masters
             Return Count("MR" & Tbl.Substring(1) & "_LOG", PI_Where)
         End Function
 
-        ''' <summary>The list view searched for the codes with Pfx</summary>
-        Public Sub Search(ByVal PI_Scr As MasterScreen(Of TForm))
+        ''' <summary>The list view searched for the codes with Pfx, or with PI_Joken as typed when given</summary>
+        Public Sub Search(ByVal PI_Scr As MasterScreen(Of TForm), Optional ByVal PI_Joken As String = Nothing)
             If PI_Scr.Ctl(Of Panel)(DetailPanel).Visible Then PI_Scr.Press(Keys.F8)
             PI_Scr.Ctl(Of RadioButton)("radSearchCd").Checked = True
-            PI_Scr.Ctl(Of Control)("txtJoken").Text = Pfx
+            PI_Scr.Ctl(Of Control)("txtJoken").Text = If(PI_Joken, Pfx)
             PI_Scr.Press(Keys.F1)
         End Sub
 
@@ -89,10 +89,7 @@ Namespace Masters
             Control.CheckForIllegalCrossThreadCalls = True
             Try
                 Using scr As MasterScreen(Of TForm) = Open()
-                    If scr.Ctl(Of Panel)(DetailPanel).Visible Then scr.Press(Keys.F8)
-                    scr.Ctl(Of RadioButton)("radSearchCd").Checked = True
-                    scr.Ctl(Of Control)("txtJoken").Text = "  " & Pfx & " "
-                    scr.Press(Keys.F1)
+                    Search(scr, "  " & Pfx & " ")
                     Assert.Empty(scr.Messages)
                     Assert.Equal(Pfx, scr.Ctl(Of Control)("txtJoken").Text)
                     Assert.True(scr.RowOf(Pfx & "B") >= 0)
